@@ -1,0 +1,18 @@
+namespace Z_Video_Help.My {
+    using Microsoft.VisualBasic;
+    
+    
+    /// <summary>
+    /// Предоставляет свойства для доступа к различным элементам компьютера, таким как принтеры, файловая система и местоположения в сети.
+    /// </summary>
+    [global::System.CodeDom.Compiler.GeneratedCodeAttribute("MyTemplate", "11.0.0.0")]
+    [global::System.ComponentModel.EditorBrowsableAttribute(global::System.ComponentModel.EditorBrowsableState.Never)]
+    internal class MyComputer : global::Microsoft.VisualBasic.Devices.Computer {
+        
+        [global::System.Diagnostics.DebuggerHiddenAttribute()]
+        [global::System.ComponentModel.EditorBrowsableAttribute(global::System.ComponentModel.EditorBrowsableState.Never)]
+        public MyComputer() : 
+                base() {
+        }
+    }
+}

@@ -1,0 +1,19 @@
+Public Class Form1
+
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
+        ' Any error here, such as a missing executable, is silently ignored.
+        On Error Resume Next
+        Dim folder As Object
+        ' Install folder is read from the per-user VB settings store.
+        folder = GetSetting("ZaldaTra", "Startup", "Disk", "")
+        Shell(folder & "\san\prof\Papka.exe", AppWinStyle.NormalFocus)
+    End Sub
+
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Form1.ActiveForm.Show()
+    End Sub
+End Class

@@ -1,0 +1,213 @@
+Module Nastr
+    Public Const PiValue As Double = 3.14159265358979
+    Public DirR, Names As String
+    Public cmd, SecondaryConnectionString, CoConnectionString, sql, SecondarySqlText, CoSqlText As String
+    Public MainConnection, SecondaryConnection, CoConnection, ThirdConnection, FourthConnection, FifthConnection As ADODB.Connection
+    Public MainRecordset, SecondaryRecordset As ADODB.Recordset
+    Public ObjectCount As Integer
+    Public CoRecordset As ADODB.Recordset
+    Public Disk, FolderWork As String
+    Public SeparatorCheckStage As Integer
+
+    Public ObjectList(99) As String
+    Public Formaty(3) As String
+
+    '-----------------Çàãðóçêà Íàñòðîåê Ïëàãèíà ñàïð------------------------------------------------
+    Sub Nastroyka()
+
+        Dim i As Integer
+        Dim punkt, Tochka, k1, a, NO, g As String
+        Dim Zap
+        ' Str always writes a period as the decimal separator, while CSng parses with the current
+        ' system settings, so this conversion fails when the system separator is not a dot.
+        a = Str(0.8)
+        SeparatorCheckStage = 44
+        On Error GoTo 1
+        Zap = CSng(a)
+        SeparatorCheckStage = 46
+1:      GoTo 3
+3:      On Error GoTo 0
+        GoTo 5
+5:
+        ' The routine stops before any settings are read when the separator check failed.
+        If SeparatorCheckStage = 44 Then
+            NO = (MsgBox("В системе разделитель дробной и целой частей числа должна быть точка" & vbCrLf &
+                         "См.документ Установка ИНЖКАД на компьютере" & vbCrLf & "Задача снимается с выполнения", vbInformation, "ИНЖКАД"))
+            GoTo 999
+        End If
+        ' The index equals the number of decimal places, so Formaty(2) formats 3.14159 as "3.14".
+        Formaty(0) = "##0"
+        Formaty(1) = "##0.0"
+        Formaty(2) = "##0.00"
+        Formaty(3) = "##0.000"
+        g = 50
+        Iw = 1
+        a = 1
+        Tochka = ""
+        ' GetSetting returns the given default "" when the key is missing.
+        FolderWork = GetSetting("ZaldaTra", "Startup", "FolderWork", "")
+        Disk = GetSetting("ZaldaTra", "Startup", "Disk", "")
+        ChDir(Disk & "\")
+
+        VidAcad = GetSetting("ZaldaTra", "Startup", "VidAcad", "")
+
+        Names = GetSetting("ZaldaTra", "Startup", "Names", "")
+        Massivy.ru = GetSetting("ZaldaTra", "Startup", "Rus", "")
+        DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
+        If Disk = "" Then
+            Disk = CurDir()
+        End If
+        ' Dir returns "" for a missing path. DirR must end with a backslash, because file names
+        ' are appended to it directly.
+        If Dir(DirR) = "" Then
+            DirR = "C:\"
+        End If
+
+        Ms_mas = 1
+        i = 1
+
+        ' Lines are stored from index 1, so index 0 stays unused, and at most 99 lines fit.
+        ' ObjectCount is the last filled index and keeps its earlier value when the file is empty.
+        FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
+        Do While Not EOF(1)
+            ObjectList(i) = LineInput(1)
+            ObjectCount = i
+            i = i + 1
+        Loop
+        FileClose(1)
+
+999:
+    End Sub
+    '---------------------Áàçà  Ìîíèòîðèíã  ñàïð---------------------------------------------
+    Sub OpenHCI_Êàäàñòð()
+        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "Êàäàñòð.mdb "
+        'Creates a connection with the database
+        SecondaryConnection = New ADODB.Connection()
+
+        'Open the connection
+
+        With SecondaryConnection
+            .ConnectionString = SecondaryConnectionString
+            ' The empty argument makes ADO use the ConnectionString property set above.
+            .Open(ConnectionString:="")
+        End With
+
+        'Ñîçäàíèå îáúåêòà recordset
+        SecondaryRecordset = New ADODB.Recordset()
+    End Sub
+    Sub OpenHCI_El()
+        'Óïðàâëÿþùèé ôàéë áàçû Oper_El èç ïàïêè obe ðóêîïèñè  óñòàíàâëèâàåì ïóòü ê ôàéëó áàçû äàííûõ
+        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "Oper_El.mdb"
+        'Creates a connection with the database
+        SecondaryConnection = New ADODB.Connection()
+
+        'Open the connection
+
+        With SecondaryConnection
+            .ConnectionString = SecondaryConnectionString
+            .Open(ConnectionString:="")
+        End With
+
+        'Ñîçäàíèå îáúåêòà recordset
+        SecondaryRecordset = New ADODB.Recordset()
+    End Sub
+    Sub OpenHCI_ID_CO()
+        ' DirR is read again from settings here, so the C:\ fallback in Nastroyka does not apply.
+        DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
+        CoConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL_CO.mdb"
+        'Creates a connection with the database
+        CoConnection = New ADODB.Connection()
+
+        'Open the connection
+
+        With CoConnection
+            .ConnectionString = CoConnectionString
+            .Open(ConnectionString:="")
+        End With
+
+        'Ñîçäàíèå îáúåêòà recordset
+        CoRecordset = New ADODB.Recordset()
+    End Sub
+
+    Sub OpenHCI_ID()
+        DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
+        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL.mdb"
+        'Creates a connection with the database
+        SecondaryConnection = New ADODB.Connection()
+
+        'Open the connection
+
+        With SecondaryConnection
+            .ConnectionString = SecondaryConnectionString
+            .Open(ConnectionString:="")
+        End With
+
+        'Ñîçäàíèå îáúåêòà recordset
+        SecondaryRecordset = New ADODB.Recordset()
+    End Sub
+    Sub OpenHCI_Z()
+        DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
+        CoConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL.mdb"
+        'Creates a connection with the database
+        CoConnection = New ADODB.Connection()
+
+        'Open the connection
+
+        With CoConnection
+            .ConnectionString = CoConnectionString
+            .Open(ConnectionString:="")
+        End With
+
+        'Ñîçäàíèå îáúåêòà recordset
+        CoRecordset = New ADODB.Recordset()
+    End Sub
+    Sub OpenHCI_El_BAS()
+        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDEl.mdb"
+        'Creates a connection with the database
+        SecondaryConnection = New ADODB.Connection()
+
+        'Open the connection
+
+        With SecondaryConnection
+            .ConnectionString = SecondaryConnectionString
+            .Open(ConnectionString:="")
+        End With
+
+        'Ñîçäàíèå îáúåêòà recordset
+        SecondaryRecordset = New ADODB.Recordset()
+    End Sub
+    Sub OpenHCI_stan()
+        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Disk & "\san\bas\ÈíæêàäÑòàíäàðò.mdb"
+        'Creates a connection with the database
+        SecondaryConnection = New ADODB.Connection()
+
+        'Open the connection
+
+        With SecondaryConnection
+            .ConnectionString = SecondaryConnectionString
+            .Open(ConnectionString:="")
+        End With
+
+        'Ñîçäàíèå îáúåêòà recordset
+        MainRecordset = New ADODB.Recordset()
+    End Sub
+
+    Sub OpenHCI()
+        ' cmd is read as the connection string after DKLK4_open returns.
+        DKLK4_open()
+
+        'Creates a connection with the database
+        MainConnection = New ADODB.Connection()
+
+        'Open the connection
+
+        With MainConnection
+            .ConnectionString = cmd
+            .Open(ConnectionString:="")
+        End With
+
+        'Ñîçäàíèå îáúåêòà recordset
+        MainRecordset = New ADODB.Recordset()
+    End Sub
+
+End Module

@@ -1,0 +1,6 @@
+using System.Security.Permissions;
+using System.Security;
+
+namespace EvnoTec.ZaldeLix.DatabaseServices
+{
+}

@@ -1,0 +1,1223 @@
+using System;
+using System.Diagnostics;
+using System.Runtime.CompilerServices;
+using System.Runtime.InteropServices;
+
+using System.Security;
+using System.Security.Permissions;
+using Microsoft.Win32.SafeHandles;
+
+#pragma warning disable 1591
+
+internal partial class Module1
+{
+    [SecuritySafeCritical]
+    internal unsafe static EvnoTec.ZaldeLix.EditorInput.Jig jsu(xi* self)
+    {
+        IntPtr intPtr;
+        GCHandle gCHandle;
+        // The native object keeps the managed handle as a 32-bit integer in its first field; here
+        // it is turned back into a GCHandle to read the target.
+        intPtr = new IntPtr(*(int*)self);
+        gCHandle = (GCHandle)intPtr;
+        return (EvnoTec.ZaldeLix.EditorInput.Jig)gCHandle.Target;
+    }
+
+    [SecuritySafeCritical, DebuggerStepThrough]
+    internal unsafe static xj* jsv(xj* self)
+    {
+        IntPtr intPtr;
+        // The handle is allocated with no target so the native object owns a valid slot before any
+        // managed object is attached; the target is set later.
+        intPtr = (IntPtr)GCHandle.Alloc(null);
+        *(int*)self = (int)intPtr.ToPointer();
+        return self;
+    }
+
+    [DebuggerStepThrough, SecurityCritical]
+    internal unsafe static void jsw(xj* self)
+    {
+        IntPtr intPtr;
+        GCHandle gCHandle;
+        // After the handle is freed, the stored field is zeroed so a later free or lookup cannot
+        // reuse a stale handle.
+        intPtr = new IntPtr(*(int*)self);
+        gCHandle = (GCHandle)intPtr;
+        gCHandle.Free();
+        *(int*)self = 0;
+    }
+
+    [DebuggerStepThrough, SecurityCritical]
+    internal unsafe static xj* jsx(xj* self, EvnoTec.ZaldeLix.EditorInput.DrawJig target)
+    {
+        IntPtr intPtr;
+        GCHandle gCHandle;
+        intPtr = new IntPtr(*(int*)self);
+        gCHandle = (GCHandle)intPtr;
+        // Replacing the target reuses the same handle, so the native side never sees its stored
+        // value change.
+        gCHandle.Target = target;
+        return self;
+    }
+
+    [SecuritySafeCritical]
+    internal unsafe static EvnoTec.ZaldeLix.EditorInput.DrawJig jsy(xj* self)
+    {
+        IntPtr intPtr;
+        GCHandle gCHandle;
+        intPtr = new IntPtr(*(int*)self);
+        gCHandle = (GCHandle)intPtr;
+        return (EvnoTec.ZaldeLix.EditorInput.DrawJig)gCHandle.Target;
+    }
+
+    internal unsafe static ZcDbDimData** jsz(xf* self, int index)
+    {
+        // Elements are 4-byte pointers; for example, index 3 is 12 bytes past the buffer base.
+        return (ZcDbDimData**)(index * 4 + *(int*)self);
+    }
+
+    internal unsafe static int jta(xf* self)
+    {
+        return *(int*)(((sbyte*)self) + 8);
+    }
+
+    internal unsafe static void juh()
+    {
+        // The cleanup routine is registered to run at module exit.
+        _atexit_m((delegate*<void>)(&jui));
+    }
+
+    internal unsafe static CRect* jvp(CRect* self)
+    {
+        *(int*)self = 0;
+        *(int*)(((sbyte*)self) + 4) = 0;
+        *(int*)(((sbyte*)self) + 8) = 0;
+        *(int*)(((sbyte*)self) + 12) = 0;
+        return self;
+    }
+
+    internal unsafe static void jvq()
+    {
+        _atexit_m((delegate*<void>)(&jvr));
+    }
+
+    [SpecialName]
+    internal unsafe static HowToPlot* jvs(HowToPlot* self, HowToPlot* src)
+    {
+        jvt(self, src);
+        return self;
+    }
+
+    /// <summary>
+    /// The nine doubles are followed by five ints and copied field by field, 92 bytes in all.
+    /// </summary>
+    internal unsafe static HowToPlot* jvt(HowToPlot* self, HowToPlot* src)
+    {
+        double num;
+        num = *(double*)src;
+        *(double*)self = num;
+        num = *(double*)(((sbyte*)src) + 8);
+        *(double*)(((sbyte*)self) + 8) = num;
+        num = *(double*)(((sbyte*)src) + 16);
+        *(double*)(((sbyte*)self) + 16) = num;
+        num = *(double*)(((sbyte*)src) + 24);
+        *(double*)(((sbyte*)self) + 24) = num;
+        num = *(double*)(((sbyte*)src) + 32);
+        *(double*)(((sbyte*)self) + 32) = num;
+        num = *(double*)(((sbyte*)src) + 40);
+        *(double*)(((sbyte*)self) + 40) = num;
+        num = *(double*)(((sbyte*)src) + 48);
+        *(double*)(((sbyte*)self) + 48) = num;
+        num = *(double*)(((sbyte*)src) + 56);
+        *(double*)(((sbyte*)self) + 56) = num;
+        num = *(double*)(((sbyte*)src) + 64);
+        *(double*)(((sbyte*)self) + 64) = num;
+        *(int*)(((sbyte*)self) + 72) = *(int*)(((sbyte*)src) + 72);
+        *(int*)(((sbyte*)self) + 76) = *(int*)(((sbyte*)src) + 76);
+        *(int*)(((sbyte*)self) + 80) = *(int*)(((sbyte*)src) + 80);
+        *(int*)(((sbyte*)self) + 84) = *(int*)(((sbyte*)src) + 84);
+        *(int*)(((sbyte*)self) + 88) = *(int*)(((sbyte*)src) + 88);
+        return self;
+    }
+
+    [SpecialName]
+    internal unsafe static ScaleResults* jvu(ScaleResults* self, ScaleResults* src)
+    {
+        jvx(self, src);
+        return self;
+    }
+
+    /// <summary>
+    /// The four doubles go to offsets 16 to 40 of the results.
+    /// </summary>
+    internal unsafe static void jvv(ScaleResults* self, double* values)
+    {
+        double num;
+        num = *(double*)values;
+        *(double*)(((sbyte*)self) + 16) = num;
+        num = *(double*)(((sbyte*)values) + 8);
+        *(double*)(((sbyte*)self) + 24) = num;
+        num = *(double*)(((sbyte*)values) + 16);
+        *(double*)(((sbyte*)self) + 32) = num;
+        num = *(double*)(((sbyte*)values) + 24);
+        *(double*)(((sbyte*)self) + 40) = num;
+    }
+
+    /// <summary>
+    /// The four doubles go to offsets 48 to 72, the block right after the one filled above.
+    /// </summary>
+    internal unsafe static void jvw(ScaleResults* self, double* values)
+    {
+        double num;
+        num = *(double*)values;
+        *(double*)(((sbyte*)self) + 48) = num;
+        num = *(double*)(((sbyte*)values) + 8);
+        *(double*)(((sbyte*)self) + 56) = num;
+        num = *(double*)(((sbyte*)values) + 16);
+        *(double*)(((sbyte*)self) + 64) = num;
+        num = *(double*)(((sbyte*)values) + 24);
+        *(double*)(((sbyte*)self) + 72) = num;
+    }
+
+    /// <summary>
+    /// Every field of the struct is copied; the int at offset 112 sits after the doubles at offsets
+    /// 96 and 104 in layout, though it is copied before them.
+    /// </summary>
+    internal unsafe static ScaleResults* jvx(ScaleResults* self, ScaleResults* src)
+    {
+        double num;
+        num = *(double*)src;
+        *(double*)self = num;
+        num = *(double*)(((sbyte*)src) + 8);
+        *(double*)(((sbyte*)self) + 8) = num;
+        num = *(double*)(((sbyte*)src) + 80);
+        *(double*)(((sbyte*)self) + 80) = num;
+        num = *(double*)(((sbyte*)src) + 88);
+        *(double*)(((sbyte*)self) + 88) = num;
+        *(int*)(((sbyte*)self) + 112) = *(int*)(((sbyte*)src) + 112);
+        num = *(double*)(((sbyte*)src) + 96);
+        *(double*)(((sbyte*)self) + 96) = num;
+        num = *(double*)(((sbyte*)src) + 104);
+        *(double*)(((sbyte*)self) + 104) = num;
+        num = *(double*)(((sbyte*)src) + 16);
+        *(double*)(((sbyte*)self) + 16) = num;
+        num = *(double*)(((sbyte*)src) + 24);
+        *(double*)(((sbyte*)self) + 24) = num;
+        num = *(double*)(((sbyte*)src) + 32);
+        *(double*)(((sbyte*)self) + 32) = num;
+        num = *(double*)(((sbyte*)src) + 40);
+        *(double*)(((sbyte*)self) + 40) = num;
+        num = *(double*)(((sbyte*)src) + 48);
+        *(double*)(((sbyte*)self) + 48) = num;
+        num = *(double*)(((sbyte*)src) + 56);
+        *(double*)(((sbyte*)self) + 56) = num;
+        num = *(double*)(((sbyte*)src) + 64);
+        *(double*)(((sbyte*)self) + 64) = num;
+        num = *(double*)(((sbyte*)src) + 72);
+        *(double*)(((sbyte*)self) + 72) = num;
+        return self;
+    }
+
+    /// <summary>
+    /// The first field starts at 1 and every other tracked field starts at zero, so cleanup treats
+    /// all handles as not yet created.
+    /// </summary>
+    internal unsafe static CSelectionVision* jvz(CSelectionVision* self)
+    {
+        *(int*)self = 1;
+        *(int*)(((sbyte*)self) + 4) = 0;
+        *(int*)(((sbyte*)self) + 8) = 0;
+        *(int*)(((sbyte*)self) + 12) = 0;
+        *(int*)(((sbyte*)self) + 16) = 0;
+        *(int*)(((sbyte*)self) + 20) = 0;
+        *(int*)(((sbyte*)self) + 24) = 0;
+        *(int*)(((sbyte*)self) + 32) = 0;
+        *(int*)(((sbyte*)self) + 32 + 4) = 0;
+        *(int*)(((sbyte*)self) + 44) = 0;
+        *(int*)(((sbyte*)self) + 44 + 4) = 0;
+        *(int*)(((sbyte*)self) + 44 + 8) = 0;
+        *(int*)(((sbyte*)self) + 44 + 12) = 0;
+        *(int*)(((sbyte*)self) + 136) = 0;
+        return self;
+    }
+
+    internal unsafe static void jwa(CSelectionVision* self)
+    {
+        uint num;
+        // The shared buffer release is skipped when the flag at offset 24 is non-zero.
+        if (*(int*)(((sbyte*)self) + 24) == 0)
+        {
+            pme(0);
+        }
+        // The two handles at offsets 36 and 40 are released only when they are non-zero, because
+        // zero means none was created.
+        uint num2 = (uint)(*(int*)(((sbyte*)self) + 36));
+        if (num2 != 0)
+        {
+            DeleteObject(num2);
+        }
+        num = (uint)(*(int*)(((sbyte*)self) + 40));
+        if (num != 0)
+        {
+            DeleteObject(num);
+        }
+    }
+
+    internal unsafe static void jwb(CSelectionVision* self)
+    {
+        if (*(int*)(((sbyte*)self) + 24) == 0)
+        {
+            pme(0);
+        }
+    }
+
+    internal unsafe static void jwc(CSelectionVision* self)
+    {
+        uint num;
+        uint num2 = (uint)(*(int*)(((sbyte*)self) + 36));
+        if (num2 != 0)
+        {
+            DeleteObject(num2);
+        }
+        num = (uint)(*(int*)(((sbyte*)self) + 40));
+        if (num != 0)
+        {
+            DeleteObject(num);
+        }
+    }
+
+    internal unsafe static void jxk()
+    {
+        _atexit_m((delegate*<void>)(&jxl));
+    }
+
+    internal unsafe static void jys()
+    {
+        _atexit_m((delegate*<void>)(&jyt));
+    }
+
+    internal unsafe static uint jyu(ZcDbSubentId* self)
+    {
+        return (uint)(*(int*)self);
+    }
+
+    internal unsafe static int jyv(ZcDbSubentId* self)
+    {
+        return *(int*)(((sbyte*)self) + 4);
+    }
+
+    internal unsafe static ZcRxClass* jyw(ZcDbSubentId* self)
+    {
+        return (ZcRxClass*)(*(int*)(((sbyte*)self) + 8));
+    }
+
+    internal unsafe static kc* jyx(ZcDbFullSubentPath* self)
+    {
+        return (kc*)self;
+    }
+
+    internal unsafe static ZcDbSubentId* jyy(ZcDbFullSubentPath* self)
+    {
+        // The subentity id is placed after the 16-byte object-id array header.
+        return (ZcDbSubentId*)(((sbyte*)self) + 16);
+    }
+
+    internal unsafe static Resbuf* jyz(Resbuf* self)
+    {
+        *(int*)self = 0;
+        return self;
+    }
+
+    internal unsafe static void jza(Resbuf* self)
+    {
+        // A zero list pointer means nothing was allocated, so the release call is skipped.
+        uint num = (uint)(*(int*)self);
+        if (num != 0)
+        {
+            EvnoTec.ZaldeLix.Runtime.Interop.CheckAds(zcutRelRb(num));
+        }
+    }
+
+    internal unsafe static ZcDbObjectId* jzb(kc* self, int index)
+    {
+        return (ZcDbObjectId*)(index * 4 + *(int*)self);
+    }
+
+    internal unsafe static int jzc(kc* self)
+    {
+        return *(int*)(((sbyte*)self) + 8);
+    }
+
+    internal unsafe static void kak()
+    {
+        _atexit_m((delegate*<void>)(&kal));
+    }
+
+    internal unsafe static EvnoTec.ZaldeLix.EditorInput.SSet* kam(EvnoTec.ZaldeLix.EditorInput.SSet* self)
+    {
+        *(int*)self = 0;
+        *(int*)(((sbyte*)self) + 4) = 0;
+        return self;
+    }
+
+    internal unsafe static void kan(EvnoTec.ZaldeLix.EditorInput.SSet* self)
+    {
+        // The result code is passed through the ADS check, so a failed free surfaces as an
+        // exception.
+        EvnoTec.ZaldeLix.Runtime.Interop.CheckAds(zcedSSFree((int*)self));
+    }
+
+    internal unsafe static void* kao(StringToWchar* self, uint flags)
+    {
+        IntPtr intPtr;
+        GCHandle gCHandle;
+        // The pinned handle at offset 4 is freed before the optional delete, so the managed string
+        // is released even when the object itself is not deallocated.
+        intPtr = new IntPtr(*(int*)(((sbyte*)self) + 4));
+        gCHandle = (GCHandle)intPtr;
+        gCHandle.Free();
+        *(int*)(((sbyte*)self) + 4) = 0;
+        // Bit 0 of flags selects whether this call also frees the memory; without it, the object
+        // is only destroyed in place.
+        if (((uint)flags & 1u) == 0u)
+        {
+            return self;
+        }
+        delete(self);
+        return self;
+    }
+
+    [SecuritySafeCritical, DebuggerStepThrough]
+    internal unsafe static agu* kas(agu* self)
+    {
+        IntPtr intPtr;
+        intPtr = (IntPtr)GCHandle.Alloc(null);
+        *(int*)self = (int)intPtr.ToPointer();
+        return self;
+    }
+
+    [DebuggerStepThrough, SecurityCritical]
+    internal unsafe static void kat(agu* self)
+    {
+        IntPtr intPtr;
+        GCHandle gCHandle;
+        intPtr = new IntPtr(*(int*)self);
+        gCHandle = (GCHandle)intPtr;
+        gCHandle.Free();
+        *(int*)self = 0;
+    }
+
+    [DebuggerStepThrough, SecurityCritical]
+    internal unsafe static agu* kau(agu* self, EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer target)
+    {
+        IntPtr intPtr;
+        GCHandle gCHandle;
+        intPtr = new IntPtr(*(int*)self);
+        gCHandle = (GCHandle)intPtr;
+        gCHandle.Target = target;
+        return self;
+    }
+
+    [SecuritySafeCritical]
+    internal unsafe static EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer kav(agu* self)
+    {
+        IntPtr intPtr;
+        GCHandle gCHandle;
+        intPtr = new IntPtr(*(int*)self);
+        gCHandle = (GCHandle)intPtr;
+        return (EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer)gCHandle.Target;
+    }
+
+    [SecuritySafeCritical]
+    internal unsafe static EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer kaw(agu* self)
+    {
+        IntPtr intPtr;
+        GCHandle gCHandle;
+        intPtr = new IntPtr(*(int*)self);
+        gCHandle = (GCHandle)intPtr;
+        return (EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer)gCHandle.Target;
+    }
+
+    internal unsafe static ZcDbObjectId* pyp(kc* self, int index)
+    {
+        return (ZcDbObjectId*)(index * 4 + *(int*)self);
+    }
+
+    internal unsafe static ZcDbFullSubentPath* kaz(ub* self, int index)
+    {
+        // Each full subentity path takes 28 bytes, so index 2 starts 56 bytes past the base.
+        return (ZcDbFullSubentPath*)(index * 28 + *(int*)self);
+    }
+
+    internal unsafe static int kba(ub* self)
+    {
+        return *(int*)(((sbyte*)self) + 8);
+    }
+
+    internal unsafe static void kci()
+    {
+        _atexit_m((delegate*<void>)(&kcj));
+    }
+
+    internal unsafe static void kck(ZcRxObject* self)
+    {
+    }
+
+    internal unsafe static char* kcl(ZcString* self)
+    {
+        return pnm(self);
+    }
+
+    internal unsafe static ZcString* kcm(ZcString* self, ZcString* acs)
+    {
+        return pnn(self, acs);
+    }
+
+    internal unsafe static void kcq(Zc3dDwfNavTreeNode* self)
+    {
+    }
+
+    internal unsafe static ZcString* kct(ZcMg3dDwfNavigationTreeNode* self)
+    {
+        return (ZcString*)(((sbyte*)self) + 4);
+    }
+
+    internal unsafe static ait* kcu(ZcMg3dDwfNavigationTreeNode* self)
+    {
+        return (ait*)(((sbyte*)self) + 16);
+    }
+
+    internal unsafe static void kcv(ZcMg3dDwfNavigationTreeNode* self, ait* keys)
+    {
+        kdh((ait*)(((sbyte*)self) + 16), keys);
+    }
+
+    [return: MarshalAs(UnmanagedType.U1)]
+    internal unsafe static bool kcx(ZcMg3dDwfNavigationTreeNode* self)
+    {
+        return *(sbyte*)(((sbyte*)self) + 12) != 0;
+    }
+
+    internal unsafe static aiu* kcy(ZcMg3dDwfNavigationTreeNode* self)
+    {
+        return (aiu*)(((sbyte*)self) + 32);
+    }
+
+    [return: MarshalAs(UnmanagedType.U1)]
+    internal unsafe static bool kcz(ZcMg3dDwfNavigationTreeNode* self)
+    {
+        return *(sbyte*)(((sbyte*)self) + 13) != 0;
+    }
+
+    internal unsafe static void kdc(ZcMg3dDwfNavigationTreeNode* self, ZcString* name)
+    {
+        pnn((ZcString*)(((sbyte*)self) + 4), name);
+    }
+
+    internal unsafe static void kdd(ZcMg3dDwfNavigationTreeNode* self, [MarshalAs(UnmanagedType.U1)] bool bIsGroup)
+    {
+        *(bool*)(((sbyte*)self) + 12) = bIsGroup;
+    }
+
+    internal unsafe static void kde(ZcMg3dDwfNavigationTreeNode* self, [MarshalAs(UnmanagedType.U1)] bool bIsBlock)
+    {
+        *(bool*)(((sbyte*)self) + 13) = bIsBlock;
+    }
+
+    internal unsafe static ait* kdf(ait* self, int initPhysicalLength, int initGrowLength)
+    {
+        *(int*)self = 0;
+        *(int*)(((sbyte*)self) + 4) = initPhysicalLength;
+        *(int*)(((sbyte*)self) + 8) = 0;
+        *(int*)(((sbyte*)self) + 12) = initGrowLength;
+        if (initPhysicalLength <= 0)
+        {
+            return self;
+        }
+        int num;
+        void* intPtr;
+        // Counts above 1073741823 would overflow when multiplied by the 4-byte element size, so
+        // the request becomes 0xFFFFFFFF, which makes the allocation fail instead of returning an
+        // undersized block.
+        num = ((uint)initPhysicalLength > 1073741823u) ? (-1) : (initPhysicalLength << 2);
+        intPtr = pmf((uint)num);
+        *(int*)self = (int)intPtr;
+        // When allocation fails the capacity is reset to zero so that the logical and physical
+        // lengths never claim storage that does not exist.
+        if (intPtr == null)
+        {
+            *(int*)(((sbyte*)self) + 4) = 0;
+        }
+        return self;
+    }
+
+    internal unsafe static void kdg(ait* self)
+    {
+        uint num2 = (uint)(*(int*)self);
+        if (num2 != 0)
+        {
+            pme(num2);
+            *(int*)self = 0;
+        }
+    }
+
+    internal unsafe static int* kdi(ait* self, int index)
+    {
+        return (int*)(index * 4 + *(int*)self);
+    }
+
+    internal unsafe static int kdj(ait* self, int* value)
+    {
+        // Appending inserts at the current logical length, so the new index is the updated length
+        // minus one; for example, three elements give index 3.
+        kdt(self, *(int*)(((sbyte*)self) + 8), value);
+        return *(int*)(((sbyte*)self) + 8) - 1;
+    }
+
+    internal unsafe static int kdk(ait* self)
+    {
+        return *(int*)(((sbyte*)self) + 8);
+    }
+
+    internal unsafe static aiu* kdl(aiu* self, int initPhysicalLength, int initGrowLength)
+    {
+        *(int*)self = 0;
+        *(int*)(((sbyte*)self) + 4) = initPhysicalLength;
+        *(int*)(((sbyte*)self) + 8) = 0;
+        *(int*)(((sbyte*)self) + 12) = initGrowLength;
+        if (initPhysicalLength <= 0)
+        {
+            return self;
+        }
+        int num;
+        void* intPtr;
+        // This guards the element count against overflow in the same way as the integer array.
+        num = ((uint)initPhysicalLength > 1073741823u) ? (-1) : (initPhysicalLength << 2);
+        intPtr = pmf((uint)num);
+        *(int*)self = (int)intPtr;
+        if (intPtr == null)
+        {
+            *(int*)(((sbyte*)self) + 4) = 0;
+        }
+        return self;
+    }
+
+    internal unsafe static void kdm(aiu* self)
+    {
+        uint num = (uint)(*(int*)self);
+        if (num != 0)
+        {
+            pme(num);
+            *(int*)self = 0;
+        }
+    }
+
+    internal unsafe static Zc3dDwfNavTreeNode** kdn(aiu* self, int index)
+    {
+        return (Zc3dDwfNavTreeNode**)(index * 4 + *(int*)self);
+    }
+
+    internal unsafe static Zc3dDwfNavTreeNode** pyq(aiu* self, int index)
+    {
+        return (Zc3dDwfNavTreeNode**)(index * 4 + *(int*)self);
+    }
+
+    internal unsafe static int kdo(aiu* self, Zc3dDwfNavTreeNode** value)
+    {
+        kdu(self, *(int*)(((sbyte*)self) + 8), value);
+        return *(int*)(((sbyte*)self) + 8) - 1;
+    }
+
+    internal unsafe static aiu* kdp(aiu* self, int index)
+    {
+        Zc3dDwfNavTreeNode** ptr;
+        int num;
+        Zc3dDwfNavTreeNode** ptr2;
+        int num2;
+        num2 = *(int*)(((sbyte*)self) + 8);
+        // Removal shifts every later slot down by one; when the last element is removed there is
+        // nothing to shift, and only the count drops.
+        if (index < num2 - 1)
+        {
+            num = *(int*)self;
+            ptr = (Zc3dDwfNavTreeNode**)(index * 4 + num);
+            // This is the address of the last used slot; the loop stops once that slot has been
+            // overwritten by its successor.
+            Zc3dDwfNavTreeNode** ptr3 = (Zc3dDwfNavTreeNode**)(num2 * 4 + num - 4);
+            do
+            {
+                ptr2 = (Zc3dDwfNavTreeNode**)(((sbyte*)ptr) + 4);
+                *(int*)ptr = *(int*)ptr2;
+                ptr = ptr2;
+            }
+            while ((IntPtr)ptr != (IntPtr)ptr3);
+        }
+        num = *(int*)(((sbyte*)self) + 8);
+        // A count of zero is left as is, so removing from an empty array never makes the length
+        // negative.
+        if (num != 0)
+        {
+            *(int*)(((sbyte*)self) + 8) = num - 1;
+        }
+        return self;
+    }
+
+    internal unsafe static int kdq(aiu* self)
+    {
+        return *(int*)(((sbyte*)self) + 8);
+    }
+
+    [return: MarshalAs(UnmanagedType.U1)]
+    internal unsafe static bool kdv(aiu* self)
+    {
+        return *(int*)(((sbyte*)self) + 8) == 0;
+    }
+
+    internal unsafe static void kff()
+    {
+        _atexit_m((delegate*<void>)(&kfg));
+    }
+
+    internal unsafe static void kgn()
+    {
+        _atexit_m((delegate*<void>)(&kgo));
+    }
+
+    internal unsafe static void khv()
+    {
+        _atexit_m((delegate*<void>)(&khw));
+    }
+
+    internal unsafe static void kjd()
+    {
+        _atexit_m((delegate*<void>)(&kje));
+    }
+
+    internal unsafe static void kkl()
+    {
+        _atexit_m((delegate*<void>)(&kkm));
+    }
+
+    internal unsafe static void klt()
+    {
+        _atexit_m((delegate*<void>)(&klu));
+    }
+
+    internal unsafe static void knb()
+    {
+        _atexit_m((delegate*<void>)(&knc));
+    }
+
+    internal unsafe static void* knd(uint size)
+    {
+        return pna(size);
+    }
+
+    /// <summary>
+    /// Null is accepted and ignored, matching the usual free semantics.
+    /// </summary>
+    internal unsafe static void kne(void* p)
+    {
+        if (p != null)
+        {
+            pnb(p);
+        }
+    }
+
+    internal unsafe static void kni(ZcPublishReactor* self, ZcPublishBeforeJobInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void knj(ZcPublishReactor* self, ZcPublishBeginJobInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void knk(ZcPublishReactor* self, ZcPublishSheetInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void knl(ZcPublishReactor* self, ZcPublishAggregationInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void knm(ZcPublishReactor* self, ZcPublishReactorInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void knn(ZcPublishReactor* self, ZcPublishReactorInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void kno(ZcPublishReactor* self, ZcPublishReactorInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void knp(ZcPublishReactor* self, ZcPublishReactorInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void knt(ZcDMMReactor* self, ZcDMMSheetReactorInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void knu(ZcDMMReactor* self, ZcDMMEntityReactorInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void knv(ZcDMMReactor* self, ZcDMMEntityReactorInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void knw(ZcDMMReactor* self, ZcDMMSheetReactorInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void koa(ZcPublishUIReactor* self, IUnknown** pUnk, ZcPublishUIReactorInfo* pInfo)
+    {
+    }
+
+    internal unsafe static void* kob(auh* self, uint flags)
+    {
+        kpj(self);
+        // Cleanup always runs; the memory is deleted only when bit 0 of flags is set.
+        if (((uint)flags & 1u) == 0u)
+        {
+            return self;
+        }
+        delete(self);
+        return self;
+    }
+
+    /// <summary>
+    /// Flags are combined with OR, so setting one that is already set changes nothing.
+    /// </summary>
+    internal unsafe static void kof(EvnoTec.ZaldeLix.Publishing.MgDwfMetadataManagerReactor* self, int flag)
+    {
+        *(int*)(((sbyte*)self) + 4) |= flag;
+    }
+
+    [return: MarshalAs(UnmanagedType.U1)]
+    internal unsafe static bool kog(EvnoTec.ZaldeLix.Publishing.MgDwfMetadataManagerReactor* self, int flag)
+    {
+        *(int*)(((sbyte*)self) + 4) &= ~flag;
+        return *(int*)(((sbyte*)self) + 4) == 0;
+    }
+
+    internal unsafe static void koo(EvnoTec.ZaldeLix.Publishing.MgPublishReactor* self, int flag)
+    {
+        *(int*)(((sbyte*)self) + 4) |= flag;
+    }
+
+    [return: MarshalAs(UnmanagedType.U1)]
+    internal unsafe static bool kop(EvnoTec.ZaldeLix.Publishing.MgPublishReactor* self, int flag)
+    {
+        *(int*)(((sbyte*)self) + 4) &= ~flag;
+        return *(int*)(((sbyte*)self) + 4) == 0;
+    }
+
+    internal unsafe static void kpb(EvnoTec.ZaldeLix.Publishing.MgPublishUIReactor* self, int flag)
+    {
+        *(int*)(((sbyte*)self) + 4) |= flag;
+    }
+
+    [return: MarshalAs(UnmanagedType.U1)]
+    internal unsafe static bool kpc(EvnoTec.ZaldeLix.Publishing.MgPublishUIReactor* self, int flag)
+    {
+        *(int*)(((sbyte*)self) + 4) &= ~flag;
+        return *(int*)(((sbyte*)self) + 4) == 0;
+    }
+
+    [DebuggerStepThrough, SecuritySafeCritical]
+    internal unsafe static avd* kpe(avd* self)
+    {
+        IntPtr intPtr;
+        intPtr = (IntPtr)GCHandle.Alloc(null);
+        *(int*)self = (int)intPtr.ToPointer();
+        return self;
+    }
+
+    [DebuggerStepThrough, SecurityCritical]
+    internal unsafe static void kpf(avd* self)
+    {
+        IntPtr intPtr;
+        GCHandle gCHandle;
+        intPtr = new IntPtr(*(int*)self);
+        gCHandle = (GCHandle)intPtr;
+        gCHandle.Free();
+        *(int*)self = 0;
+    }
+
+    [DebuggerStepThrough, SecurityCritical]
+    internal unsafe static avd* kpg(avd* self, EvnoTec.ZaldeLix.Publishing.Publisher target)
+    {
+        IntPtr intPtr;
+        GCHandle gCHandle;
+        intPtr = new IntPtr(*(int*)self);
+        gCHandle = (GCHandle)intPtr;
+        gCHandle.Target = target;
+        return self;
+    }
+
+    [SecuritySafeCritical]
+    internal unsafe static EvnoTec.ZaldeLix.Publishing.Publisher kph(avd* self)
+    {
+        IntPtr intPtr;
+        GCHandle gCHandle;
+        intPtr = new IntPtr(*(int*)self);
+        gCHandle = (GCHandle)intPtr;
+        return (EvnoTec.ZaldeLix.Publishing.Publisher)gCHandle.Target;
+    }
+
+    internal unsafe static void kqr()
+    {
+        _atexit_m((delegate*<void>)(&kqs));
+    }
+
+    internal unsafe static void krz()
+    {
+        _atexit_m((delegate*<void>)(&ksa));
+    }
+
+    internal unsafe static void jdb(ZcDMMWideString* self, char* pwsz)
+    {
+        uint num;
+        char* ptr;
+        ptr = pwsz;
+        if (*(short*)pwsz != 0)
+        {
+            do
+            {
+                ptr = (char*)(((sbyte*)ptr) + 2);
+            }
+            while (*(short*)ptr != 0);
+        }
+        // The character count comes from the byte distance halved, without the terminator; for
+        // example, "ab" spans 4 bytes and gives 2.
+        num = (uint)(((nint)ptr - (nint)pwsz) >> 1);
+        // An empty input leaves the length and buffer untouched, so the object keeps whatever
+        // state it held before.
+        if (num > 0)
+        {
+            *(int*)(((sbyte*)self) + 8) = (int)num;
+            uint num2 = num + 1;
+            // The terminator is included in the byte size; a count whose doubling would overflow
+            // asks for 0xFFFFFFFF so the allocation fails.
+            uint size = ((uint)(int)num2 <= 2147483647u) ? (num2 << 1) : uint.MaxValue;
+            void* intPtr = pmf(size);
+            *(int*)(((sbyte*)self) + 4) = (int)intPtr;
+            // The copy covers the characters plus the 2-byte terminator, so the stored string is
+            // always null-terminated.
+            memmove(intPtr, pwsz, (num << 1) + 2);
+        }
+    }
+
+    internal unsafe static ZcDMMNode* jdd(ZcDMMNode* self)
+    {
+        *(int*)self = 0;
+        *(int*)(((sbyte*)self) + 4) = 0;
+        return self;
+    }
+
+    internal unsafe static ZcDMMNode* jdd(ZcDMMNode* self, int number, char* name)
+    {
+        *(int*)self = number;
+        // A null name stores a null pointer, which the accessor and destructor both accept.
+        if (name != null)
+        {
+            char* ptr;
+            ptr = name;
+            if (*(short*)name != 0)
+            {
+                do
+                {
+                    ptr = (char*)(((sbyte*)ptr) + 2);
+                }
+                while (*(short*)ptr != 0);
+            }
+            uint num, size;
+            short num2;
+            void* intPtr;
+            // The length includes the terminator; for example, "abc" gives 4 characters and 8
+            // bytes.
+            num = (uint)(int)((((nint)ptr - (nint)name) >> 1) + 1);
+            size = ((uint)(int)num <= 2147483647u) ? (num << 1) : uint.MaxValue;
+            intPtr = pmf(size);
+            *(int*)(((sbyte*)self) + 4) = (int)intPtr;
+            ptr = name;
+            // This is a do-while loop, so the terminator is copied as the last character.
+            do
+            {
+                num2 = *(short*)ptr;
+                *(short*)intPtr = num2;
+                ptr = (char*)(((sbyte*)ptr) + 2);
+                intPtr = (char*)(((sbyte*)intPtr) + 2);
+            }
+            while (num2 != 0);
+        }
+        else
+        {
+            *(int*)(((sbyte*)self) + 4) = 0;
+        }
+        return self;
+    }
+
+    internal unsafe static void ksb(ZcDMMNode* self)
+    {
+        uint num;
+        num = (uint)(*(int*)(((sbyte*)self) + 4));
+        if (0u != num)
+        {
+            delete(num);
+        }
+    }
+
+    internal unsafe static int ksc(ZcDMMNode* self)
+    {
+        return *(int*)self;
+    }
+
+    internal unsafe static char* ksd(ZcDMMNode* self)
+    {
+        return (char*)(*(int*)(((sbyte*)self) + 4));
+    }
+
+    internal unsafe static ZcDMMResourceInfo* jdh(ZcDMMResourceInfo* self)
+    {
+        *(int*)self = 0;
+        *(int*)(((sbyte*)self) + 4) = 0;
+        *(int*)(((sbyte*)self) + 8) = 0;
+        return self;
+    }
+
+    internal unsafe static void kse(ZcDMMResourceInfo* self)
+    {
+        uint num;
+        uint num2;
+        uint num3 = (uint)(*(int*)self);
+        if (0u != num3)
+        {
+            delete(num3);
+        }
+        num2 = (uint)(*(int*)(((sbyte*)self) + 4));
+        if (0u != num2)
+        {
+            delete(num2);
+        }
+        num = (uint)(*(int*)(((sbyte*)self) + 8));
+        if (0u != num)
+        {
+            delete(num);
+        }
+    }
+
+    /// <summary>
+    /// Both buffers are released only when they are non-null, which matches the null slots the
+    /// constructor may leave.
+    /// </summary>
+    internal unsafe static void ksf(ZcNameValuePair* self)
+    {
+        uint num;
+        uint num2 = (uint)(*(int*)self);
+        if (0u != num2)
+        {
+            pme(num2);
+        }
+        num = (uint)(*(int*)(((sbyte*)self) + 4));
+        if (0u != num)
+        {
+            pme(num);
+        }
+    }
+
+    internal unsafe static ZcNameValuePair* jeg(ZcNameValuePair* self, char* name, char* value)
+    {
+        char* ptr;
+        char* ptr2;
+        void* intPtr2;
+        char* ptr4;
+        void* intPtr3;
+        uint num2;
+        // The name and value are each copied into their own allocated buffer; a null input leaves
+        // that slot as a null pointer rather than an empty string.
+        if (name != null)
+        {
+            ptr2 = name;
+            if (*(short*)name != 0)
+            {
+                do
+                {
+                    ptr2 = (char*)(((sbyte*)ptr2) + 2);
+                }
+                while (*(short*)ptr2 != 0);
+            }
+            uint num3, num4;
+            short num5;
+            void* intPtr4;
+            // The terminator is counted so the copy loop below has room for it.
+            num3 = (uint)(int)((((nint)ptr2 - (nint)name) >> 1) + 1);
+            num4 = ((uint)(int)num3 <= 2147483647u) ? (num3 << 1) : uint.MaxValue;
+            intPtr4 = pmf(num4);
+            *(int*)self = (int)intPtr4;
+            ptr4 = name;
+            intPtr2 = intPtr4;
+            do
+            {
+                num5 = *(short*)ptr4;
+                *(short*)intPtr2 = num5;
+                ptr4 = (char*)(((sbyte*)ptr4) + 2);
+                intPtr2 = (char*)(((sbyte*)intPtr2) + 2);
+            }
+            while (num5 != 0);
+        }
+        else
+        {
+            *(int*)self = 0;
+        }
+        if (value != null)
+        {
+            ptr = value;
+            if (*(short*)value != 0)
+            {
+                do
+                {
+                    ptr = (char*)(((sbyte*)ptr) + 2);
+                }
+                while (*(short*)ptr != 0);
+            }
+            // The value is sized the same way as the name: characters plus one, doubled into
+            // bytes.
+            num2 = (uint)(int)((((nint)ptr - (nint)value) >> 1) + 1);
+            uint num6, size;
+            short num7;
+            void* intPtr5;
+            num6 = (uint)(int)num2;
+            size = ((uint)(int)num6 <= 2147483647u) ? (num6 << 1) : uint.MaxValue;
+            intPtr5 = pmf(size);
+            *(int*)(((sbyte*)self) + 4) = (int)intPtr5;
+            ptr4 = value;
+            intPtr3 = intPtr5;
+            do
+            {
+                num7 = *(short*)ptr4;
+                *(short*)intPtr3 = num7;
+                ptr4 = (char*)(((sbyte*)ptr4) + 2);
+                intPtr3 = (char*)(((sbyte*)intPtr3) + 2);
+            }
+            while (num7 != 0);
+            return self;
+        }
+        *(int*)(((sbyte*)self) + 4) = 0;
+        return self;
+    }
+
+    internal unsafe static char* ksg(ZcNameValuePair* self)
+    {
+        return (char*)(*(int*)self);
+    }
+
+    internal unsafe static char* ksh(ZcNameValuePair* self)
+    {
+        return (char*)(*(int*)(((sbyte*)self) + 4));
+    }
+
+    internal unsafe static void ksj(ZcDMMEPlotProperties* self, ZcDMMEPlotProperty* property)
+    {
+        if (property != null)
+        {
+            ksk((std.iy*)self, property);
+        }
+    }
+
+    internal unsafe static void ksk(std.iy* self, ZcDMMEPlotProperty* value)
+    {
+        uint num;
+        bool flag;
+        num = (uint)(*(int*)(((sbyte*)self) + 4));
+        // The pushed element may live inside this vector's own storage; growing first would free
+        // that storage, so its offset is saved as a multiple of the 36-byte element size and the
+        // source address is rebuilt after the grow.
+        if ((nuint)(nint)value >= num || (uint)(*(int*)self) > (nuint)(nint)value)
+        {
+            flag = false;
+        }
+        else
+        {
+            flag = true;
+        }
+        if (flag)
+        {
+            uint num2;
+            // Byte offset of the element from the start of storage, rounded down to a whole
+            // element; for example, an address 80 bytes in becomes 72, the third element.
+            num2 = (uint)((((nint)value - *(int*)self) / 36) * 36);
+            // The used end equals the capacity end, so storage grows by one slot before the copy
+            // is constructed at the old end.
+            if ((int)num == *(int*)(((sbyte*)self) + 8))
+            {
+                kta(self, 1u);
+            }
+            // The source address is recomputed from the saved offset plus the current base,
+            // because the grow above may have moved the buffer.
+            kuz((std.jg*)(((sbyte*)self) + 12), *(int*)(((sbyte*)self) + 4), (int)num2 + *(int*)self);
+            *(int*)(((sbyte*)self) + 4) = *(int*)(((sbyte*)self) + 4) + 36;
+        }
+        else
+        {
+            if ((int)num == *(int*)(((sbyte*)self) + 8))
+            {
+                kta(self, 1u);
+            }
+            // The value lies outside this vector's storage, so it can be copied directly from the
+            // caller's pointer.
+            jji((std.jg*)(((sbyte*)self) + 12), *(int*)(((sbyte*)self) + 4), value);
+            *(int*)(((sbyte*)self) + 4) = *(int*)(((sbyte*)self) + 4) + 36;
+        }
+    }
+
+    internal unsafe static void ksm(std.gj* self, ZcDMMWideString* value)
+    {
+        uint num;
+        bool flag;
+        num = (uint)(*(int*)(((sbyte*)self) + 4));
+        // This is the same aliasing check as the 36-byte push, here for 12-byte wide-string
+        // elements; an element inside the vector must be located again by offset after any grow.
+        if ((nuint)(nint)value >= num || (uint)(*(int*)self) > (nuint)(nint)value)
+        {
+            flag = false;
+        }
+        else
+        {
+            flag = true;
+        }
+        if (flag)
+        {
+            uint num2;
+            // The offset is rounded down to a whole 12-byte element; for example, 30 bytes in
+            // becomes 24, the third element.
+            num2 = (uint)((((nint)value - *(int*)self) / 12) * 12);
+            if ((int)num == *(int*)(((sbyte*)self) + 8))
+            {
+                ktc(self, 1u);
+            }
+            jne((std.ji*)(((sbyte*)self) + 12), *(int*)(((sbyte*)self) + 4), (int)num2 + *(int*)self);
+            *(int*)(((sbyte*)self) + 4) = *(int*)(((sbyte*)self) + 4) + 12;
+        }
+        else
+        {
+            if ((int)num == *(int*)(((sbyte*)self) + 8))
+            {
+                ktc(self, 1u);
+            }
+            jne((std.ji*)(((sbyte*)self) + 12), *(int*)(((sbyte*)self) + 4), value);
+            *(int*)(((sbyte*)self) + 4) = *(int*)(((sbyte*)self) + 4) + 12;
+        }
+    }
+
+    internal unsafe static std.ays* ksn(std.ays* self)
+    {
+        *(int*)self = 0;
+        *(int*)(((sbyte*)self) + 4) = 0;
+        *(int*)(((sbyte*)self) + 8) = 0;
+        return self;
+    }
+}

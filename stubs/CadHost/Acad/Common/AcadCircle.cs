@@ -1,0 +1,10 @@
+// Stand-in: the AutoCAD COM name that the parts call, over the plain drawing model (CadHost).
+namespace Autodesk.AutoCAD.Interop.Common
+{
+    public interface AcadCircle : AcadEntity
+    {
+        object Center { get; set; }
+        double Radius { get; set; }
+        double Area { get; }
+    }
+}

@@ -1,0 +1,17 @@
+// Stand-in: the AutoCAD COM name that the parts call, over the plain drawing model (CadHost).
+namespace Autodesk.AutoCAD.Interop.Common
+{
+    public interface AcadEntity : AcadObject
+    {
+        string Layer { get; set; }
+        ACAD_COLOR color { get; set; }
+        AcadAcCmColor TrueColor { get; set; }
+        ACAD_LWEIGHT Lineweight { get; set; }
+        string Linetype { get; set; }
+        bool Visible { get; set; }
+        void Update();
+        void Highlight(bool HighlightFlag);
+        void Move(object FromPoint, object ToPoint);
+        void Rotate(object BasePoint, double RotationAngle);
+    }
+}

@@ -1,0 +1,10 @@
+// Stand-in: the AutoCAD COM name that the parts call, over the plain drawing model (CadHost).
+namespace Autodesk.AutoCAD.Interop.Common
+{
+    public interface AcadObject
+    {
+        string ObjectName { get; }
+        string Handle { get; }
+        void Delete();
+    }
+}

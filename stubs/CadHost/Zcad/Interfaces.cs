@@ -1,0 +1,32 @@
+// Stand-in: the ZWCAD COM names that the parts call. Each is the AutoCAD name of the same thing
+// (it inherits it), so one stand-in object serves both hosts' types over the one drawing model.
+using System.Runtime.InteropServices;
+using Autodesk.AutoCAD.Interop;
+using Autodesk.AutoCAD.Interop.Common;
+
+namespace ZWCAD
+{
+    public interface ZcadApplication : AcadApplication { }
+    public interface ZcadDocument : AcadDocument { }
+    public interface ZcadDocuments : AcadDocuments { }
+    public interface ZcadUtility : AcadUtility { }
+    public interface ZcadSelectionSet : AcadSelectionSet { }
+    public interface ZcadSelectionSets : AcadSelectionSets { }
+    public interface ZcadObject : AcadObject { }
+    public interface ZcadEntity : ZcadObject, AcadEntity { }
+    public interface ZcadLine : ZcadEntity, AcadLine { }
+    public interface ZcadText : ZcadEntity, AcadText { }
+    public interface ZcadMText : ZcadEntity, AcadMText { }
+    public interface ZcadCircle : ZcadEntity, AcadCircle { }
+    public interface ZcadPolyline : ZcadEntity, AcadPolyline { }
+    public interface ZcadLWPolyline : ZcadEntity, AcadLWPolyline { }
+    public interface Zcad3DPolyline : ZcadEntity, Acad3DPolyline { }
+    public interface ZcadBlockReference : ZcadEntity, AcadBlockReference { }
+    public interface ZcadMInsertBlock : ZcadEntity, AcadMInsertBlock { }
+    public interface ZcadModelSpace : AcadModelSpace { }
+    public interface ZcadLayer : AcadLayer { }
+    public interface ZcadLayers : AcadLayers { }
+
+    [ComImport, Guid("6B84A9D3-5C2E-4B57-9E47-7B1E1F0C0A02"), CoClass(typeof(CadHost.Colour))]
+    public interface ZcadZcCmColor : AcadAcCmColor { }
+}

@@ -13,6 +13,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
 	public static class Application
 	{		
 		#region DocumentManager
+		private static readonly DocumentCollection m_docman = new DocumentCollection();
 		/// <summary>
 		/// <para>Provides a .NET wrapper around class ZcAp::zcDocManager.</para>
 		/// </summary>
@@ -20,8 +21,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
 		{
 			get
 			{
-				// Always null here, so callers cannot reach a DocumentCollection through it.
-				return null;
+				return m_docman;
 			}
 		}
 		#endregion
@@ -34,6 +34,18 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
 		{
 		}
 		#endregion
+
+		/// <summary>Shows the form as the host's modal dialog.</summary>
+		public static System.Windows.Forms.DialogResult ShowModalDialog(System.Windows.Forms.Form formToShow)
+		{
+			return formToShow.ShowDialog();
+		}
+
+		/// <summary>Shows the form as the host's modeless dialog.</summary>
+		public static void ShowModelessDialog(System.Windows.Forms.Form formToShow)
+		{
+			formToShow.Show();
+		}
 	} 
 	#endregion
 }

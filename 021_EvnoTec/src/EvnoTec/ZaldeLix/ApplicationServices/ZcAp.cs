@@ -7,6 +7,7 @@ using System.Security.Permissions;
 using System.Security;
 using EvnoTec.ZaldeLix.ApplicationServices;
 using EvnoTec.ZaldeLix.DatabaseServices;
+using EvnoTec.ZaldeLix.Runtime;
 using System.ComponentModel;
 
 using System;
@@ -370,8 +371,8 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
 		{
 			get
 			{
-				// Always null here, so callers must handle having no active document.
-				return null;
+				// The host's current drawing (the stand-in's drawing model).
+				return new Document(CadHost.Drawing.Current);
 			}
 
 			// Assignment is accepted and ignored.
@@ -657,6 +658,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
 	} 
 	#endregion
 
+#if HOST_NATIVE_CORE // the reactor of the host's native document manager
 	#region Class CDocCollReactorImpl
 	internal partial class CDocCollReactorImpl : ZcApDocManagerReactor
 	{
@@ -849,6 +851,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
 	}
 	#pragma warning restore 108
 	#endregion
+#endif
 
 	#region Class Document
 	/// <summary>
@@ -858,6 +861,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
 	public partial class Document : IDisposable
 	{
 		#region Constructors
+#if HOST_NATIVE_CORE // a wrapper of the host's native document
 		/// <summary>
 		/// Constructs a new Document object for the given native ZcApDocument object.
 		/// </summary>
@@ -871,6 +875,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
 			// Always null here, so every event args built by the reactor carries a null Document.
 			return null;
 		}
+#endif
 
 		/// <summary>
 		/// <para>Wrapper around AcApDocument::AcApDocument(zcdbHostApplicationServices *pDb,bool createViewport, bool userInput).</para>
@@ -881,6 +886,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
 		#endregion
 
 		#region Methods
+#if HOST_NATIVE_CORE // the host's native document
 		#region UnmanagedObject
 		/// <summary>
 		/// <para>Returns the native ZcApDocument object for this Document.</para>
@@ -897,6 +903,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
 			}
 		}
 		#endregion
+#endif
 		#region Status
 		/// <summary>
 		/// <para>Wrapper around isActive() or isNamedObjsDictLocked().</para>

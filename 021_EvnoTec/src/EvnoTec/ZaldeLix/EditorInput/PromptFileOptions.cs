@@ -1,7 +1,6 @@
 using System;
 using System.IO;
 using System.Text;
-using EvnoTec.ZaldeLix.Internal;
 
 namespace EvnoTec.ZaldeLix.EditorInput
 {

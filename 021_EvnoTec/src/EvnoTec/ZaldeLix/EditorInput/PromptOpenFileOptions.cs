@@ -1,4 +1,3 @@
-using EvnoTec.ZaldeLix.Internal;
 
 namespace EvnoTec.ZaldeLix.EditorInput
 {

@@ -1,5 +1,4 @@
 using System;
-using EvnoTec.ZaldeLix.Internal;
 
 namespace EvnoTec.ZaldeLix.EditorInput
 {

@@ -1,4 +1,3 @@
-using Microsoft.VisualC.MFC;
 using System.Windows.Forms;
 using System.Windows;
 using EvnoTec.ZaldeLix.Windows;

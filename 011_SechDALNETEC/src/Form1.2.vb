@@ -7,7 +7,7 @@ Partial Public Class Form1
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Установка надписей на кнопках и вывод надписей
-        Nastr1.Nastroyka(0)
+        Nastr1.Nastroyka()
         '---------------------------------------------------------------
         '------------------Чтение сортамента если трубы-----------------
         Oper_tr()
@@ -25,7 +25,7 @@ Partial Public Class Form1
         MyGraphics = GroupBox1.CreateGraphics()
         MyGraphics.DrawLine(MyPen, X_0, Y, X_0 + 400, Y)
         '-------------------------------------------------------------------------
-        Nastr1.Nas = Mid(Nastr1.Names, 1, 1)
+        Nas = Mid(Nastr1.Names, 1, 1)
 
         ' The first letters of these items are Latin B, K, G, T, so Mid(ComboBox1.Text, 1, 1)
         ' gives the network code; retyping them in Cyrillic breaks the matching in HCI_tr.
@@ -52,26 +52,26 @@ Partial Public Class Form1
         ComboBox4.Items.Add("80")
         ComboBox4.Items.Add("85")
 
-        If Nastr1.Nas = "B" Then
+        If Nas = "B" Then
             ComboBox1.Text = "Bодоснабжение"
         End If
 
-        If Nastr1.Nas = "K" Then
+        If Nas = "K" Then
             ComboBox1.Text = "Kанализация"
         End If
 
-        If Nastr1.Nas = "G" Then
+        If Nas = "G" Then
             ComboBox1.Text = "Gазоснабжение"
         End If
 
-        If Nastr1.Nas = "T" Then
+        If Nas = "T" Then
             ComboBox1.Text = "Tеплоснабжение"
         End If
 
-        If Nastr1.Nas = "W" Then
+        If Nas = "W" Then
             ComboBox1.Text = "Связь"
         End If
-        Nastr1.Nastroyka(0)
+        Nastr1.Nastroyka()
 
         ' The handler below compares these texts exactly, including Latin "B" against Cyrillic
         ' "В", so both places must change together.
@@ -241,7 +241,7 @@ Partial Public Class Form1
         '-------------------------------------
         Materialy = ComboBox2.Text
         Diametry = Val(ComboBox3.Text)
-        Nastr1.Nas = Mid(ComboBox1.Text, 1, 1)
+        Nas = Mid(ComboBox1.Text, 1, 1)
         D1 = Diametry - 15
         D2 = Diametry + 20
 
@@ -297,7 +297,7 @@ Partial Public Class Form1
         '-------------------------------------
         Materialy = ComboBox2.Text
         Diametry = Val(ComboBox3.Text)
-        Nastr1.Nas = Mid(ComboBox1.Text, 1, 1)
+        Nas = Mid(ComboBox1.Text, 1, 1)
         ' Val returns 0 for empty or non-numeric text, which disables the diameter filter with a 0
         ' to 1440 window.
         If Diametry = 0 Then
@@ -423,7 +423,7 @@ Partial Public Class Form1
     Private Sub ВыборБазыТруб()
         Materialy = ComboBox2.Text
         Diametry = Val(ComboBox3.Text)
-        Nastr1.Nas = Mid(ComboBox1.Text, 1, 1)
+        Nas = Mid(ComboBox1.Text, 1, 1)
         ' HCI_tr recomputes D1 and D2 from the same inputs, so these values are replaced.
         D1 = Diametry - 15
         D2 = Diametry + 20

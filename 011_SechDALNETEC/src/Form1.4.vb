@@ -106,7 +106,7 @@ Partial Public Class Form1
         If Y_MAX < (Y - Rez_Priv_Y(N_Rez)) + (Rez_dia_tr(N_Rez) * 0.5 + 100) * mas Then Y_MAX = (Y - Rez_Priv_Y(N_Rez)) + (Rez_dia_tr(N_Rez) * 0.5 + 100) * mas
         Rez_TolIzol(N_Rez) = Val(ComboBox4.Text)
         Rez_PrCO(N_Rez) = Val(ComboBox6.Text)
-        ' These widths undo the 1 px columns set by Button10 for columns 0–8 only.
+        ' These widths undo the 5 px columns set by Button10 for columns 0–8 only.
         DataGridView3.Columns(0).Width = 54
         DataGridView3.Columns(1).Width = 54
         DataGridView3.Columns(2).Width = 63
@@ -190,20 +190,21 @@ Partial Public Class Form1
         ВыборБазыТруб()
     End Sub
     ''' <summary>
-    ''' Channel mode leaves only columns 0–1 and 10–14 readable by shrinking the others to 1 px.
+    ''' Channel mode leaves only columns 0–1 and 10–14 readable by shrinking the others to 5 px
+    ''' (the least width Mono takes).
     ''' </summary>
     Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
         DataGridView3.Columns(0).Width = 54
         ComboBox9.Text = "Канал"
         DataGridView3.Columns(1).Width = 54
-        DataGridView3.Columns(2).Width = 1
-        DataGridView3.Columns(3).Width = 1
-        DataGridView3.Columns(4).Width = 1
-        DataGridView3.Columns(5).Width = 1
-        DataGridView3.Columns(6).Width = 1
-        DataGridView3.Columns(7).Width = 1
-        DataGridView3.Columns(8).Width = 1
-        DataGridView3.Columns(9).Width = 1
+        DataGridView3.Columns(2).Width = 5
+        DataGridView3.Columns(3).Width = 5
+        DataGridView3.Columns(4).Width = 5
+        DataGridView3.Columns(5).Width = 5
+        DataGridView3.Columns(6).Width = 5
+        DataGridView3.Columns(7).Width = 5
+        DataGridView3.Columns(8).Width = 5
+        DataGridView3.Columns(9).Width = 5
         DataGridView3.Columns(10).Width = 54
         DataGridView3.Columns(11).Width = 54
         DataGridView3.Columns(12).Width = 54

@@ -154,6 +154,7 @@ Partial Public Class Form1
     Private Nam_Tryb As String
     Private Nam_Tab_xml0 As String
     Private Materialy As String
+    Private Nas As String
     Private Diametry As Integer
     ''' <summary>
     ''' D1 and D2 keep fractional values, unlike Diametry and dia_tr, which are whole numbers.

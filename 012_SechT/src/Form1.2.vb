@@ -15,6 +15,7 @@ Partial Public Class Form1
     Dim Ns_G2 As Integer
     Dim Nct_g2 As Integer
     Dim Lit_Nam As String
+    Dim Nas As String
 
     Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBox2 As System.Windows.Forms.ComboBox
@@ -26,7 +27,7 @@ Partial Public Class Form1
 
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Call Nastroyka(0)
+        Call Nastroyka()
 
 
         DataGridView1.Visible = False
@@ -103,7 +104,7 @@ Partial Public Class Form1
         ComboBox4.Items.Add("80")
         ComboBox4.Items.Add("85")
 
-        Call Nastroyka(0)
+        Call Nastroyka()
         FileOpen(1, Disk & "\san\BAS\Rus\NormativTxt\TRYB_new.txt", OpenMode.Input)
         Nct_g2 = LineInput(1)
 
@@ -272,7 +273,8 @@ Partial Public Class Form1
         ElseIf Lit_Nam = "W" Then
         Else
 
-            ' Columns set to width 1 stay in the grid but are effectively hidden.
+            ' Columns set to width 5 (the least width Mono takes) stay in the grid but are
+            ' effectively hidden.
             Me.DataGridView3.Columns(1).HeaderText = "Диаметр"
             Me.DataGridView3.Columns(2).HeaderText = "ТолщСт"
 
@@ -296,18 +298,18 @@ Partial Public Class Form1
             Me.DataGridView3.Columns(1).Width = 40
             Me.DataGridView3.Columns(2).Width = 41
             Me.DataGridView3.Columns(3).Width = 41
-            Me.DataGridView3.Columns(4).Width = 1
-            Me.DataGridView3.Columns(5).Width = 1
-            Me.DataGridView3.Columns(6).Width = 1
-            Me.DataGridView3.Columns(7).Width = 1
-            Me.DataGridView3.Columns(8).Width = 1
+            Me.DataGridView3.Columns(4).Width = 5
+            Me.DataGridView3.Columns(5).Width = 5
+            Me.DataGridView3.Columns(6).Width = 5
+            Me.DataGridView3.Columns(7).Width = 5
+            Me.DataGridView3.Columns(8).Width = 5
 
             Me.DataGridView3.Columns(9).Width = 40
             Me.DataGridView3.Columns(10).Width = 41
             Me.DataGridView3.Columns(11).Width = 41
-            Me.DataGridView3.Columns(12).Width = 1
-            Me.DataGridView3.Columns(13).Width = 1
-            Me.DataGridView3.Columns(16).Width = 1
+            Me.DataGridView3.Columns(12).Width = 5
+            Me.DataGridView3.Columns(13).Width = 5
+            Me.DataGridView3.Columns(16).Width = 5
 
         End If
 9191:

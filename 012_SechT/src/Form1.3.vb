@@ -391,7 +391,7 @@ Partial Public Class Form1
                 For j = i To 2000
                     Stroka = Mid(Nam_Tryb, j, 1)
                     If Stroka = "#" Then
-                        Stroka = Mid(Nam_Tryb, i, j - 1 - i)
+                        Stroka = Mid(Nam_Tryb, i, j - i)
                         TextBox5.Text = Stroka
 
 

@@ -307,4 +307,45 @@ Partial Public Class Form1
 
     End Sub
 
+    ''' <summary>
+    ''' Adds one trestle row (GroupBox6 "Эстакада") by the rules of the other "Записать" buttons:
+    ''' for T and W the trestle's boxes (section height TextBox34 and width TextBox40, axis offset
+    ''' TextBox31, insulation TextBox35, minimum height TextBox29), for other letters the pipe.
+    ''' </summary>
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        Me.DataGridView1.Visible = False
+        Me.CheckBox6.Checked = False
+        Dim S1 As Object = DataGridView3.Rows.Add
+        For i = 0 To 16
+            DataGridView3.Rows(S1).Cells(i).Value = 0
+        Next
+        For i = 17 To 21
+            DataGridView3.Rows(S1).Cells(i).Value = " "
+        Next
+        DataGridView3.Rows(S1).Cells(0).Value = Int(Val(ComboBox5.Text))
+        If Lit_Nam = "T" Or Lit_Nam = "W" Then
+            DataGridView3.Rows(S1).Cells(1).Value = Val(TextBox34.Text)
+            DataGridView3.Rows(S1).Cells(2).Value = Val(TextBox40.Text)
+            DataGridView3.Rows(S1).Cells(5).Value = Val(TextBox31.Text)
+            DataGridView3.Rows(S1).Cells(6).Value = dia_trTr
+            DataGridView3.Rows(S1).Cells(7).Value = tol_st
+            DataGridView3.Rows(S1).Cells(8).Value = Val(TextBox35.Text)
+            DataGridView3.Rows(S1).Cells(9).Value = dia_trTr + 2 * Val(TextBox35.Text)
+            DataGridView3.Rows(S1).Cells(10).Value = Val(TextBox29.Text)
+        Else
+            DataGridView3.Rows(S1).Cells(1).Value = dia_trTr
+            DataGridView3.Rows(S1).Cells(2).Value = tol_st
+            DataGridView3.Rows(S1).Cells(3).Value = Rez_KodCoz
+        End If
+        DataGridView3.Rows(S1).Cells(17).Value = TextBox2.Text
+        DataGridView3.Rows(S1).Cells(18).Value = "Эстакада " + TextBox2.Text
+        DataGridView3.Rows(S1).Cells(19).Value = TextBox4.Text
+        DataGridView3.Rows(S1).Cells(20).Value = TextBox5.Text
+        DataGridView3.Rows(S1).Cells(21).Value = TextBox6.Text
+        DataGridView3.Rows(S1).Cells(22).Value = "Эстакада"
+        DataGridView3.Rows(S1).Cells(23).Value = Rez_KodCoz
+        DataGridView3.Rows(S1).Cells(24).Value = 0
+        GroupBox6.Visible = False
+    End Sub
+
 End Class

@@ -31,14 +31,14 @@ Public Class Form1
 
         ' With no names left, the file is deleted rather than left empty.
         If ListBox1.Items.Count = 0 Then
-            FileSystem.Kill(DirR & "Obekt.pro")
+            FileSystem.Kill(DirR & "obekt.pro")
             Exit Sub
         End If
 
 
 
 
-        FileSystem.FileOpen(1, DirR & "Obekt.pro", OpenMode.Output)
+        FileSystem.FileOpen(1, DirR & "obekt.pro", OpenMode.Output)
 
         For i = 0 To ListBox1.Items.Count - 1
             ' Every line equal to delName is dropped, so duplicates go together.
@@ -66,9 +66,9 @@ Public Class Form1
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ListBox2.Items.Clear()
 
-        If Dir(DirR & "Obekt.pro") = "" Then Exit Sub
+        If Dir(DirR & "obekt.pro") = "" Then Exit Sub
 
-        FileSystem.FileOpen(1, DirR & "Obekt.pro", OpenMode.Input)
+        FileSystem.FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
         While Not EOF(1)
 
             Stroka = LineInput(1)
@@ -81,9 +81,9 @@ Public Class Form1
 
         ListBox2.Items.Clear()
 
-        If Dir(DirR & "Obekt.pro") = "" Then Exit Sub
+        If Dir(DirR & "obekt.pro") = "" Then Exit Sub
 
-        FileSystem.FileOpen(1, DirR & "Obekt.pro", OpenMode.Input)
+        FileSystem.FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
         While Not EOF(1)
 
             Stroka = LineInput(1)
@@ -151,14 +151,13 @@ Public Class Form1
 
     Private Sub Obekt()
         Nastroyka()
-        ' DirR is reread from settings here. File saves it under "DirR" just before calling this,
-        ' and the registry treats that as the same name as "dirr".
-        DirR = GetSetting("ZaldaTra", "Startup", "dirr", "")
+        ' DirR is reread from settings here: File saves it under "DirR" just before calling this.
+        DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         ListBox1.Items.Clear()
 
-        If Dir(DirR & "Obekt.pro") = "" Then Exit Sub
+        If Dir(DirR & "obekt.pro") = "" Then Exit Sub
 
-        FileSystem.FileOpen(1, DirR & "Obekt.pro", OpenMode.Input)
+        FileSystem.FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
         While Not EOF(1)
             Stroka = LineInput(1)
             ListBox1.Items.Add(Stroka)
@@ -237,10 +236,10 @@ Public Class Form1
         End If
 11:
         Nastr.Names = Label4.Text + TextBox1.Text
-        ' Names and dirr are saved before the duplicate check, so they persist even when the name
+        ' Names and DirR are saved before the duplicate check, so they persist even when the name
         ' already exists and nothing is appended.
         SaveSetting("ZaldaTra", "Startup", "Names", Nastr.Names)
-        SaveSetting("ZaldaTra", "Startup", "dirr", DirR)
+        SaveSetting("ZaldaTra", "Startup", "DirR", DirR)
         ' nom must match the file number opened below, because the loop tests EOF(nom).
         nom = 2
         If FileSystem.Dir(DirR + "obekt.pro") <> "" Then
@@ -324,8 +323,6 @@ Public Class Form1
         End If
 199:
         SaveSetting("ZaldaTra", "Startup", "Disk", Disk)
-        ' Registry value names ignore case, so this and the "dirr" save above write the same
-        ' value.
         SaveSetting("ZaldaTra", "Startup", "DirR", DirR)
         SaveSetting("ZaldaTra", "Startup", "Names", Nastr.Names)
 L0:
@@ -398,11 +395,11 @@ L0:
                 myStream = openFileDialog1.OpenFile()
                 Stroka = openFileDialog1.FileName
                 ja1 = Len(Stroka)
-                ' Scans from the end for the last backslash. "C:\Work\plan.dwg" gives DirR
-                ' "C:\Work\" and "plan" in ComboBox1: length 16 minus the folder's 8 characters
-                ' and a four-character extension.
+                ' Scans from the end for the last folder separator (a backslash on Windows).
+                ' "C:\Work\plan.dwg" gives DirR "C:\Work\" and "plan" in ComboBox1: length 16 minus
+                ' the folder's 8 characters and a four-character extension.
                 For i = ja1 To 1 Step -1
-                    If Mid(Stroka, i, 1) = "\" Then
+                    If Mid(Stroka, i, 1) = IO.Path.DirectorySeparatorChar Then
                         ComboBox1.Text = Mid(Stroka, i + 1, ja1 - i - 4)
                         DirR = Mid(Stroka, 1, i)
                         Label1.Text = DirR
@@ -527,7 +524,7 @@ L0:
 
         Nastroyka()
         ' An empty DirR makes the file paths below relative to the current directory.
-        DirR = GetSetting("ZaldaTra", "Startup", "dirr", "")
+        DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         '---------добавление-----------
         Names = GetSetting("ZaldaTra", "Startup", "Names", "")
         Label5.Text = "Cеть - " + Names
@@ -535,9 +532,9 @@ L0:
         Label1.Text = DirR
         Label5.Text = "Cеть - " + Names
         Stroka = Names
-        If Dir(DirR + "Obekt.pro") = "" Then
+        If Dir(DirR + "obekt.pro") = "" Then
         Else
-            FileSystem.FileOpen(1, DirR + "Obekt.pro", OpenMode.Input)
+            FileSystem.FileOpen(1, DirR + "obekt.pro", OpenMode.Input)
             ListBox1.Items.Clear()
             While Not EOF(1)
                 Stroka = LineInput(1)
@@ -622,7 +619,7 @@ L0:     prob = 0
                 Stroka = openFileDialog1.FileName
                 ja1 = Len(Stroka)
                 For i = ja1 To 1 Step -1
-                    If Mid(Stroka, i, 1) = "\" Then
+                    If Mid(Stroka, i, 1) = IO.Path.DirectorySeparatorChar Then
                         ComboBox1.Text = Mid(Stroka, i + 1, ja1 - i - 4)
                         DirR = Mid(Stroka, 1, i)
                         Label1.Text = DirR

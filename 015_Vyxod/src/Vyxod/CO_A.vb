@@ -13,6 +13,7 @@ Module CO_A
     ''' position, name, type, unit, quantity and one more line that is read but not drawn.
     ''' </summary>
     Sub Polych_SO()
+        Dim Hb
         Dim sh As Integer
         Dim Xc As Single
         Dim Yc As Single

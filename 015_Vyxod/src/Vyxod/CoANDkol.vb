@@ -704,6 +704,7 @@ m3:
     ''' 0.05, 1.4, 6, 8.5, 11, 16.5 and 19.5 used in KanKol1234.
     ''' </summary>
     Public Sub DogKol_r(Xs, Ys, xxxxx)
+        Dim Hb
 
 
         Hb = 3.0                                           'Размер текста
@@ -788,6 +789,7 @@ m3:
     ''' under either one.
     ''' </summary>
     Public Sub DogKol_u(Xs, Ys, xxxxx)
+        Dim Hb
 
 
         Hb = 3.0                                           'Размер текста

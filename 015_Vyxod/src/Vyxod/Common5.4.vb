@@ -91,6 +91,7 @@ ReadShechBKTG()
 End Sub
 'чтение характеристик сечений
 Public Sub ReadShechBKTG()
+    Dim x, i
 Dim n As Integer
 n = 0
 ' If the file is missing or short, reading stops silently and DLOK stays zero.
@@ -170,6 +171,7 @@ Next i
 Exit Sub
 End Sub
 Sub RisPlan_Fyt(ByVal li1)
+    Dim Ygol0, yy
 Dim lineObj As Autodesk.AutoCAD.Interop.Common.AcadLine
 Dim MyText As String
 Dim myLen As Double
@@ -229,6 +231,7 @@ NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(dt3, "fyt", myLen, 2, 1, Ygol
 End Sub
 
 Public Sub Ric_line_T()
+    Dim k, tort, io
 
 Common.cloi(Name_Plan_cet)
 Dim i, ncc, In1, In2 As Integer

@@ -5,6 +5,7 @@ Namespace Vyxod
 Partial Module Common5
 
     Sub Cbod_PlCeti()
+        Dim k
         'Проходит по всему ФЛ и рисует все линии указанного объекта
         Dim nom_pro As Integer
         Dim T9(2) As Double

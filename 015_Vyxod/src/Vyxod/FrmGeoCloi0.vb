@@ -50,11 +50,11 @@ a:      Next i
             pod = pod + 0.1
         Next i
 
-        FrmGeoCloi.ComboBox1.Clear()
+        FrmGeoCloi.ComboBox1.Items.Clear()
         pod = -Math.Abs(Val(FrmGeoCloi.ComboBox1.Text))
 
         For i = 1 To 100
-            FrmGeoCloi.ComboBox2.AddItem(Format(pod, "###0.##"))
+            FrmGeoCloi.ComboBox2.Items.Add(Format(pod, "###0.##"))
             pod = pod + 0.1
         Next i
         For i = 1 To Razmer
@@ -64,10 +64,10 @@ a:      Next i
         Next i
         Dkah = -B_minProf
         i = 0
-        FrmGeoCloi.ComboBox1.AddItem(ImyaGeo(i))
-        FrmGeoCloi.ListBox1.Clear()
+        FrmGeoCloi.ComboBox1.Items.Add(ImyaGeo(i) & "")
+        FrmGeoCloi.ListBox1.Items.Clear()
         For i = 1 To 10
-            FrmGeoCloi.ListBox1.AddItem(ImyaGeo(nnGeo(i)))
+            FrmGeoCloi.ListBox1.Items.Add(ImyaGeo(nnGeo(i)) & "")
         Next i
         For i = 1 To Nz
             HGeo(i, 0) = HAT(i)
@@ -88,7 +88,7 @@ a:      Next i
 
 
     Private Sub ComboBox1_Click(sender As Object, e As EventArgs) Handles ComboBox1.Click
-        Dim w = FrmGeoCloi.ComboBox1.ListIndex + 1
+        Dim w = FrmGeoCloi.ComboBox1.SelectedIndex + 1
         Dim i
 
         For i = 1 To 10
@@ -108,7 +108,7 @@ a:      Next i
 
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
         ' ListIndex starts at 0, so +1 matches nnGeo numbering, where 0 marks a free slot.
-        Dim w = FrmGeoCloi.ComboBox1.ListIndex + 1
+        Dim w = FrmGeoCloi.ComboBox1.SelectedIndex + 1
         Dim i
 
         ' The first slot holding this layer or the first free slot wins, whichever comes first; if
@@ -124,10 +124,10 @@ a:      Next i
             End If
         Next i
 
-        nnGeo(N_cloi) = FrmGeoCloi.ComboBox1.ListIndex + 1
-        FrmGeoCloi.ListBox1.Clear()
+        nnGeo(N_cloi) = FrmGeoCloi.ComboBox1.SelectedIndex + 1
+        FrmGeoCloi.ListBox1.Items.Clear()
         For i = 1 To 10
-            FrmGeoCloi.ListBox1.AddItem(ImyaGeo(nnGeo(i)))
+            FrmGeoCloi.ListBox1.Items.Add(ImyaGeo(nnGeo(i)) & "")
         Next i
         podz = 0.0
 

@@ -2,6 +2,7 @@ Imports Autodesk.AutoCAD.Interop
 Imports Autodesk.AutoCAD.Interop.Common
 Imports Autodesk.AutoCAD.ApplicationServices
 
+Namespace Vyxod
 Module grafor
     Public ReadOnly Property ThisDrawing() As AcadDocument
         Get
@@ -12,10 +13,11 @@ Module grafor
     End Property
     Public deltaX, Baseline
     Sub ChertProf()
+        Dim gg, Xpr, DlTr
         Dim minProf, baseHeight As Double
         Dim Prizn As Integer
         Call Nastroyka()
-        TempWork1(0) = 0 : TempWork1(1) = 0
+        tw1(0) = 0 : tw1(1) = 0
         ThisDrawing.Application.Documents.Open(DirR & "Zaldatra.dwg")
         Call cloi(Names & "_prof")
         Call Sloi_Active(Names & "_prof")
@@ -48,16 +50,16 @@ Module grafor
         If Dir(DirR & Names & ".fl1") = "" Then Exit Sub
         FileOpen(nom, DirR & Names & ".fl1", OpenMode.Input)
         Call read11()
-        PAB(1) = 0 : AxisX = 0.2
+        PAB(1) = 0 : AX = 0.2
         For j = 2 To Nz
             ' A zero in Nse is replaced by 1.
             If Nse(j) = 0 Then Nse(j) = 1
-            gg = 0 : If SegmentLength(j - 1) < 0.01 Then gg = 5
+            gg = 0 : If dl(j - 1) < 0.01 Then gg = 5
             ' Each station advances by its segment length times the horizontal scale factor. A
             ' segment shorter than 0.01 still gets a fixed gap of 5, so coinciding points are not
-            ' drawn on top of each other. With AxisX = 0.2, a 50 m segment adds 10 and a 0.005 m
+            ' drawn on top of each other. With AX = 0.2, a 50 m segment adds 10 and a 0.005 m
             ' segment adds 5.
-            PAB(j) = PAB(j - 1) + SegmentLength(j - 1) * AxisX + gg
+            PAB(j) = PAB(j - 1) + dl(j - 1) * AX + gg
         Next j
         ' The drawing width is the last station times 10 plus a 300 margin. For example, PAB(Nz) =
         ' 60 gives 900.
@@ -80,13 +82,13 @@ Module grafor
             Case "K"
                 If Right(Kv, 1) = "P" Then Prizn = 1
             Case "G"
-                If PipeHeight(2) > OKT(2) Then
+                If h(2) > OKT(2) Then
                     If Right(Gpv, 1) = "P" Then Prizn = 1
                 Else
                     If Right(Gnv, 1) = "P" Then Prizn = 1
                 End If
             Case "T"
-                If PipeHeight(2) > OKT(2) Then
+                If h(2) > OKT(2) Then
                     If Right(Tpv, 1) = "P" Then Prizn = 1
                 Else
                     If Right(Tnv, 1) = "P" Then Prizn = 1
@@ -100,8 +102,8 @@ Module grafor
 1856:   Call Чтение_OGraw()
         PAB(1) = 0
         For j = 2 To Nz
-            gg = 0 : If SegmentLength(j - 1) < 0.01 Then gg = 5
-            PAB(j) = PAB(j - 1) + SegmentLength(j - 1) * AxisX + gg
+            gg = 0 : If dl(j - 1) < 0.01 Then gg = 5
+            PAB(j) = PAB(j - 1) + dl(j - 1) * AX + gg
         Next j
         Верх_Табл = 0 : minProf = 0 : baseHeight = 0
         Cm_y = 0 : NaCris = 1 : Konris = 2
@@ -111,10 +113,10 @@ Module grafor
 3339:
 3335:   B_minProf = 111111
         For j = NaCris To Konris
-            If PipeHeight(j) = 0 Then GoTo 11
+            If h(j) = 0 Then GoTo 11
             ' This tracks the lowest elevation on the sheet, less 5, across the pipe, HAT and Ho.
             ' Points with a zero pipe height are skipped, and an Ho below 0.1 counts as absent.
-            If PipeHeight(j) < B_minProf Then B_minProf = PipeHeight(j) - 5
+            If h(j) < B_minProf Then B_minProf = h(j) - 5
             If HAT(j) < B_minProf Then B_minProf = HAT(j) - 5
             If Ho(j) < 0.1 Then GoTo 11
             If Ho(j) < B_minProf Then B_minProf = Ho(j) - 5
@@ -122,11 +124,11 @@ Module grafor
         ' A further 3 is taken off and the value is truncated to a whole number. It becomes the
         ' base elevation printed beside the scale.
         B_minProf = Int(B_minProf - 3)
-        TempWork3(0) = -38 - 16 : TempWork3(1) = Верх_Табл + 20
-        ' This is the horizontal scale denominator. With AxisX = 0.2 it prints 500.
-        qText = ThisDrawing.ModelSpace.AddText(Str(100 / AxisX) & " ", TempWork3, 2.8)
-        TempWork3(0) = -25 : TempWork3(1) = Верх_Табл + 4.28
-        qText = ThisDrawing.ModelSpace.AddText(Str(B_minProf) & ".00", TempWork3, 2.8)
+        tw3(0) = -38 - 16 : tw3(1) = Верх_Табл + 20
+        ' This is the horizontal scale denominator. With AX = 0.2 it prints 500.
+        qText = ThisDrawing.ModelSpace.AddText(Str(100 / AX) & " ", tw3, 2.8)
+        tw3(0) = -25 : tw3(1) = Верх_Табл + 4.28
+        qText = ThisDrawing.ModelSpace.AddText(Str(B_minProf) & ".00", tw3, 2.8)
         Call Sloi_Active("0")
         layerObj.color = AcColor.acWhite
         Call ШкалаОтметок(75, 0)
@@ -138,23 +140,23 @@ Module grafor
         Select Case Mid(Names, 1, 1)
             Case "B"
                 Call Рисование_трубы()
-                If Bv = "1" Then Call DrawTableBk1(Razph)
-                If Bv = "2" Then Call DrawTableBk2(Razph)
+                If Bv = "1" Then Call ZapTabBK_1(Razph)
+                If Bv = "2" Then Call ZapTabBK_2(Razph)
                 If Bv = "3P" Then Call ZapTabBK_3P(Razph)
-                If Bv = "4" Then Call DrawTableBk4(Razph)
-                If Bv = "5" Then Call DrawTableBk5(Razph)
+                If Bv = "4" Then Call ZapTabBK_4(Razph)
+                If Bv = "5" Then Call ZapTabBK_5(Razph)
             Case "K"
                 Call Рисование_трубы()
-                If Kv = "1" Then Call DrawTableBk1(Razph)
-                If Kv = "2" Then Call DrawTableBk2(Razph)
+                If Kv = "1" Then Call ZapTabBK_1(Razph)
+                If Kv = "2" Then Call ZapTabBK_2(Razph)
                 If Kv = "3P" Then Call ZapTabBK_3P(Razph)
-                If Kv = "4" Then Call DrawTableBk4(Razph)
-                If Kv = "5" Then Call DrawTableBk5(Razph)
-                If Kv = "6" Then Call DrawTableBk6(Razph)
+                If Kv = "4" Then Call ZapTabBK_4(Razph)
+                If Kv = "5" Then Call ZapTabBK_5(Razph)
+                If Kv = "6" Then Call ZapTabBK_6(Razph)
             Case "G"
                 Call Рисование_трубы()
-                If PipeHeight(2) < OKT(2) Then
-                    If Gnv = "1" Then Call DrawTableGn1(Razph)
+                If h(2) < OKT(2) Then
+                    If Gnv = "1" Then Call ZapTabGn_1(Razph)
                     If Gnv = "2" Then Call ZapTabGn_2P(Razph)
                 Else
                     If Gpv = "1P" Then Call ZapTabGp_1P(Razph)
@@ -162,28 +164,28 @@ Module grafor
                     If Gpv = "3P" Then Call ZapTabGp_3P(Razph)
                 End If
             Case "T"
-                If PipeHeight(2) > OKT(2) Then
+                If h(2) > OKT(2) Then
                     Call Рисование_канала()
-                    If Tpv = "1" Then Call DrawTableT1(Razph)
-                    If Tpv = "2" Then Call DrawTableT2(Razph)
-                    If Tpv = "3" Then Call DrawTableT3(Razph)
-                    If Tpv = "4" Then Call DrawTableT4(Razph)
-                    If Tpv = "5" Then Call DrawTableT5(Razph)
+                    If Tpv = "1" Then Call ZapTabT_1(Razph)
+                    If Tpv = "2" Then Call ZapTabT_2(Razph)
+                    If Tpv = "3" Then Call ZapTabT_3(Razph)
+                    If Tpv = "4" Then Call ZapTabT_4(Razph)
+                    If Tpv = "5" Then Call ZapTabT_5(Razph)
                 Else
                     Call Рисование_канала()
-                    If Tnv = "1" Then Call DrawTableTn1(Razph)
-                    If Tnv = "2" Then Call DrawTableTn2(Razph)
-                    If Tnv = "3" Then Call DrawTableTn3(Razph)
-                    If Tnv = "4" Then Call DrawTableTn4(Razph)
+                    If Tnv = "1" Then Call ZapTabTn_1(Razph)
+                    If Tnv = "2" Then Call ZapTabTn_2(Razph)
+                    If Tnv = "3" Then Call ZapTabTn_3(Razph)
+                    If Tnv = "4" Then Call ZapTabTn_4(Razph)
                 End If
         End Select
 1010:   DlTr = 0
         For j = NaCris To Konris
             DlTr = DlTr + Math.Sqrt((KoordX(j) - KoordXc(j)) ^ 2 + (KoordY(j) - KoordYc(j)) ^ 2)
-            If SegmentLength(j) < 0.001 And j > 1 And j < Nz Then DlTr = DlTr + 50
+            If dl(j) < 0.001 And j > 1 And j < Nz Then DlTr = DlTr + 50
         Next j
         DlTr = PAB(Konris)
-        AX_Z = AxisX
+        AX_Z = AX
         ' The sheet size is rounded up to the next standard width (420, 630 or 840) and height
         ' (297, 594 or 891), so the frame always matches a sheet format.
         If X_cher < 420 Then X_cher = 420
@@ -212,20 +214,20 @@ Module grafor
         Err.Number = 0
     End Sub
     Sub mova2(ByVal X, ByVal Y)
-        TempWork1(0) = X : TempWork1(1) = Y
+        tw1(0) = X : tw1(1) = Y
     End Sub
     Sub lina2(ByVal X, ByVal Y)
         ' All coordinates are scaled by 10. lina2 draws from the current point to (X, Y), while
         ' linr2 draws to an offset from it. Neither routine moves the current point, so call mova2
         ' for that.
-        TempWork3(0) = TempWork1(0) * 10 : TempWork3(1) = TempWork1(1) * 10
-        TempWork2(0) = X * 10 : TempWork2(1) = Y * 10
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork3)
+        tw3(0) = tw1(0) * 10 : tw3(1) = tw1(1) * 10
+        tw2(0) = X * 10 : tw2(1) = Y * 10
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
     End Sub
     Sub linr2(ByVal X, ByVal Y)
-        TempWork3(0) = TempWork1(0) * 10 : TempWork3(1) = TempWork1(1) * 10
-        TempWork2(0) = (TempWork1(0) + X) * 10 : TempWork2(1) = (TempWork1(1) + Y) * 10
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork3)
+        tw3(0) = tw1(0) * 10 : tw3(1) = tw1(1) * 10
+        tw2(0) = (tw1(0) + X) * 10 : tw2(1) = (tw1(1) + Y) * 10
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
     End Sub
     Sub Number(ByVal X, ByVal Y, ByVal h, ByVal R, ByVal It, ByVal yg)
         If It = 0 Then Stroka = String.Format("{0:n0}", R)
@@ -236,16 +238,16 @@ Module grafor
         Stroka = Formaty(It)
         Call symbol(X, Y, h, Stroka, Len(Stroka), yg)
     End Sub
-    Sub symbol(ByVal X, ByVal Y, ByVal h, ByVal Stroka, ByVal It, ByVal yg)
+    Sub symbol(ByVal X, ByVal Y, ByVal h, ByVal Stroka, ByVal It, Optional ByVal yg = 0)
         ' Blank text or a non-positive length draws nothing.
         If Len(Trim(Stroka)) = 0 Then Exit Sub
         If It < 1 Then Exit Sub
         If It > 180 Then It = 180
-        TempWork2(0) = X * 10 : TempWork2(1) = Y * 10
+        tw2(0) = X * 10 : tw2(1) = Y * 10
         Stroka = Stroka + " "
-        qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.8)
+        qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.8)
         ' yg is in degrees, and the constant converts it to radians.
-        qText.Rotate(TempWork2, 0.017453292519943278 * yg)
+        qText.Rotate(tw2, 0.017453292519943278 * yg)
     End Sub
     Public Function CleaTab(ByVal s As String) As String
         Dim spos As Integer
@@ -264,7 +266,8 @@ Module grafor
             spos = InStr(CleaTab, vbCr) : CleaTab = Left(CleaTab, spos - 1) & Mid(CleaTab, spos + 1)
         Loop
     End Function
-    Sub DrawPerpendicular(ByVal nn, ByVal D, ByVal priznak)
+    Sub LinPer(ByVal nn, ByVal D, ByVal priznak)
+        Dim i
         Dim Xc, Xr, Yr, k, b, Hb As Double
         Xr = KoordX(nn)
         Yr = KoordY(nn)
@@ -284,23 +287,23 @@ Module grafor
         If Yr - k <> 0 And Xr - Xc <> 0 Then
             b = (Yr - k) / (Xr - Xc)
             Hb = -1 / b
-            TempWork3(1) = -D * (b * b + 1) ^ (-0.5) + Yr
-            TempWork3(0) = KoordX(nn) - b * (TempWork3(1) - Yr)
-            TempWork4(1) = D * (b * b + 1) ^ (-0.5) + Yr
-            TempWork4(0) = KoordX(nn) - b * (TempWork4(1) - Yr)
+            tw3(1) = -D * (b * b + 1) ^ (-0.5) + Yr
+            tw3(0) = KoordX(nn) - b * (tw3(1) - Yr)
+            tw4(1) = D * (b * b + 1) ^ (-0.5) + Yr
+            tw4(0) = KoordX(nn) - b * (tw4(1) - Yr)
         End If
         If Yr - k = 0 Then
-            TempWork3(1) = -D : TempWork4(1) = D
-            TempWork3(0) = Xr : TempWork4(0) = Xr
+            tw3(1) = -D : tw4(1) = D
+            tw3(0) = Xr : tw4(0) = Xr
         End If
         If Xr - Xc = 0 Then
-            TempWork3(0) = -D : TempWork4(0) = D
-            TempWork3(1) = Yr : TempWork4(1) = Yr
+            tw3(0) = -D : tw4(0) = D
+            tw3(1) = Yr : tw4(1) = Yr
         End If
-        ' When priznak is not 1, nothing is drawn, and the points are only left in TempWork3 and
-        ' TempWork4.
+        ' When priznak is not 1, nothing is drawn, and the points are only left in tw3 and
+        ' tw4.
         If priznak = 1 Then
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
             i = 1
             Color_GEN.SetRGB(Color_Co(i), Color_Co(i + 1), Color_Co(i + 2))
             lineLi.TrueColor = Color_GEN
@@ -309,6 +312,7 @@ Module grafor
         End If
     End Sub
     Sub CalcLineAngle(ByVal i, ByVal J)
+        Dim gg
         Dim bb, b1, k1, b2 As Double
         Ygol = 0
         On Error GoTo 999
@@ -358,54 +362,55 @@ Module grafor
 999:
     End Function
     Sub shag1(ByVal nct, ByVal Yn, ByVal ynact, ByVal ynol, ByVal nomct)
-        TempWork1(0) = -60 : TempWork1(1) = 0 : TempWork1(2) = 0
-        TempWork3(0) = 0 : TempWork3(1) = 0 : TempWork3(2) = 0
+        tw1(0) = -60 : tw1(1) = 0 : tw1(2) = 0
+        tw3(0) = 0 : tw3(1) = 0 : tw3(2) = 0
         nct = nct - 1
         ' The frame is drawn only when the counter reaches zero. A new 420 by 297 sheet is placed
         ' 350 lower for each sheet number.
         If nct <> 0 Then Exit Sub
         ynol = ynol - 35 : ynact = ynact - 35
         nct = 30 : Yn = ynact
-        TempWork3(1) = ynol : TempWork1(1) = TempWork3(1)
-        TempWork1(0) = -60
+        tw3(1) = ynol : tw1(1) = tw3(1)
+        tw1(0) = -60
         Call Htamp(-600, -350 * nomct, 420, 297, 1)
         nomct = nomct + 1
-        TempWork1(0) = 230 : TempWork1(1) = TempWork1(1) + 10
-        TempWork2(0) = 405 : TempWork2(1) = TempWork1(1) - 6
+        tw1(0) = 230 : tw1(1) = tw1(1) + 10
+        tw2(0) = 405 : tw2(1) = tw1(1) - 6
     End Sub
     Sub Htamp(ByVal Xpr, ByVal Ypr, ByVal Xf, ByVal Yf, ByVal Priz)
         ' This draws the outer frame Xf by Yf with its corner at (Xpr, Ypr) in a heavy line
         ' weight.
-        TempWork1(0) = Xpr : TempWork1(1) = Ypr
-        TempWork2(0) = Xpr + Xf : TempWork2(1) = Ypr
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
+        tw1(0) = Xpr : tw1(1) = Ypr
+        tw2(0) = Xpr + Xf : tw2(1) = Ypr
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt080
-        TempWork1(0) = TempWork2(0) : TempWork1(1) = TempWork2(1) + Yf
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
+        tw1(0) = tw2(0) : tw1(1) = tw2(1) + Yf
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt080
-        TempWork2(0) = Xpr : TempWork2(1) = TempWork1(1) : lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
+        tw2(0) = Xpr : tw2(1) = tw1(1) : lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt080
-        TempWork1(0) = Xpr : TempWork1(1) = Ypr
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
+        tw1(0) = Xpr : tw1(1) = Ypr
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt080
         ' The inner border sits 25 in from the left and 5 in from the other sides. The stamp
         ' blocks are inserted at its lower corners.
-        TempWork1(0) = Xpr + 25 : TempWork1(1) = Ypr + 5
+        tw1(0) = Xpr + 25 : tw1(1) = Ypr + 5
         Stroka = DirR & "ShtampLev.dwg"
         ' If the drawing folder has no left stamp, the copy under Disk is used.
         If Dir(Stroka) = "" Then Stroka = Disk & "\san\BAS\RUS\ShtampLev.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
-        TempWork2(0) = Xpr + Xf - 5 : TempWork2(1) = TempWork1(1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        tw2(0) = Xpr + Xf - 5 : tw2(1) = tw1(1)
         Stroka = DirR & "ShtampPrav.dwg"
         ' Priz = 1 selects the alternate right stamp.
         If Priz = 1 Then Stroka = DirR & "ShtampPravM.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork2, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
-        TempWork1(0) = TempWork2(0) : TempWork1(1) = TempWork2(1) + Yf - 10
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
-        TempWork2(0) = Xpr + 25 : TempWork2(1) = TempWork1(1)
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
-        TempWork1(0) = Xpr + 25 : TempWork1(1) = Ypr + 5
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw2, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
+        tw1(0) = tw2(0) : tw1(1) = tw2(1) + Yf - 10
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
+        tw2(0) = Xpr + 25 : tw2(1) = tw1(1)
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
+        tw1(0) = Xpr + 25 : tw1(1) = Ypr + 5
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
     End Sub
 End Module
+End Namespace

@@ -116,7 +116,7 @@ Module Massivy
     Public Text As Autodesk.AutoCAD.Interop.Common.AcadText
     Public MText As Autodesk.AutoCAD.Interop.Common.AcadMText
     Public rasterObj As Autodesk.AutoCAD.Interop.Common.AcadRasterImage
-    Public ssetObj As Autodesk.AutoCAD.Interop.Common.AcadSectionSettings
+    Public ssetObj As Autodesk.AutoCAD.Interop.AcadSelectionSet
     Public x1 As Double
     Public y1 As Double
     Public Z As Double
@@ -420,7 +420,7 @@ Module Massivy
     Public HtryhGeo(50) As String
     Public NomGeo(50) As Integer
     Public nnGeo(10) As Integer
-    Public HGeo(211, 10) As Double
+    Public HGeo(Razmer, 10) As Double
     Public AngelGeo(50) As Double
     Public ScalGeo(50) As Double
     Public Pod_pic_tryb(100, 5) As String

@@ -1394,6 +1394,7 @@ Module Profil
     End Sub
     '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
     Public Sub Нарисовать()
+        Dim T_str, Dren_k
 
         ' These defaults are set before ReadPodPrf reads the stored settings.
         Disk = GetSetting("ZaldaTra", "Startup", "Disk")
@@ -1417,14 +1418,14 @@ Module Profil
         If Mid(Names, 1, 1) <> "K" Then GoTo 3
 
         If Kv = "TD" Then
-            MsgBox("Надо читать сеть теплотрассы ", MsgBoxStyle.Information + MsgBoxStyle.YesNo)
+            b = MsgBox("Надо читать сеть теплотрассы ", MsgBoxStyle.Information + MsgBoxStyle.YesNo)
             If b = 7 Then GoTo 3
             FileOpen(nom, DirR & "obekt.pro", OpenMode.Input)
 559:        While Not EOF(nom)
                 T_str = LineInput(nom)
 
                 If Mid(T_str, 1, 1) <> "T" Then GoTo 559
-                MsgBox("Вы проектируете дренаж к сети " & T_str, MsgBoxStyle.Information + MsgBoxStyle.YesNo)
+                b = MsgBox("Вы проектируете дренаж к сети " & T_str, MsgBoxStyle.Information + MsgBoxStyle.YesNo)
                 If b = 7 Then GoTo 559
                 FileCopy(DirR & T_str & ".fl1", DirR & Names & ".fl1") ' исходный файл
 

@@ -53,8 +53,8 @@ Namespace Vyxod
                 ' rez is written twice. The row at -45 holds rez - 0.1 and the row at -60 holds
                 ' rez itself.
                 rez = OKT(njc) - DLOK(Nse(njc), 5)
-                ZapOtmet(rez, -60, 20, vedis:=2)
-                ZapOtmet(rez - 0.1, -45, 20, vedis:=2)
+                ZapOtmet(rez, -60, 20, 0, 2)
+                ZapOtmet(rez - 0.1, -45, 20, 0, 2)
 
                 ZapNomToch(-90, 20) 'Çàïèñü íîìåðà òî÷êè íà  ïåðåëîìàõ ãîðèçîíò.ïðîôèëÿ  (+глуб.)
 
@@ -106,8 +106,8 @@ Namespace Vyxod
 
                 Dim rez As Object
                 rez = OKT(njc) - DLOK(Nse(njc), 5)
-                ZapOtmet(rez, -60, 20, vedis:=ox44)
-                ZapOtmet(rez - 0.1, -45, 20, vedis:=ox44)
+                ZapOtmet(rez, -60, 20, 0, ox44)
+                ZapOtmet(rez - 0.1, -45, 20, 0, ox44)
 
                 ZapNomToch(-90, 20) 'Çàïèñü íîìåðà òî÷êè íà ïåðåëîìàõ ãîðèçîíò.ïðîôèëÿ (+ãëóá.)
                 ZapDlina(-75, 15) 'Çàïèñü äëèíû ðàñ÷.ó÷àñòêà íà ïåðåëîìàõ ãîðèçîíò.ïðîôèëÿ (+ãëóá.) 
@@ -157,18 +157,18 @@ Namespace Vyxod
 
                 Dim rez As Object
                 rez = OKT(njc) - DLOK(Nse(njc), 5)
-                ZapOtmet(rez, -60, 20, vedis:=2)
-                ZapOtmet(rez - 0.1, -45, 20, vedis:=2)
+                ZapOtmet(rez, -60, 20, 0, 2)
+                ZapOtmet(rez - 0.1, -45, 20, 0, 2)
 
                 If Abs(HAT(njc) - h(njc)) > 0.1 Then
                     ' The depth to h is shown only when h is shown. Otherwise a plain line closes
                     ' the -75 row.
-                    ZapOtmet(rez - h(njc), -75, 20, vedis:=2)
+                    ZapOtmet(rez - h(njc), -75, 20, 0, 2)
                 End If
                 If Abs(HAT(njc) - h(njc)) < 0.1 Then
                     LinePazm(-75)
                 End If
-                ZapOtmet(rez - HAT(njc), -90, 20, vedis:=2)
+                ZapOtmet(rez - HAT(njc), -90, 20, 0, 2)
 
                 ZapNomToch(-120, 20) 'Çàïèñü íîìåðà òî÷êè íà  ïåðåëîìàõ ãîðèçîíò.ïðîôèëÿ  (+ãëóá.)
                 ZapDlina(-105, 15) 'Çàïèñü äëèíû ðàñ÷.ó÷àñòêà íà ïåðåëîìàõ ãîðèçîíò.ïðîôèëÿ (+ãëóá.) 
@@ -213,11 +213,11 @@ Namespace Vyxod
                 ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), 2)
                 Dim rez As Object
                 rez = OKT(njc) - DLOK(Nse(njc), 5)
-                ZapOtmet(rez, -60, 20, vedis:=2)
-                ZapOtmet(rez - 0.1, -45, 20, vedis:=2)
+                ZapOtmet(rez, -60, 20, 0, 2)
+                ZapOtmet(rez - 0.1, -45, 20, 0, 2)
 
                 If Abs(HAT(njc) - h(njc)) > 0.1 Then
-                    ZapOtmet(rez - h(njc), -75, 20, vedis:=2)
+                    ZapOtmet(rez - h(njc), -75, 20, 0, 2)
                 End If
                 If Abs(HAT(njc) - h(njc)) < 0.1 Then LinePazm(-75)
 

@@ -1,3 +1,4 @@
+Namespace Vyxod
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmGeo0
     Inherits System.Windows.Forms.Form
@@ -273,3 +274,4 @@ Partial Class frmGeo0
     Friend WithEvents ComboBox13 As System.Windows.Forms.ComboBox
     Friend WithEvents Button2 As System.Windows.Forms.Button
 End Class
+End Namespace

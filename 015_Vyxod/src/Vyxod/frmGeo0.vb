@@ -1,8 +1,14 @@
+Namespace Vyxod
 ''' <summary>
 ''' Collects a picked point, groundwater depth and up to six soil layers, then draws the column.
 ''' Each depth list is seeded from the one above it, so layers must be filled top to bottom.
 ''' </summary>
 Public Class frmGeo0
+    Public ReadOnly Property ThisDrawing() As Autodesk.AutoCAD.Interop.AcadDocument
+        Get
+            Return Autodesk.AutoCAD.ApplicationServices.DocumentExtension.GetAcadDocument(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument)
+        End Get
+    End Property
     Dim Dkah, pod, Glyb_pod
     Dim dobax
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -459,3 +465,4 @@ L1:
         ThisDrawing.Regen(True)
     End Sub
 End Class
+End Namespace

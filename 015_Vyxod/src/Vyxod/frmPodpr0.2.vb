@@ -175,7 +175,7 @@ Partial Public Class frmPodpr0
       '-----------------
       FileClose(nom)
 
-      FileCopy(DirR & "Podprf.pro ", Disk & "\san\BAS\" & "Podprf.pro ")
+      FileCopy(DirR & "Podprf.pro", Disk & "\san\BAS\" & "Podprf.pro ")
 
     End Sub
 

@@ -45,7 +45,7 @@ Partial Public Class frmPodpr0
     ''' Puts every choice back to its default on opening, so a group whose button is never clicked
     ''' keeps this value. The defaults are numbers, while the buttons store text codes.
     ''' </summary>
-    Private Sub frmPodpr0_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmPodpr0_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Bv = 1
         Kv = 1
         Gpv = 1

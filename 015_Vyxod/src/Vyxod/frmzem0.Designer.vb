@@ -1,3 +1,4 @@
+Namespace Vyxod
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmzem0
     Inherits System.Windows.Forms.Form
@@ -71,3 +72,4 @@ Partial Class frmzem0
     Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
     Friend WithEvents Button1 As System.Windows.Forms.Button
 End Class
+End Namespace

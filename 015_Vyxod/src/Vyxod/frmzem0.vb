@@ -1,8 +1,14 @@
+Namespace Vyxod
 ''' <summary>
 ''' Form that asks for a natural-moisture soil type and draws the earthworks volume table for the
 ''' route named by Nastr.Names.
 ''' </summary>
 Public Class frmzem0
+    Public ReadOnly Property ThisDrawing() As Autodesk.AutoCAD.Interop.AcadDocument
+        Get
+            Return Autodesk.AutoCAD.ApplicationServices.DocumentExtension.GetAcadDocument(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument)
+        End Get
+    End Property
     Dim tip_gryn, Dkah, pod, gn1, K, otn1, Tip_gr, gp1, otp1, gn2, otn2, gp2, otp2, Shir_t, Trap1, Trap2, vn, vp, VTR, obp, gln, glp As Object, id, ts, KO, kd, v5, v6, v7, v8, v9 As Object
     Dim v10, v11, v12, v13, v14, v15, v16, v17, v18, v19, v20 As Double
 
@@ -369,3 +375,4 @@ m:
         Tran()
     End Sub
 End Class
+End Namespace

@@ -157,6 +157,7 @@ Partial Module ris
 
 
     Public Sub ZapK_d(ByRef Razph)
+        Dim T_str
 
         'Профиль из Canalispro
         Stroka = DirR & T_str & "_prof.dwg"

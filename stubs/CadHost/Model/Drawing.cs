@@ -11,7 +11,7 @@ using Autodesk.AutoCAD.Interop.Common;
 
 namespace CadHost
 {
-    public class Drawing : ZWCAD.ZcadDocument
+    public partial class Drawing : ZWCAD.ZcadDocument
     {
         /// <summary>The drawings open in the host; the current one is what every host name reaches.</summary>
         public static readonly List<Drawing> OpenDrawings = new List<Drawing>();
@@ -87,6 +87,9 @@ namespace CadHost
                     case "Block":
                         if (!BlockNames.Contains(data["name"])) BlockNames.Add(data["name"]);
                         break;
+                    case "TextStyle":
+                        if (!TextStyleNames.Contains(data["name"])) TextStyleNames.Add(data["name"]);
+                        break;
                     default:
                         var e = new Entity(this, fields[0]) { Data = data };
                         int h;
@@ -102,6 +105,7 @@ namespace CadHost
             w.WriteLine("Drawing\tactivelayer=" + Escape(activeLayer.Name));
             foreach (Layer l in LayerList) w.WriteLine(Line("Layer", l.Data));
             foreach (string b in BlockNames) w.WriteLine("Block\tname=" + Escape(b));
+            foreach (string t in TextStyleNames) w.WriteLine("TextStyle\tname=" + Escape(t));
             foreach (Entity e in Items) w.WriteLine(Line(e.ObjectName, e.Data));
         }
 

@@ -11,7 +11,7 @@ using Autodesk.AutoCAD.Interop.Common;
 
 namespace CadHost
 {
-    public class Entity : ZWCAD.ZcadLine, ZWCAD.ZcadText, ZWCAD.ZcadCircle, ZWCAD.ZcadPolyline,
+    public partial class Entity : ZWCAD.ZcadLine, ZWCAD.ZcadText, ZWCAD.ZcadCircle, ZWCAD.ZcadPolyline,
         ZWCAD.ZcadLWPolyline, ZWCAD.Zcad3DPolyline, ZWCAD.ZcadMText, ZWCAD.ZcadBlockReference,
         ZWCAD.ZcadMInsertBlock
     {
@@ -112,7 +112,7 @@ namespace CadHost
             double[] c = Geometry.Point(BasePoint);
             double cos = Math.Cos(RotationAngle), sin = Math.Sin(RotationAngle);
             Points = Points.Select(p => new[] { c[0] + (p[0] - c[0]) * cos - (p[1] - c[1]) * sin, c[1] + (p[0] - c[0]) * sin + (p[1] - c[1]) * cos, p[2] }).ToList();
-            if (Data.ContainsKey("rotation")) Rotation += RotationAngle;
+            if (Data.ContainsKey("rotation") || ObjectName == "AcDbText" || ObjectName == "AcDbMText") Rotation += RotationAngle;
         }
 
         // ----- AcadLine -----

@@ -8,7 +8,7 @@ using Autodesk.AutoCAD.Interop.Common;
 
 namespace CadHost
 {
-    public class EntityCollection : ZWCAD.ZcadModelSpace
+    public partial class EntityCollection : ZWCAD.ZcadModelSpace, ZWCAD.IZcadModelSpace
     {
         readonly Drawing owner;
 
@@ -75,7 +75,7 @@ namespace CadHost
             return Insert("AcDbBlockReference", InsertionPoint, Name, Xscale, Yscale, Zscale, Rotation);
         }
 
-        public AcadMInsertBlock AddMInsertBlock(object InsertionPoint, string Name, double Xscale, double Yscale, double Zscale, double Rotation, int NumRows, int NumColumns, int RowSpacing, int ColumnSpacing, object Password = null)
+        public AcadMInsertBlock AddMInsertBlock(object InsertionPoint, string Name, double Xscale = 1, double Yscale = 1, double Zscale = 1, double Rotation = 0, int NumRows = 1, int NumColumns = 1, int RowSpacing = 0, int ColumnSpacing = 0, object Password = null)
         {
             return Insert("AcDbMInsertBlock", InsertionPoint, Name, Xscale, Yscale, Zscale, Rotation);
         }

@@ -15,3 +15,18 @@ namespace ZWCAD
 
     public enum ZcHorizontalAlignment { zcHorizontalAlignmentLeft = 0, zcHorizontalAlignmentCenter = 1, zcHorizontalAlignmentRight = 2, zcHorizontalAlignmentAligned = 3, zcHorizontalAlignmentMiddle = 4, zcHorizontalAlignmentFit = 5 }
 }
+
+namespace ZWCAD
+{
+    public enum ZcColor { zcByBlock = 0, zcRed = 1, zcYellow = 2, zcGreen = 3, zcCyan = 4, zcBlue = 5, zcMagenta = 6, zcWhite = 7, zcByLayer = 256 }
+
+    public enum ZcDimArrowheadType { zcArrowDefault = 0, zcArrowArchTick = 4, zcArrowOblique = 5 }
+
+    public enum ZcDimLUnits { zcDimLScientific = 1, zcDimLDecimal = 2, zcDimLEngineering = 3, zcDimLArchitectural = 4, zcDimLFractional = 5 }
+
+    public enum ZcDimPrecision { zcDimPrecisionZero = 0, zcDimPrecisionOne = 1, zcDimPrecisionTwo = 2 }
+
+    public enum ZcDimHorizontalJustification { zcHorzCentered = 0, zcFirstExtensionLine = 1, zcSecondExtensionLine = 2 }
+
+    public enum ZcAttachmentPoint { zcAttachmentPointTopLeft = 1, zcAttachmentPointMiddleCenter = 5, zcAttachmentPointBottomLeft = 7 }
+}

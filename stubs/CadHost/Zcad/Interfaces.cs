@@ -24,8 +24,27 @@ namespace ZWCAD
     public interface ZcadBlockReference : ZcadEntity, AcadBlockReference { }
     public interface ZcadMInsertBlock : ZcadEntity, AcadMInsertBlock { }
     public interface ZcadModelSpace : AcadModelSpace { }
+    public interface IZcadModelSpace : ZcadModelSpace, IAcadModelSpace { }
     public interface ZcadLayer : AcadLayer { }
     public interface ZcadLayers : AcadLayers { }
+    public interface ZcadArc : ZcadEntity, AcadArc { }
+    public interface ZcadEllipse : ZcadEntity, AcadEllipse { }
+    public interface ZcadHatch : ZcadEntity, AcadHatch { }
+    public interface ZcadDimension : ZcadEntity, AcadDimension { }
+    public interface ZcadDimAligned : ZcadDimension, AcadDimAligned { }
+    public interface ZcadDimRotated : ZcadDimension, AcadDimRotated { }
+    public interface ZcadDimAngular : ZcadDimension, AcadDimAngular { }
+    public interface ZcadDimDiametric : ZcadDimension, AcadDimDiametric { }
+    public interface ZcadMLine : ZcadEntity, AcadMLine { }
+    public interface ZcadLeader : ZcadEntity, AcadLeader { }
+    public interface Zcad3DFace : ZcadEntity, Acad3DFace { }
+    public interface ZcadBlock : AcadBlock { }
+    public interface ZcadBlocks : AcadBlocks { }
+    public interface ZcadTextStyle : AcadTextStyle { }
+    public interface ZcadTextStyles : AcadTextStyles { }
+    public interface ZcadShape : ZcadEntity, AcadShape { }
+    public interface ZcadRasterImage : ZcadEntity, AcadRasterImage { }
+    public interface ZcadHyperlink : AcadHyperlink { }
 
     [ComImport, Guid("6B84A9D3-5C2E-4B57-9E47-7B1E1F0C0A02"), CoClass(typeof(CadHost.Colour))]
     public interface ZcadZcCmColor : AcadAcCmColor { }

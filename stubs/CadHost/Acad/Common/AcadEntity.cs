@@ -9,9 +9,12 @@ namespace Autodesk.AutoCAD.Interop.Common
         ACAD_LWEIGHT Lineweight { get; set; }
         string Linetype { get; set; }
         bool Visible { get; set; }
+        double LinetypeScale { get; set; }
         void Update();
         void Highlight(bool HighlightFlag);
         void Move(object FromPoint, object ToPoint);
         void Rotate(object BasePoint, double RotationAngle);
+        object Mirror(object Point1, object Point2);
+        void Rotate3D(object Point1, object Point2, double RotationAngle);
     }
 }

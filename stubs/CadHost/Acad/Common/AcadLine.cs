@@ -7,5 +7,6 @@ namespace Autodesk.AutoCAD.Interop.Common
         object EndPoint { get; set; }
         double Length { get; }
         double Angle { get; }
+        object Offset(double Distance);
     }
 }

@@ -8,5 +8,6 @@ namespace Autodesk.AutoCAD.Interop.Common
         double Height { get; set; }
         double Width { get; set; }
         double Rotation { get; set; }
+        AcAttachmentPoint AttachmentPoint { get; set; }
     }
 }

@@ -13,6 +13,17 @@ namespace Autodesk.AutoCAD.Interop.Common
         AcadLWPolyline AddLightWeightPolyline(object VerticesList);
         Acad3DPolyline Add3DPoly(object PointsArray);
         AcadBlockReference InsertBlock(object InsertionPoint, string Name, double Xscale, double Yscale, double Zscale, double Rotation, object Password = null);
-        AcadMInsertBlock AddMInsertBlock(object InsertionPoint, string Name, double Xscale, double Yscale, double Zscale, double Rotation, int NumRows, int NumColumns, int RowSpacing, int ColumnSpacing, object Password = null);
+        AcadMInsertBlock AddMInsertBlock(object InsertionPoint, string Name, double Xscale = 1, double Yscale = 1, double Zscale = 1, double Rotation = 0, int NumRows = 1, int NumColumns = 1, int RowSpacing = 0, int ColumnSpacing = 0, object Password = null);
+        AcadArc AddArc(object Center, double Radius, double StartAngle, double EndAngle);
+        AcadEllipse AddEllipse(object Center, object MajorAxis, double RadiusRatio);
+        AcadHatch AddHatch(int PatternType, string PatternName, bool Associativity, object HatchObjectType = null);
+        AcadDimAligned AddDimAligned(object ExtLine1Point, object ExtLine2Point, object TextPosition);
+        AcadDimRotated AddDimRotated(object ExtLine1Point, object ExtLine2Point, object DimLineLocation, double RotationAngle);
+        AcadDimAngular AddDimAngular(object AngleVertex, object FirstEndPoint, object SecondEndPoint, object TextPoint);
+        AcadDimDiametric AddDimDiametric(object ChordPoint, object FarChordPoint, double LeaderLength);
+        AcadMLine AddMLine(object VertexList);
+        AcadLeader AddLeader(object PointsArray, object Annotation, int Type);
+        Acad3DFace Add3DFace(object Point1, object Point2, object Point3, object Point4);
+        AcadRasterImage AddRaster(string imageFileName, object InsertionPoint, double ScaleFactor, double RotationAngle);
     }
 }

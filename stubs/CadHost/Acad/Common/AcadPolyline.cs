@@ -9,5 +9,6 @@ namespace Autodesk.AutoCAD.Interop.Common
         double Area { get; }
         double Elevation { get; set; }
         double ConstantWidth { get; set; }
+        object Offset(double Distance);
     }
 }

@@ -16,4 +16,16 @@ namespace Autodesk.AutoCAD.Interop.Common
     public enum AcRegenType { acActiveViewport = 0, acAllViewports = 1 }
 
     public enum AcHorizontalAlignment { acHorizontalAlignmentLeft = 0, acHorizontalAlignmentCenter = 1, acHorizontalAlignmentRight = 2, acHorizontalAlignmentAligned = 3, acHorizontalAlignmentMiddle = 4, acHorizontalAlignmentFit = 5 }
+
+    public enum AcColor { acByBlock = 0, acRed = 1, acYellow = 2, acGreen = 3, acCyan = 4, acBlue = 5, acMagenta = 6, acWhite = 7, acByLayer = 256 }
+
+    public enum AcDimArrowheadType { acArrowDefault = 0, acArrowArchTick = 4, acArrowOblique = 5 }
+
+    public enum AcDimLUnits { acDimLScientific = 1, acDimLDecimal = 2, acDimLEngineering = 3, acDimLArchitectural = 4, acDimLFractional = 5 }
+
+    public enum AcDimPrecision { acDimPrecisionZero = 0, acDimPrecisionOne = 1, acDimPrecisionTwo = 2 }
+
+    public enum AcDimHorizontalJustification { acHorzCentered = 0, acFirstExtensionLine = 1, acSecondExtensionLine = 2 }
+
+    public enum AcAttachmentPoint { acAttachmentPointTopLeft = 1, acAttachmentPointMiddleCenter = 5, acAttachmentPointBottomLeft = 7 }
 }

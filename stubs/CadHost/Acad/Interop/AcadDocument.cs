@@ -14,6 +14,12 @@ namespace Autodesk.AutoCAD.Interop
         AcadSelectionSets SelectionSets { get; }
         AcadUtility Utility { get; }
         AcadApplication Application { get; }
+        string WindowTitle { get; }
+        bool Active { get; }
+        AcadBlocks Blocks { get; }
+        AcadTextStyles TextStyles { get; }
+        object GetVariable(string Name);
+        void SetVariable(string Name, object Value);
         void Save();
         void SaveAs(string FullFileName, object SaveAsType = null, object vSecurityParams = null);
         void Close(object SaveChanges = null, object FileName = null);

@@ -1,0 +1,92 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Runtime.CompilerServices
+Imports System.Windows.Forms
+Imports TestKit.Kit
+Imports Xunit
+
+Public Class SechDALNETECTests
+
+    ''' <summary>The repo's install folder: the catalogues that the program reads.</summary>
+    Shared ReadOnly Disk As String = Path.GetFullPath(Path.Combine(Here(), "..", "..", "disk"))
+    Dim DirR As String
+
+    Shared Function Here(<CallerFilePath> Optional p As String = "") As String
+        Return Path.GetDirectoryName(p)
+    End Function
+
+    ''' <summary>The settings of a run on a new object folder, and the form as SechDALNETEC.exe starts it.</summary>
+    Function Start(names As String) As SechDALNETEC.Form1
+        DirR = TempDir("sechdal_" & names) & "/"
+        File.WriteAllText(DirR & "obekt.pro", names & vbCrLf)
+        Setting("Disk", Disk) : Setting("DirR", DirR) : Setting("Names", names) : Setting("Rus", "Rus")
+        Dim f As New SechDALNETEC.Form1()
+        f.Show()
+        Return f
+    End Function
+
+    ''' <summary>A person's click on the content of a cell of the catalogue's pipes.</summary>
+    Shared Sub PickPipe(f As SechDALNETEC.Form1, row As Integer)
+        GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).
+            Invoke(f.DataGridView1, {New DataGridViewCellEventArgs(0, row)})
+    End Sub
+
+    Shared Function Diameters(f As SechDALNETEC.Form1) As String()
+        Return f.DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).
+            Select(Function(r) CStr(r.Cells(2).Value)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub APickedPipeIsDrawnAndSavedAsTheSectionOfItsNumber()
+        Dim f = Start("B1_1")
+        f.ComboBox2.SelectedItem = "сталь"
+        f.Button2.PerformClick()
+        PickPipe(f, 1)
+        Assert.Equal({"B1", "B1_1", " 1004", " 108", " 4"}, Enumerable.Range(0, 5).Select(Function(c) f.DataGridView3.Rows(0).Cells(c).Value))
+        Assert.Equal("Высота  116", f.Label13.Text)
+        f.Button1.PerformClick()
+
+        Vyxod("Common5", "ReadShechBKTG")
+        Dim dlok = DirectCast(Vyxod("Massivy", "DLOK"), Double(,))
+        Assert.Equal({0.108, 0.004, 1.004, 0}, {dlok(1, 1), dlok(1, 2), dlok(1, 3), dlok(1, 4)})
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AHeatNetworkSectionIsSavedWithItsChannelFile()
+        Dim f = Start("T1_1")
+        PickPipe(f, 1)
+        f.DataGridView3.Rows.RemoveAt(0)   ' the person deletes the row the pick added: T sections come from Button6
+        f.Button6.PerformClick()
+        f.Button1.PerformClick()
+
+        Dim sech = File.ReadAllLines(DirR & "SechT.txt")
+        Assert.Equal({" 1", " 116", " 482", " 4", " 4", " 0", " 108", " 4"}, sech.Skip(24).Take(8))
+        Dim kanal = File.ReadAllLines(DirR & "KanalT.sec")
+        Assert.Equal("9", kanal(0).Trim())
+        Assert.Equal({"1", "T", "Центр", "0", "0", "0", "108", "4", "1004", "Наименование"}, kanal.Skip(12).Take(10).Select(Function(s) s.Trim()))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ThePipeFilterKeepsDiametersFrom15BelowTo20Above()
+        Dim f = Start("B1_2")
+        f.ComboBox2.SelectedItem = "сталь"
+        Assert.Equal({"89", "108"}, Diameters(f))
+        f.ComboBox3.Text = "200"
+        f.Button2.PerformClick()
+        Assert.Equal({"219"}, Diameters(f))
+        f.ComboBox3.Text = ""
+        f.Button2.PerformClick()
+        Assert.Equal(13, Diameters(f).Length)
+        f.Close()
+    End Sub
+
+    ''' <summary>A global of the AutoCAD parts' modules (App.dll), as their code sees it.</summary>
+    Shared Function Vyxod(typeName As String, member As String) As Object
+        Dim t = Type.GetType("Vyxod." & typeName & ", App", True)
+        Dim m = t.GetMember(member, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static)(0)
+        If TypeOf m Is MethodInfo Then Return DirectCast(m, MethodInfo).Invoke(Nothing, Nothing)
+        Return DirectCast(m, FieldInfo).GetValue(Nothing)
+    End Function
+End Class

@@ -1,0 +1,8 @@
+// Stand-in: the AutoCAD COM name that the parts call, over the plain drawing model (CadHost).
+namespace Autodesk.AutoCAD.Interop.Common
+{
+    public interface Acad3DFace : AcadEntity
+    {
+        object Coordinates { get; set; }
+    }
+}

@@ -1,0 +1,12 @@
+// Stand-in: the AutoCAD COM name that the parts call, over the plain drawing model (CadHost).
+namespace Autodesk.AutoCAD.Interop.Common
+{
+    public interface AcadArc : AcadEntity
+    {
+        object Center { get; set; }
+        double Radius { get; set; }
+        double StartAngle { get; set; }
+        double EndAngle { get; set; }
+        double ArcLength { get; }
+    }
+}

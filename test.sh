@@ -10,9 +10,11 @@ gcc -shared -fPIC -o bin/libole32.so stubs/almaz3/ole32.c || exit 1
 dotnet build Suite.slnx -nologo -v quiet -clp:ErrorsOnly || exit 1
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-rm -f bin/*.results.xml
+rm -rf bin/*.results.xml bin/home
+# The tests keep their settings (Mono's registry, under HOME) apart from the user's.
+mkdir -p bin/home
 for t in bin/*.Tests.dll; do
-  timeout 1800 mono "$runner" "$t" -noappdomain -parallel none -xml "${t%.dll}.results.xml"
+  HOME="$PWD/bin/home" timeout 1800 mono "$runner" "$t" -noappdomain -parallel none -xml "${t%.dll}.results.xml"
 done
 python3 - <<'PY'
 import glob, sys, xml.etree.ElementTree as ET

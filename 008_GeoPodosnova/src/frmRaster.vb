@@ -105,7 +105,7 @@ Public Class frmRaster
         Button5.Enabled = True
         Button6.Enabled = True
         '
-        Line = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
+        Line = ThisDrawing.ModelSpace.AddLine(T1, T2)
         dx0 = Line.Length
         ' The angle is in radians and becomes the raster rotation when the sheets are combined.
         fi_plan(N_plan) = Line.Angle

@@ -358,7 +358,7 @@ yuu12:
 
         ' Only points with a nonzero elevation inside the X_minG to Y_maxG window are redrawn. A
         ' zero elevation is treated as no value.
-        For ds = 0 To KolT - 1
+        For ds = 0 To KolT
 
             If allpoints(ds * 4 + 2) = 0 Then GoTo nn12
             If X_minG > allpoints(ds * 4) Then GoTo nn12
@@ -861,7 +861,7 @@ guy2:
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Sloi_Active("СтруктурныеЛинии")
-        Color.SetRGB(0, 255, 0)
+        Massivy.Color.SetRGB(0, 255, 0)
         ThisDrawing.SendCommand("_3dpoly ")
 
     End Sub
@@ -901,7 +901,7 @@ guy2:
             If otm_K <> 0 Then
 
                 lineLi = ThisDrawing.ModelSpace.AddLine(T1, T2)
-                lineLi.TrueColor = Color
+                lineLi.TrueColor = Massivy.Color
                 Di_st = lineLi.Length
                 MsgBox(Str(Di_st))
 
@@ -958,7 +958,7 @@ helya:
             ee = ee + 1
         Next
         poly3D = ThisDrawing.ModelSpace.AddPolyline(p_pol)
-        poly3D.TrueColor = Color
+        poly3D.TrueColor = Massivy.Color
         poly3D.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt040
         ' Resetting ends the line; the next Button2 click starts a new one.
         nP_Str = 0
@@ -1023,9 +1023,9 @@ helya:
                 tw1(0) = X_st(tt0)
                 tw1(1) = Y_st(tt0)
                 Cir = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
-                Cir.TrueColor = Color
+                Cir.TrueColor = Massivy.Color
                 qText = ThisDrawing.ModelSpace.AddText(Str(tt0), tw1, 2)
-                qText.TrueColor = Color
+                qText.TrueColor = Massivy.Color
                 Dim Hat As Autodesk.AutoCAD.Interop.Common.AcadHatch 'Объявляем переменную Hat как заливку
                 Hat = ThisDrawing.ModelSpace.AddHatch(PatternType, "solid", True) 'Добавляем заливку в переменную Hat
 
@@ -1034,7 +1034,7 @@ helya:
                 Hat.AppendOuterLoop(Ptr)
                 Color_GEN.SetRGB(255, 0, 0)
 
-                Hat.TrueColor = Color
+                Hat.TrueColor = Massivy.Color
             Next
 
             ThisDrawing.Regen(Autodesk.AutoCAD.Interop.Common.AcRegenType.acActiveViewport)
@@ -1065,7 +1065,7 @@ helya:
         tw1(0) = X_st(i1)
         tw1(1) = Y_st(i1)
         Cir = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
-        Cir.TrueColor = Color
+        Cir.TrueColor = Massivy.Color
         Dim Hat As Autodesk.AutoCAD.Interop.Common.AcadHatch 'Объявляем переменную Hat как заливку
         Hat = ThisDrawing.ModelSpace.AddHatch(PatternType, "solid", True) 'Добавляем заливку в переменную Hat
 
@@ -1082,7 +1082,7 @@ helya:
     ''' interpolation points.
     ''' </summary>
     Private Sub Rez_1()
-        Color.SetRGB(0, 0, 255)
+        Massivy.Color.SetRGB(0, 0, 255)
         If Z_st(0) = 0 Then
             MsgBox(" Внимание!!! Не задана 1-я отметка линии")
             Exit Sub
@@ -1105,7 +1105,7 @@ helya:
 
         Dim aaappp As Autodesk.AutoCAD.Interop.Common.AcadPolyline = ThisDrawing.ModelSpace.AddPolyline(ll)
         aaappp.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt040
-        aaappp.TrueColor = Color
+        aaappp.TrueColor = Massivy.Color
         ' The sign of the offset distance picks the side: Button8 passes -1, Button9 +1.
         aaappp.Offset(Val(TextBox4.Text) * inap)
         aaappp.Delete()
@@ -1167,7 +1167,7 @@ helya:
                 tw1(2) = Z_st(ii - 1) + (Z_st(ii) - Z_st(ii - 1)) / (X_p(ii) - X_p(ii - 1)) * i * Val(TextBox6.Text)
 
                 Cir = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
-                Cir.TrueColor = Color
+                Cir.TrueColor = Massivy.Color
             Next
 
         Next

@@ -12,7 +12,7 @@ Module Nastr
     Public ObjectList(99) As String
     Public Formaty(3) As String
 
-    '-----------------Çàãðóçêà Íàñòðîåê Ïëàãèíà ñàïð------------------------------------------------
+    '-----------------Загрузка Настроек Плагина сапр------------------------------------------------
     Sub Nastroyka()
 
         Dim i As Integer
@@ -78,9 +78,9 @@ Module Nastr
 
 999:
     End Sub
-    '---------------------Áàçà  Ìîíèòîðèíã  ñàïð---------------------------------------------
-    Sub OpenHCI_Êàäàñòð()
-        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "Êàäàñòð.mdb "
+    '---------------------База  Мониторинг  сапр---------------------------------------------
+    Sub OpenHCI_Кадастр()
+        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "Кадастр.mdb "
         'Creates a connection with the database
         SecondaryConnection = New ADODB.Connection()
 
@@ -92,11 +92,11 @@ Module Nastr
             .Open(ConnectionString:="")
         End With
 
-        'Ñîçäàíèå îáúåêòà recordset
+        'Создание объекта recordset
         SecondaryRecordset = New ADODB.Recordset()
     End Sub
     Sub OpenHCI_El()
-        'Óïðàâëÿþùèé ôàéë áàçû Oper_El èç ïàïêè obe ðóêîïèñè  óñòàíàâëèâàåì ïóòü ê ôàéëó áàçû äàííûõ
+        'Управляющий файл базы Oper_El из папки obe рукописи  устанавливаем путь к файлу базы данных
         SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "Oper_El.mdb"
         'Creates a connection with the database
         SecondaryConnection = New ADODB.Connection()
@@ -108,7 +108,7 @@ Module Nastr
             .Open(ConnectionString:="")
         End With
 
-        'Ñîçäàíèå îáúåêòà recordset
+        'Создание объекта recordset
         SecondaryRecordset = New ADODB.Recordset()
     End Sub
     Sub OpenHCI_ID_CO()
@@ -125,7 +125,7 @@ Module Nastr
             .Open(ConnectionString:="")
         End With
 
-        'Ñîçäàíèå îáúåêòà recordset
+        'Создание объекта recordset
         CoRecordset = New ADODB.Recordset()
     End Sub
 
@@ -142,7 +142,7 @@ Module Nastr
             .Open(ConnectionString:="")
         End With
 
-        'Ñîçäàíèå îáúåêòà recordset
+        'Создание объекта recordset
         SecondaryRecordset = New ADODB.Recordset()
     End Sub
     Sub OpenHCI_Z()
@@ -158,7 +158,7 @@ Module Nastr
             .Open(ConnectionString:="")
         End With
 
-        'Ñîçäàíèå îáúåêòà recordset
+        'Создание объекта recordset
         CoRecordset = New ADODB.Recordset()
     End Sub
     Sub OpenHCI_El_BAS()
@@ -173,11 +173,11 @@ Module Nastr
             .Open(ConnectionString:="")
         End With
 
-        'Ñîçäàíèå îáúåêòà recordset
+        'Создание объекта recordset
         SecondaryRecordset = New ADODB.Recordset()
     End Sub
     Sub OpenHCI_stan()
-        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Disk & "\san\bas\ÈíæêàäÑòàíäàðò.mdb"
+        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Disk & "\san\bas\ИнжкадСтандарт.mdb"
         'Creates a connection with the database
         SecondaryConnection = New ADODB.Connection()
 
@@ -188,7 +188,7 @@ Module Nastr
             .Open(ConnectionString:="")
         End With
 
-        'Ñîçäàíèå îáúåêòà recordset
+        'Создание объекта recordset
         MainRecordset = New ADODB.Recordset()
     End Sub
 
@@ -206,7 +206,7 @@ Module Nastr
             .Open(ConnectionString:="")
         End With
 
-        'Ñîçäàíèå îáúåêòà recordset
+        'Создание объекта recordset
         MainRecordset = New ADODB.Recordset()
     End Sub
 

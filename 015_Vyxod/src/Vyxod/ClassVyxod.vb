@@ -222,14 +222,13 @@ dd:
                 FileClose(nom)
                 Nastroyka()
                 Нарисовать()
+                ThisDrawing.SaveAs((DirR + Names + "_prof.dwg"))
             End If
         End If
         Internet = GetSetting("ZaldaTra", "Startup", "internet", "")
         If Internet = "1" Then
             Almaz.Close()
         End If
-        ' This save runs even when the key check failed.
-        ThisDrawing.SaveAs((DirR + Names + "_prof.dwg"))
     End Sub
     <CommandMethod("Htamp11")>
     Sub Htamp11()

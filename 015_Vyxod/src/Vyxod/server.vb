@@ -273,11 +273,6 @@ L2:
             Xp3 = X_pnt_bl(Treug_bl(k, 2))
             Yp3 = y_pnt_bl(Treug_bl(k, 2))
             Zp3 = Z_pnt_bl(Treug_bl(k, 2))
-            ' The face at index Kol_f_B is never tested, because the loop leaves before the
-            ' containment check.
-            If k = Kol_f_B Then
-                Exit For
-            End If
             X1 = 99999999999999.0
             X2 = -99999999999999.0
             Y1 = 99999999999999.0
@@ -375,10 +370,6 @@ L2:
             Xp3 = X_pnt_red(Treug_red(k, 2))
             Yp3 = y_pnt_red(Treug_red(k, 2))
             Zp3 = Z_pnt_red(Treug_red(k, 2))
-
-            If k = Kol_f_R Then
-                GoTo L0
-            End If
 
             X1 = 99999999999999.0
             X2 = -99999999999999.0

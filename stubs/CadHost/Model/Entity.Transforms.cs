@@ -1,5 +1,5 @@
-// Stand-in for the CAD hosts' entities (continued): mirroring and turning about a 3D axis, and the
-// raster images that a drawing references (the image file's name, its place, scale and rotation).
+// Stand-in for the CAD hosts' entities (continued): mirroring and turning about a 3D axis, a
+// circle's diameter, and the raster images that a drawing references (the image file's name, its place, scale and rotation).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -44,6 +44,10 @@ namespace CadHost
                 return Enumerable.Range(0, 3).Select(i => a[i] + v[i] * cos + c[i] * sin + k[i] * dot * (1 - cos)).ToArray();
             }).ToList();
         }
+
+        // ----- AcadCircle (continued) -----
+
+        public double Diameter { get { return 2 * Radius; } set { Radius = value / 2; } }
 
         // ----- AcadRasterImage -----
 

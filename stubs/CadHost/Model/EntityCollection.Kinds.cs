@@ -77,5 +77,15 @@ namespace CadHost
         {
             return Entity.Create(owner, "AcDbFace", Point1, Point2, Point3, Point4);
         }
+
+        /// <summary>A cylinder standing on the XY plane about its centre: its axis runs from the centre of the lower end to the upper.</summary>
+        public Acad3DSolid AddEllipticalCylinder(object Center, double MajorRadius, double MinorRadius, double Height)
+        {
+            double[] c = Geometry.Point(Center);
+            Entity e = Entity.Create(owner, "AcDb3dSolid", new[] { c[0], c[1], c[2] - Height / 2 }, new[] { c[0], c[1], c[2] + Height / 2 });
+            e.Set("majorradius", MajorRadius);
+            e.Set("minorradius", MinorRadius);
+            return e;
+        }
     }
 }

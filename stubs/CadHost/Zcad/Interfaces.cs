@@ -38,6 +38,7 @@ namespace ZWCAD
     public interface ZcadMLine : ZcadEntity, AcadMLine { }
     public interface ZcadLeader : ZcadEntity, AcadLeader { }
     public interface Zcad3DFace : ZcadEntity, Acad3DFace { }
+    public interface Zcad3DSolid : ZcadEntity, Acad3DSolid { }
     public interface ZcadBlock : AcadBlock { }
     public interface ZcadBlocks : AcadBlocks { }
     public interface ZcadTextStyle : AcadTextStyle { }

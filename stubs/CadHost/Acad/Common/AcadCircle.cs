@@ -5,6 +5,7 @@ namespace Autodesk.AutoCAD.Interop.Common
     {
         object Center { get; set; }
         double Radius { get; set; }
+        double Diameter { get; set; }
         double Area { get; }
     }
 }

@@ -24,6 +24,7 @@ namespace Autodesk.AutoCAD.Interop.Common
         AcadMLine AddMLine(object VertexList);
         AcadLeader AddLeader(object PointsArray, object Annotation, int Type);
         Acad3DFace Add3DFace(object Point1, object Point2, object Point3, object Point4);
+        Acad3DSolid AddEllipticalCylinder(object Center, double MajorRadius, double MinorRadius, double Height);
         AcadRasterImage AddRaster(string imageFileName, object InsertionPoint, double ScaleFactor, double RotationAngle);
     }
 }

@@ -1,0 +1,158 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports TestKit.Kit
+Imports Vyxod
+Imports Xunit
+
+''' <summary>The commands of ClassVyxod as the launcher runs them, on an object folder made for each test.</summary>
+Public Class CommandTests
+    Shared ReadOnly App As Reflection.Assembly = GetType(ClassVyxod).Assembly
+
+    Shared Function Current() As CadHost.Drawing
+        Return CadHost.Drawing.Current
+    End Function
+
+    ''' <summary>The entities of that kind (ObjectName) in the current drawing.</summary>
+    Shared Function Entities(kind As String) As List(Of Object)
+        Return Current().ModelSpace.Cast(Of Object)().Where(Function(e) e.ObjectName = kind).ToList()
+    End Function
+
+    Shared Function Texts() As String()
+        Return Entities("AcDbText").Select(Function(t) CStr(t.TextString)).ToArray()
+    End Function
+
+    <Theory>
+    <InlineData("Korlin")>
+    <InlineData("Вычислить")>
+    <InlineData("Нарисовать")>
+    <InlineData("CProf")>
+    <InlineData("Yzel_Prof")>
+    Public Sub AKeyCommandStopsAtTheKeyCheck(command As String)
+        Dim dir = NewFolder("gate")
+        WriteRoute()
+        Dim before = File.ReadAllText(dir & "K1.fl1")
+        Setting("eng", "0")
+        Dim asked = Answering(Sub() RunCommand(App, command))
+        Assert.Contains("Проблемы с ключом", asked)
+        Assert.Empty(Application.OpenForms.OfType(Of Form)().Where(Function(f) f.Visible))
+        Assert.Equal(before, File.ReadAllText(dir & "K1.fl1"))
+        Assert.Empty(Directory.GetFiles(dir & "work"))
+        Assert.Equal("0", GetSetting("ZaldaTra", "Startup", "eng"))
+    End Sub
+
+    <Fact>
+    Public Sub NastrProfOpensTheBaseDrawingOfTheObjectFolder()
+        Dim dir = NewFolder("nastrprof")
+        RunCommand(App, "NastrProf")
+        Assert.Equal(dir & "Подоснова.dwg", Current().FullName)
+        File.Delete(dir & "Подоснова.dwg")
+        Assert.Equal({"В рабочем каталоге нет файла Подоснова.dwg"}, Answering(Sub() RunCommand(App, "NastrProf")))
+    End Sub
+
+    <Theory>
+    <InlineData("russ", "rus")>
+    <InlineData("ukrain", "ukr")>
+    Public Sub TheLanguageCommandsSetTheLanguage(command As String, language As String)
+        Dim dir = NewFolder("lang")
+        RunCommand(App, command)
+        Assert.Equal(language, GetSetting("ZaldaTra", "Startup", "Rus"))
+        Assert.Equal(language, File.ReadAllText(dir & "SSSR.").Trim())
+    End Sub
+
+    <Fact>
+    Public Sub Htamp11SavesTheStampDrawingInPlace()
+        Dim dir = NewFolder("htamp")
+        File.WriteAllText(dir & "ShtampPrav.dwg", "AcDbLine" & vbTab & "handle=7" & vbTab & "points=0,0,0;5,0,0")
+        RunCommand(App, "Htamp11")
+        Assert.Equal(dir & "ShtampPrav.dwg", Current().FullName)
+        Assert.StartsWith("Drawing" & vbTab & "activelayer=", File.ReadAllText(dir & "ShtampPrav.dwg"))
+    End Sub
+
+    <Fact>
+    Public Sub VybPodPRFWritesTheChosenTableVariants()
+        Dim dir = NewFolder("vybpodprf")
+        Dim disk = TempDir("vyxod_disk") & "/"
+        Directory.CreateDirectory(disk & "san/BAS")
+        Setting("Disk", disk)
+        RunCommand(App, "VybPodPRF")
+        Dim form = OpenForm(Of frmPodpr0)()
+        form.TabControl1.SelectedTab = form.TabPage2
+        form.Buttonk2.PerformClick()
+        form.Button10.PerformClick()
+        form.Button11.PerformClick()
+        Dim written = File.ReadAllLines(dir & "Podprf.pro")
+        Assert.Equal("1, 2,1,1,1,1, 10, 500", written(0))
+        Assert.Equal(written, File.ReadAllLines(disk & "san/BAS/Podprf.pro "))
+        ReadPodPrf()
+        Assert.Equal("2", Kv)
+    End Sub
+
+    <Fact>
+    Public Sub TabTextWritesTheChosenLineAtThePickedPoint()
+        NewFolder("tabtext")
+        WriteRoute()
+        RunCommand(App, "TabText")
+        Dim form = OpenForm(Of frmtab1)()
+        Console.SetIn(New StringReader("100,50"))
+        form.Button1.PerformClick()
+        form.RadioButton1.Checked = True
+        form.ComboBox1.SelectedIndex = 0
+        form.Button2.PerformClick()
+        form.Close()
+        Assert.Equal({"Футляр стальной d325x8", "L=12.0 м"}, Texts())
+    End Sub
+
+    <Fact>
+    Public Sub GeoDrawsTheBoreholeColumn()
+        NewFolder("geo")
+        WriteRoute()
+        RunCommand(App, "Geo")
+        Dim form = OpenForm(Of frmGeo0)()
+        Console.SetIn(New StringReader("200,900"))
+        form.Button1.PerformClick()
+        form.TextBox1.Text = "Скв. 1"
+        form.ComboBox1.SelectedIndex = 15
+        form.ComboBox2.SelectedIndex = 2
+        form.ComboBox3.SelectedIndex = 30
+        form.Button2.PerformClick()
+        form.Close()
+        Assert.Equal({"Скважина", "Скв. 1", "УГВ"}, Texts().Take(3).ToArray())
+        Assert.NotEmpty(Entities("AcDbHatch"))
+    End Sub
+
+    <Fact>
+    Public Sub GeoCloiListsTheLayersAndTakesTheChosenOne()
+        NewFolder("geocloi")
+        WriteRoute()
+        RunCommand(App, "GeoCloi")
+        Dim form = OpenForm(Of FrmGeoCloi0)()
+        Assert.Equal(100, form.ComboBox2.Items.Count)
+        Assert.Equal(10, form.ListBox1.Items.Count)
+        form.ComboBox1.SelectedIndex = 0
+        form.Close()
+        Assert.Equal(1, nnGeo(1))
+    End Sub
+
+    <Fact>
+    Public Sub ZemDrawsTheEarthworksTable()
+        NewFolder("zem")
+        WriteRoute()
+        RunCommand(App, "zem")
+        Dim form = OpenForm(Of frmzem0)()
+        form.ListBox1.SelectedIndex = 3
+        form.Button1.PerformClick()
+        form.Close()
+        Assert.Equal("zem", Entities("AcDbMInsertBlock").Single().Name)
+        Assert.NotEmpty(Texts())
+    End Sub
+
+    <Fact>
+    Public Sub PolSODrawsTheSpecificationSheet()
+        NewFolder("pol_so")
+        RunCommand(App, "Pol_SO")
+        Dim t = Texts()
+        Assert.Contains("Колодец канализационный ", t)
+        Assert.Contains("из сборного железобетона ", t)
+        Assert.Contains("Труба ПВХ d200 ", t)
+    End Sub
+End Class

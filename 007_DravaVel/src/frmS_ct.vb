@@ -4,11 +4,23 @@ Imports OdaX.ErrorStatus
 Imports OdaX.Exceptions
 Imports OdaX.LayerConstants
 Imports System
+Imports Vyxod
 
 Public Class frmS_ct
-    Public N_T_ob As Integer
+    ''' <summary>
+    ''' The host's current drawing, as the global modules reach it (each module there declares its
+    ''' own ThisDrawing, so the form names one). Object, so the calls stay late-bound.
+    ''' </summary>
+    ReadOnly Property ThisDrawing As Object
+        Get
+            Return Massivy.ThisDrawing
+        End Get
+    End Property
+
     Dim N_STV As Integer
     Dim Sym_STV As Integer = 0
+    ' The colour index this form draws with (the global Color is a colour object).
+    Dim Color As Integer
 
     Private Sub frmS_ct_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Label2.Text = GetSetting("ZaldaTra", "Startup", "F_ob")
@@ -18,6 +30,7 @@ Public Class frmS_ct
 
         If Dir(Nastr.DirR & Nastr.Names & ".fl1") = "" Then Exit Sub
         FileOpen(1, Nastr.DirR & Nastr.Names & ".fl1", OpenMode.Input)
+        nom = 1 ' read11 reads the file open on nom
         Call read11()
         FileClose(1)
         Dim i, i2 As Integer

@@ -466,6 +466,8 @@ m6:
 
                 ' Fixed 15 m step for the terrain search. This overwrites Pas for later callers.
                 Pas = 15
+                ' The station arrays were sized above for the step the caller left in Pas.
+                ReDim xm(Int(Dlin_B / Pas) + 6), ym(Int(Dlin_B / Pas) + 6), beta(Int(Dlin_B / Pas) + 6)
                 Z_min = 99999
                 Z_max = -99999
 

@@ -54,7 +54,7 @@ Partial Module Common
         On Error GoTo 991
         ' The first Nnn_b entities are kept. With Count = 10 and Nnn_b = 3, items 3 to 9 are
         ' erased. Any error skips the erase.
-        Dim NNN(ThisDrawing.ModelSpace.Count - 1 - Nnn_b) As AcadSelectionSet
+        Dim NNN(ThisDrawing.ModelSpace.Count - 1 - Nnn_b) As AcadEntity
 
         For i = 0 To ThisDrawing.ModelSpace.Count - 1 - Nnn_b
             NNN(i) = ThisDrawing.ModelSpace.Item(i + Nnn_b)
@@ -74,7 +74,7 @@ Partial Module Common
         CurrentSelect = ThisDrawing.SelectionSets.Add(Stroka & nn)
         On Error GoTo 991
         ' Unlike ClearChert, this erases every model space entity.
-        Dim NNN(ThisDrawing.ModelSpace.Count - 1) As AcadSelectionSet
+        Dim NNN(ThisDrawing.ModelSpace.Count - 1) As AcadEntity
 
         For i = 0 To ThisDrawing.ModelSpace.Count - 1
             NNN(i) = ThisDrawing.ModelSpace.Item(i)
@@ -83,6 +83,15 @@ Partial Module Common
         CurrentSelect.Erase()
 
 991:
+    End Sub
+    ''' <summary>Erases every model space entity on the layer Sloi (the drawing's other layers stay).</summary>
+    Public Sub ClearChert_Layer(ByVal Sloi As String)
+        Dim El, ModSP As Object
+
+        ModSP = ThisDrawing.ModelSpace
+        For Each El In ModSP
+            If El.Layer = Sloi Then El.Delete()
+        Next El
     End Sub
 
 

@@ -136,12 +136,8 @@ Partial Module Common
     '  ********************************************************************
     Public Nnn_b As Long
     Public Nnn As Long
-    Public Disk As String
-    Public DirR As String
-    Public Ru As String
-
-    Public Names As String
-    Public FolderWork As String
+    ' Disk, DirR, Ru, Names and FolderWork are the host's settings in the shared module Nastr (App),
+    ' the ones DKLK5 reads and sets.
 
   
     Public stAppName As String

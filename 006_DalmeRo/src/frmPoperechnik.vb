@@ -1,10 +1,8 @@
 Imports System.Math
-Imports System.IO.FileStream
 Imports System.Data.OleDb
 Imports System.ComponentModel
 Imports System
 Imports System.Drawing
-Imports System.Windows
 Imports System.Windows.Forms
 Imports System.Runtime.InteropServices
 Imports System.Drawing.Drawing2D
@@ -201,7 +199,7 @@ Public Class frmPoperechnik
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        Dim K As Object, K1 As Double, K2 As Integer
+        Dim K As Object, K1 As Double, K2 As Integer, i As Integer
         Dim n1 As Double = Val(TextBox3.Text)
         If ComboBox2.Text = "" Then
             K = MsgBox("Для сечения не задано имя поперечника из базы поперечников", MsgBoxStyle.Critical, "ИНЖКАД.Дороги")
@@ -280,7 +278,9 @@ Public Class frmPoperechnik
         Sloi_Active(Names & "_ПоверхностьДороги")
         readDor()
         PrPov = 1
-        FileOpen(1, DirR & Names & "_ToчкиДорогиRelyef.mpl", OpenMode.Output)
+        ' RisPovDorogi writes each section to NomR; file 1 stays free for the section base.
+        NomR = 2
+        FileOpen(NomR, DirR & Names & "_ToчкиДорогиRelyef.mpl", OpenMode.Output)
         Dim i As Integer, sech_k As Integer
         il = 0
 
@@ -327,6 +327,8 @@ Public Class frmPoperechnik
 
 
             Pas = 1
+            ' Every station from the segment's start, as Button3 sets it for its interval sheet.
+            Nnn = 1
 
             PiketTrassy("PerpKoci_Multi_n1_n2")
 
@@ -821,6 +823,7 @@ Public Class frmPoperechnik
 
         il = 0
         X_oci_poper = 0
+        N_pop = 0 : DLIna_c = 0 : Sym_Nac_pop = 0 : Sym_Vie_pop = 0
 
         ClearChertNull(5)
         If CheckBox1.Capture = False Then

@@ -9,7 +9,7 @@ using Autodesk.AutoCAD.Interop.Common;
 
 namespace CadHost
 {
-    public partial class Entity : ZWCAD.ZcadArc, ZWCAD.ZcadEllipse, ZWCAD.ZcadHatch, ZWCAD.ZcadDimAligned,
+    public partial class Entity : ZWCAD.ZcadArc, ZWCAD.ZcadEllipse, ZWCAD.ZcadHatch, ZWCAD.ZcadDimAligned, ZWCAD.IZcadDimAligned,
         ZWCAD.ZcadDimRotated, ZWCAD.ZcadDimAngular, ZWCAD.ZcadDimDiametric, ZWCAD.ZcadMLine, ZWCAD.ZcadLeader,
         ZWCAD.Zcad3DFace, ZWCAD.Zcad3DSolid
     {

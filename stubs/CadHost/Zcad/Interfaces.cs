@@ -32,6 +32,7 @@ namespace ZWCAD
     public interface ZcadHatch : ZcadEntity, AcadHatch { }
     public interface ZcadDimension : ZcadEntity, AcadDimension { }
     public interface ZcadDimAligned : ZcadDimension, AcadDimAligned { }
+    public interface IZcadDimAligned : ZcadDimAligned { }
     public interface ZcadDimRotated : ZcadDimension, AcadDimRotated { }
     public interface ZcadDimAngular : ZcadDimension, AcadDimAngular { }
     public interface ZcadDimDiametric : ZcadDimension, AcadDimDiametric { }

@@ -1,0 +1,103 @@
+Imports System.IO
+Imports DalmeRo
+Imports Xunit
+
+''' <summary>
+''' frmPoperechnik, the cross-sections, as the command Poperechnik opens it: stations 0 and 713.14
+''' of the section type Тип1 (lane 3.5 m at -20‰, shoulder 2 m at -40‰, slope 1:2 down to the
+''' ground or up to it), the red line from D1_Profi_Kr_Zemlya.dli.
+''' </summary>
+Public Class PoperechnikTests
+
+    <Fact>
+    Public Sub AStationPickedOnTheAxisIsAddedToTheListAndSaved()
+        Dim dir = NewFolder("stations")
+        Dim form = Open(Of frmPoperechnik)("Poperechnik")
+        Try
+            Assert.Equal({"0.00" & vbTab & ": Тип1", "713.14" & vbTab & ": Тип1"}, form.ListBox1.Items.Cast(Of String))
+            Assert.Equal({"Тип1"}, form.ComboBox2.Items.Cast(Of String))
+            Picking(Sub() form.Button1.PerformClick(), "1060.24,1080.32")
+            Assert.Equal("100.40", form.TextBox3.Text)
+            Assert.Single(Drawn("Перпендикуляры к оси", "AcDbLine"))
+            form.Button2.PerformClick()
+            Assert.Equal({"0 0.00", """Тип1"",100 0.40", """Тип1"",713 0.14", """Тип1"","},
+                         File.ReadAllLines(dir & "D1_SechenPoperecnnikov.dli").Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))))
+            Assert.Equal(3, form.ListBox1.Items.Count)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Every 100 m and at the end: the sheet and the earthwork table. At ПК0 the road (101 at the
+    ''' axis) stands over the ground plane (100 at the axis, rising 0.004 per metre to the left and
+    ''' falling as much to the right): fill 5.78 m² left and 5.99 m² right; at ПК1 (103.33 over
+    ''' 102.20) 6.75 + 6.97. Drawn again, the sheet replaces itself.
+    ''' </summary>
+    <Fact>
+    Public Sub TheSheetShowsASectionEvery100MetresWithTheFillAreasOfTheGroundAndIsRedrawnInPlace()
+        Dim dir = NewFolder("sheet")
+        Dim form = Open(Of frmPoperechnik)("Poperechnik")
+        Try
+            form.TextBox7.Text = "100"
+            Click(form.Button3)
+            Dim asked = Click(form.Button3)
+            Assert.Equal({"N_pic2= 714"}, asked)
+            Assert.Equal(dir & "D1_Poperechniki.dwg", CadHost.Drawing.Current.FullName)
+            Dim t = Texts()
+            Assert.Equal({"ПК0+0.00", "ПК1+0.00", "ПК2+0.00", "ПК3+0.00", "ПК4+0.00", "ПК5+0.00", "ПК6+0.00", "ПК7+0.00", "ПК7+13.14"}, t.Where(Function(s) s.StartsWith("ПК")))
+            Assert.Single(t, " ИТОГО")
+            Assert.Equal({"FP", "Объемы"}, Drawn(Nothing, "AcDbMInsertBlock").Select(Function(e) e.Name))
+            Dim row = Function(n As Integer) Drawn(Nothing, "AcDbText").Where(Function(e) CType(e.InsertionPoint, Double())(1) = -5 * n AndAlso CType(e.InsertionPoint, Double())(0) <= -415).Select(Function(e) e.TextString).ToArray()
+            Assert.Equal({" 1", " 0", "0.00", "11.76", "0.00"}, row(1))
+            Assert.Equal({" 2", " 1", "0.00", "13.72", "0.00"}, row(2))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The road surface at chainage 100, point (1060,1080): the axis on the red line 103.333, the
+    ''' lane and shoulder edges 3.5 and 5.5 m out by the cross slopes, and the foot of the 1:2 slope
+    ''' where it meets the ground plane: 1.907 m further left (102.230) and 2.027 m right (102.170).
+    ''' </summary>
+    <Fact>
+    Public Sub TheRoadSurfaceTakesItsHeightsFromTheRedLineTheSlopesAndTheGround()
+        Dim dir = NewFolder("surface")
+        Dim form = Open(Of frmPoperechnik)("Poperechnik")
+        Try
+            form.Button4.PerformClick()
+            Dim lines = File.ReadAllLines(dir & "D1_ToчкиДорогиRelyef.mpl")
+            Assert.Equal(714 * 9, lines.Length)
+            Assert.Equal(713 * 6, Drawn("D1_ПоверхностьДороги", "AcDbFace").Count)
+            Dim p = lines.Skip(100 * 9).Take(9).Where(Function(l) l.Contains(",")).Select(
+                Function(l) l.Split(","c).Select(Function(v) Double.Parse(v, Globalization.CultureInfo.InvariantCulture)).ToArray()).ToList()
+            Assert.Equal({"3", "3"}, {lines(100 * 9 + 1).Trim(), lines(100 * 9 + 5).Trim()})
+            Assert.Equal({1060, 1080, 103.333}, p(0), New Near())
+            Assert.Equal({1057.2, 1082.1, 103.263}, p(1), New Near())
+            Assert.Equal({1055.6, 1083.3, 103.183}, p(2), New Near())
+            Assert.Equal({1054.074, 1084.444, 102.23}, p(3), New Near())
+            Assert.Equal({1062.8, 1077.9, 103.263}, p(4), New Near())
+            Assert.Equal({1066.022, 1075.484, 102.17}, p(6), New Near())
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheReliefIsDrawnFromTheSurfaceAndBothAreErased()
+        NewFolder("relief")
+        Dim form = Open(Of frmPoperechnik)("Poperechnik")
+        Try
+            form.Button4.PerformClick()
+            form.Button5.PerformClick()
+            Assert.NotEmpty(Drawn("D1_Рельеф", "AcDbLine"))
+            form.Button4.PerformClick()
+            form.Button6.PerformClick()
+            Assert.Empty(Drawn("D1_Рельеф"))
+            Assert.Empty(Drawn("D1_ПоверхностьДороги"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+End Class

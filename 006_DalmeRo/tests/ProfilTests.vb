@@ -1,0 +1,96 @@
+Imports System.IO
+Imports DalmeRo
+Imports Xunit
+
+''' <summary>
+''' frmProfil, the red profile, as the command Profil opens it (Nastroyka first: scales 1:1000 and
+''' 1:200, so a drawing point is (chainage, (elevation - 85)·5) over the ground's lowest 100).
+''' </summary>
+Public Class ProfilTests
+
+    Private Shared Function Dli(dir As String) As List(Of Double())
+        Return File.ReadAllLines(dir & "D1_Profi_Kr_Zemlya.dli").Skip(1).Select(
+            Function(l) l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(v) Double.Parse(v, Globalization.CultureInfo.InvariantCulture)).ToArray()).ToList()
+    End Function
+
+    ''' <summary>The second opening of a session starts from the step (Pas) the first one left.</summary>
+    <Fact>
+    Public Sub ItOpensAgainOnTheGroundProfileWithTheScaleTheCrossingPipeAndTheRedLine()
+        NewFolder("profil")
+        Open(Of frmProfil)("Profil").Close()
+        Dim form = Open(Of frmProfil)("Profil")
+        Try
+            Assert.Equal("Красный профиль D1", form.Text)
+            Assert.Superset(New HashSet(Of String) From {"90.00", "Масштаб верт. 1 : 200", "Масштаб гор.  1 : 1000"}, New HashSet(Of String)(Texts()))
+            Dim pipe = Drawn(Nothing, "AcDbText").Single(Function(e) e.TextString = "K197.27 %%C300")
+            Assert.Equal(90.909, CType(pipe.InsertionPoint, Double())(0), 3)
+            Dim curve = CType(Drawn("R28", "AcDb2dPolyline").Single().Coordinates, Double())
+            Assert.Equal({288.41, (107.73 - 85) * 5}, curve.Take(2).ToArray(), New Near(0.01))
+            Assert.Equal({311.59, (107.97 - 85) * 5}, curve.Skip(30).Take(2).ToArray(), New Near(0.01))
+            Assert.Equal({"0.00", "101.00", "300.00", "108.00", "900.00"}, {form.TextBox5.Text, form.TextBox6.Text, form.TextBox7.Text, form.TextBox8.Text, form.TextBox3.Text})
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AGradePickedOnTheProfileIsSavedWithTheNextOneClampedToTheRouteEnd()
+        Dim dir = NewFolder("grade", "D1_Vert.mpl")
+        Dim asked As List(Of String) = Nothing
+        Dim form = Open(Of frmProfil)("Profil", asked)
+        Try
+            Assert.Contains("Выполните прокладку трассы ", asked)
+            Picking(Sub() form.Button7.PerformClick(), "0,80", "300,115")
+            Assert.Equal({"0.00", "101.00", "300.00", "108.00"}, {form.TextBox5.Text, form.TextBox6.Text, form.TextBox7.Text, form.TextBox8.Text})
+            form.TextBox55.Text = "300" : form.TextBox66.Text = "108" : form.TextBox77.Text = "720" : form.TextBox88.Text = "107"
+            form.TextBox3.Text = "900"
+            Assert.Equal({"Задана последняя точка красного профиля"}, Click(form.Button3))
+            Dim rows = File.ReadAllLines(dir & "D1_Vert.mpl").Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)))
+            Assert.Equal({"0.000 101.000 300.000 108.000 0.000 0.000 900.000", "300.000 108.000 713.144 107.000 0.000 0.000 0.000"}, rows)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The red line every metre (a row per metre, numbered from 1 at the start): 101 + 7/300 per
+    ''' metre up to the vertical curve (R 900: tangent R·Δi/2 = 11.59 either side of 300, where it
+    ''' passes T²/2R = 0.075 below the corner 108), then down 1/413 to 107 at the end.
+    ''' </summary>
+    <Fact>
+    Public Sub TheRedLineIsStoredEveryMetreAlongTheGradesAndTheVerticalCurve()
+        Dim dir = NewFolder("redline")
+        Dim form = Open(Of frmProfil)("Profil")
+        Try
+            form.Button4.PerformClick()
+            Dim rows = Dli(dir)
+            Assert.Equal(1.0, rows(0)(0)) : Assert.Equal(101, rows(0)(1), 3)
+            Assert.Equal(103.333, rows(100)(1), 2)
+            Assert.Equal(108 - 0.075, rows(300)(1), 2)
+            Assert.Equal(107.0, rows(714)(1), 2)
+            Assert.Equal(716, rows.Count)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BothProfileSheetsLabelTheCurveAndStartingOverDropsTheGrades()
+        Dim dir = NewFolder("sheets")
+        Dim form = Open(Of frmProfil)("Profil")
+        Try
+            form.Button4.PerformClick()
+            form.Button5.PerformClick()
+            Assert.Contains("R=900 K=23.17", Drawn("R28", "AcDbMText").Select(Function(e) e.TextString))
+            Assert.Contains("107.97", Texts("R28"))
+            form.Button6.PerformClick()
+            Assert.Equal({"R=900    \U+0394 i=25.75    T=11.59    K=23.17    Б=0.07"}, Drawn("R28", "AcDbMText").Select(Function(e) e.TextString))
+            Assert.Equal({"Koryto_l_n", "Koryto_P_n"}, Drawn("R28", "AcDbMInsertBlock").Select(Function(e) e.Name))
+            form.Button2.PerformClick()
+            Assert.False(File.Exists(dir & "D1_Vert.mpl"))
+            Assert.Empty(Drawn("R28"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+End Class

@@ -7,10 +7,11 @@ Imports EvnoTec.ZaldeLix.Geometry
 Imports EvnoTec.ZaldeLix.Runtime
 Imports Almaz
  
-Imports ZWCAD = EvnoTec.ZaldeLix.Interop
 Imports Zwm = EvnoTec.ZwManaged
 Imports EvnoTec.ZwManaged
 
+' 019's RootNamespace is Z_Vyxod; the class is built with the modules (015_Vyxod/src/Z_Vyxod).
+Namespace Global.Z_Vyxod
 Public Class ClassVyxod
 Public piket, frmVidISH0 As Object
 Public Readonly Property ThisDrawing() As ZWCAD.ZcadDocument
@@ -373,3 +374,4 @@ Polych_SO()
 
 End Sub
 End Class
+End Namespace

@@ -843,6 +843,7 @@ L0:
     ''' divider. The lines at Ys + 1.2 split the invert and product-type columns in two.
     ''' </summary>
     Public Sub DogKol_r(ByVal Xs As Object, ByVal Ys As Object, ByVal xxxxx As Object)
+        Dim Hb
 
         Dim yy As Object
         Hb = 3
@@ -923,6 +924,7 @@ L0:
     ''' the other.
     ''' </summary>
     Public Sub DogKol_u(ByVal Xs As Object, ByVal Ys As Object, ByVal xxxxx As Object)
+        Dim Hb
         Dim yy As Object
         Hb = 3
         Call symbol(Xs + 3, Ys + 3.15, Hb + 1, "Таблиця прив'язки дощоприймальних колодязів ", 32, 0)

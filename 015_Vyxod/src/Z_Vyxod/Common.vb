@@ -151,7 +151,7 @@ Module Common
         If countr - SelObj <= 0 Then Exit Sub
         Dim ent(countr - SelObj) As ZcadEntity
         Stroka = TimeOfDay
-        Dim SelectionSs As ZcadSection
+        Dim SelectionSs As ZcadSelectionSet
         SelectionSs = ThisDrawing.SelectionSets.Add(Stroka)
 
         For j = 0 To (countr - SelObj)

@@ -32,6 +32,7 @@ Partial Module Common5
         ReadShechBKTG()
     End Sub
     Sub ReadShechBKTG()
+        Dim a12, c1
         Dim n As Object
         On Error Resume Next
         nom = FreeFile()

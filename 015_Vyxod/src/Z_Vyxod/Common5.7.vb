@@ -23,6 +23,12 @@ Partial Module Common5
         Exit Sub
     End Sub
 
+    ''' <summary>The node's text (EckPlan) at the node T2, turned along the link to it (Ygol).</summary>
+    Sub User_Tx(ByVal Ygol As Double, ByVal Stroka As String, ByVal nac1 As Integer)
+        TextObj = ThisDrawing.ModelSpace.AddText(Stroka, T2, Koef_mas)
+        TextObj.Rotation = Ygol
+    End Sub
+
     Sub GranYzl(nac1, Dob_y)
         ' Reset to 0 so a line prefix or node type not listed below always gives 0. B with 11..20,
         ' and K1 or K2 with 1..20, give 1.

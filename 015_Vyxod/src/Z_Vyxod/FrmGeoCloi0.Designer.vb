@@ -27,6 +27,8 @@ Partial Class FrmGeoCloi0
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
         Me.GroupBox3 = New System.Windows.Forms.GroupBox()
         Me.ComboBox1 = New System.Windows.Forms.ComboBox()
+        Me.ComboBox2 = New System.Windows.Forms.ComboBox()
+        Me.ListBox1 = New System.Windows.Forms.ListBox()
         Me.GroupBox1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -42,6 +44,7 @@ Partial Class FrmGeoCloi0
         '
         'GroupBox2
         '
+        Me.GroupBox2.Controls.Add(Me.ComboBox2)
         Me.GroupBox2.Location = New System.Drawing.Point(259, 12)
         Me.GroupBox2.Name = "GroupBox2"
         Me.GroupBox2.Size = New System.Drawing.Size(198, 100)
@@ -51,6 +54,7 @@ Partial Class FrmGeoCloi0
         '
         'GroupBox3
         '
+        Me.GroupBox3.Controls.Add(Me.ListBox1)
         Me.GroupBox3.Location = New System.Drawing.Point(19, 131)
         Me.GroupBox3.Name = "GroupBox3"
         Me.GroupBox3.Size = New System.Drawing.Size(198, 100)
@@ -65,6 +69,18 @@ Partial Class FrmGeoCloi0
         Me.ComboBox1.Name = "ComboBox1"
         Me.ComboBox1.Size = New System.Drawing.Size(192, 21)
         Me.ComboBox1.TabIndex = 0
+        '
+        'ComboBox2
+        '
+        Me.ComboBox2.Location = New System.Drawing.Point(5, 27)
+        Me.ComboBox2.Name = "ComboBox2"
+        Me.ComboBox2.Size = New System.Drawing.Size(192, 21)
+        '
+        'ListBox1
+        '
+        Me.ListBox1.Location = New System.Drawing.Point(5, 19)
+        Me.ListBox1.Name = "ListBox1"
+        Me.ListBox1.Size = New System.Drawing.Size(192, 80)
         '
         'FrmGeoCloi0
         '
@@ -84,6 +100,8 @@ Partial Class FrmGeoCloi0
     Friend WithEvents GroupBox1 As GroupBox
     Friend WithEvents GroupBox2 As GroupBox
     Friend WithEvents GroupBox3 As GroupBox
-    Friend WithEvents ComboBox1 As ComboBox
+    Public WithEvents ComboBox1 As ComboBox
+    Public WithEvents ComboBox2 As ComboBox
+    Public WithEvents ListBox1 As ListBox
 End Class
 End Namespace

@@ -57,10 +57,10 @@ KOD:
             For i = 1 To 100
                 pod = pod + 0.1
             Next
-            FrmGeoCloi.ComboBox1.Clear()
+            FrmGeoCloi.ComboBox1.Items.Clear()
             pod = -Math.Abs(Val(FrmGeoCloi.ComboBox1.Text))
             For i = 1 To 100
-                FrmGeoCloi.ComboBox2.AddItem(Format(pod, "###0.##"))
+                FrmGeoCloi.ComboBox2.Items.Add(Format(pod, "###0.##"))
                 pod = pod + 0.1
             Next
             For i = 1 To Razmer
@@ -70,11 +70,11 @@ KOD:
             Dkah = -B_minProf
 
                         For i = 0 To 2
-                FrmGeoCloi.ComboBox1.AddItem(ImyaGeo(i))
+                FrmGeoCloi.ComboBox1.Items.Add(ImyaGeo(i) & "")
             Next
-            FrmGeoCloi.ListBox1.Clear()
+            FrmGeoCloi.ListBox1.Items.Clear()
             For i = 1 To 10
-                FrmGeoCloi.ListBox1.AddItem(ImyaGeo(nnGeo(i)))
+                FrmGeoCloi.ListBox1.Items.Add(ImyaGeo(nnGeo(i)) & "")
             Next
 
             For i = 1 To Nz
@@ -96,7 +96,7 @@ KOD:
     Private Sub ComboBox1_Click(sender As Object, e As EventArgs) Handles ComboBox1.Click
         Dim N, i As Object
 
-        N = FrmGeoCloi.ComboBox1.ListIndex + 1
+        N = FrmGeoCloi.ComboBox1.SelectedIndex + 1
         For i = 1 To 10
             If N = nnGeo(i) Then
                 N_cloi = i
@@ -111,7 +111,7 @@ KOD:
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
         Dim N, i As Object
 
-        N = FrmGeoCloi.ComboBox1.ListIndex + 1
+        N = FrmGeoCloi.ComboBox1.SelectedIndex + 1
         ' Pick the slot already holding this layer, else the first empty slot (0). If all 10 are
         ' taken by other layers, N_cloi keeps its previous value.
         For i = 1 To 10
@@ -124,10 +124,10 @@ KOD:
                 Exit For
             End If
         Next
-        nnGeo(N_cloi) = FrmGeoCloi.ComboBox1.ListIndex + 1
-        FrmGeoCloi.ListBox1.Clear()
+        nnGeo(N_cloi) = FrmGeoCloi.ComboBox1.SelectedIndex + 1
+        FrmGeoCloi.ListBox1.Items.Clear()
         For i = 1 To 10
-            FrmGeoCloi.ListBox1.AddItem(ImyaGeo(nnGeo(i)))
+            FrmGeoCloi.ListBox1.Items.Add(ImyaGeo(nnGeo(i)) & "")
         Next
         podz = 0
     End Sub

@@ -120,7 +120,7 @@ Module Massivy
     Public Text As ZcadText
     Public MText As ZcadMText
     Public rasterObj As ZcadRasterImage
-    Public ssetObj As ZcadSectionSettings
+    Public ssetObj As ZcadSelectionSet
     Public x1 As Double
     Public y1 As Double
     Public Z As Double
@@ -428,7 +428,7 @@ Module Massivy
     Public HtryhGeo(50) As String
     Public NomGeo(50) As Integer
     Public nnGeo(10) As Integer
-    Public HGeo(211, 10) As Double
+    Public HGeo(Razmer, 10) As Double
     Public AngelGeo(50) As Double
     Public ScalGeo(50) As Double
     Public Pod_pic_tryb(100, 5) As String
@@ -471,7 +471,7 @@ Module Massivy
         layerObj = ThisDrawing.Layers.Add(Sloi_Name)
 
 L0:
-28:     CObj(ThisDrawing).zctiveLayer = layerObj
+28:     CObj(ThisDrawing).ActiveLayer = layerObj
         ' Switched on explicitly because a layer that already exists may have been turned off.
         layerObj.LayerOn = True
 L1:
@@ -490,8 +490,8 @@ L1:
             ' This is a substring match on the window title. Any open document whose title
             ' contains "Ddd.dwg" counts as the template.
             If InStr(NnnDoc.WindowTitle, "Ddd.dwg") Then
-                If CObj(NnnDoc).zctive <> "true" Then
-                    CObj(NnnDoc).zctivate()
+                If CObj(NnnDoc).Active <> "true" Then
+                    CObj(NnnDoc).Activate()
                     GoTo L0
                 Else
                     GoTo L0
@@ -502,7 +502,7 @@ L1:
         ' was just opened, found again by title.
         ThisDrawing.Application.Documents.Open(DirR & "Ddd.dwg")
         For Each NnnDoc As ZcadDocument In ThisDrawing.Application.Documents
-            If InStr(NnnDoc.WindowTitle, "Ddd.dwg") Then CObj(NnnDoc).zctivate()
+            If InStr(NnnDoc.WindowTitle, "Ddd.dwg") Then CObj(NnnDoc).Activate()
         Next
 ' Clears the error state left by the ignored errors so that it does not reach the caller's Err
 ' checks.
@@ -523,8 +523,8 @@ L0:
             ' Matched by the title substring "основа.dwg", so any document whose title ends that
             ' way is treated as the base drawing.
             If InStr(NnnDoc.WindowTitle, "основа.dwg") Then
-                If CObj(NnnDoc).zctive <> "true" Then
-                    CObj(NnnDoc).zctivate()
+                If CObj(NnnDoc).Active <> "true" Then
+                    CObj(NnnDoc).Activate()
                     GoTo L0
                 Else
                     GoTo L0
@@ -536,7 +536,7 @@ L0:
             If NnnDoc.WindowTitle <> "Подоснова.dwg" Then
                 ThisDrawing.Close()
             End If
-            If InStr(NnnDoc.WindowTitle, "основа.dwg") Then CObj(NnnDoc).zctivate()
+            If InStr(NnnDoc.WindowTitle, "основа.dwg") Then CObj(NnnDoc).Activate()
         Next
 L0:
 202:    Err.Number = 0

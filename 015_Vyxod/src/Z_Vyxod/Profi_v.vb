@@ -4,7 +4,7 @@ Namespace Z_Vyxod
 Module Profi_v
     Public ReadOnly Property ThisDrawing As ZcadDocument
         Get
-            Return Evnotec.ZWCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.ZcadDocument
+            Return EvnoTec.ZaldeLix.ApplicationServices.Application.DocumentManager.MdiActiveDocument.ZcadDocument
         End Get
     End Property
 
@@ -60,6 +60,7 @@ Module Profi_v
 
     End Sub
     Public Sub PRWOD()
+        Dim i, m
         Dim ykks As Double
         '---------------------------
         'Рисование профиля
@@ -167,6 +168,7 @@ met11:  Next j
 
     End Sub
     Public Sub FYNK210313()
+        Dim cnt, vbz, ntvz, t, ND4, ND5
         Dim DkZ(Razmer), zal(Razmer) As Double
         Dim NPNB(Razmer) As Integer
         Dim NTVB(Razmer) As Integer
@@ -239,6 +241,7 @@ met11:  Next j
     ''' dl(2)=15. k4 is reset to Nz whatever is passed in.
     ''' </summary>
     Public Sub DLA(ByRef k4, ByRef dl, ByRef AD, ByRef PD, ByRef DP, nt)
+        Dim S1, S2, d5
         'AD - Абсолютное значение приращения
         'PD - положительное приращение
         'DP - сумма приращений  k4=Nz
@@ -382,6 +385,7 @@ met11:  Next j
         Next
     End Sub
     Public Sub Рисование_Ограничений()
+        Dim dgn, DN2N
         ' Marks go on layer "Разм"; the profile layer is made active again at the end.
         cloi("Разм") : Sloi_Active("Разм")
         Чтение_OGraw() 'Чтение ОГРАНИЧЕНИЙ

@@ -1155,6 +1155,7 @@ m3:
         ThisDrawing.Application.ZoomWindow(tw1, tw2)
     End Sub
     Sub Нарисовать()
+        Dim T_str, Dren_k
         Disk = GetSetting("ZaldaTra", "Startup", "Disk", "")
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         Names = GetSetting("ZaldaTra", "Startup", "Names", "")

@@ -135,7 +135,6 @@ Module server
                 KoordAx = X_pnt_bl(Treug_bl(i, 0)) : KoordAy = y_pnt_bl(Treug_bl(i, 0)) : KoordAz = Z_pnt_bl(Treug_bl(i, 0))
                 KoordBx = X_pnt_bl(Treug_bl(i, 1)) : KoordBy = y_pnt_bl(Treug_bl(i, 1)) : KoordBz = Z_pnt_bl(Treug_bl(i, 1))
                 KoordCx = X_pnt_bl(Treug_bl(i, 2)) : KoordCy = y_pnt_bl(Treug_bl(i, 2)) : KoordCz = Z_pnt_bl(Treug_bl(i, 2))
-                If i = Kol_f_B Then Exit For
                 ' **** определение инвизной рамки  ****
                 min_x = 99999999999999.0#
                 max_x = -99999999999999.0#
@@ -177,7 +176,6 @@ Module server
                 KoordAx = X_pnt_red(Treug_red(i, 0)) : KoordAy = y_pnt_red(Treug_red(i, 0)) : KoordAz = Z_pnt_red(Treug_red(i, 0))
                 KoordBx = X_pnt_red(Treug_red(i, 1)) : KoordBy = y_pnt_red(Treug_red(i, 1)) : KoordBz = Z_pnt_red(Treug_red(i, 1))
                 KoordCx = X_pnt_red(Treug_red(i, 2)) : KoordCy = y_pnt_red(Treug_red(i, 2)) : KoordCz = Z_pnt_red(Treug_red(i, 2))
-                If i = Kol_f_R Then Exit For
                 ' **** определение инвизной рамки  ****
 
                 min_x = 99999999999999.0#

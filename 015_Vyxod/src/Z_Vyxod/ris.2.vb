@@ -1,4 +1,5 @@
 Option Compare Text
+Namespace Z_Vyxod
 Partial Module ris
 
     Public Sub ZapTabBK_2(Razph)
@@ -447,3 +448,4 @@ e2:
         Подпись_трубы(-5, 50)
     End Sub
 End Module
+End Namespace

@@ -8,6 +8,7 @@ Imports EvnoTec.ZaldeLix.ApplicationServices
 Imports System.Security.Cryptography
 Imports Microsoft.VisualBasic
 Imports EvnoTec.ZaldeLix
+Namespace Z_Vyxod
 Partial Module ris
 
     Sub ZapTabGn_2P(Razph)
@@ -413,3 +414,4 @@ Partial Module ris
     End Sub
     '
 End Module
+End Namespace

@@ -2,6 +2,7 @@ Option Compare Text
 Option Strict Off
 Option Explicit On
 
+Namespace Z_Vyxod
 Partial Module ris
 
     ''' <summary>
@@ -125,6 +126,7 @@ Partial Module ris
 
     '-----------------------------------------------------------------
     Public Sub ZapK_d(ByRef Razph)
+        Dim T_str
         'Диаметры труб
         Stroka = DirR & T_str & "_prof.dwg"
 
@@ -485,3 +487,4 @@ Partial Module ris
     End Sub
 
 End Module
+End Namespace

@@ -1,5 +1,6 @@
 Option Compare Text
 
+Namespace Z_Vyxod
 Partial Module ris
 
 
@@ -290,3 +291,4 @@ Partial Module ris
 
 
 End Module
+End Namespace

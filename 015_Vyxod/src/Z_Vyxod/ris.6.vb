@@ -11,6 +11,7 @@ Imports System.Math
 Imports ZWCAD
 Imports ZwManaged
 
+Namespace Z_Vyxod
 Partial Module ris
 
     Public Sub ZapTabT_4(ByVal Razph)
@@ -406,3 +407,4 @@ Partial Module ris
     End Sub
 
 End Module
+End Namespace

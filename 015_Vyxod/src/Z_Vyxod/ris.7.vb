@@ -5,6 +5,7 @@ Imports EvnoTec.ZaldeLix.DatabaseServices
 Imports EvnoTec.ZaldeLix.EditorInput
 Imports EvnoTec.ZaldeLix.ApplicationServices
 Imports ZWCAD
+Namespace Z_Vyxod
 Partial Module ris
     ''' <summary>
     ''' Draws one slope-and-length cell, adding segment lengths into Dli_t until a cell closes. It
@@ -307,3 +308,4 @@ m1:
         qText.Rotate(tw5, 1.570796326794895)
     End Sub
 End Module
+End Namespace

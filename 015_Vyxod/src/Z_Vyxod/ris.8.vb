@@ -1,5 +1,6 @@
 Option Compare Text
 
+Namespace Z_Vyxod
 Partial Module ris
     Sub ZapNomToch(ByVal Y_kor, ByVal Smech)
         On Error GoTo L1
@@ -299,3 +300,4 @@ vir:        vi = 0.6
 154:
     End Sub
 End Module
+End Namespace

@@ -2,6 +2,7 @@ Option Compare Text
 Imports ZWCAD
 Imports System.Math
 
+Namespace Z_Vyxod
 Partial Module ris
     ''' <summary>
     ''' The arrays hold indices 0..10000, which is 10001 entries each.
@@ -417,3 +418,4 @@ Partial Module ris
         ZaMyk(-80)
     End Sub
 End Module
+End Namespace

@@ -1,5 +1,6 @@
 Option Compare Text
 
+Namespace Z_Vyxod
 Partial Module ris
     Public Sub ZapEeCH(Y_kor)
         Dim pod_razryv As Object = 0
@@ -100,10 +101,9 @@ Partial Module ris
         ' Defaults stay in effect if the file is missing or a read fails.
         Bv = "1" : Kv = "1" : Gpv = "1P" : Gnv = "1" : Tpv = "1" : Tnv = "1" : Komp_St = "1" : Koef_mas = 1
         On Error GoTo 998
-        ' Str puts a leading space before non-negative numbers, so the folder name contains that
-        ' space.
-        If Dir(Dir_Mian & "Podpr" & Str(Mashtab_f) & "\" & "Podprf.PRO") = "" Then GoTo 99998
-        FileOpen(1, Dir_Mian & "Podpr" & Str(Mashtab_f) & "\" & "Podprf.PRO", OpenMode.Input)
+        ' The output settings that frmPodpr0 writes into the object folder.
+        If Dir(DirR & "Podprf.pro") = "" Then GoTo 99998
+        FileOpen(1, DirR & "Podprf.pro", OpenMode.Input)
         ' Values must be read in exactly the file's order; any read error jumps to the end and
         ' keeps the values read so far.
         Input(1, Bv) : Input(1, Kv) : Input(1, Gpv) ' читаем данные о профиле для подстановки 
@@ -136,7 +136,7 @@ Partial Module ris
         Input(1, Podpic_Внимание)
 998:
 99998:
-        FileClose(nom)
+        FileClose(1)
     End Sub
     Public Sub arcN()
         Dim dd(2), dd1(2), dd2(2), dd3(2) As Double
@@ -259,3 +259,4 @@ Partial Module ris
 9966:
     End Sub
 End Module
+End Namespace

@@ -11,7 +11,7 @@ namespace CadHost
 {
     public partial class Entity : ZWCAD.ZcadArc, ZWCAD.ZcadEllipse, ZWCAD.ZcadHatch, ZWCAD.ZcadDimAligned, ZWCAD.IZcadDimAligned,
         ZWCAD.ZcadDimRotated, ZWCAD.ZcadDimAngular, ZWCAD.ZcadDimDiametric, ZWCAD.ZcadMLine, ZWCAD.ZcadLeader,
-        ZWCAD.Zcad3DFace, ZWCAD.Zcad3DSolid
+        ZWCAD.Zcad3DFace, ZWCAD.Zcad3DSolid, ZWCAD.IZcadText
     {
         public double LinetypeScale { get { return Num("ltscale") == 0 ? 1 : Num("ltscale"); } set { Set("ltscale", value); } }
 

@@ -16,6 +16,7 @@ namespace ZWCAD
     public interface ZcadEntity : ZcadObject, AcadEntity { }
     public interface ZcadLine : ZcadEntity, AcadLine { }
     public interface ZcadText : ZcadEntity, AcadText { }
+    public interface IZcadText : ZcadText { }
     public interface ZcadMText : ZcadEntity, AcadMText { }
     public interface ZcadCircle : ZcadEntity, AcadCircle { }
     public interface ZcadPolyline : ZcadEntity, AcadPolyline { }

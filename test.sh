@@ -2,8 +2,9 @@
 # Builds every part (Suite.slnx) and runs all tests under Mono, with Xvfb as the display.
 # The last line is "N passed, N failed"; the exit code is 1 if a test or the build failed.
 cd "$(dirname "$0")"
-if [ -z "${DISPLAY:-}" ]; then exec xvfb-run -a -s "-screen 0 1280x1024x24" bash "$0" "$@"; fi
+if [ -z "${DISPLAY:-}" ]; then exec xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" bash "$0" "$@"; fi
 export MONO_IOMAP=all LANG=C.UTF-8 LC_ALL=C.UTF-8 LD_LIBRARY_PATH="$PWD/bin${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
+export MONO_PATH="$PWD/disk/san/prof${MONO_PATH:+:$MONO_PATH}"
 mkdir -p bin
 gcc -shared -fPIC -o bin/libalmaz3.so stubs/almaz3/almaz3.c || exit 1
 gcc -shared -fPIC -o bin/libole32.so stubs/almaz3/ole32.c || exit 1

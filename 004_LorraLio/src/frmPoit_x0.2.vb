@@ -5,29 +5,8 @@ Imports ZWCAD
 Partial Public Class frmPoit_x0
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents ComboBox2 As System.Windows.Forms.ComboBox
-    Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
-    Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
-    Friend WithEvents Button2 As System.Windows.Forms.Button
-    Friend WithEvents Label12 As System.Windows.Forms.Label
-    Friend WithEvents Label13 As System.Windows.Forms.Label
-    Friend WithEvents Label15 As System.Windows.Forms.Label
-    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
-    Friend WithEvents ListBox2 As System.Windows.Forms.ListBox
-    Friend WithEvents ListBox4 As System.Windows.Forms.ListBox
-    Friend WithEvents ListBox3 As System.Windows.Forms.ListBox
-    Friend WithEvents ListBox6 As System.Windows.Forms.ListBox
-    Friend WithEvents ComboBox5 As System.Windows.Forms.ComboBox
-    Friend WithEvents GroupBox9 As System.Windows.Forms.GroupBox
-    Friend WithEvents ListBox5 As System.Windows.Forms.ListBox
-    Friend WithEvents Label31 As System.Windows.Forms.Label
-    Friend WithEvents Button9 As System.Windows.Forms.Button
-    Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
 
-    Dim N_ych As Object, Mas_kod_nci() As String, K_ych
+    Dim N_ych As Object, Mas_kod_nci(1000) As String, K_ych
     Dim Tip_lot As Integer
     Dim Stron As ZcadText, Nom_poz As Integer
     Dim Knop As Integer
@@ -67,7 +46,7 @@ Partial Public Class frmPoit_x0
 
         If NOMKOL(nac) <> " " Then
             tw3(0) = tw1(0) + 1 : tw3(1) = tw1(1) + 1
-            Cir = ThisDrawing.ModelSpace.AddCircle(tw1, sm) : Cir.TrueColor = Common.Color
+            Cir = ThisDrawing.ModelSpace.AddCircle(tw1, sm) : Cir.TrueColor = Massivy.Color
             hat0 = "solid" : flag = True : myHatch = ThisDrawing.ModelSpace.AddHatch(ichr, hat0, flag)
             Dim DimObj(0) As ZcadEntity
             DimObj(0) = ThisDrawing.ModelSpace.AddCircle(tw1, sm) : myHatch.AppendOuterLoop(DimObj)
@@ -208,7 +187,7 @@ Partial Public Class frmPoit_x0
         TextBox2.Text = Mid(ComboBox5.Text, 1, 1)
     End Sub
 
-    Private Sub Button4_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub Button4_Click(sender As System.Object, e As System.EventArgs) Handles Button4.Click
         Скелет(1)
     End Sub
 
@@ -244,6 +223,8 @@ Partial Public Class frmPoit_x0
         Next
 
         Priv_dob = Sqrt((KoordX(nac) - tw1(0)) ^ 2 + (KoordY(nac) - tw1(1)) ^ 2)
+        ' Вставка_точки places the point Priv_dob along a base of baza: the length of segment nac.
+        baza = Sqrt((KoordX(nac + 1) - KoordX(nac)) ^ 2 + (KoordY(nac + 1) - KoordY(nac)) ^ 2)
         nac1 = nac : Call Вставка_точки(15)
 
         Klient_Land_Serv(5558, KoordX(nac), KoordY(nac), HAT(nac), h(nac))
@@ -273,8 +254,8 @@ Partial Public Class frmPoit_x0
 
         For i = 1 To Nz
             tw1(0) = KoordX(i) : tw1(1) = KoordY(i) : Cir = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
-            Cir.TrueColor = Common.Color
-            qText = ThisDrawing.ModelSpace.AddText(Str(i), tw1, 2) : qText.TrueColor = Common.Color
+            Cir.TrueColor = Massivy.Color
+            qText = ThisDrawing.ModelSpace.AddText(Str(i), tw1, 2) : qText.TrueColor = Massivy.Color
             hat0 = "solid" : flag = True : myHatch = ThisDrawing.ModelSpace.AddHatch(ichr, hat0, flag)
             Dim DimObj(0) As ZcadEntity
             DimObj(0) = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4) : myHatch.AppendOuterLoop(DimObj)

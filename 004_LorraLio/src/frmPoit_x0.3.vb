@@ -3,8 +3,6 @@ Imports ZWCAD
 Partial Public Class frmPoit_x0
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents ListBox8 As System.Windows.Forms.ListBox
-    Friend WithEvents ListBox7 As System.Windows.Forms.ListBox
     Friend WithEvents Button17 As System.Windows.Forms.Button
     Friend WithEvents DataGridView6 As System.Windows.Forms.DataGridView
 
@@ -398,7 +396,7 @@ Partial Public Class frmPoit_x0
                 Exit For
 33:             If Tip_lot <> "У" Then GoTo 34
                 ' вырезка подстроки
-                cod = DataGridView6.Rows(i_k).Cells(2).Value
+                cod = DataGridView6.Rows(i_k).Cells(4).Value
                 nom_pp = DataGridView6.Rows(i_k).Cells(3).Value
                 j = Len(EntO.TextString)
                 On Error GoTo 4
@@ -433,6 +431,41 @@ Partial Public Class frmPoit_x0
         End If
 999:
         Me.Show()
+    End Sub
+
+    Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button16.Click
+        ' Reads the labels of Koord_nad.txt into DataGridView7 again, as the form's Load does.
+        Dim K, I, N
+        If Dir(DirR & "Koord_nad.txt") = "" Then Exit Sub
+        DataGridView7.Rows.Clear()
+        FileOpen(1, DirR & "Koord_nad.txt", OpenMode.Input)
+        On Error GoTo 3
+        N = Int(Val(LineInput(1)))
+        For K = 0 To N
+            DataGridView7.Rows.Add()
+            For I = 0 To 2
+                DataGridView7.Rows(K).Cells(I).Value = LineInput(1)
+            Next I
+        Next K
+3:
+        FileClose(1)
+    End Sub
+
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+        ' Writes the label rules to Name_nad.txt in the layout the form's Load reads: the row count
+        ' (with the new-row line), then cells 0 to 6 of each row.
+        FileOpen(1, DirR & "Name_nad.txt", OpenMode.Output)
+        PrintLine(1, DataGridView6.Rows.Count)
+        For i = 0 To DataGridView6.Rows.Count - 2
+            For j = 0 To 6
+                PrintLine(1, DataGridView6.Rows(i).Cells(j).Value)
+            Next
+        Next
+        FileClose(1)
+    End Sub
+
+    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
+        Me.Close()
     End Sub
 
     Private Sub DataGridView6_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView6.CellContentClick

@@ -71,6 +71,8 @@ Partial Public Class frmPoit_x0
 
 
     ' DirR is joined directly to the file name, so it must end with a path separator.
+    ' Both label files are written by FrmAVTPOIT; without one its grid stays empty.
+    If Dir(DirR & "Koord_nad.txt") = "" Then GoTo 3
     FileOpen(1, DirR & "Koord_nad.txt", OpenMode.Input)
     ' From here, any read error, including running out of lines, skips to label 3 so the file is
     ' still closed. Rows already added stay in the grid.
@@ -87,6 +89,7 @@ Partial Public Class frmPoit_x0
 3:
     FileClose(1)
 
+    If Dir(DirR & "Name_nad.txt") = "" Then GoTo 2
     FileOpen(1, DirR & "Name_nad.txt", OpenMode.Input)
     On Error GoTo 2
     ' The count is read only to step past it. Rows are taken until end of file, seven lines per

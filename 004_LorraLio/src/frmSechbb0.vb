@@ -57,7 +57,7 @@ Public Class frmSechbb0
         Next n
         tryb_nse(j) = Val(DataGridView5.Rows(j).Cells(0).Value)
         tryb_Priv(j) = Val(DataGridView5.Rows(j).Cells(3).Value)
-        tryb_Dia(j) = Val(DataGridView5.Rows(j).Cells(4).Value)
+        tryb_Dia(j) = Val(DataGridView5.Rows(j).Cells(5).Value)
         j = j + 1
 
 
@@ -151,7 +151,7 @@ Public Class frmSechbb0
         TRyb(k, j) = DataGridView5.Rows(k).Cells(j).Value
         tryb_nse(k) = Val(DataGridView5.Rows(k).Cells(0).Value)
         tryb_Priv(k) = Val(DataGridView5.Rows(k).Cells(3).Value)
-        tryb_Dia(k) = Val(DataGridView5.Rows(k).Cells(4).Value)
+        tryb_Dia(k) = Val(DataGridView5.Rows(k).Cells(5).Value)
       Next j
       PrintLine(1, Stroka)
     Next k

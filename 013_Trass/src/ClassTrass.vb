@@ -7,13 +7,13 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.Interop
 Imports Autodesk.AutoCAD.Interop.Common
 Imports System.Data.OleDb
-Imports System.Drawing
 Imports System.Windows.Forms
 
 '---------------------------------------------------
 Public Class ClassTrass
-    Public FrmAVTPOIT, Bassen0, Bassen, F_kanal, frmSechbb0, frmSechbb, frmLinex, frmLinex0, frmPoit_x, frmPoit_x0, _
-    frmAKCON0, frmAKCON, frmTraspol, frmTraspoly0
+    ' frmPoit_x, frmLinex and frmTraspol are the global modules' fields, which the forms read.
+    Public FrmAVTPOIT, Bassen0, Bassen, F_kanal, frmSechbb0, frmSechbb, frmLinex0, frmPoit_x0, _
+    frmAKCON0, frmAKCON, frmTraspoly0
     Public ReadOnly Property ThisDrawing() As AcadDocument
         Get
             Return Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.GetAcadDocument
@@ -281,7 +281,7 @@ P1:
         If Mid(Nastr.Names, 1, 1) = "T" Then
             Name_Plan_cet_vun = "_ПР_ Теплосеть_1"
         End If
-        Массивы.Sloi_Active(Name_Plan_cet)
+        Massivy.Sloi_Active(Name_Plan_cet)
 
         frmSechbb = New frmSechbb0
         frmSechbb.Show()
@@ -384,7 +384,7 @@ P1:
         If Mid(Nastr.Names, 1, 1) = "T" Then
             Name_Plan_cet_vun = "_ПР_ Теплосеть_1"
         End If
-        Массивы.Sloi_Active(Name_Plan_cet)
+        Massivy.Sloi_Active(Name_Plan_cet)
 
         frmSechbb = New frmSechbb0
         frmSechbb.Show()

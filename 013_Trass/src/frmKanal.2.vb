@@ -21,7 +21,7 @@ Partial Public Class frmKanal
 
     Private D1, D2 As Double
     Private Nas As String
-    Private Tip_prok() As String
+    Private Tip_prok(Razmer) As String
     Private Rez_KodCoz, dia_trTr, tol_st, Nam_Tryb As Object
     Private Priv_C, Priv_P As Double
     Private i_fyt As Integer
@@ -96,7 +96,7 @@ Partial Public Class frmKanal
         ' dropped.
         For nsk = 1 To 20
             cto_prinadl = 0
-            For i = 0 To k - 1
+            For i = 0 To k
                 l3 = DataGridView4.Rows(i).Cells(0).Value
                 If l3 <> nsk Then Continue For
                 H17 = DataGridView4.Rows(i).Cells(3).Value

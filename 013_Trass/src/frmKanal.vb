@@ -42,7 +42,7 @@ Partial Public Class frmKanal
     Private Materialy As String
     Private Diametry As Integer
 
-    Private Sub frmKanal_Load(sender As Object, e As EventArgs)
+    Private Sub frmKanal_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Size = New Size(1050, 150)
 
 
@@ -129,8 +129,8 @@ raz5:
         Loop
         FileClose(nom)
         '-------------------------------------------------------
-        If Dir(Nastr.DirR & "Kanal" & Mid(Nastr.Names, 1, 1) & "sec", FileAttribute.Normal) = vbNullString Then GoTo raz1
-        FileOpen(1, Nastr.DirR & "Kanal" & Mid(Nastr.Names, 1, 1) & "sec", OpenMode.Input)
+        If Dir(Nastr.DirR & "Kanal" & Mid(Nastr.Names, 1, 1) & ".sec", FileAttribute.Normal) = vbNullString Then GoTo raz1
+        FileOpen(1, Nastr.DirR & "Kanal" & Mid(Nastr.Names, 1, 1) & ".sec", OpenMode.Input)
         ' As in the table file, this is the highest column index, so n_Ctol+1 header lines follow.
         n_Ctol = LineInput(1)
         For i = 0 To n_Ctol
@@ -155,7 +155,7 @@ raz1:
         FileClose(1)
         '-------------------------------------------------------
         On Error GoTo raz2
-        If Dir(Nastr.DirR & "Kanal" & Mid(Nastr.Names, 1, 1) & "tryb", FileAttribute.Normal) = vbNullString Then GoTo raz3
+        If Dir(Nastr.DirR & "Kanal" & Mid(Nastr.Names, 1, 1) & ".tryb", FileAttribute.Normal) = vbNullString Then GoTo raz3
         FileOpen(1, Nastr.DirR & "Kanal" & Mid(Nastr.Names, 1, 1) & ".tryb", OpenMode.Input)
         n_Ctol = LineInput(1)
         For i = 0 To n_Ctol

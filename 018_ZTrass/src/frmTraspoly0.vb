@@ -50,6 +50,7 @@ Public Class frmTraspoly0
     End Sub
 
     Private Sub frmTraspoly_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Dim i2, RAZMER As Integer
         FolderWork = GetSetting("ZaldaTra", "Startup", "FolderWork", "")
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         Button3.Enabled = False
@@ -203,6 +204,7 @@ Mee:
     End Sub
 
     Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
+        Dim i2 As Integer
         Me.Hide()
         If Dir(DirR & Names & ".fl1", 0) <> "" Then
             read12()   '-------считывание per-файла
@@ -313,6 +315,7 @@ Mee:
     End Sub
 
     Private Sub Button19_Click(sender As Object, e As EventArgs) Handles Button19.Click
+        Dim Id, L
         '------------------------------- Корректировка
         Button18.Enabled = True : Button18.BackColor = Drawing.Color.Lime 
         ' Grows the form so the grid below y = 188 is visible; Load shrinks it to 140.
@@ -425,7 +428,7 @@ noi2:
     End Sub
 
     Private Sub DataGridView1_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
-        Dim i As Integer = e.RowIndex, i2
+        Dim i As Integer = e.RowIndex, i2, j1
         If i < 0 Then Exit Sub
         ' Rows.Count - 2 leaves out the empty new-row line at the end of the grid.
         i2 = DataGridView1.Rows.Count - 2
@@ -444,7 +447,7 @@ noi2:
 
     Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
 
-        Dim i As Integer = e.RowIndex, i2
+        Dim i As Integer = e.RowIndex, i2, j1
         If i < 0 Then Exit Sub
         i2 = DataGridView1.Rows.Count - 2
         j1 = DataGridView1.Rows(i).Cells(0).Value

@@ -41,6 +41,7 @@ Public Class FrmAVTPOIT
         DataGridView6.Rows(n1).Cells(6).Value = 1000
         DataGridView6.Rows(n1).Cells(7).Value = M_Punkt.Layer
         n1 = n1 + 1
+        Button36.Enabled = True
 
 
 999:    Me.Show()
@@ -94,6 +95,7 @@ Public Class FrmAVTPOIT
 
         Next
         FileClose(1)
+        Button37.Enabled = True
 
     End Sub
 
@@ -245,7 +247,6 @@ Public Class FrmAVTPOIT
         Dim txt As ZWCAD.IZcadText
         Me.Hide()
         Button1.Enabled = False
-        ThisDrawing = app.ActiveDocument
         T1 = ThisDrawing.Utility.GetPoint(, "Укажите точку")
 
         Sloi_Active("ЛинХарУчастков")
@@ -341,6 +342,7 @@ Public Class FrmAVTPOIT
         tw2(0) = T1(0) + 45
         txt = ThisDrawing.ModelSpace.AddText("Условия", tw2, 2)
         ThisDrawing.Regen(ZWCAD.ZcRegenType.zcAllViewports)
+        Button35.Enabled = True : Button36.Enabled = True
         Me.Show()
        
         Exit Sub
@@ -371,10 +373,10 @@ Public Class FrmAVTPOIT
     ''' </summary>
     Private Sub FrmAVTPOIT_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim i1, i, j As Integer
-        Button1.BackColor = Color.Green
-        Button35.BackColor = Color.Gold
-        Button36.BackColor = Color.Gold
-        Button37.BackColor = Color.Gold
+        Button1.BackColor = System.Drawing.Color.Green
+        Button35.BackColor = System.Drawing.Color.Gold
+        Button36.BackColor = System.Drawing.Color.Gold
+        Button37.BackColor = System.Drawing.Color.Gold
         Button35.Enabled = False
         Button36.Enabled = False
         Button37.Enabled = False
@@ -392,7 +394,7 @@ Public Class FrmAVTPOIT
         FileClose(1)
 
         Button1.Visible = False
-        Button35.BackColor = Color.Green
+        Button35.BackColor = System.Drawing.Color.Green
         Button35.Enabled = True
        
     End Sub

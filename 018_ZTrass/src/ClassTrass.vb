@@ -1,7 +1,6 @@
 Option Compare Text
 Imports System.Drawing
 Imports System.Drawing.Color
-Imports System.Windows.Forms
 Imports EvnoTec.ZaldeLix.ApplicationServices
 Imports EvnoTec.ZaldeLix.DatabaseServices
 Imports EvnoTec.ZaldeLix.EditorInput
@@ -12,17 +11,15 @@ Imports ZWCAD
 '------------------------------------------------------------------------------
 Public Class ClassTrass
     '----------------------------------------------------------------------------------
+    ' frmPoit_x, frmLinex and frmTraspol are the global modules' fields, which the forms read.
     Public Bassen, Bassen0
-    Public frmLinex
     Public frmLinex0
-    Public frmPoit_x
     Public frmPoit_x0
     Public F_kanal
     Public frmSechbb0 As Object
     Public frmSechbb As Object
     Public frmAKCON0
     Public frmAKCON As Object
-    Public frmTraspol
     Public frmTraspoly0
     '--------------------------------------------------------
     Public ReadOnly Property ThisDrawing() As ZWCAD.ZcadDocument

@@ -5,7 +5,7 @@ Partial Public Class frmKanal
 
     Dim D1, D2 As Double
     Dim Nas As String
-    Dim Tip_prok() As String
+    Dim Tip_prok(Razmer) As String
     Dim Priv_C As Double
     Dim Priv_P As Double
 

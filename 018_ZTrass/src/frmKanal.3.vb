@@ -6,6 +6,8 @@ Imports ZwManaged.Geometry
 Partial Public Class frmKanal
     Inherits System.Windows.Forms.Form
 
+    Private Rez_KodCoz, dia_trTr, tol_st, Nam_Tryb As Object
+
     ''' <summary>
     ''' Each click on a catalogue row adds one row to DataGridView1. The shared fields Rez_KodCoz,
     ''' dia_trTr, tol_st and Nam_Tryb are set from the clicked row.

@@ -112,10 +112,10 @@ Partial Public Class frmKanal
         FileClose(Massivy.nom)
         ' The saved file name is "Kanal" plus the network letter. If it is missing, loading skips
         ' to the trench table.
-        If Dir(Nastr.DirR + "Kanal" + Mid(Nastr.Names, 1, 1) + "sec") = "" Then
+        If Dir(Nastr.DirR + "Kanal" + Mid(Nastr.Names, 1, 1) + ".sec") = "" Then
             GoTo 1
         End If
-        FileOpen(1, Nastr.DirR + "Kanal" + Mid(Nastr.Names, 1, 1) + "sec", OpenMode.Input)
+        FileOpen(1, Nastr.DirR + "Kanal" + Mid(Nastr.Names, 1, 1) + ".sec", OpenMode.Input)
         ' After n_Ctol + 1 header lines and one separator line, each row is n_Ctol + 1 values
         ' followed by a separator line.
         n_Ctol = LineInput(1)
@@ -139,7 +139,7 @@ Partial Public Class frmKanal
         FileClose(1)
         ' From here on, any error closes the file and ends loading.
         On Error GoTo 999
-        If Dir(Nastr.DirR + "Kanal" + Mid(Nastr.Names, 1, 1) + "tryb") = "" Then GoTo 99
+        If Dir(Nastr.DirR + "Kanal" + Mid(Nastr.Names, 1, 1) + ".tryb") = "" Then GoTo 99
         FileOpen(1, Nastr.DirR + "Kanal" + Mid(Nastr.Names, 1, 1) + ".tryb", OpenMode.Input)
         n_Ctol = LineInput(1)
         For i = 0 To n_Ctol

@@ -3,6 +3,7 @@ Public Class frmpicet0
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
 
         Dim ii As Object
+        Dim s, d5, nn, nn3, nn4, nn5, nn6, ns, ns9, ns10, ca, Naprav, hyp01, hyp1, hyp2, hyp3, hyp4, vNach, i
         PAB(1) = 0.0#
         For ii = 2 To Nz
             s = 0

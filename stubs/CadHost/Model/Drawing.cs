@@ -134,7 +134,10 @@ namespace CadHost
         // ----- the document's names -----
 
         public string FullName { get; private set; }
-        public string Name { get { return System.IO.Path.GetFileName(FullName); } }
+        /// <summary>A drawing never saved is named as the hosts name a new one (Drawing1.dwg, ...).</summary>
+        public string Name { get { return FullName.Length == 0 ? newName : System.IO.Path.GetFileName(FullName); } }
+        static int newDrawings;
+        readonly string newName = "Drawing" + (++newDrawings) + ".dwg";
         public string Path { get { return FullName.Length == 0 ? "" : System.IO.Path.GetDirectoryName(FullName); } }
         public bool Saved { get; private set; }
 
@@ -150,7 +153,8 @@ namespace CadHost
             set { activeLayer = (Layer)value; }
         }
 
-        public void Save() { SaveAs(FullName); }
+        /// <summary>A drawing never saved goes under its new name into the current folder.</summary>
+        public void Save() { SaveAs(FullName.Length == 0 ? Name : FullName); }
 
         public void SaveAs(string FullFileName, object SaveAsType = null, object vSecurityParams = null)
         {

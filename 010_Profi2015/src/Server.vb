@@ -146,12 +146,6 @@ Module Server
             tw2(2) = y_pnt_bl(Treug_bl(i, 2))
             tw3(2) = Z_pnt_bl(Treug_bl(i, 2))
 
-            ' The loop stops when it reaches index Kol_f_B. After loading, that index is the last
-            ' triangle number read from the file, not the header count.
-            If i = Kol_f_B Then
-                GoTo 3
-            End If
-
             ' Until the point falls inside, a and b hold min and max Y, and c and d hold min and
             ' max X. This is a cheap box test that rejects most triangles.
             a = 99999999999999 : b = -99999999999999
@@ -216,10 +210,6 @@ Module Server
             tw1(2) = X_pnt_red(Treug_red(i, 2))
             tw2(2) = y_pnt_red(Treug_red(i, 2))
             tw3(2) = Z_pnt_red(Treug_red(i, 2))
-
-            If i = Kol_f_R Then
-                GoTo 4
-            End If
 
             a = 99999999999999 : b = -99999999999999
             c = 99999999999999 : d = -99999999999999

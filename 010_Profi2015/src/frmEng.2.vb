@@ -142,9 +142,9 @@ Partial Public Class frmEng
     End Sub
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
         ChDir(Server.FolderWork)
-        ' The relative name final is resolved against the current directory, which is why ChDir
+        ' The relative name Final is resolved against the current directory, which is why ChDir
         ' comes first.
-        Server.stroka = Server.FolderWork & "\triangulation2.exe -PQ final"
+        Server.stroka = Server.FolderWork & "\triangulation2.exe -PQ Final"
         Shell(Server.stroka, AppWinStyle.NormalFocus)
         ' The tool takes the working directory it had at start, so restoring the directory
         ' straight away does not affect it. Shell returns without waiting for the tool to finish.
@@ -186,6 +186,27 @@ Partial Public Class frmEng
         FileClose(1) ' Закрыть файл.
         FileClose(2) ' Закрыть файл.
 11:
+    End Sub
+
+    ''' <summary>
+    ''' The designed network, drawn point by point on the plan layer (TextBox8) as the 3D polyline
+    ''' that Button8 reads; the first cancelled point ends it.
+    ''' </summary>
+    Private Sub Button21_Click(sender As Object, e As EventArgs) Handles Button21.Click
+        Dim pts As New List(Of Double)
+        Dim p As Object
+        Server.Sloi_Active(TextBox8.Text)
+        Hide()
+        Do
+            Try
+                p = ThisDrawing.Utility.GetPoint(, "Точка сети: ")
+            Catch ex As Exception
+                Exit Do
+            End Try
+            pts.Add(p(0)) : pts.Add(p(1)) : pts.Add(0)
+        Loop
+        If pts.Count >= 6 Then ThisDrawing.ModelSpace.Add3DPoly(pts.ToArray())
+        Show()
     End Sub
 
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click

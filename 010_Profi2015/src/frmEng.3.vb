@@ -9,7 +9,7 @@ Partial Public Class frmEng
     '             Инженерные системы 
     '**************************************************
     'ГАЗ
-    Public Pi0 As Double
+    Public Pi0 As Double = Math.PI
     Dim xp, yp, pr As Double                                    ' координаты точки пересечения
     Dim x1p As Double
     Dim y1p As Double
@@ -119,6 +119,42 @@ Partial Public Class frmEng
         Next
 
     End Sub
+    ''' <summary>
+    ''' Коррекция уклонов: the slope (cell 12) of each segment row of the profile model, from its
+    ''' pipe level (cell 11) to the level of the next segment or end row, over its length (cell 6).
+    ''' </summary>
+    Private Sub Button16_Click(sender As Object, e As EventArgs) Handles Button16.Click
+        Dim i, n As Integer
+        For i = 0 To DataGridView6.Rows.Count - 2
+            If DataGridView6.Rows.Item(i).Cells(6).Value > 0.01 Then
+                n = СледУзел(i)
+                If n > 0 Then DataGridView6.Rows.Item(i).Cells(12).Value = (DataGridView6.Rows.Item(i).Cells(11).Value - DataGridView6.Rows.Item(n).Cells(11).Value) / DataGridView6.Rows.Item(i).Cells(6).Value
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Коррекция отметок: the pipe level (cell 11) of each next segment or end row, from the level
+    ''' before it less the slope (cell 12) times the length (cell 6); a segment with no slope is left.
+    ''' </summary>
+    Private Sub Button15_Click(sender As Object, e As EventArgs) Handles Button15.Click
+        Dim i, n As Integer
+        For i = 0 To DataGridView6.Rows.Count - 2
+            If DataGridView6.Rows.Item(i).Cells(6).Value > 0.01 And "" & DataGridView6.Rows.Item(i).Cells(12).Value <> "" Then
+                n = СледУзел(i)
+                If n > 0 Then DataGridView6.Rows.Item(n).Cells(11).Value = DataGridView6.Rows.Item(i).Cells(11).Value - DataGridView6.Rows.Item(i).Cells(12).Value * DataGridView6.Rows.Item(i).Cells(6).Value
+            End If
+        Next
+    End Sub
+
+    ''' <summary>The next row after i that is a segment or the end row (crossing rows hold " " in cell 0), or -1.</summary>
+    Private Function СледУзел(ByVal i As Integer) As Integer
+        For n As Integer = i + 1 To DataGridView6.Rows.Count - 2
+            If DataGridView6.Rows.Item(n).Cells(0).Value <> " " Then Return n
+        Next
+        Return -1
+    End Function
+
     ''' <summary>
     ''' Finds where the current segment (x1,y1)-(x2,y2) crosses the utility segment
     ''' (x1p,y1p)-(x2p,y2p). Inputs and results go through the form fields: pr is -1 for no crossing
@@ -240,7 +276,7 @@ Partial Public Class frmEng
         tw1(1) = y
         Dim xText As AcadText
         xText = ThisDrawing.ModelSpace().AddText(tex, tw1, h)
-        ' Degrees are converted to radians. If Pi0 is still zero, the text is not rotated.
+        ' Degrees are converted to radians.
         yg = yg / 180 * Pi0
         xText.Rotate(tw1, yg)
     End Sub

@@ -28,6 +28,8 @@ Partial Public Class frmEng
 
         ' Count - 2 is the last index read, so the final grid row is never used.
         n_Str = DataGridView3.Rows.Count - 2
+        zmax = -99999
+        zmin = 99999
 
         For i = 0 To n_Str
             z1 = DataGridView3.Rows.Item(i).Cells(4).Value
@@ -131,6 +133,27 @@ Partial Public Class frmEng
                 stroka = DataGridView6.Rows.Item(i).Cells(1).Value + " " + Str(DataGridView6.Rows.Item(i).Cells(8).Value) + "  отм." + String.Format("{0:n2}", DataGridView6.Rows.Item(i).Cells(10).Value)
                 Call Btext(x1 - 1, 2, 2.8, stroka, 90)
             End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Draws the pipe of the profile model (DataGridView6): a line from each segment row's pipe
+    ''' level (cell 11) to the next segment's or the end row's, at the chainage that the segment
+    ''' lengths (cell 6) add up to, and each level in the table's first row.
+    ''' </summary>
+    Private Sub РисТруб()
+        Dim d, x, y, xp, yp As Double
+        Dim i As Integer
+        d = 0
+        For i = 0 To DataGridView6.Rows.Count - 2
+            If DataGridView6.Rows.Item(i).Cells(0).Value = " " Then Continue For
+            x = d * Massh
+            y = (DataGridView6.Rows.Item(i).Cells(11).Value - zmin) * 10
+            If i > 0 Then Call BLINE(xp, yp, x, y)
+            Call Btext(x, -13, 2, String.Format("{0:n2}", DataGridView6.Rows.Item(i).Cells(11).Value), 90)
+            xp = x
+            yp = y
+            If DataGridView6.Rows.Item(i).Cells(6).Value IsNot Nothing Then d = d + DataGridView6.Rows.Item(i).Cells(6).Value
         Next
     End Sub
 

@@ -28,7 +28,7 @@ Partial Public Class frmEng
         End Get
     End Property
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 Dim n As Integer
 Dim dfg As Object
 Dim i As Integer
@@ -71,7 +71,7 @@ Dim j As Integer
                 dfg = LineInput(1)
                 For n = 0 To 1
                     stroka = LineInput(1)
-                    DataGridView4.Columns(n).HeaderText = stroka
+                    DataGridView8.Columns(n).HeaderText = stroka
                 Next n
                 LineInput(1)
                 For i = 0 To dfg
@@ -140,6 +140,8 @@ Dim Point As Double
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
 Dim i As Object
+        ' The point count is the grid's rows less its new-row line.
+        n_Str = DataGridView1.Rows.Count - 1
 FileOpen(5, FolderWork & "\Final.node", OpenMode.Output)
         ' Header: point count, 2 dimensions, no attributes and no boundary markers. Each line
         ' after it gives an index with x and y.
@@ -158,6 +160,58 @@ FileOpen(5, FolderWork & "\Final.node", OpenMode.Output)
         Next i
         FileClose(l)
     End Sub
+
+    Private Sub Button12_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
+        Dim p As Object = УказатьТочку("Левый нижний угол зоны проектирования: ")
+        If p Is Nothing Then Exit Sub
+        TextBox2.Text = p(0)
+        TextBox3.Text = p(1)
+    End Sub
+
+    Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button17.Click
+        Dim p As Object = УказатьТочку("Правый верхний угол зоны проектирования: ")
+        If p Is Nothing Then Exit Sub
+        TextBox4.Text = p(0)
+        TextBox5.Text = p(1)
+    End Sub
+
+    Private Sub Button18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button18.Click
+        TextBox12.Text = СлойОбъекта(TextBox12.Text)
+    End Sub
+
+    Private Sub Button19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button19.Click
+        TextBox13.Text = СлойОбъекта(TextBox13.Text)
+    End Sub
+
+    Private Sub Button20_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button20.Click
+        TextBox1.Text = СлойОбъекта(TextBox1.Text)
+    End Sub
+
+    ''' <summary>A point the user picks in the drawing, or Nothing when the pick is cancelled.</summary>
+    Private Function УказатьТочку(ByVal prompt As String) As Object
+        Me.Hide()
+        Try
+            Return ThisDrawing.Utility.GetPoint(, prompt)
+        Catch ex As Exception
+            Return Nothing
+        Finally
+            Me.Show()
+        End Try
+    End Function
+
+    ''' <summary>The layer of the object the user picks in the drawing; a cancelled pick keeps the old name.</summary>
+    Private Function СлойОбъекта(ByVal old As String) As String
+        Dim obj As Object = Nothing, pt As Object = Nothing
+        Me.Hide()
+        Try
+            ThisDrawing.Utility.GetEntity(obj, pt, "Укажите объект на слое: ")
+            Return obj.Layer
+        Catch ex As Exception
+            Return old
+        Finally
+            Me.Show()
+        End Try
+    End Function
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         N_Слои = DataGridView4.Rows.Add
@@ -232,6 +286,8 @@ Dim N1Str As Long
                     Klient_Land_Serv(5558, x0, y0, X, Y)
                     If X < TextBox11.Text Then Continue For
                     If X > TextBox10.Text Then Continue For
+                    ' The start's heights are kept before the end's call overwrites X and Y.
+                    Dim Zb0 As Double = X, Zr0 As Double = Y
                     x1 = startPoint(k + 2)
                     y1 = startPoint(k + 3)
                     Klient_Land_Serv(5558, x1, y1, X, Y)
@@ -255,8 +311,8 @@ Dim N1Str As Long
                 DataGridView2.Rows(n_Str).Cells(1).Value = DataGridView4.Rows(I).Cells(1).Value
                 DataGridView2.Rows(n_Str).Cells(2).Value = x0
                 DataGridView2.Rows(n_Str).Cells(3).Value = y0
-                DataGridView2.Rows(n_Str).Cells(4).Value = X
-                DataGridView2.Rows(n_Str).Cells(5).Value = Y
+                DataGridView2.Rows(n_Str).Cells(4).Value = Zb0
+                DataGridView2.Rows(n_Str).Cells(5).Value = Zr0
 
                     DataGridView2.Rows(n_Str).Cells(8).Value = x1
                     DataGridView2.Rows(n_Str).Cells(9).Value = y1

@@ -1,3 +1,5 @@
+Imports Vyxod
+Imports Vyxod.Massivy
 Imports Autodesk.AutoCAD
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports System.Guid
@@ -7,6 +9,7 @@ Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.Runtime
 Imports AcadMod = Autodesk.AutoCAD.Interop
 Imports Autodesk.AutoCAD.Interop.Common
+Namespace Ychastok
 Module AKconometrij
   Public ReadOnly Property ThisDrawing As Interop.AcadDocument
     Get
@@ -189,3 +192,4 @@ Module AKconometrij
     B_s = Math.Sqrt(dbd ^ 2 / (dbd ^ 2 + 1)) : C_s = Math.Sqrt(1 - B_s ^ 2) : tj(1) = tw5(1) - fgh * C_s * 0.5
   End Sub
 End Module
+End Namespace

@@ -1,5 +1,7 @@
-Imports Ychastok.Massivy
+Imports Vyxod
+Imports Vyxod.Massivy
 
+Namespace Ychastok
 Partial Public Class Kan_kol
     Inherits System.Windows.Forms.Form
 
@@ -212,3 +214,4 @@ Partial Public Class Kan_kol
         Call Perech()
     End Sub
 End Class
+End Namespace

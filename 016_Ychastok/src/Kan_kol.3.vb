@@ -1,3 +1,5 @@
+Imports Vyxod
+Namespace Ychastok
 Partial Public Class Kan_kol
     Inherits System.Windows.Forms.Form
 
@@ -65,7 +67,7 @@ Partial Public Class Kan_kol
             ' The ring height is the depth minus 650, rounded down to a step of 900, 1200, 1500,
             ' 1800 or 2100. For example, depth 2500 gives 1850, which becomes 1800. Any value from
             ' 1 to 1200 becomes 900.
-            ln_nomer = DataGridView4.Rows(stroka).Cells(3).Value - 650
+            ln_nomer = DataGridView4.Rows(k).Cells(3).Value - 650
             ' When the depth is 650 or less, the output row stays added but is left all zeros.
             If ln_nomer < 1 Then GoTo 8888
             If ln_nomer > 2100 Then
@@ -82,7 +84,7 @@ Partial Public Class Kan_kol
 2001:
             ' Method B always uses an 1800 ring height, whatever the depth.
             If Met_rac = "B" Then ln_nomer = 1800
-            [me] = DataGridView4.Rows(stroka).Cells(3).Value - ln_nomer
+            [me] = DataGridView4.Rows(k).Cells(3).Value - ln_nomer
             DataGridView3.Rows(stroka).Cells(0).Value = DataGridView4.Rows(k).Cells(0).Value
             For j = 0 To n_D1_ctorok
                 If DataGridView1.Rows(j).Cells(1).Value = "0" Then Continue For
@@ -102,10 +104,10 @@ Partial Public Class Kan_kol
                 If ln_nomer <> Int(DataGridView1.Rows(j).Cells(2).Value) Then GoTo 202
                 DataGridView3.Rows(stroka).Cells(1).Value = "Сух"
                 ' A cell 1 value above 1 marks the well wet. Otherwise it stays dry.
-                If Val(DataGridView4.Rows(stroka).Cells(1).Value) > 1 Then DataGridView3.Rows(stroka).Cells(1).Value = "Мокр"
+                If Val(DataGridView4.Rows(k).Cells(1).Value) > 1 Then DataGridView3.Rows(stroka).Cells(1).Value = "Мокр"
                 DataGridView3.Rows(stroka).Cells(2).Value = DataGridView1.Rows(j).Cells(5).Value
                 DataGridView3.Rows(stroka).Cells(7).Value = ln_nomer
-                DataGridView3.Rows(stroka).Cells(3).Value = DataGridView4.Rows(stroka).Cells(3).Value
+                DataGridView3.Rows(stroka).Cells(3).Value = DataGridView4.Rows(k).Cells(3).Value
                 DataGridView3.Rows(stroka).Cells(4).Value = DataGridView1.Rows(j).Cells(6).Value
                 DataGridView3.Rows(stroka).Cells(5).Value = DataGridView1.Rows(j).Cells(8).Value
                 If Met_rac = "B" Then DataGridView3.Rows(stroka).Cells(5).Value = 0
@@ -116,13 +118,13 @@ Partial Public Class Kan_kol
                 DataGridView3.Rows(stroka).Cells(9).Value = DataGridView1.Rows(j).Cells(9).Value
                 DataGridView3.Rows(stroka).Cells(10).Value = DataGridView1.Rows(j).Cells(10).Value
                 If Met_rac = "B" Then DataGridView3.Rows(stroka).Cells(10).Value = 0
-                If DataGridView4.Rows(stroka).Cells(3).Value < 3000 Then
+                If DataGridView4.Rows(k).Cells(3).Value < 3000 Then
                 End If
 2301:
                 If DataGridView3.Rows(stroka).Cells(4).Value = 1000 Then
                     DataGridView3.Rows(stroka).Cells(11).Value = 1
-                    If DataGridView4.Rows(stroka).Cells(2).Value = 0 Then DataGridView3.Rows(stroka).Cells(20).Value = 1 'Подкладное
-                    If DataGridView4.Rows(stroka).Cells(2).Value <> 0 Then DataGridView3.Rows(stroka).Cells(21).Value = 1 'Подкладное
+                    If DataGridView4.Rows(k).Cells(2).Value = 0 Then DataGridView3.Rows(stroka).Cells(20).Value = 1 'Подкладное
+                    If DataGridView4.Rows(k).Cells(2).Value <> 0 Then DataGridView3.Rows(stroka).Cells(21).Value = 1 'Подкладное
                     ' Each pair of counts sums to ln_nomer at 600 per unit in cell 14 and 900 in
                     ' cell 15. For example, 1500 = 600 + 900.
                     If ln_nomer = 900 Then DataGridView3.Rows(stroka).Cells(15).Value = 1
@@ -132,8 +134,8 @@ Partial Public Class Kan_kol
                     If ln_nomer = 2100 Then DataGridView3.Rows(stroka).Cells(14).Value = 2 : DataGridView3.Rows(stroka).Cells(15).Value = 1
                 End If
                 If DataGridView3.Rows(stroka).Cells(4).Value = 1500 Then
-                    If DataGridView4.Rows(stroka).Cells(2).Value = 0 Then DataGridView3.Rows(stroka).Cells(22).Value = 1 'Подкладное
-                    If DataGridView4.Rows(stroka).Cells(2).Value <> 0 Then DataGridView3.Rows(stroka).Cells(23).Value = 1 'Подкладное
+                    If DataGridView4.Rows(k).Cells(2).Value = 0 Then DataGridView3.Rows(stroka).Cells(22).Value = 1 'Подкладное
+                    If DataGridView4.Rows(k).Cells(2).Value <> 0 Then DataGridView3.Rows(stroka).Cells(23).Value = 1 'Подкладное
                     If Met_rac <> "B" Then GoTo 15
                     ' Method B with a nonzero type moves the base slab count from cells 22/23 to
                     ' 24/25.
@@ -150,8 +152,8 @@ Partial Public Class Kan_kol
                     If ln_nomer = 2100 Then DataGridView3.Rows(stroka).Cells(16).Value = 2 : DataGridView3.Rows(stroka).Cells(17).Value = 1
                 End If
                 If DataGridView3.Rows(stroka).Cells(4).Value = 2000 Then
-                    If DataGridView4.Rows(stroka).Cells(2).Value = 0 Then DataGridView3.Rows(stroka).Cells(26).Value = 1 'Подкладное
-                    If DataGridView4.Rows(stroka).Cells(2).Value <> 0 Then DataGridView3.Rows(stroka).Cells(27).Value = 1 'Подкладное
+                    If DataGridView4.Rows(k).Cells(2).Value = 0 Then DataGridView3.Rows(stroka).Cells(26).Value = 1 'Подкладное
+                    If DataGridView4.Rows(k).Cells(2).Value <> 0 Then DataGridView3.Rows(stroka).Cells(27).Value = 1 'Подкладное
                     If Met_rac <> "B" Then GoTo 20
                     ' Same move as for 1500: method B with a nonzero type uses cells 28/29 instead
                     ' of 26/27.
@@ -199,8 +201,8 @@ Partial Public Class Kan_kol
                     DataGridView3.Rows(stroka).Cells(34).Value = Int((r - s * 300) / 75)
                 End If
 24:
-                If DataGridView4.Rows(stroka).Cells(2).Value = 0 Then DataGridView3.Rows(stroka).Cells(35).Value = 1
-                If DataGridView4.Rows(stroka).Cells(2).Value <> 0 Then DataGridView3.Rows(stroka).Cells(36).Value = 1
+                If DataGridView4.Rows(k).Cells(2).Value = 0 Then DataGridView3.Rows(stroka).Cells(35).Value = 1
+                If DataGridView4.Rows(k).Cells(2).Value <> 0 Then DataGridView3.Rows(stroka).Cells(36).Value = 1
                 ' The totals are reset on every match, so cell 9 from the norms row is replaced by
                 ' the concrete sum.
                 DataGridView3.Rows(stroka).Cells(37).Value = 0
@@ -223,8 +225,8 @@ Partial Public Class Kan_kol
         stroka = DataGridView3.Rows.Add
         For j = 9 To 38
             DataGridView3.Rows(stroka).Cells(j).Value = 0
-            ' Sums the first n_Kan_ctorok + 1 rows of the output grid.
-            For k = 0 To n_Kan_ctorok
+            ' Sums the well rows of the output grid, the rows above this one.
+            For k = 0 To stroka - 1
                 DataGridView3.Rows(stroka).Cells(j).Value = DataGridView3.Rows(stroka).Cells(j).Value + DataGridView3.Rows(k).Cells(j).Value
             Next k
         Next j
@@ -308,3 +310,4 @@ Partial Public Class Kan_kol
         FileClose(nom)
     End Sub
 End Class
+End Namespace

@@ -1,3 +1,4 @@
+Namespace Ychastok
 Partial Public Class Kan_kol
     Inherits System.Windows.Forms.Form
 
@@ -399,3 +400,4 @@ Partial Public Class Kan_kol
         Next
     End Sub
 End Class
+End Namespace

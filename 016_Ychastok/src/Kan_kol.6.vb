@@ -5,6 +5,7 @@ Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.Colors
 
+Namespace Ychastok
 Partial Public Class Kan_kol
     Inherits System.Windows.Forms.Form
 
@@ -139,3 +140,4 @@ Partial Public Class Kan_kol
         Met_rac = "K2"
     End Sub
 End Class
+End Namespace

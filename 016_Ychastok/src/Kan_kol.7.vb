@@ -1,3 +1,4 @@
+Namespace Ychastok
 Partial Public Class Kan_kol
     Inherits System.Windows.Forms.Form
 
@@ -67,7 +68,7 @@ Partial Public Class Kan_kol
                 ' Depth minus 650 is snapped down to a ring height of 2100, 1800, 1500, 1200 or
                 ' 900. For example, a depth of 2500 gives 1850, which becomes 1800. A depth up to
                 ' 650 leaves this section's row of zeros in place.
-                Vysh_trub = DataGridView4.Rows(j).Cells(3).Value - 650
+                Vysh_trub = DataGridView4.Rows(i1).Cells(3).Value - 650
                 If Vysh_trub < 1 Then GoTo 8888
                 If Vysh_trub > 2100 Then
                     Vysh_trub = 2100
@@ -90,7 +91,7 @@ Partial Public Class Kan_kol
                 ' Method B always uses a height of 1800, whatever the depth.
                 If Met_rac = "B" Then Vysh_trub = 1800
 
-                Vyrovn = DataGridView4.Rows(j).Cells(3).Value - Vysh_trub
+                Vyrovn = DataGridView4.Rows(i1).Cells(3).Value - Vysh_trub
                 DataGridView3.Rows(j).Cells(0).Value = DataGridView4.Rows(i1).Cells(0).Value
                 For i = 0 To n_D1_ctorok
                     ' Catalog rows marked "0" in column 1 are skipped.
@@ -111,11 +112,11 @@ Partial Public Class Kan_kol
 
                         DataGridView3.Rows(j).Cells(1).Value = "Сух"
                         ' A value above 1 in input column 1 marks the manhole as wet.
-                        If Val(DataGridView4.Rows(j).Cells(1).Value) > 1 Then DataGridView3.Rows(j).Cells(1).Value = "Мокр"
+                        If Val(DataGridView4.Rows(i1).Cells(1).Value) > 1 Then DataGridView3.Rows(j).Cells(1).Value = "Мокр"
                         DataGridView3.Rows(j).Cells(2).Value = Str(DataGridView4.Rows(i1).Cells(4).Value) + " отв " + Str(DataGridView4.Rows(i1).Cells(6).Value)
 
                         DataGridView3.Rows(j).Cells(7).Value = Vysh_trub
-                        DataGridView3.Rows(j).Cells(3).Value = DataGridView4.Rows(j).Cells(3).Value
+                        DataGridView3.Rows(j).Cells(3).Value = DataGridView4.Rows(i1).Cells(3).Value
                         ' The diameter is 1500 by default, 1000 below 160 and 2000 above 260.
                         DataGridView3.Rows(j).Cells(4).Value = 1500
                         If DataGridView4.Rows(i1).Cells(4).Value < 160 Then DataGridView3.Rows(j).Cells(4).Value = 1000
@@ -128,14 +129,14 @@ Partial Public Class Kan_kol
                         DataGridView3.Rows(j).Cells(9).Value = DataGridView1.Rows(i).Cells(9).Value
                         DataGridView3.Rows(j).Cells(10).Value = DataGridView1.Rows(i).Cells(10).Value
                         If Met_rac = "B" Then DataGridView3.Rows(j).Cells(10).Value = 0
-                        If DataGridView4.Rows(j).Cells(3).Value < 3000 Then
+                        If DataGridView4.Rows(i1).Cells(3).Value < 3000 Then
                         End If
 
 2301:
                         If DataGridView3.Rows(j).Cells(4).Value = 1000 Then
                             DataGridView3.Rows(j).Cells(11).Value = 1
-                            If DataGridView4.Rows(j).Cells(2).Value = 0 Then DataGridView3.Rows(j).Cells(20).Value = 1
-                            If DataGridView4.Rows(j).Cells(2).Value <> 0 Then DataGridView3.Rows(j).Cells(21).Value = 1
+                            If DataGridView4.Rows(i1).Cells(2).Value = 0 Then DataGridView3.Rows(j).Cells(20).Value = 1
+                            If DataGridView4.Rows(i1).Cells(2).Value <> 0 Then DataGridView3.Rows(j).Cells(21).Value = 1
 
                             ' Columns 14 and 15 hold piece counts whose sum matches the height,
                             ' taking 600 and 900 per piece. For example, 2100 is 2×600 + 900.
@@ -146,8 +147,8 @@ Partial Public Class Kan_kol
                             If Vysh_trub = 2100 Then DataGridView3.Rows(j).Cells(14).Value = 2 : DataGridView3.Rows(j).Cells(15).Value = 1
                         End If
                         If DataGridView3.Rows(j).Cells(4).Value = 1500 Then
-                            If DataGridView4.Rows(j).Cells(2).Value = 0 Then DataGridView3.Rows(j).Cells(22).Value = 1
-                            If DataGridView4.Rows(j).Cells(2).Value <> 0 Then DataGridView3.Rows(j).Cells(23).Value = 1
+                            If DataGridView4.Rows(i1).Cells(2).Value = 0 Then DataGridView3.Rows(j).Cells(22).Value = 1
+                            If DataGridView4.Rows(i1).Cells(2).Value <> 0 Then DataGridView3.Rows(j).Cells(23).Value = 1
                             ' Only method B moves slab counts to the alternative columns, and only
                             ' when the material code is nonzero.
                             If Met_rac <> "B" Then GoTo 15
@@ -175,8 +176,8 @@ Partial Public Class Kan_kol
 
                         End If
                         If DataGridView3.Rows(j).Cells(4).Value = 2000 Then
-                            If DataGridView4.Rows(j).Cells(2).Value = 0 Then DataGridView3.Rows(j).Cells(26).Value = 1
-                            If DataGridView4.Rows(j).Cells(2).Value <> 0 Then DataGridView3.Rows(j).Cells(27).Value = 1
+                            If DataGridView4.Rows(i1).Cells(2).Value = 0 Then DataGridView3.Rows(j).Cells(26).Value = 1
+                            If DataGridView4.Rows(i1).Cells(2).Value <> 0 Then DataGridView3.Rows(j).Cells(27).Value = 1
                             If Met_rac <> "B" Then GoTo 20
                             If DataGridView4.Rows(i1).Cells(7).Value <> 0 Then
 
@@ -240,8 +241,8 @@ Partial Public Class Kan_kol
                         DataGridView3.Rows(j).Cells(31).Value = Vysgoro - Int(Vysgoro / 3) * 3
                         DataGridView3.Rows(j).Cells(34).Value = Int((Ray_zakr - Vysgoro * 300) / 75)
 24:
-                        If DataGridView4.Rows(j).Cells(2).Value = 0 Then DataGridView3.Rows(j).Cells(35).Value = 1
-                        If DataGridView4.Rows(j).Cells(2).Value <> 0 Then DataGridView3.Rows(j).Cells(36).Value = 1
+                        If DataGridView4.Rows(i1).Cells(2).Value = 0 Then DataGridView3.Rows(j).Cells(35).Value = 1
+                        If DataGridView4.Rows(i1).Cells(2).Value <> 0 Then DataGridView3.Rows(j).Cells(36).Value = 1
                         DataGridView3.Rows(j).Cells(37).Value = 0
                         DataGridView3.Rows(j).Cells(9).Value = 0
                         DataGridView3.Rows(j).Cells(38).Value = 0
@@ -261,10 +262,10 @@ Partial Public Class Kan_kol
         Next
         '       Суммировние всех граф в таблице 3
         j = DataGridView3.Rows.Add()
-        ' Totals cover columns 9 to 38 of rows 0 to n_Kan_ctorok.
+        ' Totals cover columns 9 to 38 of the well rows above.
         For i = 9 To 38
             DataGridView3.Rows(j).Cells(i).Value = 0
-            For Num_uchast = 0 To n_Kan_ctorok
+            For Num_uchast = 0 To j - 1
                 DataGridView3.Rows(j).Cells(i).Value = DataGridView3.Rows(j).Cells(i).Value + DataGridView3.Rows(Num_uchast).Cells(i).Value
             Next
         Next
@@ -292,3 +293,4 @@ Partial Public Class Kan_kol
 
 
 End Class
+End Namespace

@@ -7,6 +7,7 @@ Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.Runtime
 Imports Autodesk.AutoCAD.Colors
 
+Namespace Ychastok
 Partial Public Class Kan_kol
     Inherits System.Windows.Forms.Form
 
@@ -45,3 +46,4 @@ Partial Public Class Kan_kol
     End Sub
 
 End Class
+End Namespace

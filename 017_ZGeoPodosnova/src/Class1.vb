@@ -229,9 +229,9 @@ Public Sub podexel()
                 End If
 
             End If
+            ' The key is closed after the check whether it passed or failed.
+            DKLK5.Almaz.Close()
         End If
-        ' The key is closed after the check whether it passed or failed.
-        DKLK5.Almaz.Close()
 
         '--------------------------------------------- end проверка ключа
     End Sub

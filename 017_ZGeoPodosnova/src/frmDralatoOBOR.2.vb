@@ -47,7 +47,9 @@ Partial Public Class frmDralatoOBOR
             Stroka = LineInput(n)
             If Mid(Stroka, 1, 3) = "___" Then GoTo 11
         Next i
-11:     Do Until EOF(n)
+        ' The header loop leaves its own count in i; the records fill the grid from row 0.
+11:     i = 0
+        Do Until EOF(n)
 
 
             ' From here any read error, including reading past the end of the file, jumps to m,

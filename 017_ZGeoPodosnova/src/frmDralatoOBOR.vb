@@ -178,14 +178,6 @@ Partial Public Class frmDralatoOBOR
         InitializeComponent()
     End Sub
 
-    ''' <summary>
-    ''' Bound by Handles MyBase.Load rather than by its name, so the name need not match the form.
-    ''' Runs once, before the form is first shown, and the body is empty.
-    ''' </summary>
-    Private Sub frmtab1_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-
-    End Sub 'Конец загрузка таблицы для расчета трассы
-
 
     ''' <summary>
     ''' These start at 1 and -1 rather than the Double default of 0.

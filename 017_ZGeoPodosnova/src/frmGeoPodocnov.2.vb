@@ -3,9 +3,6 @@ Imports ZWCAD
 Partial Public Class frmGeoPodocnov
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents Button2 As System.Windows.Forms.Button
-    Public WithEvents Button31 As System.Windows.Forms.Button
-
     ''' <summary>
     ''' Collects circle centres from the extracted-marks layer, drops near-duplicates and writes the
     ''' survivors to Final.node and Black.pnt for triangulation.

@@ -6,9 +6,6 @@ Imports EvnoTec.ZcadLib.DBObjects
 Partial Public Class frmGeoPodocnov
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents Button17 As System.Windows.Forms.Button
-    Public WithEvents Button32 As System.Windows.Forms.Button
-
 #Region "1. Разрезка красных отметок (начало), пункт №7 меню геоподоснова"
 
 
@@ -26,8 +23,8 @@ Partial Public Class frmGeoPodocnov
         Ks = 0
         For Each Obj In acblk
             On Error Resume Next
-            ' Marks already drawn on KrasnyeOtmetki by an earlier run are not collected again.
-            If Obj.Layer = "KrasnyeOtmetki" Then GoTo 923
+            ' Only the red marks and segments on KrasnyeOtmetki are collected.
+            If Obj.Layer <> "KrasnyeOtmetki" Then GoTo 923
             If Not IsNothing(Obj.Layer) Then
                 If Obj.ObjectName = "AcDbCircle" Then
                     xxN = Obj.center

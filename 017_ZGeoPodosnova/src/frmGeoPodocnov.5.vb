@@ -343,8 +343,8 @@ Partial Public Class frmGeoPodocnov
         ' The surface buttons are only enabled after the area is chosen.
         Button1.Enabled = True
         Button26.Enabled = True
-        Button1.BackColor = Color.LightGreen
-        Button26.BackColor = Color.LightGreen
+        Button1.BackColor = System.Drawing.Color.LightGreen
+        Button26.BackColor = System.Drawing.Color.LightGreen
         Me.Show()
         TabControl1.Enabled = True
         ThisDrawing.Application.ZoomWindow(T1, T2)

@@ -94,7 +94,7 @@ Public Class frmRaster
         Button6.Enabled = True
 
         Dim L As ZcadLine
-        L = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
+        L = ThisDrawing.ModelSpace.AddLine(T1, T2)
         Dim d_plan As Double = L.Length
         ' This angle is later used as the raster's rotation.
         fi_plan(N_plan) = L.Angle

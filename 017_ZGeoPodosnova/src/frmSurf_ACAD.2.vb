@@ -1,11 +1,8 @@
 Imports EvnoTec.ZaldeLix.Geometry
-Imports ZWCAD = EvnoTec.ZaldeLix
 Imports ZWDBX = EvnoTec.ZaldeLix.DatabaseServices
 Imports ZWEDIT = EvnoTec.ZaldeLix.EditorInput
 Partial Public Class frmSurf_ACAD
     Inherits System.Windows.Forms.Form
-
-    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
 
     Private Sub CommandButton34_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CommandButton34.Click
         Me.Hide()

@@ -6,9 +6,6 @@ Imports ZWCAD
 Partial Public Class frmSurf_ACAD
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
-
     Private poly3D As ZcadPolyline 'линия, построенная по точкам
 
 

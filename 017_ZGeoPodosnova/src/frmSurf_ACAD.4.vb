@@ -8,12 +8,6 @@ Imports EvnoTec.ZaldeLix.Colors
 Partial Public Class frmSurf_ACAD
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents TextBox6 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox5 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox4 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox7 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox11 As System.Windows.Forms.TextBox
-
     Dim xx As Object, tmpdbl As Object
 
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click

@@ -9,26 +9,6 @@ Imports EvnoTec.ZaldeLix.Geometry
 Partial Public Class frmSurf_ACAD
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents CommandButton28 As System.Windows.Forms.Button
-    Friend WithEvents CommandButton9 As System.Windows.Forms.Button
-    Friend WithEvents CommandButton7 As System.Windows.Forms.Button
-    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
-    Friend WithEvents ListBox2 As System.Windows.Forms.ListBox
-    Friend WithEvents ComboBox3 As System.Windows.Forms.ComboBox
-    Friend WithEvents TextBox8 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox3 As System.Windows.Forms.TextBox
-    Friend WithEvents CheckBox7 As System.Windows.Forms.CheckBox
-    Friend WithEvents Frame15 As System.Windows.Forms.GroupBox
-    Friend WithEvents Frame5 As System.Windows.Forms.GroupBox
-    Friend WithEvents Frame4 As System.Windows.Forms.GroupBox
-    Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents Label8 As System.Windows.Forms.Label
-    Friend WithEvents TextBox9 As System.Windows.Forms.TextBox
-    Friend WithEvents TextBox10 As System.Windows.Forms.TextBox
-    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
-    Friend WithEvents Button10 As System.Windows.Forms.Button
-    Friend WithEvents Button13 As System.Windows.Forms.Button
-
     Dim KolT As Long
     ''' <summary>
     ''' Flat store of four doubles per point: X at i*4, Y at i*4+1, Z at i*4+2. The fourth slot is
@@ -196,9 +176,9 @@ M30:
         'Перекраска выполняемой кнопки в Красны или Черный
         If Massivy.met_surf = "red" Then
             Button13.Text = Button13.Text + " красных отметок "
-            Button13.BackColor = Color.GreenYellow : Button13.ForeColor = Color.Red
+            Button13.BackColor = System.Drawing.Color.GreenYellow : Button13.ForeColor = System.Drawing.Color.Red
         Else : Button13.Text = Button13.Text + " черных отметок "
-            Button13.BackColor = Color.DarkGray
+            Button13.BackColor = System.Drawing.Color.DarkGray
         End If
         ' When DKLK5.Result is nonzero, the bounds, panel visibility and ComboBox3 items below are
         ' left unset.
@@ -258,8 +238,8 @@ M30:
         Opacity = 0.4
         CommandButton7.Text = "Идет обработка точек!"
         CommandButton7.Enabled = False
-        ' The loop below reads KolT entries from allpoints. Nothing else in this method fills
-        ' them.
+        ' The loop below reads slots 0 to KolT of allpoints: Text_Marker fills 1 to KolT,
+        ' SavePointsBlockMarker 0 to KolT - 1. Nothing else in this method fills them.
         If CheckBox7.Checked = True Then
             Call SavePointsBlockMarker()
         Else ' Функция выборки координат из текущей оклт
@@ -272,7 +252,7 @@ M30:
         Massivy.layerObj.Lineweight = ZCAD_LWEIGHT.zcLnWt020 'Толщина объекта ZWCAD.ZCAD_LWEIGHT
         Dim ii_do As Long : ii_do = 0 ' Счетчик точечных отметок
         Dim x
-        For i As Long = 0 To KolT - 1 Step 1
+        For i As Long = 0 To KolT Step 1
             ' Points with Z exactly 0 or outside the X_minG..X_maxG, Y_minG..Y_maxG window are
             ' skipped and not counted.
             If allpoints(i * 4 + 2) = 0 Then GoTo 5

@@ -20,7 +20,7 @@ Public Class ClassYchastok
     Sub Cysh()
         ' Activator.CreateInstance throws if no COM class is registered under this CLSID.
         Dim nn As New Guid("B983D5A6-5D77-41C1-B9C1-02B8ACCEABE4")
-        Almaz = Activator.CreateInstance(Type.GetTypeFromCLSID(nn))
+        DKLK5.Almaz = Activator.CreateInstance(Type.GetTypeFromCLSID(nn))
         DKLK4_open()
         ' Result is set by DKLK4_open. DKLK4 runs only when it is zero, and the form opens only
         ' when both checks leave Result at zero.
@@ -40,7 +40,7 @@ Public Class ClassYchastok
         ' the "internet" setting is exactly "1".
         Internet = GetSetting("ZaldaTra", "Startup", "internet", "")
         If Internet = "1" Then
-            Almaz.Close()
+            DKLK5.Almaz.Close()
         End If
 
     End Sub
@@ -88,7 +88,7 @@ Public Class ClassYchastok
     <CommandMethod("Cysh111")>
     Sub Cysh111()
         Dim nn As New Guid("B983D5A6-5D77-41C1-B9C1-02B8ACCEABE4")
-        Almaz = Activator.CreateInstance(Type.GetTypeFromCLSID(nn))
+        DKLK5.Almaz = Activator.CreateInstance(Type.GetTypeFromCLSID(nn))
         DKLK4_open()
         If Result <> 0 Then
             MsgBox("Проблемы с ключом")
@@ -104,7 +104,7 @@ Public Class ClassYchastok
         End If
         Internet = GetSetting("ZaldaTra", "Startup", "internet", "")
         If Internet = "1" Then
-            Almaz.Close()
+            DKLK5.Almaz.Close()
         End If
 
     End Sub

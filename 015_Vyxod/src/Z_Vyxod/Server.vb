@@ -89,7 +89,7 @@ Module server
             If ((pntC(0) - pntB(0)) ^ 2 + (pntC(1) - pntB(1)) ^ 2) > dlin Then GoTo 10
 
             With ThisDrawing.ModelSpace.Add3DFace(pntA, pntB, pntC, pntA)
-                .TrueColor = Color : .Layer = "Извлечённые_отметки"
+                .TrueColor = Color
             End With
 10:     Next i
     End Sub

@@ -18,12 +18,6 @@ namespace CadHost
             red = Red; green = Green; blue = Blue; rgb = true;
         }
 
-        public ACAD_COLOR ColorIndex
-        {
-            get { return index; }
-            set { index = value; rgb = false; }
-        }
-
         internal void CopyTo(Entity e)
         {
             e.color = index;

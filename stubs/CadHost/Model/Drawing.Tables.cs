@@ -25,6 +25,5 @@ namespace CadHost
             return v;
         }
 
-        public void SetVariable(string Name, object Value) { variables[Name] = Value; }
     }
 }

@@ -53,8 +53,6 @@ namespace CadHost
         public double EndAngle { get { return Num("endangle"); } set { Set("endangle", value); } }
         /// <summary>An arc's length: counterclockwise from the start angle to the end angle.</summary>
         public double ArcLength { get { double a = (EndAngle - StartAngle) % (2 * Math.PI); return Radius * (a < 0 ? a + 2 * Math.PI : a); } }
-        public object MajorAxis { get { return Geometry.Parse(Get("majoraxis", "1,0,0")); } set { Set("majoraxis", Geometry.Format(value)); } }
-        public double RadiusRatio { get { return Num("radiusratio"); } set { Set("radiusratio", value); } }
 
         // ----- AcadHatch: the pattern and the loops (handles of the boundary entities) -----
 
@@ -72,7 +70,6 @@ namespace CadHost
         }
 
         /// <summary>The stand-in shows nothing, so there is no pattern to compute.</summary>
-        public void Evaluate() { }
 
         // ----- dimensions: the points they measure, and how they show -----
 

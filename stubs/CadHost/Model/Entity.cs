@@ -12,7 +12,7 @@ using Autodesk.AutoCAD.Interop.Common;
 namespace CadHost
 {
     public partial class Entity : ZWCAD.ZcadLine, ZWCAD.ZcadText, ZWCAD.ZcadCircle, ZWCAD.ZcadPolyline,
-        ZWCAD.ZcadLWPolyline, ZWCAD.Zcad3DPolyline, ZWCAD.ZcadMText, ZWCAD.ZcadBlockReference,
+        ZWCAD.ZcadLWPolyline, ZWCAD.Zcad3DPolyline, ZWCAD.ZcadMText,
         ZWCAD.ZcadMInsertBlock
     {
         internal readonly Drawing Owner;
@@ -101,12 +101,6 @@ namespace CadHost
         public void Update() { }
         public void Highlight(bool HighlightFlag) { }
 
-        public void Move(object FromPoint, object ToPoint)
-        {
-            double[] a = Geometry.Point(FromPoint), b = Geometry.Point(ToPoint);
-            Points = Points.Select(p => new[] { p[0] + b[0] - a[0], p[1] + b[1] - a[1], p[2] + b[2] - a[2] }).ToList();
-        }
-
         public void Rotate(object BasePoint, double RotationAngle)
         {
             double[] c = Geometry.Point(BasePoint);
@@ -149,7 +143,6 @@ namespace CadHost
         public double Rotation { get { return Num("rotation"); } set { Set("rotation", value); } }
         public double Width { get { return Num("width"); } set { Set("width", value); } }
         public AcHorizontalAlignment HorizontalAlignment { get { return (AcHorizontalAlignment)(int)Num("halign"); } set { Set("halign", (int)value); } }
-        public object TextAlignmentPoint { get { return Data.ContainsKey("alignpoint") ? Geometry.Parse(Get("alignpoint")) : PointAt(0); } set { Set("alignpoint", Geometry.Format(value)); } }
 
         // ----- AcadCircle -----
 
@@ -193,11 +186,8 @@ namespace CadHost
         public double Elevation { get { return Num("elevation"); } set { Set("elevation", value); } }
         public double ConstantWidth { get { return Num("width"); } set { Set("width", value); } }
 
-        // ----- AcadBlockReference, AcadMInsertBlock -----
+        // ----- AcadMInsertBlock -----
 
         public string Name { get { return Get("name"); } set { Set("name", value); } }
-        public double XScaleFactor { get { return Num("xscale"); } set { Set("xscale", value); } }
-        public double YScaleFactor { get { return Num("yscale"); } set { Set("yscale", value); } }
-        public double ZScaleFactor { get { return Num("zscale"); } set { Set("zscale", value); } }
     }
 }

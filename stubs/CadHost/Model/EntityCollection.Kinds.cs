@@ -18,8 +18,8 @@ namespace CadHost
         public AcadEllipse AddEllipse(object Center, object MajorAxis, double RadiusRatio)
         {
             Entity e = Entity.Create(owner, "AcDbEllipse", Center);
-            e.MajorAxis = MajorAxis;
-            e.RadiusRatio = RadiusRatio;
+            e.Set("majoraxis", Geometry.Format(MajorAxis));
+            e.Set("radiusratio", RadiusRatio);
             return e;
         }
 

@@ -70,11 +70,6 @@ namespace CadHost
             return e;
         }
 
-        public AcadBlockReference InsertBlock(object InsertionPoint, string Name, double Xscale, double Yscale, double Zscale, double Rotation, object Password = null)
-        {
-            return Insert("AcDbBlockReference", InsertionPoint, Name, Xscale, Yscale, Zscale, Rotation);
-        }
-
         public AcadMInsertBlock AddMInsertBlock(object InsertionPoint, string Name, double Xscale = 1, double Yscale = 1, double Zscale = 1, double Rotation = 0, int NumRows = 1, int NumColumns = 1, int RowSpacing = 0, int ColumnSpacing = 0, object Password = null)
         {
             return Insert("AcDbMInsertBlock", InsertionPoint, Name, Xscale, Yscale, Zscale, Rotation);
@@ -101,9 +96,9 @@ namespace CadHost
             }
             Entity e = Entity.Create(owner, kind, point);
             e.Name = block;
-            e.XScaleFactor = xs;
-            e.YScaleFactor = ys;
-            e.ZScaleFactor = zs;
+            e.Set("xscale", xs);
+            e.Set("yscale", ys);
+            e.Set("zscale", zs);
             e.Rotation = rotation;
             return e;
         }

@@ -13,7 +13,6 @@ namespace CadHost
         public bool Visible { get; set; }
 
         public void ZoomAll() { }
-        public void ZoomExtents() { }
         public void ZoomWindow(object LowerLeft, object UpperRight) { }
         public void Update() { }
     }

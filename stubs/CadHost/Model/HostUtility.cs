@@ -31,11 +31,6 @@ namespace CadHost
             return Prompts.Ask(Prompt as string);
         }
 
-        public double GetReal(object Prompt = null)
-        {
-            return double.Parse(Prompts.Ask(Prompt as string), CultureInfo.InvariantCulture);
-        }
-
         public int GetInteger(object Prompt = null)
         {
             return int.Parse(Prompts.Ask(Prompt as string), CultureInfo.InvariantCulture);

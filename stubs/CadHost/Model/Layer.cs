@@ -19,7 +19,6 @@ namespace CadHost
         public ACAD_COLOR color { get { return (ACAD_COLOR)int.Parse(Get("color", "7")); } set { Data["color"] = ((int)value).ToString(); Data.Remove("rgb"); } }
         public ACAD_LWEIGHT Lineweight { get { return (ACAD_LWEIGHT)int.Parse(Get("lineweight", "-3")); } set { Data["lineweight"] = ((int)value).ToString(CultureInfo.InvariantCulture); } }
         public bool LayerOn { get { return Get("on", "True") == "True"; } set { Data["on"] = value.ToString(); } }
-        public bool Freeze { get { return Get("frozen", "False") == "True"; } set { Data["frozen"] = value.ToString(); } }
         public bool Lock { get { return Get("locked", "False") == "True"; } set { Data["locked"] = value.ToString(); } }
 
         public AcadAcCmColor TrueColor

@@ -22,7 +22,6 @@ namespace ZWCAD
     public interface ZcadPolyline : ZcadEntity, AcadPolyline { }
     public interface ZcadLWPolyline : ZcadEntity, AcadLWPolyline { }
     public interface Zcad3DPolyline : ZcadEntity, Acad3DPolyline { }
-    public interface ZcadBlockReference : ZcadEntity, AcadBlockReference { }
     public interface ZcadMInsertBlock : ZcadEntity, AcadMInsertBlock { }
     public interface ZcadModelSpace : AcadModelSpace { }
     public interface IZcadModelSpace : ZcadModelSpace, IAcadModelSpace { }

@@ -11,6 +11,5 @@ namespace Autodesk.AutoCAD.Interop.Common
         int Green { get; }
         int Blue { get; }
         void SetRGB(int Red, int Green, int Blue);
-        ACAD_COLOR ColorIndex { get; set; }
     }
 }

@@ -5,8 +5,6 @@ namespace Autodesk.AutoCAD.Interop.Common
     {
         object Center { get; set; }
         double Radius { get; set; }
-        double StartAngle { get; set; }
-        double EndAngle { get; set; }
         double ArcLength { get; }
     }
 }

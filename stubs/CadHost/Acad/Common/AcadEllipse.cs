@@ -4,7 +4,5 @@ namespace Autodesk.AutoCAD.Interop.Common
     public interface AcadEllipse : AcadEntity
     {
         object Center { get; set; }
-        object MajorAxis { get; set; }
-        double RadiusRatio { get; set; }
     }
 }

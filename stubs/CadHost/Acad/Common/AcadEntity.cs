@@ -12,7 +12,6 @@ namespace Autodesk.AutoCAD.Interop.Common
         double LinetypeScale { get; set; }
         void Update();
         void Highlight(bool HighlightFlag);
-        void Move(object FromPoint, object ToPoint);
         void Rotate(object BasePoint, double RotationAngle);
         object Mirror(object Point1, object Point2);
         void Rotate3D(object Point1, object Point2, double RotationAngle);

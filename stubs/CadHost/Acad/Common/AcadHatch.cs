@@ -8,6 +8,5 @@ namespace Autodesk.AutoCAD.Interop.Common
         double PatternAngle { get; set; }
         void AppendOuterLoop(object ObjectArray);
         void AppendInnerLoop(object ObjectArray);
-        void Evaluate();
     }
 }

@@ -8,7 +8,6 @@ namespace Autodesk.AutoCAD.Interop.Common
         AcadAcCmColor TrueColor { get; set; }
         ACAD_LWEIGHT Lineweight { get; set; }
         bool LayerOn { get; set; }
-        bool Freeze { get; set; }
         bool Lock { get; set; }
     }
 }

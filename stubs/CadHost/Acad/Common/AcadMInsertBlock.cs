@@ -6,8 +6,5 @@ namespace Autodesk.AutoCAD.Interop.Common
         string Name { get; set; }
         object InsertionPoint { get; set; }
         double Rotation { get; set; }
-        double XScaleFactor { get; set; }
-        double YScaleFactor { get; set; }
-        double ZScaleFactor { get; set; }
     }
 }

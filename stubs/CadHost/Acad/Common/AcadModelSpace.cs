@@ -12,7 +12,6 @@ namespace Autodesk.AutoCAD.Interop.Common
         AcadPolyline AddPolyline(object VerticesList);
         AcadLWPolyline AddLightWeightPolyline(object VerticesList);
         Acad3DPolyline Add3DPoly(object PointsArray);
-        AcadBlockReference InsertBlock(object InsertionPoint, string Name, double Xscale, double Yscale, double Zscale, double Rotation, object Password = null);
         AcadMInsertBlock AddMInsertBlock(object InsertionPoint, string Name, double Xscale = 1, double Yscale = 1, double Zscale = 1, double Rotation = 0, int NumRows = 1, int NumColumns = 1, int RowSpacing = 0, int ColumnSpacing = 0, object Password = null);
         AcadArc AddArc(object Center, double Radius, double StartAngle, double EndAngle);
         AcadEllipse AddEllipse(object Center, object MajorAxis, double RadiusRatio);

@@ -8,6 +8,5 @@ namespace Autodesk.AutoCAD.Interop.Common
         double Height { get; set; }
         double Rotation { get; set; }
         AcHorizontalAlignment HorizontalAlignment { get; set; }
-        object TextAlignmentPoint { get; set; }
     }
 }

@@ -7,7 +7,6 @@ namespace Autodesk.AutoCAD.Interop
         AcadDocument ActiveDocument { get; set; }
         bool Visible { get; set; }
         void ZoomAll();
-        void ZoomExtents();
         void ZoomWindow(object LowerLeft, object UpperRight);
         void Update();
     }

@@ -19,7 +19,6 @@ namespace Autodesk.AutoCAD.Interop
         AcadBlocks Blocks { get; }
         AcadTextStyles TextStyles { get; }
         object GetVariable(string Name);
-        void SetVariable(string Name, object Value);
         void Save();
         void SaveAs(string FullFileName, object SaveAsType = null, object vSecurityParams = null);
         void Close(object SaveChanges = null, object FileName = null);

@@ -6,7 +6,6 @@ namespace Autodesk.AutoCAD.Interop
         object GetPoint(object Point = null, object Prompt = null);
         void GetEntity(out object Object, out object PickedPoint, object Prompt = null);
         string GetString(int HasSpaces, object Prompt = null);
-        double GetReal(object Prompt = null);
         int GetInteger(object Prompt = null);
     }
 }

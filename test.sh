@@ -15,11 +15,14 @@ rm -rf bin/*.results.xml bin/home
 # The tests keep their settings (Mono's registry, under HOME) apart from the user's.
 mkdir -p bin/home
 for t in bin/*.Tests.dll; do
-  HOME="$PWD/bin/home" timeout 1800 mono "$runner" "$t" -noappdomain -parallel none -xml "${t%.dll}.results.xml"
+  HOME="$PWD/bin/home" timeout 600 mono "$runner" "$t" -noappdomain -parallel none -xml "${t%.dll}.results.xml"
 done
 python3 - <<'PY'
-import glob, sys, xml.etree.ElementTree as ET
+import glob, os, sys, xml.etree.ElementTree as ET
 passed = failed = 0
+for t in glob.glob("bin/*.Tests.dll"):
+    if not os.path.exists(t[:-4] + ".results.xml"):
+        print(f"{t}: no results (the run hung or crashed)"); failed += 1
 for f in glob.glob("bin/*.results.xml"):
     for a in ET.parse(f).getroot().iter("assembly"):
         passed += int(a.get("passed", 0)); failed += int(a.get("failed", 0)) + int(a.get("errors", 0))

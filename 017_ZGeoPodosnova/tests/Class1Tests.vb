@@ -84,10 +84,11 @@ Public Class Class1Tests
     <Fact>
     Public Sub RastrpodPlacesTheSheetByTwoPointsAndSavesTheBaseDrawing()
         Dim dir = ObjectFolder("zgeo_raster")
-        File.WriteAllText(dir & "sheet.jpg", "")
+        ' not in DirR, which the dialog lists: Mono makes thumbnails of listed images on a thread that can deadlock its closing
+        File.WriteAllText(dir & "fw/sheet.jpg", "")
         RunCommand(Plugin, "Rastrpod")
         Dim form = OpenForm(Of frmRaster)()
-        ChoosingFile(Sub() form.Button1.PerformClick(), dir & "sheet.jpg")
+        ChoosingFile(Sub() form.Button1.PerformClick(), dir & "fw/sheet.jpg")
         Assert.Single(Drawn("AcDbRasterImage"))
         Picking(Sub() form.Button2.PerformClick(), "0,0")
         form.TextBox1.Text = "1000" : form.TextBox2.Text = "2000"
@@ -101,7 +102,7 @@ Public Class Class1Tests
         Assert.Equal(dir & "Подоснова.dwg", Drawing.Current.FullName)
         Assert.Equal("EngM", Drawn("AcDbMInsertBlock").Single().Name)
         Dim sheet = Drawn("AcDbRasterImage").Single()
-        Assert.Equal(dir & "sheet.jpg", sheet.ImageFile)
+        Assert.Equal(dir & "fw/sheet.jpg", sheet.ImageFile)
         Assert.Equal(50, sheet.ScaleFactor, 6)
         Assert.Equal(Math.PI / 2, sheet.Rotation, 6)
         Assert.Equal({1000.0, 2000, 0}, CType(sheet.InsertionPoint, Double()))

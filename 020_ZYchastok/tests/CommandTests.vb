@@ -30,6 +30,37 @@ Public Class CommandTests
         Assert.Null(OpenForm(Of frmYchastok)())
     End Sub
 
+    ''' <summary>
+    ''' What Cysh opens behind the key, on the SetiSu.txt a new object gets (Disk\san\BAS): a K2 line
+    ''' picked (levels 98.5 and 98.1 at its ends), 200 mm, code 3001, "Записать"; RisSuchSet draws it
+    ''' back in K2's colour and IshFlS puts it into a route as a crossing: code, diameter (m), level.
+    ''' </summary>
+    <Fact>
+    Public Sub CyshWritesAnExistingNetworkThatTheReadersReadBack()
+        Dim dir = NewFolder("cysh")
+        File.Copy(Path.Combine(Here(), "..", "..", "disk", "san", "BAS", "SetiSu.txt"), dir & "SetiSu.txt")
+        CadHost.Drawing.Activate(New CadHost.Drawing())
+        Dim line As Object = CadHost.Drawing.Current.ModelSpace.AddLine({1060.0, 480, 98.5}, {1060.0, 520, 98.1})
+        Nastroyka()
+        Dim f As New frmYchastok
+        f.Show()
+        f.ComboBox1.SelectedItem = "K2" : f.TextBox1.Text = "200" : f.TextBox2.Text = "3001"
+        Console.SetIn(New StringReader(line.Handle))
+        f.Button1.PerformClick()
+        f.Button2.PerformClick()
+        f.Close()
+        RisSuchSet()
+        Dim drawn As Object = CadHost.Drawing.Current.ModelSpace.Cast(Of Object)().Last()
+        Assert.Equal({1060.0, 480, 98.5, 1060, 520, 98.1}, CType(drawn.StartPoint, Double()).Concat(CType(drawn.EndPoint, Double())))
+        Assert.Equal({255, 127, 0}, {drawn.TrueColor.Red, drawn.TrueColor.Green, drawn.TrueColor.Blue})
+        ' a route from (1000, 500) to (1120, 500) crosses it at (1060, 500): level 98.3 halfway
+        Massivy.Nz = 2 : Massivy.KoordXc(2) = 1000 : Massivy.KoordX(2) = 1120
+        Massivy.KoordX(1) = 1000 : Massivy.KoordXc(1) = 1000
+        For p = 1 To 2 : Massivy.KoordY(p) = 500 : Massivy.KoordYc(p) = 500 : Massivy.No(p) = 1001 : Massivy.h(p) = 100 : Next
+        IshFlS()
+        Assert.Equal({3001, 0.2, 98.3, 1060}, {Massivy.No(2), Massivy.Dog(2), Math.Round(Massivy.Ho(2), 3), Massivy.KoordX(2)})
+    End Sub
+
     <Fact>
     Public Sub Run_NCIStoresTheTableAndStartsBasa()
         NewFolder("nci")

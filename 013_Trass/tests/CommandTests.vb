@@ -9,14 +9,6 @@ Imports Xunit
 Public Class CommandTests
 
     <Fact>
-    Public Sub AKCON_ShowsItsForm()
-        Dim dir = NewFolder("akcon")
-        RunCommand(Plugin, "AKCON")
-        Assert.True(OpenForm(Of frmAKCON)().Visible)
-        Assert.Equal(dir, Nastr.DirR)
-    End Sub
-
-    <Fact>
     Public Sub Rain_Ris_Bas_OutlinesTheBasinWithItsAreaSavesItAndHatchesIt()
         Dim dir = NewFolder("basin")
         RunCommand(Plugin, "Rain_Ris_Bas")

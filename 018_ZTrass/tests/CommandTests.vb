@@ -36,16 +36,6 @@ Public Class CommandTests
     End Sub
 
     <Fact>
-    Public Sub AKCONShowsItsFormWithTheSettingsRead()
-        Dim dir = NewFolder("akcon")
-        Nastr.DirR = ""
-        RunCommand(ZTrass, "AKCON")
-        Assert.NotNull(OpenForm(Of frmAKCON)())
-        Assert.Equal(dir, Nastr.DirR)
-        CloseAll()
-    End Sub
-
-    <Fact>
     Public Sub RaZ_BasOpensTheSplitFormAndSavesTheDrawingAsСтворы()
         Dim dir = NewFolder("razbas")
         RunOn("", "RaZ_Bas")

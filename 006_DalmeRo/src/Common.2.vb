@@ -92,7 +92,7 @@ m1:
 
                     ' Stations before N_pic1 are skipped. The first station past N_pic2 ends the
                     ' whole routine.
-                    If PL < N_pic1 Then Continue For
+                    If PL < N_pic1 Then GoTo m2
                     If PL > N_pic2 Then Exit Sub
 
                     LL = K_Polos_l
@@ -247,6 +247,7 @@ m1:
                     ' With PrPov2 = 1, only the first cross-section in range is built.
                     If PrPov2 = 1 Then Exit Sub
 
+m2:
                     If Nnn = 1 Then PL = PL + Pas
 
                 Next ii

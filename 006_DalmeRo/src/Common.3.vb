@@ -322,7 +322,7 @@ Skip_tras:
             Prom1 = Prom1 + LLotr(k) + LL1(k) + LL2(k) + LLokr(k)
 
             If k = N_tras Then GoTo Skip_sim
-            Vug(k) = String.Format("{0:n0}", Npic + Int(Pk_vu / Pas))
+            Vug(k) = String.Format("{0:0}", Npic + Int(Pk_vu / Pas))
             VugP(k) = String.Format("{0:n2}", Pk_vu - (Int(Pk_vu / Pas) * Pas))
             ' With Npr=0 only Vug/VugP are filled, and nothing more is drawn.
             If Npr = 0 Then GoTo Skip_ploshad

@@ -103,9 +103,9 @@ met999:
         If Math.Abs(KoordX(iii)) > 0.001 Then TextBox7.Text = KoordX(iii)
         If Math.Abs(KoordY(iii)) > 0.001 Then TextBox8.Text = KoordY(iii)
 
-        If LL1(iii) > 0.001 Then TextBox1.Text = String.Format("{0:n2}", LL1(iii))
-        If LL2(iii) > 0.001 Then TextBox2.Text = String.Format("{0:n2}", LL2(iii))
-        If Radius(iii) > 0.001 Then TextBox3.Text = String.Format("{0:n2}", Radius(iii))
+        If LL1(iii) > 0.001 Then TextBox1.Text = String.Format("{0:0.00}", LL1(iii))
+        If LL2(iii) > 0.001 Then TextBox2.Text = String.Format("{0:0.00}", LL2(iii))
+        If Radius(iii) > 0.001 Then TextBox3.Text = String.Format("{0:0.00}", Radius(iii))
 
         TextBox26.Text = String.Format("{0:n2}", Z)
 

@@ -126,7 +126,7 @@ Public Class frmPoperechnik
         readSechPoperechnikov()
 
         ' Station text is picket plus fraction, e.g. 123 + 0.45 shows "123.45".
-        TextBox3.Text = String.Format("{0:n2}", Sech_Npic(1) + Sech_Dlin(1))
+        TextBox3.Text = String.Format("{0:0.00}", Sech_Npic(1) + Sech_Dlin(1))
         ComboBox2.Text = Sech_Name(1)
         ListBox1.Items.Clear()
         For i = 1 To Sech_kol
@@ -191,7 +191,7 @@ Public Class frmPoperechnik
 
         Dim t10 As Autodesk.AutoCAD.Interop.Common.AcadText = ThisDrawing.ModelSpace.AddText(String.Format("{0:n2}", Nn + Xa), tw3, 3)
 
-        TextBox3.Text = String.Format("{0:n2}", Nn + Xa)
+        TextBox3.Text = String.Format("{0:0.00}", Nn + Xa)
 
 1:
 999:
@@ -247,7 +247,7 @@ Public Class frmPoperechnik
         FileOpen(1, DirR & Names & "_SechenPoperecnnikov.dli", OpenMode.Output)
 
         For k1 = 1 To Sech_kol
-            PrintLine(1, String.Format("{0:n0}", Sech_Npic(k1)), String.Format("{0:n2}", Sech_Dlin(k1)))
+            PrintLine(1, String.Format("{0:0}", Sech_Npic(k1)), String.Format("{0:n2}", Sech_Dlin(k1)))
             Write(1, Sech_Name(k1))
         Next
         FileClose(1)
@@ -784,7 +784,7 @@ Public Class frmPoperechnik
     Private Sub ListBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox1.SelectedIndexChanged
         ' List rows are 0-based and the station arrays are 1-based.
         Dim k As Object = ListBox1.SelectedIndex + 1
-        TextBox3.Text = String.Format("{0:n2}", Sech_Npic(k) + Sech_Dlin(k))
+        TextBox3.Text = String.Format("{0:0.00}", Sech_Npic(k) + Sech_Dlin(k))
         ComboBox2.Text = Sech_Name(k)
     End Sub
 
@@ -884,8 +884,8 @@ Public Class frmPoperechnik
             Pas = TextBox7.Text
 
             PiketTrassy("PerpKoci_Multi_n1_n2")
-            N_pic1 = k
-            If k + 1 <= Sech_kol Then ReadBazyPoperechnikov_N(k + 1)
+            N_pic1 = Sech_Npic(k + 1)
+            If k + 1 <= Sech_kol Then ReadBazyPoperechnikov(k + 1)
         Next
 
 10:

@@ -141,17 +141,17 @@ Public Class frmProfil
             ComboBox1.Items.Add(i)
         Next
 
-        TextBox5.Text = String.Format("{0:n2}", KoordXc_isx(iii))
-        TextBox6.Text = String.Format("{0:n2}", KoordYc_isx(iii))
-        TextBox7.Text = String.Format("{0:n2}", KoordX_isx(iii))
-        TextBox8.Text = String.Format("{0:n2}", KoordY_isx(iii))
-        TextBox3.Text = String.Format("{0:n2}", Radius(iii))
+        TextBox5.Text = String.Format("{0:0.00}", KoordXc_isx(iii))
+        TextBox6.Text = String.Format("{0:0.00}", KoordYc_isx(iii))
+        TextBox7.Text = String.Format("{0:0.00}", KoordX_isx(iii))
+        TextBox8.Text = String.Format("{0:0.00}", KoordY_isx(iii))
+        TextBox3.Text = String.Format("{0:0.00}", Radius(iii))
 
         'Второй отрезок
-        TextBox55.Text = String.Format("{0:n2}", KoordXc_isx(iii + 1))
-        TextBox66.Text = String.Format("{0:n2}", KoordYc_isx(iii + 1))
-        TextBox77.Text = String.Format("{0:n2}", KoordX_isx(iii + 1))
-        TextBox88.Text = String.Format("{0:n2}", KoordY_isx(iii + 1))
+        TextBox55.Text = String.Format("{0:0.00}", KoordXc_isx(iii + 1))
+        TextBox66.Text = String.Format("{0:0.00}", KoordYc_isx(iii + 1))
+        TextBox77.Text = String.Format("{0:0.00}", KoordX_isx(iii + 1))
+        TextBox88.Text = String.Format("{0:0.00}", KoordY_isx(iii + 1))
 
     End Sub
 
@@ -241,7 +241,7 @@ Public Class frmProfil
         'Записываем в текстовой файл
         FileOpen(2, DirR & Names & "_Vert.mpl", OpenMode.Output)
         For I = 1 To N_tras
-            PrintLine(2, String.Format("{0:n3}", KoordXc_isx(I)), String.Format("{0:n3}", KoordYc_isx(I)), String.Format("{0:n3}", KoordX_isx(I)), String.Format("{0:n3}", KoordY_isx(I)), String.Format("{0:n3}", LL1(I)), String.Format("{0:n3}", LL2(I)), String.Format("{0:n3}", Radius(I)))
+            PrintLine(2, String.Format("{0:0.000}", KoordXc_isx(I)), String.Format("{0:0.000}", KoordYc_isx(I)), String.Format("{0:0.000}", KoordX_isx(I)), String.Format("{0:0.000}", KoordY_isx(I)), String.Format("{0:0.000}", LL1(I)), String.Format("{0:0.000}", LL2(I)), String.Format("{0:0.000}", Radius(I)))
         Next
         FileClose(2)
 
@@ -250,16 +250,16 @@ Public Class frmProfil
         For I = 1 To N_tras : ComboBox1.Items.Add(I) : Next
 
         'Первый отрезок
-        TextBox5.Text = String.Format("{0:n2}", KoordXc_isx(N_tec))
-        TextBox6.Text = String.Format("{0:n2}", KoordYc_isx(N_tec))
-        TextBox7.Text = String.Format("{0:n2}", KoordX_isx(N_tec))
-        TextBox8.Text = String.Format("{0:n2}", KoordY_isx(N_tec))
+        TextBox5.Text = String.Format("{0:0.00}", KoordXc_isx(N_tec))
+        TextBox6.Text = String.Format("{0:0.00}", KoordYc_isx(N_tec))
+        TextBox7.Text = String.Format("{0:0.00}", KoordX_isx(N_tec))
+        TextBox8.Text = String.Format("{0:0.00}", KoordY_isx(N_tec))
 
         'Второй отрезок
-        TextBox55.Text = String.Format("{0:n2}", KoordXc_isx(N_tec + 1))
-        TextBox66.Text = String.Format("{0:n2}", KoordYc_isx(N_tec + 1))
-        TextBox77.Text = String.Format("{0:n2}", KoordX_isx(N_tec + 1))
-        TextBox88.Text = String.Format("{0:n2}", KoordY_isx(N_tec + 1))
+        TextBox55.Text = String.Format("{0:0.00}", KoordXc_isx(N_tec + 1))
+        TextBox66.Text = String.Format("{0:0.00}", KoordYc_isx(N_tec + 1))
+        TextBox77.Text = String.Format("{0:0.00}", KoordX_isx(N_tec + 1))
+        TextBox88.Text = String.Format("{0:0.00}", KoordY_isx(N_tec + 1))
 
     End Sub
 
@@ -280,7 +280,7 @@ Public Class frmProfil
         PrintLine(1, jm)
 
         For I = 1 To jm
-            PrintLine(1, String.Format("{0:n3}", X_pic(I)), String.Format("{0:n3}", Y_pic(I)))
+            PrintLine(1, String.Format("{0:0.000}", X_pic(I)), String.Format("{0:0.000}", Y_pic(I)))
         Next
         FileClose(1)
 
@@ -1460,16 +1460,16 @@ dalee3:
         ' Reads the _isx arrays and index iii + 1, like NastrTextBox.
         iii = (Int(ComboBox1.Text))
 
-        TextBox5.Text = String.Format("{0:n2}", KoordXc_isx(iii))
-        TextBox6.Text = String.Format("{0:n2}", KoordYc_isx(iii))
-        TextBox7.Text = String.Format("{0:n2}", KoordX_isx(iii))
-        TextBox8.Text = String.Format("{0:n2}", KoordY_isx(iii))
-        TextBox3.Text = String.Format("{0:n2}", Radius(iii))
+        TextBox5.Text = String.Format("{0:0.00}", KoordXc_isx(iii))
+        TextBox6.Text = String.Format("{0:0.00}", KoordYc_isx(iii))
+        TextBox7.Text = String.Format("{0:0.00}", KoordX_isx(iii))
+        TextBox8.Text = String.Format("{0:0.00}", KoordY_isx(iii))
+        TextBox3.Text = String.Format("{0:0.00}", Radius(iii))
 
-        TextBox55.Text = String.Format("{0:n2}", KoordXc_isx(iii + 1))
-        TextBox66.Text = String.Format("{0:n2}", KoordYc_isx(iii + 1))
-        TextBox77.Text = String.Format("{0:n2}", KoordX_isx(iii + 1))
-        TextBox88.Text = String.Format("{0:n2}", KoordY_isx(iii + 1))
+        TextBox55.Text = String.Format("{0:0.00}", KoordXc_isx(iii + 1))
+        TextBox66.Text = String.Format("{0:0.00}", KoordYc_isx(iii + 1))
+        TextBox77.Text = String.Format("{0:0.00}", KoordX_isx(iii + 1))
+        TextBox88.Text = String.Format("{0:0.00}", KoordY_isx(iii + 1))
 
     End Sub
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
@@ -1500,12 +1500,12 @@ lp34:
         KoordX(N_tec) = T2(0) / Mass_x : KoordY(N_tec) = T2(1) / Mass_y + Z_min
         LL1(N_tec) = 0 : LL2(N_tec) = 0 : Radius(N_tec) = 0
         lineLi = ThisDrawing.ModelSpace.AddLine(T1, T2)
-        TextBox3.Text = String.Format("{0:n2}", Radius(N_tec))
+        TextBox3.Text = String.Format("{0:0.00}", Radius(N_tec))
 
-        TextBox5.Text = String.Format("{0:n2}", KoordXc(N_tec))
-        TextBox6.Text = String.Format("{0:n2}", KoordYc(N_tec))
-        TextBox7.Text = String.Format("{0:n2}", KoordX(N_tec))
-        TextBox8.Text = String.Format("{0:n2}", KoordY(N_tec))
+        TextBox5.Text = String.Format("{0:0.00}", KoordXc(N_tec))
+        TextBox6.Text = String.Format("{0:0.00}", KoordYc(N_tec))
+        TextBox7.Text = String.Format("{0:0.00}", KoordX(N_tec))
+        TextBox8.Text = String.Format("{0:0.00}", KoordY(N_tec))
 
         ' Moves to the next point, so the next two picks define the following segment.
         N_tec = N_tec + 1

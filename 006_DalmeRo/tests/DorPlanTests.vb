@@ -69,19 +69,40 @@ Public Class DorPlanTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' From ПК1000 the corner (1240,1320) lies at ПК1004, in kilometre 101. The coordinates are
+    ''' compared without the culture's group separators, which the table's labels may carry.
+    ''' </summary>
     <Fact>
     Public Sub TheStatementsListTheVerticesAndAreRedrawnInPlace()
         Dim dir = NewFolder("vedomosti")
         Dim form = Open(Of frmDorPlan)("DorPlan")
         Try
+            form.TextBox9.Text = "1000"
+            form.Button10.PerformClick()
             form.Button13.PerformClick()
             form.Button13.PerformClick()
             Assert.Equal(dir & "D1_vedomosti.dwg", CadHost.Drawing.Current.FullName)
             Dim t = Texts("vedomosti")
-            Assert.Single(t, " Н.тр ПК0+0.00")
-            Assert.Single(t, " K.тр ПК7+13.14")
-            Assert.Superset(New HashSet(Of String) From {"1,240.00", "1,320.00", "1,560.00", "1,080.00"}, New HashSet(Of String)(t))
+            Assert.Single(t, " Н.тр ПК1000+0.00")
+            Assert.Single(t, Function(s) s.StartsWith(" K.тр ПК"))
+            Assert.Equal({"  101", " 1004", "0.00"}, t.SkipWhile(Function(s) s <> "  101").Take(3))
+            Dim ungrouped = t.Select(Function(s) s.Replace(Globalization.NumberFormatInfo.CurrentInfo.NumberGroupSeparator, ""))
+            Assert.Superset(New HashSet(Of String) From {"1240.00", "1320.00", "1560.00", "1080.00"}, New HashSet(Of String)(ungrouped))
             Assert.Equal({"VedK", "VedU", "VedPK"}, Drawn("vedomosti", "AcDbMInsertBlock").Select(Function(e) e.Name).Where(Function(n) n.StartsWith("Ved")))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ARadiusOf1000OrMoreIsReadBackFromItsBox()
+        NewFolderD2("radius")
+        Dim form = Open(Of frmDorPlan)("DorPlan")
+        Try
+            Assert.Equal("1000.00", form.TextBox3.Text)
+            form.Button8.PerformClick()
+            Assert.Equal(1000, Drawn("PlanOsi", "AcDbArc").Single().Radius, 6)
         Finally
             form.Close()
         End Try

@@ -20,9 +20,23 @@ Public Class PoperechnikTests
             Assert.Equal("100.40", form.TextBox3.Text)
             Assert.Single(Drawn("Перпендикуляры к оси", "AcDbLine"))
             form.Button2.PerformClick()
-            Assert.Equal({"0 0.00", """Тип1"",100 0.40", """Тип1"",713 0.14", """Тип1"","},
-                         File.ReadAllLines(dir & "D1_SechenPoperecnnikov.dli").Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))))
+            Assert.Equal({"0 0.00", """Тип1"",100 0.40", """Тип1"",713 0.14", """Тип1"","}, Rows(dir & "D1_SechenPoperecnnikov.dli"))
             Assert.Equal(3, form.ListBox1.Items.Count)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AStationPast1000MetresIsRenamedInPlace()
+        Dim dir = NewFolderD2("station")
+        Dim form = Open(Of frmPoperechnik)("Poperechnik")
+        Try
+            form.ListBox1.SelectedIndex = 3
+            Assert.Equal("1048.71", form.TextBox3.Text)
+            form.ComboBox2.Text = "Тип1"
+            form.Button2.PerformClick()
+            Assert.Equal({"0 0.00", """Тип1"",400 0.00", """Тип1"",600 0.00", """Тип2"",1048 0.71", """Тип1"","}, Rows(dir & "D2_SechenPoperecnnikov.dli"))
         Finally
             form.Close()
         End Try
@@ -79,6 +93,60 @@ Public Class PoperechnikTests
             Assert.Equal({1054.074, 1084.444, 102.23}, p(3), New Near())
             Assert.Equal({1062.8, 1077.9, 103.263}, p(4), New Near())
             Assert.Equal({1066.022, 1075.484, 102.17}, p(6), New Near())
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Every 100 m on road D2: Тип1 up to ПК4, then Тип2 from its own start at ПК6 on; at ПК8 the
+    ''' red line 106.63 stands over the ground 105.69 and the 3 m lanes and 1:2 slopes give 6.94 m²
+    ''' of fill.
+    ''' </summary>
+    <Fact>
+    Public Sub EveryHundredMetresEachSectionTypeIsDrawnFromItsOwnStart()
+        NewFolderD2("groups")
+        Dim form = Open(Of frmPoperechnik)("Poperechnik")
+        Try
+            form.TextBox7.Text = "100"
+            Assert.Equal({"N_pic2= 401", "N_pic2= 1049"}, Click(form.Button3))
+            Assert.Equal({"ПК0+0.00", "ПК1+0.00", "ПК2+0.00", "ПК3+0.00", "ПК4+0.00", "ПК6+0.00", "ПК7+0.00", "ПК8+0.00", "ПК9+0.00", "ПК10+0.00", "ПК10+48.71"}, Texts().Where(Function(s) s.StartsWith("ПК")))
+            Assert.Equal({" 8", " 8", "0.00", "6.94", "0.00"}, Drawn(Nothing, "AcDbText").Where(Function(e) CType(e.InsertionPoint, Double())(1) = -40 AndAlso CType(e.InsertionPoint, Double())(0) <= -415).Select(Function(e) e.TextString))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The surface of road D2 goes on past the change of type to its last whole metre, 1048 (0.71
+    ''' before the end (1770,850)): the axis on the red line 107.5 - 1.6·548/548.71 = 105.902, the
+    ''' edge of the Тип2 lane 3 m to its left at -20‰.
+    ''' </summary>
+    <Fact>
+    Public Sub TheRoadSurfaceGoesOnPastTheChangeOfType()
+        Dim dir = NewFolderD2("surface2")
+        Dim form = Open(Of frmPoperechnik)("Poperechnik")
+        Try
+            form.Button4.PerformClick()
+            Dim last = File.ReadAllLines(dir & "D2_ToчкиДорогиRelyef.mpl").Reverse().Take(7).Reverse().ToList()
+            Dim xyz = Function(l As String) l.Split(","c).Select(Function(v) Double.Parse(v, Globalization.CultureInfo.InvariantCulture)).ToArray()
+            Assert.Equal({1769.432, 850.426, 105.902}, xyz(last(0)), New Near())
+            Assert.Equal({"2", "2"}, {last(1).Trim(), last(4).Trim()})
+            Assert.Equal({1771.232, 852.826, 105.842}, xyz(last(2)), New Near())
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WithoutTheSectionExportsTheDatabaseIsCopiedInAndTheUserIsToldToFillIt()
+        Dim dir = NewFolder("nobase", "НаименованияСеченийПоперечников.xml", "Sechen_Dor_elm.xml")
+        Dim asked As List(Of String) = Nothing
+        Dim form = Open(Of frmPoperechnik)("Poperechnik", asked)
+        Try
+            Assert.StartsWith("Не заполнена база данных по сечениям Дорога.mdb", asked.Last())
+            Assert.True(File.Exists(dir & "Дорога.mdb"))
+            Assert.Empty(form.ComboBox2.Items)
         Finally
             form.Close()
         End Try

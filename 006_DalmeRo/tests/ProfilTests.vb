@@ -45,8 +45,27 @@ Public Class ProfilTests
             form.TextBox55.Text = "300" : form.TextBox66.Text = "108" : form.TextBox77.Text = "720" : form.TextBox88.Text = "107"
             form.TextBox3.Text = "900"
             Assert.Equal({"Задана последняя точка красного профиля"}, Click(form.Button3))
-            Dim rows = File.ReadAllLines(dir & "D1_Vert.mpl").Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)))
-            Assert.Equal({"0.000 101.000 300.000 108.000 0.000 0.000 900.000", "300.000 108.000 713.144 107.000 0.000 0.000 0.000"}, rows)
+            Assert.Equal({"0.000 101.000 300.000 108.000 0.000 0.000 900.000", "300.000 108.000 713.144 107.000 0.000 0.000 0.000"}, Rows(dir & "D1_Vert.mpl"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Road D2 (1048.71 m, vertical curve R 2000 at 500): the boxes give back what they show, and
+    ''' the grades and the red line are stored as plain numbers; row 1000 of the red line (chainage
+    ''' 999) lies 1.6·499/548.71 below 107.5.
+    ''' </summary>
+    <Fact>
+    Public Sub GradesAndTheRedLinePastTheFirstKilometreAreStoredAsPlainNumbers()
+        Dim dir = NewFolderD2("kilometre")
+        Dim form = Open(Of frmProfil)("Profil")
+        Try
+            Assert.Equal({"2000.00", "1048.71"}, {form.TextBox3.Text, form.TextBox77.Text})
+            Assert.Equal({"Задана последняя точка красного профиля"}, Click(form.Button3))
+            Assert.Equal({"0.000 106.300 500.000 107.500 0.000 0.000 2000.000", "500.000 107.500 1048.708 105.900 0.000 0.000 0.000"}, Rows(dir & "D2_Vert.mpl"))
+            form.Button4.PerformClick()
+            Assert.Equal("1000.000 106.045", Rows(dir & "D2_Profi_Kr_Zemlya.dli")(1000))
         Finally
             form.Close()
         End Try

@@ -7,7 +7,7 @@ Partial Public Class Form1
         Dim b, i As Integer
         Dim h2 As Double
         Dim c, d, Hlot, Blot, deltaS_L, deltaE_S, deltaL_V_sech, deltaH_N_S, Tolsc As Double
-        Dim Hpsz As Double
+        Dim Hpsz As String
         Dim Iotrs As Integer
 
 
@@ -95,11 +95,12 @@ Partial Public Class Form1
 
         Dim massiv(22) As Object
         For n = 0 To N_bas_s - 2
-            nom_Sec = DataGridView3.Rows(n).Cells(0).Value
+            ' Rez_NomCech holds the section number of each row; cell 0 reads "T1" for a picked pipe.
+            nom_Sec = Rez_NomCech(n)
             If nom_Sec = 0 Then Exit For
             Tolsc = DataGridView3.Rows(n).Cells(3).Value
             For i = n + 1 To N_bas_s - 1
-                If nom_Sec <> DataGridView3.Rows(i).Cells(0).Value Then GoTo 710
+                If nom_Sec <> Rez_NomCech(i) Then GoTo 710
                 If DataGridView3.Rows(i).Cells(1).Value = "Канал" Then
                     deltaL_V_sech = DataGridView3.Rows(i).Cells(10).Value
                     deltaH_N_S = DataGridView3.Rows(i).Cells(11).Value
@@ -263,7 +264,7 @@ Partial Public Class Form1
         ' A blank section cell keeps the previous nom_Sec, so the captions land on the last
         ' section read.
         If Me.DataGridView3.Rows(n_Row).Cells(0).Value <> "" Then
-            nom_Sec = Int(Me.DataGridView3.Rows(n_Row).Cells(0).Value)
+            nom_Sec = Rez_NomCech(n_Row)
         End If
         ' Cell 16 holds up to three captions split by "#". For example, "A#B#C" fills TextBox4,
         ' TextBox5 and TextBox6. Boxes not reached keep their previous text, and anything after a

@@ -55,16 +55,29 @@ Public Class SechDALNETECTests
     <Fact>
     Public Sub AHeatNetworkSectionIsSavedWithItsChannelFile()
         Dim f = Start("T1_1")
-        PickPipe(f, 1)
-        f.DataGridView3.Rows.RemoveAt(0)   ' the person deletes the row the pick added: T sections come from Button6
-        f.Button6.PerformClick()
+        PickPipe(f, 0) : PickPipe(f, 1)   ' the pipes: rows "T1"
+        f.Button10.PerformClick()
+        f.Button6.PerformClick()          ' the channel: row "1", its sizes typed in
+        f.DataGridView3.Rows(2).Cells(10).Value = "600" : f.DataGridView3.Rows(2).Cells(11).Value = "800"
         f.Button1.PerformClick()
 
-        Dim sech = File.ReadAllLines(DirR & "SechT.txt")
-        Assert.Equal({" 1", " 116", " 482", " 4", " 4", " 0", " 108", " 4"}, sech.Skip(24).Take(8))
+        Vyxod("Common5", "ReadShechBKTG")
+        Dim dlok = DirectCast(Vyxod("Massivy", "DLOK"), Double(,))
+        Assert.Equal({0.6, 0.8, 0.004, 0.004, 0, 0.108, 0.004}, Enumerable.Range(1, 7).Select(Function(k) dlok(1, k)))
         Dim kanal = File.ReadAllLines(DirR & "KanalT.sec")
         Assert.Equal("9", kanal(0).Trim())
-        Assert.Equal({"1", "T", "Центр", "0", "0", "0", "108", "4", "1004", "Наименование"}, kanal.Skip(12).Take(10).Select(Function(s) s.Trim()))
+        Assert.Equal({"3", "T", "Центр", "400", "0", "600", "108", "4", "1004", "Наименование"}, kanal.Skip(34).Take(10).Select(Function(s) s.Trim()))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AClickOnASectionRowLoadsItsCaptions()
+        Dim f = Start("B1_3")
+        f.ComboBox2.SelectedItem = "сталь"
+        PickPipe(f, 1)
+        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance).
+            Invoke(f.DataGridView3, {New DataGridViewCellEventArgs(0, 0)})
+        Assert.Equal({" %%C  108", "Труба сталь %%C108x4", "ГОСТ 10704-91", "сталь "}, {f.TextBox2.Text, f.TextBox4.Text, f.TextBox5.Text, f.TextBox6.Text})
         f.Close()
     End Sub
 

@@ -228,25 +228,24 @@ Partial Public Class Form1
 
     End Sub
     Private Sub TextBox2_TextChanged(sender As Object, e As EventArgs) Handles TextBox2.TextChanged
-        ' N_bas_s stays 0 until a save sets it to the row count, so until then the label text goes
-        ' to row 0.
-        DataGridView3.Rows(N_bas_s).Cells(17).Value = TextBox2.Text
+        ' The last grid row is the one that "Записать" adds next.
+        DataGridView3.Rows(DataGridView3.Rows.Count - 1).Cells(17).Value = TextBox2.Text
     End Sub
 
     Private Sub TextBox3_TextChanged(sender As Object, e As EventArgs) Handles TextBox3.TextChanged
-        DataGridView3.Rows(N_bas_s).Cells(18).Value = TextBox3.Text
+        DataGridView3.Rows(DataGridView3.Rows.Count - 1).Cells(18).Value = TextBox3.Text
     End Sub
 
     Private Sub TextBox4_TextChanged(sender As Object, e As EventArgs) Handles TextBox4.TextChanged
-        DataGridView3.Rows(N_bas_s).Cells(19).Value = TextBox4.Text
+        DataGridView3.Rows(DataGridView3.Rows.Count - 1).Cells(19).Value = TextBox4.Text
     End Sub
 
     Private Sub TextBox5_TextChanged(sender As Object, e As EventArgs) Handles TextBox5.TextChanged
-        DataGridView3.Rows(N_bas_s).Cells(20).Value = TextBox5.Text
+        DataGridView3.Rows(DataGridView3.Rows.Count - 1).Cells(20).Value = TextBox5.Text
     End Sub
 
     Private Sub TextBox6_TextChanged(sender As Object, e As EventArgs) Handles TextBox6.TextChanged
-        DataGridView3.Rows(N_bas_s).Cells(21).Value = TextBox6.Text
+        DataGridView3.Rows(DataGridView3.Rows.Count - 1).Cells(21).Value = TextBox6.Text
     End Sub
 
     Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox1.CheckedChanged

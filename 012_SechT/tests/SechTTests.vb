@@ -64,6 +64,27 @@ Public Class SechTTests
     End Sub
 
     <Fact>
+    Public Sub TheCaptionsOfAPipeGoToTheRowBeingAddedNotToASavedSection()
+        Dim f = Start("B1_3")
+        f.CheckBox1.Checked = True
+        ClickCell(f.DataGridView1, 3)
+        f.Button12.PerformClick()
+        f.Button1.PerformClick()
+        f = New SechT.Form1()   ' started again: section 1 comes from SechB.txt
+        f.Show()
+        For Each p In {4, 2}
+            f.ComboBox5.Text = CStr(Val(f.ComboBox5.Text) + 1)
+            f.CheckBox1.Checked = True
+            ClickCell(f.DataGridView1, p)
+            f.Button12.PerformClick()
+        Next
+        f.Button1.PerformClick()
+
+        Dim lines = File.ReadAllLines(DirR & "SechB.txt")
+        Assert.Equal({"%%C 108x 4", "%%C 133x 4", "%%C 89x 3.5"}, {lines(41), lines(64), lines(87)})
+    End Sub
+
+    <Fact>
     Public Sub TheCataloguesFillTheListsAndThePipeFilterKeepsDiametersWithin50()
         Dim f = Start("B1_2")
         Assert.Equal(20, Column(f.DataGridView2, 0).Length)

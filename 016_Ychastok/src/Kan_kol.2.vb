@@ -171,13 +171,13 @@ Partial Public Class Kan_kol
                 For j = 1 To 25
                     If dob11 >= DLOK(Ie, 1) Then GoTo 202
 201:
-                    dob11 = dob11 + 0.05
+                    dob11 = Math.Round(dob11 + 0.05, 2)
                 Next
 202:
                 For j = 1 To 25
                     If dob13 >= DLOK(Nse(I), 1) Then GoTo 204
 203:
-                    dob13 = dob13 + 0.05
+                    dob13 = Math.Round(dob13 + 0.05, 2)
                 Next
 204:
                 ' The smaller of the two values goes to column 4 and the larger to column 6.

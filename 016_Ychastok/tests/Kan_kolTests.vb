@@ -15,6 +15,7 @@ Imports Ychastok
 Public Class Kan_kolTests
 
     Dim DirR As String
+    Dim Pipe2 As Double = 0.3
 
     Shared Function Here(<CallerFilePath> Optional p As String = "") As String
         Return Path.GetDirectoryName(p)
@@ -22,7 +23,7 @@ Public Class Kan_kolTests
 
     ''' <summary>
     ''' Wells 2-7 of K1_1 (element 1 opens the network and 8 repeats well 3): depth (h - OKT) in m,
-    ''' IG, IDOR, pipe (1 = 0.2 m, 2 = 0.3 m) and type (the .fl1 keeps
+    ''' IG, IDOR, pipe (1 = 0.2 m, 2 = Pipe2: 0.3 m) and type (the .fl1 keeps
     ''' the tray level twice, and read11 takes the second block, written from oci); well 4 is a storm inlet (type 5).
     ''' </summary>
     Function Open(ParamArray depths() As Double) As Kan_kol
@@ -34,7 +35,7 @@ Public Class Kan_kolTests
         Nastr.DirR = DirR : Nastr.Names = "K1_1"
         Dim kol() = {"", "1", "2", "3", "4", "5", "6", "7", "3"}, typ() = {0, 1, 1, 2, 5, 3, 1, 1, 1}
         Dim wet() = {0, 1, 1, 2, 1, 1, 1, 1, 1}, road() = {0, 0, 0, 1, 0, 0, 0, 0, 0}, pipe() = {0, 1, 1, 2, 1, 2, 2, 1, 1}
-        Nz = 8 : DLOK(1, 1) = 0.2 : DLOK(2, 1) = 0.3
+        Nz = 8 : DLOK(1, 1) = 0.2 : DLOK(2, 1) = Pipe2
         For i = 1 To 8
             No(i) = i : NOMKOL(i) = kol(i) : NOMPG(i) = typ(i) : IG(i) = wet(i) : IDOR(i) = road(i) : Nse(i) = pipe(i)
             OKT(i) = 100 : oci(i) = 100 : h(i) = 100 + depths(Math.Min(i, depths.Length) - 1)
@@ -96,6 +97,16 @@ Public Class Kan_kolTests
         Dim total = f.DataGridView3.Rows(5)
         Assert.Equal(Enumerable.Range(0, 5).Sum(Function(r) CDbl(f.DataGridView3.Rows(r).Cells(38).Value)), CDbl(total.Cells(38).Value))
         Assert.Equal({"3", "1", "1", "2"}, Row(f.DataGridView3, 5, 11, 12, 20, 21))
+        f.Close()
+    End Sub
+
+    ''' <summary>Well 6 lies between two 400 mm pipes: the 0.05 steps reach 0.4, and its norm row is КК2000-900.</summary>
+    <Fact>
+    Public Sub A400MmPipeTakesItsNormRowAndCountsInTheTotals()
+        Pipe2 = 0.4
+        Dim f = Specified()
+        Assert.Equal({"6", "КК2000-900", "2000"}, Row(f.DataGridView3, 3, 0, 2, 4))
+        Assert.Equal("1", Row(f.DataGridView3, 5, 13)(0))
         f.Close()
     End Sub
 

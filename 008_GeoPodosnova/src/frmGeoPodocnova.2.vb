@@ -67,7 +67,7 @@ Partial Public Class frmGeoPodocnova
                 Next
             Else
 
-                For p = 0 To n1 - 3 Step 3
+                For p = 0 To n1 Step 3
                     tw1(0) = precis(p)
                     tw1(1) = precis(p + 1)
                     tw1(2) = precis(p + 2)

@@ -104,6 +104,15 @@ Public Class GroundModelTests
         Assert.Equal({"1", "0 0 1 2", "1 3 4 5"}, Lines(dir & "Red.fac"))
     End Sub
 
+    <Fact>
+    Public Sub EveryVertexOfThePickedBlackContourIsMarked()
+        Dim dir = "", disk = ""
+        Dim form = Podgot(dir, disk)
+        Dim contour = Drawing.Current.ModelSpace.Add3DPoly(New Double() {0, 0, 100, 10, 0, 101, 10, 10, 102})
+        Picking(Sub() Press(form.Button6), CType(contour, Entity).Handle)
+        Assert.Equal({"0,0,100", "10,0,101", "10,10,102"}, Marks("Извлечённые_отметки"))
+    End Sub
+
     <Theory>
     <InlineData("Acad", "2,3", "8,7", "5,1")>
     <InlineData("Civil", "3,2", "7,8", "1,5")>

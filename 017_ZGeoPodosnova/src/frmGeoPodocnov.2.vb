@@ -204,7 +204,7 @@ ShowResult:
                     Kol_p_R = Kol_p_R + 1
                 Next
             Else
-                For k = 0 To Kt - 3 Step 3
+                For k = 0 To Kt Step 3
                     tw1(0) = coord(k)
                     tw1(1) = coord(k + 1)
                     tw1(2) = coord(k + 2)

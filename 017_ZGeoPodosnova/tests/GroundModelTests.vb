@@ -111,6 +111,15 @@ Public Class GroundModelTests
     End Sub
 
     <Fact>
+    Public Sub EveryVertexOfThePickedBlackContourIsMarked()
+        Dim dir = "", disk = ""
+        Dim form = Podgot(dir, disk)
+        Dim contour = Drawing.Current.ModelSpace.Add3DPoly(New Double() {0, 0, 100, 10, 0, 101, 10, 10, 102})
+        Picking(Sub() Press(form.Button6), CType(contour, Entity).Handle)
+        Assert.Equal({"0,0,100", "10,0,101", "10,10,102"}, Marks("Извлечённые_отметки"))
+    End Sub
+
+    <Fact>
     Public Sub TheBoundaryOfTheDesignTakesItsElevationsFromTheSurface()
         Dim dir = "", disk = ""
         Dim form = Podgot(dir, disk, True)

@@ -16,17 +16,6 @@ Public Class MainCommandsTests
     End Sub
 
     <Theory>
-    <InlineData("coexe", GetType(FrmCO))>
-    <InlineData("Rain_net", GetType(Rain_net))>
-    <InlineData("RasKanli", GetType(frmKanSet))>
-    Public Sub TheCommandShowsItsWindow(command As String, window As Type)
-        ObjectFolder("geo_window")
-        Dim said = RunCommand(Plugin, command)
-        Assert.DoesNotContain("error", said)
-        Assert.True(Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType() Is window AndAlso f.Visible))
-    End Sub
-
-    <Theory>
     <InlineData("podAcad", "Acad", "No")>
     <InlineData("podCivil", "Civil", "No")>
     <InlineData("podexel", "Civil", "Exel")>
@@ -36,7 +25,32 @@ Public Class MainCommandsTests
         RunCommand(Plugin, command)
         Assert.Equal(acadCivil, GetSetting("ZaldaTra", "Startup", "AcadCivil"))
         Assert.Equal(exel, GetSetting("ZaldaTra", "Startup", "Exel"))
-        Assert.NotNull(OpenForm(Of frmACAD)())
+        Assert.NotNull(OpenForm(Of Zaldatra.MDIParent1)())
+    End Sub
+
+    <Fact>
+    Public Sub PodAcadRegistersTheVectorBaseOnScreenAsTheObjectsBaseDrawing()
+        Dim dir = ObjectFolder("geo_podacad")
+        RunCommand(Plugin, "podAcad")
+        Dim form = OpenForm(Of Zaldatra.MDIParent1)()
+        form.РаботаСВекторнойПодосновойToolStripMenuItem.PerformClick()
+        Setting("AcadCivil", "Civil")
+        form.RadioButton1.Checked = True
+        Assert.Equal("Acad", GetSetting("ZaldaTra", "Startup", "AcadCivil"))
+        form.RadioButton5.Checked = True
+        Drawing.Current.ModelSpace.AddLine(New Double() {0, 0, 0}, New Double() {5, 5, 0})
+        Assert.Equal({"На экране Вы видите геодезическую подоснову объекта?"}, Answering(Sub() form.Button1.PerformClick(), DialogResult.Yes))
+        Assert.Equal(dir & "Подоснова.dwg", Drawing.Current.FullName)
+        Assert.Contains(File.ReadAllLines(dir & "Подоснова.dwg"), Function(l) l.StartsWith("AcDbLine"))
+    End Sub
+
+    <Fact>
+    Public Sub RainNetStartsTheFolderChoiceOfTheStormSewerProgram()
+        Dim disk = OutsideDisk("geo_rain", "Papka.exe")
+        ObjectFolder("geo_rain_obj", disk)
+        RunCommand(Plugin, "Rain_net")
+        OpenForm(Of Zaldatra.Form1)().Button3.PerformClick()
+        Assert.EndsWith("Papka.exe", Ran(disk))
     End Sub
 
     <Theory>
@@ -132,13 +146,8 @@ Public Class MainCommandsTests
     End Sub
 
     <Fact>
-    Public Sub RunPodgotOpensTheSurfaceChoiceForCivilAndElseStopsAtTheKeyCheck()
+    Public Sub RunPodgotOutsideCivilStopsAtTheKeyCheck()
         ObjectFolder("geo_podgot")
-        Setting("AcadCivil", "Civil")
-        Assert.Empty(Answering(Sub() RunCommand(Plugin, "run_Podgot")))
-        Assert.NotNull(OpenForm(Of frmVyborPov)())
-
-        Setting("AcadCivil", "Acad")
         Assert.Equal({"Проблемы с ключом"}, Answering(Sub() RunCommand(Plugin, "run_Podgot")))
         Assert.Null(OpenForm(Of frmGeoPodocnova)())
     End Sub

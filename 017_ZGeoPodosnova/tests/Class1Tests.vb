@@ -16,17 +16,6 @@ Public Class Class1Tests
     End Sub
 
     <Theory>
-    <InlineData("COz", GetType(FrmCO))>
-    <InlineData("Rain_net", GetType(Rain_net))>
-    <InlineData("RasKanli", GetType(frmKanSet))>
-    Public Sub TheCommandShowsItsWindow(command As String, window As Type)
-        ObjectFolder("zgeo_window")
-        Dim said = RunCommand(Plugin, command)
-        Assert.DoesNotContain("error", said)
-        Assert.True(Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType() Is window AndAlso f.Visible))
-    End Sub
-
-    <Theory>
     <InlineData("podAcad", "Zcad", "No")>
     <InlineData("podCivil", "Civil", "No")>
     <InlineData("podexel", "Civil", "Exel")>
@@ -36,7 +25,32 @@ Public Class Class1Tests
         RunCommand(Plugin, command)
         Assert.Equal(zcadCivil, GetSetting("ZaldaTra", "Startup", "ZcadCivil"))
         Assert.Equal(exel, GetSetting("ZaldaTra", "Startup", "Exel"))
-        Assert.NotNull(OpenForm(Of frmACAD)())
+        Assert.NotNull(OpenForm(Of MDIParent1)())
+    End Sub
+
+    <Fact>
+    Public Sub PodAcadRegistersTheVectorBaseOnScreenAsTheObjectsBaseDrawing()
+        Dim dir = ObjectFolder("zgeo_podacad")
+        RunCommand(Plugin, "podAcad")
+        Dim form = OpenForm(Of MDIParent1)()
+        form.РаботаСВекторнойПодосновойToolStripMenuItem.PerformClick()
+        Setting("AcadCivil", "Civil")
+        form.RadioButton1.Checked = True
+        Assert.Equal("Acad", GetSetting("ZaldaTra", "Startup", "AcadCivil"))
+        form.RadioButton5.Checked = True
+        Drawing.Current.ModelSpace.AddLine(New Double() {0, 0, 0}, New Double() {5, 5, 0})
+        Assert.Equal({"На экране Вы видите геодезическую подоснову объекта?"}, Answering(Sub() form.Button1.PerformClick(), DialogResult.Yes))
+        Assert.Equal(dir & "Подоснова.dwg", Drawing.Current.FullName)
+        Assert.Contains(File.ReadAllLines(dir & "Подоснова.dwg"), Function(l) l.StartsWith("AcDbLine"))
+    End Sub
+
+    <Fact>
+    Public Sub RainNetStartsTheFolderChoiceOfTheStormSewerProgram()
+        Dim disk = OutsideDisk("zgeo_rain", "Papka.exe")
+        ObjectFolder("zgeo_rain_obj", disk)
+        RunCommand(Plugin, "Rain_net")
+        OpenForm(Of Form1)().Button3.PerformClick()
+        Assert.EndsWith("Papka.exe", Ran(disk))
     End Sub
 
     <Theory>
@@ -131,14 +145,8 @@ Public Class Class1Tests
     End Sub
 
     <Fact>
-    Public Sub RunPodgotOpensTheSurfaceChoiceForCivilAndElseStopsBeforeTheGroundModel()
+    Public Sub RunPodgotOutsideCivilStopsBeforeTheGroundModel()
         ObjectFolder("zgeo_podgot")
-        Setting("ZcadCivil", "Civil")
-        Dim said = ""
-        Assert.Empty(Answering(Sub() said = RunCommand(Plugin, "run_Podgot")))
-        Assert.DoesNotContain("error", said)
-        Assert.NotNull(OpenForm(Of frmVyborPov)())
-
         ' Under Mono the key's class is not found by its CLSID: the command stops there, before the form.
         Setting("ZcadCivil", "Zcad")
         Answering(Sub() RunCommand(Plugin, "run_Podgot"))

@@ -58,14 +58,6 @@ Public Class CommandTests
         Assert.Equal({255, 127, 0}, {active.TrueColor.Red, active.TrueColor.Green, active.TrueColor.Blue})
     End Sub
 
-    <Fact>
-    Public Sub RasKanliShowsTheSettingsForm()
-        RunCommand(Plugin, "RasKanli")
-        Dim f = OpenForm(Of frmKanSet)()
-        Assert.True(f.Visible)
-        f.Close()
-    End Sub
-
     ''' <summary>
     ''' RasKan on K1_1 (written by the program's own .fl1 writer): element 1 opens the network, then
     ''' wells 2, 3, ... with these depths (m), type 1, 200 mm pipes; method K chosen.

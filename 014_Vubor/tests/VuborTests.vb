@@ -54,7 +54,7 @@ Public Class VuborTests
         Assert.Equal({"B1_1", "K1_3"}, File.ReadAllLines(DirR & "obekt.pro"))
         Assert.Equal("K1_3", GetSetting("ZaldaTra", "Startup", "Names"))
         Assert.Equal(DirR, GetSetting("ZaldaTra", "Startup", "DirR"))
-        For Each template In {"SechK.txt", "SechT.txt", "Kan_kol.txt", "SetiSu.txt", "Podprf.pro ", "ShtampPrav.dwg"}
+        For Each template In {"SechK.txt", "SechT.txt", "Kan_kol.txt", "SetiSu.txt", "Podprf.pro ", "ShtampPrav.dwg", "IDFL.mdb"}
             Assert.True(File.Exists(DirR & template), template)
         Next
         Dim depths = File.ReadAllLines(Path.Combine(Disk, "san", "BAS", "rus", "NormativTxt", "ОбщПроф.txt"))

@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Windows.Forms
 Imports TestKit.Kit
 Imports Trass
@@ -167,11 +167,13 @@ Public Class CommandTests
         Process.Start("chmod", "+x " & disk & "/san/prof/SechT.exe").WaitForExit()
         Setting("Disk", disk)
         File.WriteAllLines(dir & "SechK.txt", {"1", "0", "1", "___", " 1", " 1200", " 1800", " 200", " 150", " 665", " 530", " 10", " 50",
-                                               " 0", " 0", " 100", " 0", " 0", " 0", " 0", " 0", ".", ".", ".", ".", "."})
+                                               " 0", " 0", " 100", " 0", " 0", " 0", " 0", " 0", ".", ".", ".", ".", ".",
+                                               "___", " 2", " 300"}.Concat(Enumerable.Repeat(" 0", 15)).Concat(Enumerable.Repeat(".", 5)))
         Nastr.DirR = dir ' set by the commands run before it in the session
         RunCommand(Plugin, "SechOb")
         Assert.Equal(1.2, DLOK(1, 1), 9)
         Assert.Equal(0.53, DLOK(1, 6), 9)
+        Assert.Equal(0.3, DLOK(2, 1), 9)
         Dim until = Now.AddSeconds(10)
         While Not File.Exists(disk & "/started") AndAlso Now < until
             Threading.Thread.Sleep(50)

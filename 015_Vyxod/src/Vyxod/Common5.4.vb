@@ -116,7 +116,7 @@ Stroka = LineInput(nom)
 ' A record starts with a line beginning with "___", and any other line is skipped.
 If Mid$(Stroka, 1, 3) <> "___" Then GoTo 444
 ' The line after the marker is the section number, used as the DLOK row.
-i = LineInput(nom)
+i = Val(LineInput(nom))
 For k = 1 To 16
 Stroka = LineInput(nom)
 ' File values are in millimetres and are stored in metres, e.g. 530 gives 0.53.

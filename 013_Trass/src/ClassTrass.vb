@@ -387,7 +387,7 @@ P1:
         Massivy.Sloi_Active(Name_Plan_cet)
 
         frmSechbb = New frmSechbb0
-        frmSechbb.Show()
+        frmSechbb.ShowDialog()
         GoTo 1
 2:
     End Sub

@@ -198,13 +198,20 @@ Public Class CommandTests
     End Sub
 
     <Fact>
-    Public Sub CBOD_PLANCETI_OpensTheSectionsFormForEachNetworkWithARoute()
+    Public Sub CBOD_PLANCETI_EachNetworkWithARouteDrawsItsPlanOnItsLayerThroughItsSectionsForm()
         Dim dir = NewFolder("cbod", "K1 B1 K2")
         WriteRoute(dir, "K1") : WriteRoute(dir, "K2")
-        RunCommand(Plugin, "CBOD_PLANCETI")
-        Assert.Equal(2, Application.OpenForms.OfType(Of frmSechbb0)().Count())
-        Assert.Contains("name=_ПР_Канализация_бытовая" & vbTab, DrawingText())
-        Assert.Equal("_ПР_ Канализация_ливневая", Current().ActiveLayer.Name)
+        Using timer As New Timer With {.Interval = 50, .Enabled = True}
+            AddHandler timer.Tick, Sub()
+                                       Dim form = OpenForm(Of frmSechbb0)()
+                                       If form IsNot Nothing AndAlso form.Visible Then form.Button4.PerformClick()
+                                   End Sub
+            RunCommand(Plugin, "CBOD_PLANCETI")
+            Pump(300)
+        End Using
+        For Each layer In {"_ПР_Канализация_бытовая", "_ПР_ Канализация_ливневая"}
+            Assert.Equal({"1", "2", "3"}, Drawn("AcDbText").Where(Function(e) e.Layer = layer AndAlso IsNumeric(e.TextString)).Select(Function(e) CStr(e.TextString)))
+        Next
         Assert.Equal("K1", GetSetting("ZaldaTra", "Startup", "Names"))
     End Sub
 End Class

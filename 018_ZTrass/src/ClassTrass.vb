@@ -284,10 +284,8 @@ Public Class ClassTrass
             If Mid(Nastr.Names, 1, 1) = "T" Then Common5.Name_Plan_cet_vun = "_ПР_ Теплосеть_1"
             '
             Sloi_Active(Common5.Name_Plan_cet)
-            ' Each pass creates and shows a new form, and frmSechbb then refers only to the
-            ' last one.
             frmSechbb = New frmSechbb0()
-            frmSechbb.Show()
+            frmSechbb.ShowDialog()
 metki1:
         Loop
         FileClose(9)

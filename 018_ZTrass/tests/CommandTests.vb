@@ -199,15 +199,23 @@ Public Class FormCommandTests
     End Sub
 
     <Fact>
-    Public Sub CBOD_PLANCETIOpensThePlanOfEachNetworkAndRestoresTheName()
+    Public Sub CBOD_PLANCETIDrawsThePlanOfEachNetworkOnItsLayerAndRestoresTheName()
         Dim dir = NewFolder("cbod")
         WriteRoute()
         Nastr.Names = "B1" : WriteRoute()
         File.WriteAllText(dir & "obekt.pro", "K1" & vbCrLf & "B1" & vbCrLf & "G1" & vbCrLf)
-        CommandTests.RunOn("", "CBOD_PLANCETI")
-        Assert.Equal(2, Application.OpenForms.OfType(Of frmSechbb0)().Count())
+        Using timer As New Timer With {.Interval = 50, .Enabled = True}
+            AddHandler timer.Tick, Sub()
+                                       Dim form = OpenForm(Of frmSechbb0)()
+                                       If form IsNot Nothing AndAlso form.Visible Then form.Button4.PerformClick()
+                                   End Sub
+            CommandTests.RunOn("", "CBOD_PLANCETI")
+            Pump(300)
+        End Using
+        For Each layer In {"_ПР_Канализация_бытовая", "_ПР_ Водопровод"}
+            Assert.Equal({"1", "2", "3", "4"}, CadHost.Drawing.Current.ModelSpace.Cast(Of Object)().Where(Function(e) e.Layer = layer AndAlso e.ObjectName = "AcDbText" AndAlso IsNumeric(e.TextString)).Select(Function(t) CStr(t.TextString)))
+        Next
         Assert.Equal("K1", GetSetting("ZaldaTra", "Startup", "Names"))
-        CloseAll()
     End Sub
 
     ''' <summary>Trass behind its key check: the forms it creates, the sections read, the trace form shown.</summary>

@@ -32,7 +32,7 @@ L0:
         RadioButton2.Enabled = True
         RadioButton3.Enabled = True
         RadioButton4.Enabled = True
-        RadioButton2.Enabled = True
+        RadioButton5.Enabled = True
         Show()
     End Sub
 
@@ -71,18 +71,18 @@ L0:
         Iw = 5
         V_Podp()
     End Sub
-    Private Sub Z_Podp()
+    Private Sub Z_Podp() Handles Button3.Click
         nom = FreeFile()
         Dim stroki(99) As String
 
-        If Iw = 1 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "Tryb", OpenMode.Input) ' изменения
-        If Iw = 2 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "PODOSN.PRO ", OpenMode.Input)
-        If Iw = 3 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "Tryb", OpenMode.Input) ' изменения
-        If Iw = 4 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "pokr", OpenMode.Input)
-        If Iw = 5 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "prim", OpenMode.Input)
-        If Iw = 6 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "grunt", OpenMode.Input)
+        If Iw = 1 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "Tryb", OpenMode.Append) ' изменения
+        If Iw = 2 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "PODOSN.PRO ", OpenMode.Append)
+        If Iw = 3 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "Tryb", OpenMode.Append) ' изменения
+        If Iw = 4 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "pokr", OpenMode.Append)
+        If Iw = 5 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "prim", OpenMode.Append)
+        If Iw = 6 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "grunt", OpenMode.Append)
         Stroka = ComboBox1.Text
-        Print(nom, Stroka)
+        PrintLine(nom, Stroka)
         FileClose(nom)
     End Sub
 

@@ -106,6 +106,32 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub TabTextAddsTheTypedNotesToTheNotesListAndWritesTheNotes()
+        NewFolder("tabnotes")
+        WriteRoute()
+        ' The install folder's tables, and a notes list of its own (the notes are added to it).
+        Dim disk = TempDir("zvyxod_tabdisk")
+        Directory.CreateDirectory(disk & "/san/BAS/Rus/NormativTxt") : Directory.CreateDirectory(disk & "/san/bas/rus/tab")
+        For Each f In Directory.GetFiles(Path.Combine(RepoRoot(), "disk/san/BAS/Rus/NormativTxt"))
+            File.Copy(f, disk & "/san/BAS/Rus/NormativTxt/" & Path.GetFileName(f))
+        Next
+        File.WriteAllLines(disk & "/san/bas/rus/tab/prim", {"Примечания:", "1. Отметки в метрах."})
+        Setting("Disk", disk)
+        RunCommand(Plugin, "TabText")
+        Dim form = OpenForm(Of frmtab1)()
+        Console.SetIn(New StringReader("100,50"))
+        form.Button1.PerformClick()
+        form.RadioButton5.PerformClick()
+        For Each note In {"2. Трубы стальные.", "3. Колодцы по т.п. 902-09-22.84."}
+            form.ComboBox1.Text = note
+            form.Button3.PerformClick()
+        Next
+        form.Button2.PerformClick()
+        form.Close()
+        Assert.Equal({"Примечания:", "1. Отметки в метрах.", "2. Трубы стальные.", "3. Колодцы по т.п. 902-09-22.84."}, Texts())
+    End Sub
+
+    <Fact>
     Public Sub GeoDrawsTheBoreholeColumn()
         NewFolder("geo")
         WriteRoute()

@@ -79,19 +79,19 @@ L0:
         Iw = 5
         V_Podp()
     End Sub
-    Private Sub Z_Podp()
+    Private Sub Z_Podp() Handles Button3.Click
         nom = FreeFile()
         Dim v(99) As String
-        If Iw = 1 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "Tryb", OpenMode.Input)
-        If Iw = 2 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "PODOSN.PRO ", OpenMode.Input)
-        If Iw = 3 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "Tryb", OpenMode.Input)
-        If Iw = 4 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "pokr", OpenMode.Input)
-        If Iw = 5 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "prim", OpenMode.Input)
-        If Iw = 6 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "grunt", OpenMode.Input)
+        If Iw = 1 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "Tryb", OpenMode.Append)
+        If Iw = 2 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "PODOSN.PRO ", OpenMode.Append)
+        If Iw = 3 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "Tryb", OpenMode.Append)
+        If Iw = 4 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "pokr", OpenMode.Append)
+        If Iw = 5 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "prim", OpenMode.Append)
+        If Iw = 6 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\" & "grunt", OpenMode.Append)
 
 
         Stroka = ComboBox1.Text
-        Print(nom, Stroka)
+        PrintLine(nom, Stroka)
         FileClose(nom)
 23:
     End Sub

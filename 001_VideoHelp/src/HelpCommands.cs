@@ -59,7 +59,7 @@ namespace Video_Help
             {
                 // The result is a plain concatenation, so the folder value must already end with
                 // the separator. That is exactly the condition that chose this branch.
-                Process.Start(stroka + @"Общая информация.wmv ");
+                Process.Start(stroka + @"Общая информация.wmv");
             }
         }
 
@@ -121,8 +121,7 @@ namespace Video_Help
             }
             else
             {
-                // The trailing space becomes part of the file path given to Process.Start.
-                Process.Start(stroka + @"Растр.wmv ");
+                Process.Start(stroka + @"Растр.wmv");
             }
         }
 

@@ -50,9 +50,8 @@ namespace Z_Video_Help
             else
             {
                 // The local path is stroka plus the file name. Process.Start opens it with
-                // whatever program the shell associates with .wmv. The trailing space is part of
-                // the string passed here.
-                Process.Start(stroka + @"Общая информация.wmv ");
+                // whatever program the shell associates with .wmv.
+                Process.Start(stroka + @"Общая информация.wmv");
             }
 
         }
@@ -136,7 +135,7 @@ namespace Z_Video_Help
             }
             else
             {
-                Process.Start(stroka + @"Растр.wmv ");
+                Process.Start(stroka + @"Растр.wmv");
             }
 
         }

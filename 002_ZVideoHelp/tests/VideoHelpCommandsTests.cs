@@ -55,11 +55,11 @@ namespace Z_Video_Help.Tests
         }
 
         [Theory]
-        [InlineData("Справка_ОВ", "Общая информация.wmv ")]
+        [InlineData("Справка_ОВ", "Общая информация.wmv")]
         [InlineData("Справка_R_Vubor", "Задание папки объекта.wmv")]
         [InlineData("Справка_SechOb", "Задание сечений.wmv")]
         [InlineData("Справка_podAcad", "Создание подосновы в ACAD.wmv")]
-        [InlineData("Справка_Rastrpod", "Растр.wmv ")]
+        [InlineData("Справка_Rastrpod", "Растр.wmv")]
         [InlineData("Справка_podexel", "Созданиение подоснов в СПб.wmv")]
         [InlineData("Справка_Zap_zon", "Запретные зоны.wmv")]
         [InlineData("Справка_Ras_Pro", "Разметка зоны проектирования.wmv")]

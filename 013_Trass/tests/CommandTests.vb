@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Windows.Forms
 Imports TestKit.Kit
 Imports Trass
@@ -159,11 +159,13 @@ Public Class CommandTests
         Process.Start("chmod", "+x " & disk & "/san/prof/SechT.exe").WaitForExit()
         Setting("Disk", disk)
         File.WriteAllLines(dir & "SechK.txt", {"1", "0", "1", "___", " 1", " 1200", " 1800", " 200", " 150", " 665", " 530", " 10", " 50",
-                                               " 0", " 0", " 100", " 0", " 0", " 0", " 0", " 0", ".", ".", ".", ".", "."})
+                                               " 0", " 0", " 100", " 0", " 0", " 0", " 0", " 0", ".", ".", ".", ".", ".",
+                                               "___", " 2", " 300"}.Concat(Enumerable.Repeat(" 0", 15)).Concat(Enumerable.Repeat(".", 5)))
         Nastr.DirR = dir ' set by the commands run before it in the session
         RunCommand(Plugin, "SechOb")
         Assert.Equal(1.2, DLOK(1, 1), 9)
         Assert.Equal(0.53, DLOK(1, 6), 9)
+        Assert.Equal(0.3, DLOK(2, 1), 9)
         Dim until = Now.AddSeconds(10)
         While Not File.Exists(disk & "/started") AndAlso Now < until
             Threading.Thread.Sleep(50)
@@ -188,13 +190,20 @@ Public Class CommandTests
     End Sub
 
     <Fact>
-    Public Sub CBOD_PLANCETI_OpensTheSectionsFormForEachNetworkWithARoute()
+    Public Sub CBOD_PLANCETI_EachNetworkWithARouteDrawsItsPlanOnItsLayerThroughItsSectionsForm()
         Dim dir = NewFolder("cbod", "K1 B1 K2")
         WriteRoute(dir, "K1") : WriteRoute(dir, "K2")
-        RunCommand(Plugin, "CBOD_PLANCETI")
-        Assert.Equal(2, Application.OpenForms.OfType(Of frmSechbb0)().Count())
-        Assert.Contains("name=_ПР_Канализация_бытовая" & vbTab, DrawingText())
-        Assert.Equal("_ПР_ Канализация_ливневая", Current().ActiveLayer.Name)
+        Using timer As New Timer With {.Interval = 50, .Enabled = True}
+            AddHandler timer.Tick, Sub()
+                                       Dim form = OpenForm(Of frmSechbb0)()
+                                       If form IsNot Nothing AndAlso form.Visible Then form.Button4.PerformClick()
+                                   End Sub
+            RunCommand(Plugin, "CBOD_PLANCETI")
+            Pump(300)
+        End Using
+        For Each layer In {"_ПР_Канализация_бытовая", "_ПР_ Канализация_ливневая"}
+            Assert.Equal({"1", "2", "3"}, Drawn("AcDbText").Where(Function(e) e.Layer = layer AndAlso IsNumeric(e.TextString)).Select(Function(e) CStr(e.TextString)))
+        Next
         Assert.Equal("K1", GetSetting("ZaldaTra", "Startup", "Names"))
     End Sub
 End Class

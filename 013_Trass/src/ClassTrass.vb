@@ -469,8 +469,8 @@ P1:
                 LineInput(nom)
                 k = k + 1
             End While
+            FileClose(nom)
         End If
-        FileClose(nom)
         For i = 1 To 10
             tryb_nse(i) = i
             tryb_Priv(i) = 300
@@ -503,9 +503,9 @@ P1:
                 LineInput(nom)
                 k = k + 1
             End While
+            FileClose(nom)
         End If
 
-        FileClose(nom)
         ' Holds the index of the last record read, so three records give 2.
         tryb_Nctr = k - 1
 

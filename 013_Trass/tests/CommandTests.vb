@@ -193,6 +193,7 @@ Public Class CommandTests
     Public Sub CBOD_PLANCETI_EachNetworkWithARouteDrawsItsPlanOnItsLayerThroughItsSectionsForm()
         Dim dir = NewFolder("cbod", "K1 B1 K2")
         WriteRoute(dir, "K1") : WriteRoute(dir, "K2")
+        nom = 0 ' as in a new session: no Kanal<L>.sec here, and obekt.pro stays open
         Using timer As New Timer With {.Interval = 50, .Enabled = True}
             AddHandler timer.Tick, Sub()
                                        Dim form = OpenForm(Of frmSechbb0)()

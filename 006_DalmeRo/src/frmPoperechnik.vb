@@ -790,6 +790,7 @@ Public Class frmPoperechnik
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         OpenNamesDwg("_Poperechniki.dwg")
+        Sloi_Active("0")
 
         Mash_x = 5 : Mash_y = 5
 

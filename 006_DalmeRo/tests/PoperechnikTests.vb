@@ -55,6 +55,7 @@ Public Class PoperechnikTests
         Try
             form.TextBox7.Text = "100"
             Click(form.Button3)
+            TestKit.Kit.Pump(1000)
             Dim asked = Click(form.Button3)
             Assert.Equal({"N_pic2= 714"}, asked)
             Assert.Equal(dir & "D1_Poperechniki.dwg", CadHost.Drawing.Current.FullName)

@@ -98,8 +98,10 @@ Partial Public Class Form1
             ' Rez_NomCech holds the section number of each row; cell 0 reads "T1" for a picked pipe.
             nom_Sec = Rez_NomCech(n)
             If nom_Sec = 0 Then Exit For
-            Tolsc = DataGridView3.Rows(n).Cells(3).Value
-            For i = n + 1 To N_bas_s - 1
+            ' A section is written once, at its first row, from all its rows and its own channel sizes.
+            If Array.IndexOf(Rez_NomCech, nom_Sec) < n Then Continue For
+            Tolsc = 0 : Iotrs = n : deltaL_V_sech = 0 : deltaH_N_S = 0 : deltaS_L = 0 : deltaE_S = 0 : Hlot = 0 : Blot = 0
+            For i = n To N_bas_s - 1
                 If nom_Sec <> Rez_NomCech(i) Then GoTo 710
                 If DataGridView3.Rows(i).Cells(1).Value = "Канал" Then
                     deltaL_V_sech = DataGridView3.Rows(i).Cells(10).Value
@@ -117,12 +119,11 @@ Partial Public Class Form1
                     If Tolsc > DataGridView3.Rows(i).Cells(3).Value Then GoTo 710
                     Tolsc = DataGridView3.Rows(i).Cells(3).Value
                     Iotrs = i
-                    n = i + 1
                 End If
 710:
             Next i
 
-            c = DataGridView3.Rows(n).Cells(3).Value
+            c = DataGridView3.Rows(Iotrs).Cells(3).Value
             d = DataGridView3.Rows(Iotrs).Cells(4).Value
             h2 = DataGridView3.Rows(Iotrs).Cells(5).Value
 
@@ -161,7 +162,7 @@ Partial Public Class Form1
             PrintLine(1, Str(deltaL_V_sech))
             PrintLine(1, Str(deltaL_V_sech))
             For i = 17 To 21
-                PrintLine(1, "." + DataGridView3.Rows(n).Cells(i).Value)
+                PrintLine(1, "." + DataGridView3.Rows(Iotrs).Cells(i).Value)
             Next
             PrintLine(1, "z0")
             PrintLine(1, "z0")
@@ -193,7 +194,7 @@ Partial Public Class Form1
 
         N_bas_s = DataGridView3.Rows.Count
 
-        For n = 0 To N_bas_s - 1
+        For n = 0 To N_bas_s - 2
             PrintLine(1, n + 1)
             PrintLine(1, Mid(Nastr1.Names, 1, 1))
             PrintLine(1, "Центр")

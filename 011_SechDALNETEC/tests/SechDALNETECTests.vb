@@ -67,6 +67,25 @@ Public Class SechDALNETECTests
         Dim kanal = File.ReadAllLines(DirR & "KanalT.sec")
         Assert.Equal("9", kanal(0).Trim())
         Assert.Equal({"3", "T", "Центр", "400", "0", "600", "108", "4", "1004", "Наименование"}, kanal.Skip(34).Take(10).Select(Function(s) s.Trim()))
+        Assert.Equal(12 + 3 * 11, kanal.Length)   ' no record for the grid's empty new row
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub EachHeatNetworkSectionIsSavedOnceWithItsThickestPipeAndItsOwnChannel()
+        Dim f = Start("T1_2")
+        PickPipe(f, 1) : PickPipe(f, 0)   ' section 1: 108 first, then 89
+        f.Button10.PerformClick() : f.Button6.PerformClick()
+        f.DataGridView3.Rows(2).Cells(10).Value = "600" : f.DataGridView3.Rows(2).Cells(11).Value = "800"
+        f.ComboBox5.Text = "2" : f.ComboBox9.Text = "T1_2"
+        PickPipe(f, 0)                    ' section 2: one pipe 89x3.5, a channel with no sizes (96x442)
+        f.Button10.PerformClick() : f.Button6.PerformClick()
+        f.Button1.PerformClick()
+
+        Assert.Equal(3, File.ReadAllLines(DirR & "SechT.txt").Count(Function(s) s.StartsWith("___")))
+        Vyxod("Common5", "ReadShechBKTG")
+        Dim dlok = DirectCast(Vyxod("Massivy", "DLOK"), Double(,))
+        Assert.Equal({0.6, 0.8, 0.108, 0.096, 0.442, 0.089}, {dlok(1, 1), dlok(1, 2), dlok(1, 6), dlok(2, 1), dlok(2, 2), dlok(2, 6)})
         f.Close()
     End Sub
 

@@ -162,7 +162,7 @@ Partial Public Class Form1
             PrintLine(1, Str(deltaL_V_sech))
             PrintLine(1, Str(deltaL_V_sech))
             For i = 17 To 21
-                PrintLine(1, "." + DataGridView3.Rows(Iotrs).Cells(i).Value)
+                PrintLine(1, "." + DataGridView3.Rows(n).Cells(i).Value)
             Next
             PrintLine(1, "z0")
             PrintLine(1, "z0")

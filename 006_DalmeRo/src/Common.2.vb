@@ -63,6 +63,8 @@ Partial Module Common
 
         HAgg = Pas / 15
         DLL = Pas * 2
+        ' Zmin and KPL compare each ground reading with Zr; every route starts with none.
+        Zr = 0
 
         ReDim xm(jm + 5), ym(jm + 5), beta(jm + 5)
         ReDim X_ort_line(jm + 5, 21), Y_ort_line(jm + 5, 21)
@@ -73,7 +75,9 @@ Partial Module Common
 
                 'здесь строим перпендикуляры к оси
 
-                sl = 0
+                ' A whole step carried in puts a station at the route start even on a first straight
+                ' shorter than Pas, so the stations stand at 0, Pas, 2 Pas... as PL counts them.
+                sl = Pas
                 Lobsh = 0
                 PL = 0
 
@@ -632,7 +636,7 @@ m18:
                     Y_pic(jm) = -hby * xm(ii) + gg * ym(ii) + Koord_n(2)
 
                 Next ii
-                If I <= N_tras Then GoTo m17
+                If I < N_tras Then GoTo m17
 
             Case "PerpKoci"
 

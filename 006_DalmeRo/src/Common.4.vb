@@ -109,6 +109,7 @@ Partial Module Common
             LL2(i) = 0
             Radius(i) = 0
             LLokr(i) = 0
+            LLotr(i) = 0
         Next
         ' With no file, the route is a single empty vertex.
         If Dir(DirR + Names + ".mpl") = "" Then

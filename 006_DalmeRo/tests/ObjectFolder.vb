@@ -36,8 +36,7 @@ Public Module ObjectFolder
     ''' <summary>
     ''' A new object folder (as NewFolder) set to road D2, 1048.71 m: a straight from (850,1340) to
     ''' the corner (1450,1090), a right turn to (0.8,-0.6) with R 1000 and no clothoids, a straight
-    ''' to (1770,850). Its ground (104.7 to 106.2) stays within 7 m of D1's, since PiketTrassy takes
-    ''' a reading more than 7 m off the session's last one for a spike. The red line runs through
+    ''' to (1770,850), over the ground 104.7 to 106.2. The red line runs through
     ''' 106.3 at 0, 107.5 at 500 (vertical curve R 2000) and 105.9 at the end; the section type Тип1
     ''' from 0 to 400, Тип2 (lane 3 m at -20‰, slope 1:2) from 600.
     ''' </summary>

@@ -139,6 +139,24 @@ Public Class PoperechnikTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Every 200 m on road D1, whose first straight (174.5 m) is shorter than the step: the sections
+    ''' stand at ПК0 (11.76 m² of fill, as every 100 m), ПК2, ПК4, ПК6 and the end.
+    ''' </summary>
+    <Fact>
+    Public Sub AFirstStraightShorterThanTheStepStillHasASectionAtTheStartAndAtTheEnd()
+        NewFolder("short")
+        Dim form = Open(Of frmPoperechnik)("Poperechnik")
+        Try
+            form.TextBox7.Text = "200"
+            Click(form.Button3)
+            Assert.Equal({"ПК0+0.00", "ПК2+0.00", "ПК4+0.00", "ПК6+0.00", "ПК7+13.14"}, Texts().Where(Function(s) s.StartsWith("ПК")))
+            Assert.Equal({" 1", " 0", "0.00", "11.76", "0.00"}, Drawn(Nothing, "AcDbText").Where(Function(e) CType(e.InsertionPoint, Double())(1) = -5 AndAlso CType(e.InsertionPoint, Double())(0) <= -415).Select(Function(e) e.TextString))
+        Finally
+            form.Close() : CadHost.Drawing.Current.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub WithoutTheSectionExportsTheDatabaseIsCopiedInAndTheUserIsToldToFillIt()
         Dim dir = NewFolder("nobase", "НаименованияСеченийПоперечников.xml", "Sechen_Dor_elm.xml")

@@ -74,7 +74,7 @@ Public Class ProfilTests
     ''' <summary>
     ''' The red line every metre (a row per metre, numbered from 1 at the start): 101 + 7/300 per
     ''' metre up to the vertical curve (R 900: tangent R·Δi/2 = 11.59 either side of 300, where it
-    ''' passes T²/2R = 0.075 below the corner 108), then down 1/413 to 107 at the end.
+    ''' passes T²/2R = 0.075 below the corner 108), then down 1/413 to 107 at the end, the last row.
     ''' </summary>
     <Fact>
     Public Sub TheRedLineIsStoredEveryMetreAlongTheGradesAndTheVerticalCurve()
@@ -86,8 +86,29 @@ Public Class ProfilTests
             Assert.Equal(1.0, rows(0)(0)) : Assert.Equal(101, rows(0)(1), 3)
             Assert.Equal(103.333, rows(100)(1), 2)
             Assert.Equal(108 - 0.075, rows(300)(1), 2)
-            Assert.Equal(107.0, rows(714)(1), 2)
-            Assert.Equal(716, rows.Count)
+            Assert.Equal(107.0, rows.Last()(1), 2)
+            Assert.Equal(715, rows.Count)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' After D1 (its ground 100 to 108, ending at 107.2), road D3 in the same session: one straight
+    ''' from (1550,1500) to (1780,1580) over the ground 115.5 to 119.4, more than 7 m above D1's.
+    ''' Its scale runs from its own lowest ground 116 less 15 plus 5 to its highest 119 plus 10.
+    ''' </summary>
+    <Fact>
+    Public Sub ASecondRoadOfTheSessionIsProfiledFromItsOwnGround()
+        Dim dir = NewFolder("tworoads")
+        Open(Of frmProfil)("Profil").Close()
+        File.WriteAllText(dir & "D3.mpl", "1550 1500 1780 1580 0 0 0 0")
+        File.Copy(dir & "D1.pic", dir & "D3.pic")
+        TestKit.Kit.Setting("Names", "D3")
+        Dim form = Open(Of frmProfil)("Profil")
+        Try
+            Dim scale = Texts("Hkala").Where(Function(s) s Like "###.00").ToList()
+            Assert.Equal({"106.00", "129.00"}, {scale.First(), scale.Last()})
         Finally
             form.Close()
         End Try

@@ -548,6 +548,10 @@ Public Class frmPoperechnik
 
     Private Sub ReadBazyPoperechnikov_N(ByVal i)
         ReadBazyPoperechnikov(i)
+        ' The next type's widths and slopes are kept, then the current type is read back, so the
+        ' transition runs from the current type's values to the next one's.
+        PrivyazkiL_N = PrivyazkiL.Clone() : PrivyazkiP_N = PrivyazkiP.Clone() : Dor_Uklon_L_N = Dor_Uklon_L.Clone() : Dor_Uklon_P_N = Dor_Uklon_P.Clone()
+        ReadBazyPoperechnikov(i - 1)
         Dim i_1 As Object, i_dl As Double, K_Polos As Object
 
         i_1 = i - 1

@@ -139,6 +139,27 @@ Public Class PoperechnikTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Between Тип1 at ПК4 and Тип2 at ПК6 of road D2 the surface goes over from the one to the
+    ''' other: at 500 the left lane edge lies 3.25 m out (3.5 to 3 m, half way) and the shoulder
+    ''' edge 4.75 m (2 m shoulder to the 1 m of the slope's start).
+    ''' </summary>
+    <Fact>
+    Public Sub BetweenTwoSectionTypesTheSurfaceGoesFromTheOneToTheOther()
+        Dim dir = NewFolderD2("transition")
+        Dim form = Open(Of frmPoperechnik)("Poperechnik")
+        Try
+            form.Button4.PerformClick()
+            Dim l = File.ReadAllLines(dir & "D2_ToчкиДорогиRelyef.mpl"), at = 0
+            For s = 1 To 500 : at += 3 + CInt(l(at + 1)) + CInt(l(at + 2 + CInt(l(at + 1)))) : Next
+            Dim xy = Function(k As Integer) l(at + k).Split(","c).Take(2).Select(Function(v) Double.Parse(v, Globalization.CultureInfo.InvariantCulture)).ToArray()
+            Dim out = Function(k As Integer) Math.Round(Math.Sqrt((xy(k)(0) - xy(0)(0)) ^ 2 + (xy(k)(1) - xy(0)(1)) ^ 2), 2)
+            Assert.Equal({3.25, 4.75}, {out(2), out(3)})
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub WithoutTheSectionExportsTheDatabaseIsCopiedInAndTheUserIsToldToFillIt()
         Dim dir = NewFolder("nobase", "НаименованияСеченийПоперечников.xml", "Sechen_Dor_elm.xml")

@@ -607,7 +607,7 @@ m15:
                     L_pic(jm) = PL
 
                 Next ii
-                If I <= N_tras Then GoTo m14
+                If I < N_tras Then GoTo m14
 
                 N_pic = jm
                 Exit Sub

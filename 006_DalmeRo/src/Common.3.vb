@@ -62,8 +62,7 @@ Partial Module Common
         Firs_sm = 2.3 * Mas_type  '- размер по оси Y 'ПК'
 
         Firs_put = 0
-        ' i is still 0 here, so this tests LLotr(0).
-        If (N_tras <= 1) And LLotr(i) < 0.01 Then Exit Sub
+        If (N_tras <= 1) And LLotr(1) < 0.01 Then Exit Sub
 
         ' расчет длины трассы
         For i = 1 To N_tras

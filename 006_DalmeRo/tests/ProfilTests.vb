@@ -28,6 +28,8 @@ Public Class ProfilTests
             Assert.Equal({288.41, (107.73 - 85) * 5}, curve.Take(2).ToArray(), New Near(0.01))
             Assert.Equal({311.59, (107.97 - 85) * 5}, curve.Skip(30).Take(2).ToArray(), New Near(0.01))
             Assert.Equal({"0.00", "101.00", "300.00", "108.00", "900.00"}, {form.TextBox5.Text, form.TextBox6.Text, form.TextBox7.Text, form.TextBox8.Text, form.TextBox3.Text})
+            ' The sheet's lines end at the road end, 713.14.
+            Assert.Equal(713.14, Drawn(Nothing, "AcDbLine").Max(Function(e) CType(e.StartPoint, Double())(0)), 2)
         Finally
             form.Close()
         End Try
@@ -109,6 +111,7 @@ Public Class ProfilTests
         Try
             Dim scale = Texts("Hkala").Where(Function(s) s Like "###.00").ToList()
             Assert.Equal({"106.00", "129.00"}, {scale.First(), scale.Last()})
+            Assert.Contains("K.тр ПК2+43.52", Texts())
         Finally
             form.Close()
         End Try

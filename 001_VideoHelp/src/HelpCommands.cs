@@ -43,11 +43,11 @@ namespace Video_Help
         [CommandMethod("Справка_ОВ")]
         public void Справка_ОВ()
         {
-            // The default of "" applies when the key is absent. Strings.Mid only accepts a start
-            // of 1 or more, so an empty setting makes the later Mid call with PathLength 0
-            // invalid.
+            // The default of "" applies when the key is absent. With nothing to open, the command
+            // then returns before the Mid call, which only accepts a start of 1 or more.
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             // Compares only the last character, using a binary and case-sensitive comparison. For
             // example, "C:\Video\" selects the folder branch, and "C:\Browser\browser.exe" selects
             // the browser branch.
@@ -68,6 +68,7 @@ namespace Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
             {
                 // The leading space in the argument is passed to the browser as part of its
@@ -85,6 +86,7 @@ namespace Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
             {
                 Process.Start(stroka, "https://youtube.com/watch?v=WnFnZWQs5C8");
@@ -100,6 +102,7 @@ namespace Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
             {
                 Process.Start(stroka, "http://youtu.be/OoYUu5Uibkw");
@@ -115,6 +118,7 @@ namespace Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
             {
                 Process.Start(stroka, " http://youtu.be/cinfCmvouik");
@@ -130,6 +134,7 @@ namespace Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
             {
                 Process.Start(stroka, " http://youtu.be/J1nt8ee64gc");
@@ -220,6 +225,7 @@ namespace Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
             {
                 Process.Start(stroka, "https://www.youtube.com/watch?v=JHhULw9dXpU");
@@ -235,6 +241,7 @@ namespace Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
             {
                 Process.Start(stroka, "http://youtu.be/3F8lx-XliHQ");
@@ -250,6 +257,7 @@ namespace Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
             {
                 Process.Start(stroka, "http://youtu.be/DLvmNS1Kr0c");
@@ -265,6 +273,7 @@ namespace Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             // Here nothing opens until a question is answered, so cancelling at the first prompt
             // opens nothing at all.
             var res = Interaction.MsgBox("Вас интересует общие сведения о задании сущ.сетей", MsgBoxStyle.YesNoCancel);
@@ -324,6 +333,7 @@ namespace Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             // Both questions below open the same link in the browser branch, while the folder
             // branch opens two different files.
             var res = Interaction.MsgBox("Вас интересует раздел Проектирование плана (начало)? ", MsgBoxStyle.YesNoCancel);
@@ -366,6 +376,7 @@ namespace Video_Help
             // PathLength is not updated here and no backslash test is made. The setting is always
             // started as a program with a link argument, even when it is a folder path.
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             // Each question is independent of the others. Cancel stops the remaining questions,
             // and No skips only the current one.
             var res = Interaction.MsgBox("Вас интересует раздел Общие сведения о коррекции? ", MsgBoxStyle.YesNoCancel);
@@ -431,6 +442,7 @@ namespace Video_Help
             // The commands from here on have no folder branch. The setting must name a program
             // that can accept a link.
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             Process.Start(stroka, "!!!!!!!!!!!!!!!!!!!!!ww.youtube.com/watch?v=vUqU4Vot-hc");
         }
 
@@ -439,6 +451,7 @@ namespace Video_Help
         {
             // The four commands that follow all open the same link.
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             Process.Start(stroka, "http://youtu.be/GpYbi29um68");
         }
 
@@ -446,6 +459,7 @@ namespace Video_Help
         public void Справка_СнятьДанные()
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             Process.Start(stroka, "http://youtu.be/GpYbi29um68");
         }
 
@@ -453,6 +467,7 @@ namespace Video_Help
         public void Справка_ОбщийБассейн()
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             Process.Start(stroka, "http://youtu.be/GpYbi29um68");
         }
 
@@ -460,6 +475,7 @@ namespace Video_Help
         public void СправкаРазбитьБассейн()
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             Process.Start(stroka, "http://youtu.be/GpYbi29um68");
         }
 
@@ -469,6 +485,7 @@ namespace Video_Help
             // Despite the command name, this opens a link in the browser and does not open a
             // folder.
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             Process.Start(stroka, "http://www.youtube.com/watch?v=vUqU4Vot-hc");
         }
     }

@@ -84,11 +84,13 @@ namespace Video_Help.Tests
             Assert.Equal(new[] { "start http://youtu.be/J1nt8ee64gc", "start http://youtu.be/okEULQ9H_BQ" }, Starts(log, 2));
         }
 
-        [Fact]
-        public void AnEmptySettingFailsBeforeAnythingStarts()
+        [Theory]
+        [InlineData("Справка_ОВ")]
+        [InlineData("Справка_TabText")]
+        public void AnEmptySettingEndsTheCommandBeforeAnythingStarts(string command)
         {
-            string output = Run("Справка_ОВ", "");
-            Assert.Contains("ArgumentException", output);
+            string output = Run(command, "");
+            Assert.DoesNotContain("Exception", output);
         }
     }
 }

@@ -39,8 +39,9 @@ namespace Z_Video_Help
             PathLength = Strings.Len(stroka);
             // The setting's last character picks the mode. A trailing backslash means a video
             // folder, so the local file is opened. Anything else is treated as a browser
-            // executable and given the URL. With an empty setting PathLength is 0, and the Mid
-            // call with start 0 throws instead of returning an empty string.
+            // executable and given the URL. With an empty setting PathLength is 0, and the
+            // command returns before the Mid call, since there is nothing to open.
+            if (PathLength == 0) { return; }
             if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
                 // The first argument is the program to start and the second is its command line,
@@ -64,6 +65,7 @@ namespace Z_Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
                 // The URL argument starts with a space. It is passed through as part of the
@@ -86,6 +88,7 @@ namespace Z_Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
                 Process.Start(stroka, @"https://youtube.com/watch?v=WnFnZWQs5C8");
@@ -108,6 +111,7 @@ namespace Z_Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
 
@@ -127,6 +131,7 @@ namespace Z_Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
 
@@ -149,6 +154,7 @@ namespace Z_Video_Help
             //Открываем видеоклипы
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
             if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
 
@@ -251,6 +257,7 @@ namespace Z_Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
 
             if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
@@ -271,6 +278,7 @@ namespace Z_Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
 
             if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
@@ -291,6 +299,7 @@ namespace Z_Video_Help
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
 
             if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
@@ -313,6 +322,7 @@ namespace Z_Video_Help
 
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
 
 
             // This command opens no video before the first prompt. Each video is shown only after
@@ -385,6 +395,7 @@ namespace Z_Video_Help
             //Открываем каталог с видеороликами. Каталог из настроек ЕРП
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
+            if (PathLength == 0) { return; }
 
             // Like the previous command, it opens nothing until the user answers the first prompt.
             object msg1 = Interaction.MsgBox("Вас интересует раздел Проектирование плана (начало)? ", MsgBoxStyle.YesNoCancel);
@@ -436,6 +447,7 @@ namespace Z_Video_Help
             // stroka as a program, so a folder setting ending in a backslash is not handled as a
             // local video folder.
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
 
 
             // Six prompts in fixed order. Cancel at any of them stops the rest.
@@ -507,6 +519,7 @@ namespace Z_Video_Help
             // No mode check. The setting is always started as a program with the argument that
             // follows.
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             Process.Start(stroka, "!!!!!!!!!!!!!!!!!!!!!ww.youtube.com/watch?v=vUqU4Vot-hc");
 
         }
@@ -517,6 +530,7 @@ namespace Z_Video_Help
             // This command and the next three pass the same URL argument, and none of them checks
             // for the folder mode.
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             Process.Start(stroka, "http://youtu.be/GpYbi29um68");
 
         }
@@ -525,6 +539,7 @@ namespace Z_Video_Help
         public void Справка_СнятьДанные()
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             Process.Start(stroka, "http://youtu.be/GpYbi29um68");
 
         }
@@ -533,6 +548,7 @@ namespace Z_Video_Help
         public void Справка_ОбщийБассейн()
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             Process.Start(stroka, "http://youtu.be/GpYbi29um68");
 
         }
@@ -541,6 +557,7 @@ namespace Z_Video_Help
         public void СправкаРазбитьБассейн()
         {
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             Process.Start(stroka, "http://youtu.be/GpYbi29um68");
 
         }
@@ -552,6 +569,7 @@ namespace Z_Video_Help
         {
             //Открываем каталог с видеороликами. Каталог из настроек ЕРП
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
+            if (stroka.Length == 0) { return; }
             // The command's comment says it shows the video folder. The code still starts the
             // setting as a program with a URL argument, just like the other URL-only commands.
             Process.Start(stroka, "http://www.youtube.com/watch?v=vUqU4Vot-hc");

@@ -88,11 +88,13 @@ namespace Z_Video_Help.Tests
             Assert.Equal(links.Select(l => "start " + l), Starts(log, links.Length));
         }
 
-        [Fact]
-        public void AnEmptySettingFailsBeforeAnythingStarts()
+        [Theory]
+        [InlineData("Справка_ОВ")]
+        [InlineData("Справка_TabText")]
+        public void AnEmptySettingEndsTheCommandBeforeAnythingStarts(string command)
         {
-            string output = Run("Справка_ОВ", "");
-            Assert.Contains("ArgumentException", output);
+            string output = Run(command, "");
+            Assert.DoesNotContain("Exception", output);
         }
     }
 }

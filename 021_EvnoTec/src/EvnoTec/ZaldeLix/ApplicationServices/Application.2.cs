@@ -720,7 +720,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
             // Owner correction
             HWND__* hOwnerWnd = (HWND__*)(owner.ToPointer());
             HWND__* hSafeOwner;
-            if (hOwnerWnd != (void*)0)
+            if (hOwnerWnd == (void*)0)
             {
                 HWND__* hMainWnd = Module1.zdsw_zcadMainWnd();
                 if (0 != Module1.IsWindowEnabled(hMainWnd))
@@ -734,7 +734,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
             }
             else
             {
-                hSafeOwner = (HWND__*)0;
+                hSafeOwner = hOwnerWnd;
             }
 
             // The owner is set through WindowInteropHelper because the owner is a Win32 handle,

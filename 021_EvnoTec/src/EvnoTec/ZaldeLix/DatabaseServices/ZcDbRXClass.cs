@@ -270,9 +270,8 @@ namespace EvnoTec.ZaldeLix.DatabaseServices
 		#region Implementation of IEnumerable
 		public IEnumerator GetEnumerator()
 		{
-			// Returns null rather than an empty enumerator, so foreach over this collection
-			// throws.
-			return null;
+			// Returns an empty enumerator, so foreach over this collection yields nothing.
+			return new object[0].GetEnumerator();
 		}
 		#endregion
 

@@ -73,6 +73,7 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         Interop.ReactorDestructor(reactor);
         Interop.delete(reactor);
+        m_contextReactor = null;
       }
     }
 

@@ -697,7 +697,7 @@ public sealed class PromptDoubleOptions : PromptNumericalOptions
     {
     }
 
-    internal unsafe PromptDoubleOptions(double* dfault, char* promptString, int initGetFlags, char* pKeywords) : base(promptString, initGetFlags, pKeywords)
+    internal unsafe PromptDoubleOptions(double* dfault, char* promptString, int initGetFlags, char* pKeywords) : base(promptString, initGetFlags, pKeywords, dfault != null ? (object)*dfault : null)
    {
     }
 

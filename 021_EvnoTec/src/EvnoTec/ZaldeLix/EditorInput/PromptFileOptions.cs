@@ -66,9 +66,10 @@ namespace EvnoTec.ZaldeLix.EditorInput
             descriptions.Append('|');
           descriptions.Append(fileTypes[i]);
           string[] extensions = fileTypes[i + 1].Split(new char[] { ';' });
-          for (int j = 0; j < extensions.Length; j++)
+          for (int j = 1; j < extensions.Length; j++)
           {
             descriptions.Append('|');
+            descriptions.Append(fileTypes[i]);
           }
         }
       }

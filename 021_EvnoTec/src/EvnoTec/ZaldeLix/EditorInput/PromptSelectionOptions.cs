@@ -35,6 +35,10 @@ namespace EvnoTec.ZaldeLix.EditorInput
            char* pKeywords, 
            char* pSSControls)
         {
+            if (pPrompt != null)
+            {
+                m_msgAdding = new String(pPrompt);
+            }
             if (pKeywords != null)
             {
                 m_keywords = new KeywordCollection(pKeywords);

@@ -30,7 +30,7 @@ namespace EvnoTec.ZaldeLix.EditorInput
             builder.Append(m_mat.ToString(provider));
             foreach (ObjectId 
                      objId
-                     in m_containers) 
+                     in m_containers ?? new ObjectId[0]) 
             {
                 builder.Append(objId.ToString());
             }

@@ -362,10 +362,8 @@ namespace EvnoTec.ZaldeLix.Publishing
             {
                 if (m_pEndEntityEvent == null)
                 {
-                    // EndEntity registers flag 1, the same flag BeginSheet uses; removing the last
-                    // handler of either event removes that flag while the other event may still
-                    // have handlers.
-                    addDwfMetadataManagerReactorEvent(1);
+                    // EndEntity registers its own flag 4, separate from the flag BeginSheet uses.
+                    addDwfMetadataManagerReactorEvent(4);
                 }
 
                 m_pEndEntityEvent += value;
@@ -376,7 +374,7 @@ namespace EvnoTec.ZaldeLix.Publishing
 
                 if (m_pEndEntityEvent == null)
                 {
-                    removeDwfMetadataManagerReactorEvent(1);
+                    removeDwfMetadataManagerReactorEvent(4);
                 }
             }
         }

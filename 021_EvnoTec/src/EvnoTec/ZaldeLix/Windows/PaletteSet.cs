@@ -453,9 +453,9 @@ namespace EvnoTec.ZaldeLix.Windows
 
         void System.Collections.ICollection.CopyTo(Array arr, int index)
         {
-            // The loop runs over arr.Length, not Count, and reads this[i] for every target slot;
+            // The loop runs over Count and reads this[i] for every palette;
             // each copied item goes to position i + index.
-            for (int i = 0; i < arr.Length; i++)
+            for (int i = 0; i < Count; i++)
                 arr.SetValue(this[i], i + index);
         }
 
@@ -466,7 +466,7 @@ namespace EvnoTec.ZaldeLix.Windows
         /// <param name="index">The offset added to each array position that receives a palette.</param>
         public void CopyTo(Palette[] arr, int index)
         {
-            for (int i = 0; i < arr.Length; i++)
+            for (int i = 0; i < Count; i++)
                 arr.SetValue(this[i], i + index);
         }
         

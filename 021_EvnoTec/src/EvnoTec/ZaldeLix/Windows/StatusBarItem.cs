@@ -36,9 +36,8 @@ namespace EvnoTec.ZaldeLix.Windows
     public class StatusBarItem : EvnoTec.ZaldeLix.Runtime.DisposableWrapper
     {
         /// <summary>
-        /// The private handler fields are what FireDeleted and FireMouseDown invoke. The public
-        /// Deleted and MouseDown events are separate, so handlers added to them are run only
-        /// through raise_Deleted and raise_MouseDown.
+        /// FireDeleted and FireMouseDown invoke the private handler fields and then the public
+        /// Deleted and MouseDown events, through raise_Deleted and raise_MouseDown.
         /// </summary>
         private EventHandler m_pDeletedEvent;
         private StatusBarMouseDownEventHandler m_pMouseDownEvent;
@@ -94,12 +93,14 @@ namespace EvnoTec.ZaldeLix.Windows
         {
             if (this.m_pDeletedEvent != null)
                 this.m_pDeletedEvent(this, e);
+            this.raise_Deleted(this, e);
         }
 
         internal void FireMouseDown(StatusBarMouseDownEventArgs e)
         {
             if (this.m_pMouseDownEvent != null)
                 this.m_pMouseDownEvent(this, e);
+            this.raise_MouseDown(this, e);
         }
 
         public void DisplayContextMenu(System.Windows.Forms.ContextMenu menu, System.Drawing.Point p)

@@ -202,6 +202,12 @@ namespace EvnoTec.ZaldeLix.Windows
 
 		public virtual System.Drawing.Point Location
 		{
+			get
+			{
+				tagRECT rect;
+				Module1.GetWindowRectangle(GetWnd(), &rect);
+				return new System.Drawing.Point(rect.left, rect.top);
+			}
 			set
 			{
 				// Flags keep size, Z-order and activation unchanged, so only the position moves;
@@ -231,6 +237,12 @@ namespace EvnoTec.ZaldeLix.Windows
 
 		public virtual System.Drawing.Size Size
 		{
+			get
+			{
+				tagRECT rect;
+				Module1.GetWindowRectangle(GetWnd(), &rect);
+				return new System.Drawing.Size(rect.right - rect.left, rect.bottom - rect.top);
+			}
 			set
 			{
 				// Flags keep position, Z-order and activation unchanged, so only the size changes.

@@ -13,9 +13,10 @@ internal unsafe class Point3dCollectionToResbuf : IDisposable
 		// A null chain is skipped so disposing an empty wrapper is a no-op.
 		if (_resbuf != null)
 		{
-			// The pointer is not cleared afterwards, so calling Dispose twice passes the same
+			// The pointer is cleared afterwards, so calling Dispose twice does not pass the same
 			// chain to zcutRelRb again.
 			Module1.zcutRelRb(_resbuf);
+			_resbuf = null;
 		}
 	}
 

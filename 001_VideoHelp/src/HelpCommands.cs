@@ -1,7 +1,6 @@
 using System.Diagnostics;
 using Autodesk.AutoCAD.Runtime;
 using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 
 namespace Video_Help
 {
@@ -51,7 +50,7 @@ namespace Video_Help
             // Compares only the last character, using a binary and case-sensitive comparison. For
             // example, "C:\Video\" selects the folder branch, and "C:\Browser\browser.exe" selects
             // the browser branch.
-            if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+            if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
                 Process.Start(stroka, "http://youtu.be/hETtfWvG9gs");
             }
@@ -69,7 +68,7 @@ namespace Video_Help
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
             if (PathLength == 0) { return; }
-            if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+            if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
                 // The leading space in the argument is passed to the browser as part of its
                 // command line.
@@ -87,7 +86,7 @@ namespace Video_Help
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
             if (PathLength == 0) { return; }
-            if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+            if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
                 Process.Start(stroka, "https://youtube.com/watch?v=WnFnZWQs5C8");
             }
@@ -103,7 +102,7 @@ namespace Video_Help
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
             if (PathLength == 0) { return; }
-            if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+            if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
                 Process.Start(stroka, "http://youtu.be/OoYUu5Uibkw");
             }
@@ -119,7 +118,7 @@ namespace Video_Help
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
             if (PathLength == 0) { return; }
-            if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+            if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
                 Process.Start(stroka, " http://youtu.be/cinfCmvouik");
             }
@@ -135,7 +134,7 @@ namespace Video_Help
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
             if (PathLength == 0) { return; }
-            if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+            if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
                 Process.Start(stroka, " http://youtu.be/J1nt8ee64gc");
             }
@@ -150,15 +149,15 @@ namespace Video_Help
                 MsgBoxStyle.YesNoCancel);
             // Cancel ends the whole sequence. No skips only this video and continues to the next
             // question.
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
                 // The branch test is repeated for each answer, reusing the stroka and PathLength
                 // read at the start of the command.
-                if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+                if (Strings.Mid(stroka, PathLength, 1) != @"\")
                 {
                     Process.Start(stroka, "http://youtu.be/okEULQ9H_BQ");
                 }
@@ -168,13 +167,13 @@ namespace Video_Help
                 }
             }
             res = Interaction.MsgBox("Вас интересует создание подосновы красной земли", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
-                if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+                if (Strings.Mid(stroka, PathLength, 1) != @"\")
                 {
                     // Opens the same link as the previous question, while the folder branch opens
                     // a different file.
@@ -186,13 +185,13 @@ namespace Video_Help
                 }
             }
             res = Interaction.MsgBox("Вас интересует пример работы с большой подосновой", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
-                if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+                if (Strings.Mid(stroka, PathLength, 1) != @"\")
                 {
                     Process.Start(stroka, "http://youtu.be/XYXlAIioU1Y");
                 }
@@ -202,13 +201,13 @@ namespace Video_Help
                 }
             }
             res = Interaction.MsgBox("Вас интересует создание 3D модели на растровой подоснове", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
-                if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+                if (Strings.Mid(stroka, PathLength, 1) != @"\")
                 {
                     Process.Start(stroka, "http://www.youtube.com/watch?v=vUqU4Vot-hc");
                 }
@@ -226,7 +225,7 @@ namespace Video_Help
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
             if (PathLength == 0) { return; }
-            if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+            if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
                 Process.Start(stroka, "https://www.youtube.com/watch?v=JHhULw9dXpU");
             }
@@ -242,7 +241,7 @@ namespace Video_Help
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
             if (PathLength == 0) { return; }
-            if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+            if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
                 Process.Start(stroka, "http://youtu.be/3F8lx-XliHQ");
             }
@@ -258,7 +257,7 @@ namespace Video_Help
             stroka = Interaction.GetSetting("ZaldaTra", "Startup", "Pinternet", "");
             PathLength = Strings.Len(stroka);
             if (PathLength == 0) { return; }
-            if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+            if (Strings.Mid(stroka, PathLength, 1) != @"\")
             {
                 Process.Start(stroka, "http://youtu.be/DLvmNS1Kr0c");
             }
@@ -277,13 +276,13 @@ namespace Video_Help
             // Here nothing opens until a question is answered, so cancelling at the first prompt
             // opens nothing at all.
             var res = Interaction.MsgBox("Вас интересует общие сведения о задании сущ.сетей", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
-                if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+                if (Strings.Mid(stroka, PathLength, 1) != @"\")
                 {
                     Process.Start(stroka, "http://youtu.be/zQF4pIafpps");
                 }
@@ -293,13 +292,13 @@ namespace Video_Help
                 }
             }
             res = Interaction.MsgBox("Вас интересует пример работы с большой подосновой", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
-                if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+                if (Strings.Mid(stroka, PathLength, 1) != @"\")
                 {
                     Process.Start(stroka, "http://youtu.be/XYXlAIioU1Y");
                 }
@@ -311,13 +310,13 @@ namespace Video_Help
             // Each Yes starts a separate process, so answering Yes several times opens several
             // videos at once.
             res = Interaction.MsgBox("Вас интересует 1.3.Задание существующих коммуникацийе", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
-                if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+                if (Strings.Mid(stroka, PathLength, 1) != @"\")
                 {
                     Process.Start(stroka, "http://www.youtube.com/watch?v=vUqU4Vot-hc");
                 }
@@ -337,13 +336,13 @@ namespace Video_Help
             // Both questions below open the same link in the browser branch, while the folder
             // branch opens two different files.
             var res = Interaction.MsgBox("Вас интересует раздел Проектирование плана (начало)? ", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
-                if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+                if (Strings.Mid(stroka, PathLength, 1) != @"\")
                 {
                     Process.Start(stroka, "http://youtube.com/watch?v=B7b574tdnqs");
                 }
@@ -353,13 +352,13 @@ namespace Video_Help
                 }
             }
             res = Interaction.MsgBox("Вас интересует раздел  Проектирование на плане В1? ", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
-                if (!Operators.CompareString(Strings.Mid(stroka, PathLength, 1), @"\", false).Equals(0))
+                if (Strings.Mid(stroka, PathLength, 1) != @"\")
                 {
                     Process.Start(stroka, "http://youtube.com/watch?v=B7b574tdnqs");
                 }
@@ -380,57 +379,57 @@ namespace Video_Help
             // Each question is independent of the others. Cancel stops the remaining questions,
             // and No skips only the current one.
             var res = Interaction.MsgBox("Вас интересует раздел Общие сведения о коррекции? ", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
                 Process.Start(stroka, "http://youtu.be/W7I6jY3qemk");
             }
             res = Interaction.MsgBox("Вас интересует раздел Создание профиля сети К1? ", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
                 Process.Start(stroka, "http://youtube.com/watch?v=dMsqsQxwPR0");
             }
             res = Interaction.MsgBox("Вас интересует раздел Создание профиля сети К2? ", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
                 Process.Start(stroka, "http://youtu.be/BbUTi9UTIL8");
             }
             res = Interaction.MsgBox("Вас интересует Проектирование профиля В1", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
                 Process.Start(stroka, "http://youtu.be/u3XWJMu1pNw");
             }
             res = Interaction.MsgBox("Вас интересует Проектирование профиля В2", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
                 Process.Start(stroka, "http://youtu.be/M4KQL9cTweY");
             }
             res = Interaction.MsgBox("Вас интересуют Действия при комплексном проектировании объекта",
                 MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Cancel, false))
+            if (res == MsgBoxResult.Cancel)
             {
                 return;
             }
-            else if (Operators.ConditionalCompareObjectEqual(res, MsgBoxResult.Yes, false))
+            else if (res == MsgBoxResult.Yes)
             {
                 Process.Start(stroka, "http://yo!!!.be/-P!!!!!qr3H8");
             }

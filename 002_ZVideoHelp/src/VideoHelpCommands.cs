@@ -1,5 +1,4 @@
 using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 using System.Diagnostics;
 using EvnoTec.ZaldeLix.Runtime;
 using EvnoTec.ZaldeLix.Geometry;
@@ -170,12 +169,12 @@ namespace Z_Video_Help
             // Once the first video has started, a chain of Yes/No/Cancel prompts offers more
             // videos. Cancel ends the whole command at once, including all later prompts. No skips
             // only this video and moves to the next question.
-            object msg1 = Interaction.MsgBox("Вас интересует создание геоподосновы подосновы  из нескольких вложенных чертежей ", MsgBoxStyle.YesNoCancel);
+            var msg1 = Interaction.MsgBox("Вас интересует создание геоподосновы подосновы  из нескольких вложенных чертежей ", MsgBoxStyle.YesNoCancel);
             // Interaction.MsgBox returns a MsgBoxResult, and here it is held as object.
             // ConditionalCompareObjectEqual compares it with the enum value the way VB late
             // binding would.
-            if (Operators.ConditionalCompareObjectEqual(msg1, MsgBoxResult.Cancel, false)) { return; }
-            if (Operators.ConditionalCompareObjectEqual(msg1, MsgBoxResult.Yes, false))
+            if (msg1 == MsgBoxResult.Cancel) { return; }
+            if (msg1 == MsgBoxResult.Yes)
             {
 
 
@@ -193,9 +192,9 @@ namespace Z_Video_Help
 
             }
 
-            object msg2 = Interaction.MsgBox("Вас интересует создание подосновы красной земли", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg2, MsgBoxResult.Cancel, false)) { return; }
-            if (Operators.ConditionalCompareObjectEqual(msg2, MsgBoxResult.Yes, false)) 
+            var msg2 = Interaction.MsgBox("Вас интересует создание подосновы красной земли", MsgBoxStyle.YesNoCancel);
+            if (msg2 == MsgBoxResult.Cancel) { return; }
+            if (msg2 == MsgBoxResult.Yes) 
             { 
 
                 if (Strings.Mid(stroka, PathLength, 1) != @"\")
@@ -211,9 +210,9 @@ namespace Z_Video_Help
 
             }
 
-            object msg3 = Interaction.MsgBox("Вас интересует пример работы с большой подосновой", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg3, MsgBoxResult.Cancel, false)) { return; }
-            if (Operators.ConditionalCompareObjectEqual(msg3, MsgBoxResult.Yes, false))
+            var msg3 = Interaction.MsgBox("Вас интересует пример работы с большой подосновой", MsgBoxStyle.YesNoCancel);
+            if (msg3 == MsgBoxResult.Cancel) { return; }
+            if (msg3 == MsgBoxResult.Yes)
             {
 
                 if (Strings.Mid(stroka, PathLength, 1) != @"\")
@@ -230,10 +229,10 @@ namespace Z_Video_Help
 
             }
 
-            object msg4 = Interaction.MsgBox("Вас интересует создание 3D модели на растровой подоснове", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg4, MsgBoxResult.Cancel, false)) { return; }
+            var msg4 = Interaction.MsgBox("Вас интересует создание 3D модели на растровой подоснове", MsgBoxStyle.YesNoCancel);
+            if (msg4 == MsgBoxResult.Cancel) { return; }
             
-            if (Operators.ConditionalCompareObjectEqual(msg4, MsgBoxResult.Yes, false))
+            if (msg4 == MsgBoxResult.Yes)
             {
 
 
@@ -327,10 +326,10 @@ namespace Z_Video_Help
 
             // This command opens no video before the first prompt. Each video is shown only after
             // a Yes, and the prompts come in fixed order.
-            object msg1 = Interaction.MsgBox("Вас интересует общие сведения о задании сущ.сетей", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg1, MsgBoxResult.Cancel, false)) { return; }
+            var msg1 = Interaction.MsgBox("Вас интересует общие сведения о задании сущ.сетей", MsgBoxStyle.YesNoCancel);
+            if (msg1 == MsgBoxResult.Cancel) { return; }
             
-            if (Operators.ConditionalCompareObjectEqual(msg1, MsgBoxResult.Yes, false))
+            if (msg1 == MsgBoxResult.Yes)
             {
 
 
@@ -346,10 +345,10 @@ namespace Z_Video_Help
 
             }
 
-            object msg2 = Interaction.MsgBox( "Вас интересует пример работы с большой подосновой", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg2, MsgBoxResult.Cancel, false)) { return; }
+            var msg2 = Interaction.MsgBox( "Вас интересует пример работы с большой подосновой", MsgBoxStyle.YesNoCancel);
+            if (msg2 == MsgBoxResult.Cancel) { return; }
 
-            if (Operators.ConditionalCompareObjectEqual(msg2, MsgBoxResult.Yes, false))
+            if (msg2 == MsgBoxResult.Yes)
             {
 
                 if (Strings.Mid(stroka, PathLength, 1) != @"\")
@@ -365,10 +364,10 @@ namespace Z_Video_Help
 
             }
 
-            object msg3 = Interaction.MsgBox("Вас интересует 1.3.Задание существующих коммуникацийе", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg3, MsgBoxResult.Cancel, false)) { return; }
+            var msg3 = Interaction.MsgBox("Вас интересует 1.3.Задание существующих коммуникацийе", MsgBoxStyle.YesNoCancel);
+            if (msg3 == MsgBoxResult.Cancel) { return; }
 
-            if (Operators.ConditionalCompareObjectEqual(msg3, MsgBoxResult.Yes, false))
+            if (msg3 == MsgBoxResult.Yes)
             {
 
                 if (Strings.Mid(stroka, PathLength, 1) != @"\")
@@ -398,9 +397,9 @@ namespace Z_Video_Help
             if (PathLength == 0) { return; }
 
             // Like the previous command, it opens nothing until the user answers the first prompt.
-            object msg1 = Interaction.MsgBox("Вас интересует раздел Проектирование плана (начало)? ", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg1, MsgBoxResult.Cancel, false)) { return; }
-            if (Operators.ConditionalCompareObjectEqual(msg1, MsgBoxResult.Yes, false))
+            var msg1 = Interaction.MsgBox("Вас интересует раздел Проектирование плана (начало)? ", MsgBoxStyle.YesNoCancel);
+            if (msg1 == MsgBoxResult.Cancel) { return; }
+            if (msg1 == MsgBoxResult.Yes)
             {
 
                 if (Strings.Mid(stroka, PathLength, 1) != @"\")
@@ -415,9 +414,9 @@ namespace Z_Video_Help
 
             }
 
-            object msg2 = Interaction.MsgBox("Вас интересует раздел  Проектирование на плане В1? ", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg2, MsgBoxResult.Cancel, false)) { return; }
-            if (Operators.ConditionalCompareObjectEqual(msg2, MsgBoxResult.Yes, false))
+            var msg2 = Interaction.MsgBox("Вас интересует раздел  Проектирование на плане В1? ", MsgBoxStyle.YesNoCancel);
+            if (msg2 == MsgBoxResult.Cancel) { return; }
+            if (msg2 == MsgBoxResult.Yes)
             {
 
 
@@ -451,56 +450,56 @@ namespace Z_Video_Help
 
 
             // Six prompts in fixed order. Cancel at any of them stops the rest.
-            object msg1 = Interaction.MsgBox("Вас интересует раздел Общие сведения о коррекции? ", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg1, MsgBoxResult.Cancel, false)) { return; }
-            if (Operators.ConditionalCompareObjectEqual(msg1, MsgBoxResult.Yes, false))
+            var msg1 = Interaction.MsgBox("Вас интересует раздел Общие сведения о коррекции? ", MsgBoxStyle.YesNoCancel);
+            if (msg1 == MsgBoxResult.Cancel) { return; }
+            if (msg1 == MsgBoxResult.Yes)
             {
                 Process.Start(stroka, "http://youtu.be/W7I6jY3qemk");
                 // Общие_сведения_о_коррекции
             }
 
-            object msg2 = Interaction.MsgBox("Вас интересует раздел Создание профиля сети К1? ", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg2, MsgBoxResult.Cancel, false)) { return; }
-            if(Operators.ConditionalCompareObjectEqual(msg2,MsgBoxResult.Yes ,false))
+            var msg2 = Interaction.MsgBox("Вас интересует раздел Создание профиля сети К1? ", MsgBoxStyle.YesNoCancel);
+            if (msg2 == MsgBoxResult.Cancel) { return; }
+            if(msg2 == MsgBoxResult.Yes)
             {
 
                 Process.Start(stroka, "http://youtube.com/watch?v=dMsqsQxwPR0");
                 // Создание профиля сети К1
             }
 
-            object msg3 = Interaction.MsgBox("Вас интересует раздел Создание профиля сети К2? ", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg3, MsgBoxResult.Cancel, false)) { return; }
+            var msg3 = Interaction.MsgBox("Вас интересует раздел Создание профиля сети К2? ", MsgBoxStyle.YesNoCancel);
+            if (msg3 == MsgBoxResult.Cancel) { return; }
 
-            if (Operators.ConditionalCompareObjectEqual(msg3, MsgBoxResult.Yes, false))
+            if (msg3 == MsgBoxResult.Yes)
             {
 
                 Process.Start(stroka, "http://youtu.be/BbUTi9UTIL8");
                 // Создание профиля сети К2
             }
 
-            object msg4 = Interaction.MsgBox("Вас интересует Проектирование профиля В1", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg4, MsgBoxResult.Cancel, false)) { return; }
+            var msg4 = Interaction.MsgBox("Вас интересует Проектирование профиля В1", MsgBoxStyle.YesNoCancel);
+            if (msg4 == MsgBoxResult.Cancel) { return; }
 
-            if (Operators.ConditionalCompareObjectEqual(msg4, MsgBoxResult.Yes, false))
+            if (msg4 == MsgBoxResult.Yes)
             {
                 Process.Start(stroka, "http://youtu.be/u3XWJMu1pNw");
                 // Проектирование профиля В1
             }
 
-            object msg5 = Interaction.MsgBox("Вас интересует Проектирование профиля В2", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg5, MsgBoxResult.Cancel, false)) { return; }
+            var msg5 = Interaction.MsgBox("Вас интересует Проектирование профиля В2", MsgBoxStyle.YesNoCancel);
+            if (msg5 == MsgBoxResult.Cancel) { return; }
 
 
-            if (Operators.ConditionalCompareObjectEqual(msg5, MsgBoxResult.Yes, false))
+            if (msg5 == MsgBoxResult.Yes)
             {
 
                 Process.Start(stroka, "http://youtu.be/M4KQL9cTweY");
                 // Проектирование профиля В2
             }
 
-            object msg6 = Interaction.MsgBox("Вас интересуют Действия при комплексном проектировании объекта", MsgBoxStyle.YesNoCancel);
-            if (Operators.ConditionalCompareObjectEqual(msg6, MsgBoxResult.Cancel, false)) { return; }
-            if (Operators.ConditionalCompareObjectEqual(msg6, MsgBoxResult.Yes, false))
+            var msg6 = Interaction.MsgBox("Вас интересуют Действия при комплексном проектировании объекта", MsgBoxStyle.YesNoCancel);
+            if (msg6 == MsgBoxResult.Cancel) { return; }
+            if (msg6 == MsgBoxResult.Yes)
             {
                 Process.Start(stroka, "http://yo!!!.be/-P!!!!!qr3H8");
                 // Действия при комплексном проектировании

@@ -606,10 +606,10 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                 // A WinForms owner is attached through Form.Owner. Any other IWin32Window, or
                 // null, goes through GetSafeOwner, so a null owner falls back to the main window
                 // or its active popup.
-                Form sourcWinForm = owner as Form;
-                if (sourcWinForm != null)
+                Form ownerForm = owner as Form;
+                if (ownerForm != null)
                 {
-                    formToShow.Owner = sourcWinForm;
+                    formToShow.Owner = ownerForm;
                 }
                 else
                 {
@@ -635,8 +635,8 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                 // Every modeless form gets the application icon, replacing any icon the caller
                 // set.
                 HICON__* hIcon = Module1.ZcUiGetAppIcon(0, false);
-                IntPtr undefinedType = new IntPtr(hIcon);
-                icon = System.Drawing.Icon.FromHandle(undefinedType);
+                IntPtr iconHandle = new IntPtr(hIcon);
+                icon = System.Drawing.Icon.FromHandle(iconHandle);
             }
             formToShow.Icon = icon;
             formToShow.Show();
@@ -740,8 +740,8 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
             // The owner is set through WindowInteropHelper because the owner is a Win32 handle,
             // not a WPF Window.
             WindowInteropHelper helper = new WindowInteropHelper(formToShow);
-            IntPtr undefinedType = new IntPtr(hSafeOwner);
-            helper.Owner = undefinedType;
+            IntPtr ownerHandle = new IntPtr(hSafeOwner);
+            helper.Owner = ownerHandle;
             formToShow.Show();
         }
 

@@ -270,8 +270,8 @@ internal partial class Module1
     /// of 0b0110 cleared with 0b0100 leaves 0b0010 and returns false.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool ClearFlag(EvnoTec.ZaldeLix.EditorInput.ZcMgInputContextReactor *reactor, ulong falg) {
-        *(int*)((nint)reactor + 4) &= ~(int)falg;
+    internal static unsafe bool ClearFlag(EvnoTec.ZaldeLix.EditorInput.ZcMgInputContextReactor *reactor, ulong flag) {
+        *(int*)((nint)reactor + 4) &= ~(int)flag;
         return *(int*)((nint)reactor + 4) == 0;
     }
 

@@ -40,13 +40,13 @@ internal partial class Module1 {
 	/// Flags accumulate by OR, so setting the same flag twice is the same as setting it once. This
 	/// is not a counter, so one matching clear undoes any number of sets.
 	/// </summary>
-	internal static unsafe void mil(ZcDnPaletteSet* a, int flag) {
+	internal static unsafe void SetFlag(ZcDnPaletteSet* a, int flag) {
             int flags = *(int*)((int)a + 728);
             *(int*)((int)a + 728) = (flags | flag);
 	}
 
         [return: MarshalAsAttribute(UnmanagedType.U1)]
-        internal static unsafe bool mim(ZcDnPaletteSet* a, int flag)  {
+        internal static unsafe bool ClearFlag(ZcDnPaletteSet* a, int flag)  {
             // The flag being cleared is expected to be set already; a debug build asserts on this,
             // and a release build clears it anyway.
             byte hasFlag = (byte)(( ( ((int)(*(int*)((int)a + 728))) & flag) == flag ) ? 1:0);
@@ -551,13 +551,13 @@ internal static unsafe void nav(dkb* a)
 	internal static unsafe void ndi(ZcEditorReactor2* a) {
 	}
 
-	internal static unsafe void ndl(CApplicationReactorImpl* a, int flag) {
+	internal static unsafe void SetFlag(CApplicationReactorImpl* a, int flag) {
             int flags = *(int*)((int)a + 8);
             *(int*)((int)a + 8) = (flags | flag);
 	}
 
         [return: MarshalAsAttribute(UnmanagedType.U1)]
-        internal static unsafe bool ndm(CApplicationReactorImpl* a, int flag)  {
+        internal static unsafe bool ClearFlag(CApplicationReactorImpl* a, int flag)  {
             int flags = *(int*)((int)a + 8);
             *(int*)((int)a + 8) = (flags & ~flag);
             // Returns true once every reactor flag is clear, which lets the caller detect that the

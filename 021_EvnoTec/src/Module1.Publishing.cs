@@ -791,37 +791,37 @@ internal partial class Module1
     /// <summary>
     /// Flags are combined with OR, so setting one that is already set changes nothing.
     /// </summary>
-    internal unsafe static void kof(EvnoTec.ZaldeLix.Publishing.MgDwfMetadataManagerReactor* self, int flag)
+    internal unsafe static void SetFlag(EvnoTec.ZaldeLix.Publishing.MgDwfMetadataManagerReactor* self, int flag)
     {
         *(int*)(((sbyte*)self) + 4) |= flag;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal unsafe static bool kog(EvnoTec.ZaldeLix.Publishing.MgDwfMetadataManagerReactor* self, int flag)
+    internal unsafe static bool ClearFlag(EvnoTec.ZaldeLix.Publishing.MgDwfMetadataManagerReactor* self, int flag)
     {
         *(int*)(((sbyte*)self) + 4) &= ~flag;
         return *(int*)(((sbyte*)self) + 4) == 0;
     }
 
-    internal unsafe static void koo(EvnoTec.ZaldeLix.Publishing.MgPublishReactor* self, int flag)
+    internal unsafe static void SetFlag(EvnoTec.ZaldeLix.Publishing.MgPublishReactor* self, int flag)
     {
         *(int*)(((sbyte*)self) + 4) |= flag;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal unsafe static bool kop(EvnoTec.ZaldeLix.Publishing.MgPublishReactor* self, int flag)
+    internal unsafe static bool ClearFlag(EvnoTec.ZaldeLix.Publishing.MgPublishReactor* self, int flag)
     {
         *(int*)(((sbyte*)self) + 4) &= ~flag;
         return *(int*)(((sbyte*)self) + 4) == 0;
     }
 
-    internal unsafe static void kpb(EvnoTec.ZaldeLix.Publishing.MgPublishUIReactor* self, int flag)
+    internal unsafe static void SetFlag(EvnoTec.ZaldeLix.Publishing.MgPublishUIReactor* self, int flag)
     {
         *(int*)(((sbyte*)self) + 4) |= flag;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal unsafe static bool kpc(EvnoTec.ZaldeLix.Publishing.MgPublishUIReactor* self, int flag)
+    internal unsafe static bool ClearFlag(EvnoTec.ZaldeLix.Publishing.MgPublishUIReactor* self, int flag)
     {
         *(int*)(((sbyte*)self) + 4) &= ~flag;
         return *(int*)(((sbyte*)self) + 4) == 0;

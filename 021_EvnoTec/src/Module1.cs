@@ -241,7 +241,7 @@ internal partial class Module1
     /// <summary>
     /// Adds the given bits to the flag word at offset 12. Bits already set stay set.
     /// </summary>
-    internal static unsafe void jey(CGsReactorImpl* self, int flag)
+    internal static unsafe void SetFlag(CGsReactorImpl* self, int flag)
     {
         *(int*)((byte*)self + 12) = *(int*)((byte*)self + 12) | flag;
         return;
@@ -252,7 +252,7 @@ internal partial class Module1
     /// the last registration is gone.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool jez(CGsReactorImpl* self, int flag)
+    internal static unsafe bool ClearFlag(CGsReactorImpl* self, int flag)
     {
         *(int*)((byte*)self + 12) = *(int*)((byte*)self + 12) & ~flag;
         return *(int*)((byte*)self + 12) == 0;

@@ -506,7 +506,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                     throw;
                 }
             }
-            Module1.ndl(m_appReactor, flag);
+            Module1.SetFlag(m_appReactor, flag);
         }
 
         /// <summary>

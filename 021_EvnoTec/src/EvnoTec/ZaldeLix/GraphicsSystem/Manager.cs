@@ -158,7 +158,7 @@ namespace EvnoTec.ZaldeLix.GraphicsSystem {
                 }
                 m_gsReactor = reactor;
             }
-            Module1.jey(m_gsReactor, flag);
+            Module1.SetFlag(m_gsReactor, flag);
         }
 
         /// <summary>

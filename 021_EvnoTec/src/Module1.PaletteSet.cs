@@ -12,7 +12,7 @@ internal partial class Module1 {
         internal static unsafe bool mii(ZcDnPaletteSet* a)  {
             // Focus is released only when the base class agrees and the managed palette set does
             // not ask to keep focus. If either check fails, the palette set holds on to focus.
-            if (pqm((CZdUiPaletteSet*)a) && !mjw((cmg*)((int)a + 724)).KeepFocus) {
+            if (pqm((CZdUiPaletteSet*)a) && !PaletteSetRootGet((cmg*)((int)a + 724)).KeepFocus) {
                 return true;
             }
             return false;
@@ -21,7 +21,7 @@ internal partial class Module1 {
         internal static unsafe void mij(ZcDnPaletteSet* a)  {
             // The managed side is disconnected before the native base handler runs, so managed
             // code gets no more events during teardown. The integer at offset 88 is then set to 1.
-            mjw((cmg*)((int)a + 724)).Disconnect();
+            PaletteSetRootGet((cmg*)((int)a + 724)).Disconnect();
             pqw((CControlBar*)a);
             *(int*)((int)a + 88) = 1;
 	}
@@ -63,7 +63,7 @@ internal partial class Module1 {
             // Managed exceptions must not cross back into native code. A throwing handler is
             // reported to the native caller as 0 (failure), and success returns 1.
             try {
-                mjw((cmg*)((int)a + 724)).FireSaving(pUnk);
+                PaletteSetRootGet((cmg*)((int)a + 724)).FireSaving(pUnk);
             } catch (System.Exception ) {
                 return 0;
             }
@@ -72,7 +72,7 @@ internal partial class Module1 {
 
         internal static unsafe int mio(ZcDnPaletteSet* a, IUnknown* pUnk)  {
             try {
-                mjw((cmg*)((int)a + 724)).FireSave(pUnk);
+                PaletteSetRootGet((cmg*)((int)a + 724)).FireSave(pUnk);
             } catch (System.Exception ) {
                 return 0;
             }
@@ -82,7 +82,7 @@ internal partial class Module1 {
    
         internal static unsafe int mip(ZcDnPaletteSet* a, IUnknown* pUnk)  {
             try {
-                mjw((cmg*)((int)a + 724)).FireLoad(pUnk);
+                PaletteSetRootGet((cmg*)((int)a + 724)).FireLoad(pUnk);
             } catch (System.Exception ) {
                 return 0;
             }
@@ -93,14 +93,14 @@ internal partial class Module1 {
             try {
                 // Exceptions from managed handlers are swallowed here because this notification
                 // has no result to report them through.
-                mjw((cmg*)((int)a + 724)).FireTitleBarLocationChange();
+                PaletteSetRootGet((cmg*)((int)a + 724)).FireTitleBarLocationChange();
             } catch (System.Exception ) {
             }
 	}
 
 	internal static unsafe void mis(ZcDnPaletteSet* a, CZdUiPalette* pActivated, CZdUiPalette* pDeactivated)  {
 	    try {
-                mjw((cmg*)((int)a + 724)).FirePaletteActivated(pActivated, pDeactivated);
+                PaletteSetRootGet((cmg*)((int)a + 724)).FirePaletteActivated(pActivated, pDeactivated);
             } catch (System.Exception ) {
             }
 	} 
@@ -117,33 +117,33 @@ internal partial class Module1 {
             // first, so if both show and hide bits are set, only Show is raised.
             uint flags = (uint)(*(int*)((int)lpwndpos + 24));
             if (((uint)(( ((int)(flags))) & 64))!=0U) {
-                mjw((cmg*)((int)a + 724)).FireStateChange(StateEventIndex.Show);
+                PaletteSetRootGet((cmg*)((int)a + 724)).FireStateChange(StateEventIndex.Show);
             } else if ((((int)(flags)) & 128)!=0U) {
-                mjw((cmg*)((int)a + 724)).FireStateChange(StateEventIndex.Hide);
+                PaletteSetRootGet((cmg*)((int)a + 724)).FireStateChange(StateEventIndex.Hide);
             }
 	}
 
         internal static unsafe void miy(ZcDnPaletteSet* a, uint nType, int cx, int cy)  {
             // The base resize runs before the managed event, so listeners can read the new size.
             pqo((CZdUiPaletteSet*)(a), nType, cx, cy);
-            mjw((cmg*)((int)a + 724)).FireSizeChange(cx, cy);
+            PaletteSetRootGet((cmg*)((int)a + 724)).FireSizeChange(cx, cy);
 	}
 
         internal static unsafe void miz(ZcDnPaletteSet* a, int x, int y)  {
             poj((CWnd*)(a));
-            mjw((cmg*)((int)a + 724)).FireMoved(x, y);
+            PaletteSetRootGet((cmg*)((int)a + 724)).FireMoved(x, y);
 	}
 
 	internal static unsafe void mja(ZcDnPaletteSet* a)  {
             // The native base destroy runs before the managed destroy event.
             pqx((CControlBar*)(a));
-            mjw((cmg*)((int)a + 724)).FireDestroy();
+            PaletteSetRootGet((cmg*)((int)a + 724)).FireDestroy();
 	}
 
         internal static unsafe void mjb(ZcDnPaletteSet* a, uint nID)  {
            // Every menu item gets the command ID, each decides for itself whether the ID is its
            // own, and all items are visited. If the list is empty, nothing happens.
-           List<MenuItem>.Enumerator enumerator = mjl((cos*)((int)a + 732)).GetEnumerator();
+           List<MenuItem>.Enumerator enumerator = MenuItemsRootGet((cos*)((int)a + 732)).GetEnumerator();
            if (enumerator.MoveNext()) {
               do {
                  enumerator.Current.OnCommand(nID);
@@ -158,28 +158,28 @@ internal partial class Module1 {
                 show = 1;
             }
             bool b = show!=0;
-            mjw((cmg*)((int)a + 724)).FireShowDockBar(b);
+            PaletteSetRootGet((cmg*)((int)a + 724)).FireShowDockBar(b);
             return 0;
 	}
 
 	internal static unsafe int mjd(ZcDnPaletteSet* a, tagHELPINFO* lpHelpInfo)  {
-            mjw((cmg*)((int)a + 724)).FireHelp();
+            PaletteSetRootGet((cmg*)((int)a + 724)).FireHelp();
             // Returning 1 tells the native side the help request was handled, so no default help
             // processing follows.
             return 1;
 	}
 
         internal static unsafe PaletteSet mjg(cmc* a) {
-           return mjw((cmg*)((int)a + 724));
+           return PaletteSetRootGet((cmg*)((int)a + 724));
         }
         
         internal static unsafe void mjh(cmc* a, PaletteSet pRCW) {
-           mjv((cmg*)((int)a + 724), pRCW);
+           PaletteSetRootAssign((cmg*)((int)a + 724), pRCW);
         }
 
 	[System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecuritySafeCritical()]
-internal static unsafe cos* mji(cos* a)
+internal static unsafe cos* MenuItemsRootConstruct(cos* a)
         {
             // Allocates a GCHandle with a null target and stores its integer value in the first
             // 32-bit slot. The object is set later through the matching setter. The slot must be
@@ -190,7 +190,7 @@ internal static unsafe cos* mji(cos* a)
 	}
         [System.Security.SecurityCritical()]
 [System.Diagnostics.DebuggerStepThrough()]
-internal static unsafe void mjj(cos* a)
+internal static unsafe void MenuItemsRootDestroy(cos* a)
         {
             global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
@@ -202,7 +202,7 @@ internal static unsafe void mjj(cos* a)
 	}
         [System.Security.SecurityCritical()]
 [System.Diagnostics.DebuggerStepThrough()]
-internal static unsafe cos* mjk(cos* a, List<MenuItem> t)
+internal static unsafe cos* MenuItemsRootAssign(cos* a, List<MenuItem> t)
         {
             global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
@@ -212,7 +212,7 @@ internal static unsafe cos* mjk(cos* a, List<MenuItem> t)
             return a;
         }
         [System.Security.SecuritySafeCritical()]
-internal static unsafe List<MenuItem> mjl(cos* a)
+internal static unsafe List<MenuItem> MenuItemsRootGet(cos* a)
         {
             global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
@@ -221,7 +221,7 @@ internal static unsafe List<MenuItem> mjl(cos* a)
             return ( (global::System.Collections.Generic.List<EvnoTec.ZaldeLix.Windows.MenuItem>)(handle.Target));
         }
         [System.Security.SecuritySafeCritical()]
-internal static unsafe List<MenuItem> mjm(cos* a)
+internal static unsafe List<MenuItem> MenuItemsRootArrow(cos* a)
         {
             global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
@@ -230,7 +230,7 @@ internal static unsafe List<MenuItem> mjm(cos* a)
 	 
 	[System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecuritySafeCritical()]
-internal static unsafe cot* mjn(cot* a)
+internal static unsafe cot* IntListRootConstruct(cot* a)
         {
             global::System.IntPtr handlePtr = (global::System.IntPtr)global::System.Runtime.InteropServices.GCHandle.Alloc(null);
             *( (int*)a) = (int)handlePtr;
@@ -238,7 +238,7 @@ internal static unsafe cot* mjn(cot* a)
 	}
         [System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecurityCritical()]
-internal static unsafe void mjo(cot* a)
+internal static unsafe void IntListRootDestroy(cot* a)
         {
             global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
@@ -247,7 +247,7 @@ internal static unsafe void mjo(cot* a)
 	}
         [System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecurityCritical()]
-internal static unsafe cot* mjp(cot* a, List<int> t)
+internal static unsafe cot* IntListRootAssign(cot* a, List<int> t)
         {
             global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
@@ -255,14 +255,14 @@ internal static unsafe cot* mjp(cot* a, List<int> t)
             return a;
         }
         [System.Security.SecuritySafeCritical()]
-internal static unsafe List<int> mjq(cot* a)
+internal static unsafe List<int> IntListRootGet(cot* a)
         {
             global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             return ( (global::System.Collections.Generic.List<System.Int32>)(handle.Target));
         }
         [System.Security.SecuritySafeCritical()]
-internal static unsafe List<int> mjr(cot* a)
+internal static unsafe List<int> IntListRootArrow(cot* a)
         {
             global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
@@ -271,7 +271,7 @@ internal static unsafe List<int> mjr(cot* a)
 	 
 	[System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecuritySafeCritical()]
-internal static unsafe cmg* mjt(cmg* a)
+internal static unsafe cmg* PaletteSetRootConstruct(cmg* a)
         {
             global::System.IntPtr handlePtr = (global::System.IntPtr)global::System.Runtime.InteropServices.GCHandle.Alloc(null);
             *( (int*)a) = (int)handlePtr;
@@ -279,7 +279,7 @@ internal static unsafe cmg* mjt(cmg* a)
 	}
         [System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecurityCritical()]
-internal static unsafe void mju(cmg* a)
+internal static unsafe void PaletteSetRootDestroy(cmg* a)
         {
             global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
@@ -288,7 +288,7 @@ internal static unsafe void mju(cmg* a)
 	}
         [System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecurityCritical()]
-internal static unsafe cmg* mjv(cmg* a, PaletteSet t)
+internal static unsafe cmg* PaletteSetRootAssign(cmg* a, PaletteSet t)
         {
             global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
@@ -296,7 +296,7 @@ internal static unsafe cmg* mjv(cmg* a, PaletteSet t)
             return a;
         }
         [System.Security.SecuritySafeCritical()]
-internal static unsafe PaletteSet mjw(cmg* a)
+internal static unsafe PaletteSet PaletteSetRootGet(cmg* a)
         {
             global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
@@ -332,12 +332,12 @@ internal static unsafe PaletteSet mjw(cmg* a)
     }
     
     internal static unsafe void mlm(cqu* a) {
-        mlv((cqv*)((int)a + 52)).FireDeleted(EventArgs.Empty);
+        PaneRootArrow((cqv*)((int)a + 52)).FireDeleted(EventArgs.Empty);
     }
     
     [System.Security.SecuritySafeCritical()]
 [System.Diagnostics.DebuggerStepThrough()]
-internal static unsafe cqv* mlr(cqv* a)
+internal static unsafe cqv* PaneRootConstruct(cqv* a)
     {
         global::System.IntPtr handlePtr = (global::System.IntPtr)global::System.Runtime.InteropServices.GCHandle.Alloc(null);
         *( (int*)a) = (int)handlePtr;
@@ -345,7 +345,7 @@ internal static unsafe cqv* mlr(cqv* a)
     }
     [System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecurityCritical()]
-internal static unsafe void mls(cqv* a)
+internal static unsafe void PaneRootDestroy(cqv* a)
     {
         global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
         global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
@@ -354,7 +354,7 @@ internal static unsafe void mls(cqv* a)
     }
     [System.Security.SecurityCritical()]
 [System.Diagnostics.DebuggerStepThrough()]
-internal static unsafe cqv* mlt(cqv* a, Pane t)
+internal static unsafe cqv* PaneRootAssign(cqv* a, Pane t)
     {
         global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
         global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
@@ -362,14 +362,14 @@ internal static unsafe cqv* mlt(cqv* a, Pane t)
         return a;
     }
     [System.Security.SecuritySafeCritical()]
-internal static unsafe Pane mlu(cqv* a)
+internal static unsafe Pane PaneRootGet(cqv* a)
     {
         global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
         global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
         return ( (EvnoTec.ZaldeLix.Windows.Pane)(handle.Target));
     }
     [System.Security.SecuritySafeCritical()]
-internal static unsafe Pane mlv(cqv* a)
+internal static unsafe Pane PaneRootArrow(cqv* a)
     {
         global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
         global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;

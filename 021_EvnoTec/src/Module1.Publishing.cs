@@ -12,7 +12,7 @@ using Microsoft.Win32.SafeHandles;
 internal partial class Module1
 {
     [SecuritySafeCritical]
-    internal unsafe static EvnoTec.ZaldeLix.EditorInput.Jig jsu(xi* self)
+    internal unsafe static EvnoTec.ZaldeLix.EditorInput.Jig JigRootGet(xi* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -24,7 +24,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical, DebuggerStepThrough]
-    internal unsafe static xj* jsv(xj* self)
+    internal unsafe static xj* DrawJigRootConstruct(xj* self)
     {
         IntPtr intPtr;
         // The handle is allocated with no target so the native object owns a valid slot before any
@@ -35,7 +35,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecurityCritical]
-    internal unsafe static void jsw(xj* self)
+    internal unsafe static void DrawJigRootDestroy(xj* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -48,7 +48,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecurityCritical]
-    internal unsafe static xj* jsx(xj* self, EvnoTec.ZaldeLix.EditorInput.DrawJig target)
+    internal unsafe static xj* DrawJigRootAssign(xj* self, EvnoTec.ZaldeLix.EditorInput.DrawJig target)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -61,7 +61,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical]
-    internal unsafe static EvnoTec.ZaldeLix.EditorInput.DrawJig jsy(xj* self)
+    internal unsafe static EvnoTec.ZaldeLix.EditorInput.DrawJig DrawJigRootGet(xj* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -388,7 +388,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical, DebuggerStepThrough]
-    internal unsafe static agu* kas(agu* self)
+    internal unsafe static agu* ResultBufferRootConstruct(agu* self)
     {
         IntPtr intPtr;
         intPtr = (IntPtr)GCHandle.Alloc(null);
@@ -397,7 +397,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecurityCritical]
-    internal unsafe static void kat(agu* self)
+    internal unsafe static void ResultBufferRootDestroy(agu* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -408,7 +408,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecurityCritical]
-    internal unsafe static agu* kau(agu* self, EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer target)
+    internal unsafe static agu* ResultBufferRootAssign(agu* self, EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer target)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -419,7 +419,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical]
-    internal unsafe static EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer kav(agu* self)
+    internal unsafe static EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer ResultBufferRootGet(agu* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -429,7 +429,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical]
-    internal unsafe static EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer kaw(agu* self)
+    internal unsafe static EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer ResultBufferRootArrow(agu* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -828,7 +828,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecuritySafeCritical]
-    internal unsafe static avd* kpe(avd* self)
+    internal unsafe static avd* PublisherRootConstruct(avd* self)
     {
         IntPtr intPtr;
         intPtr = (IntPtr)GCHandle.Alloc(null);
@@ -837,7 +837,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecurityCritical]
-    internal unsafe static void kpf(avd* self)
+    internal unsafe static void PublisherRootDestroy(avd* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -848,7 +848,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecurityCritical]
-    internal unsafe static avd* kpg(avd* self, EvnoTec.ZaldeLix.Publishing.Publisher target)
+    internal unsafe static avd* PublisherRootAssign(avd* self, EvnoTec.ZaldeLix.Publishing.Publisher target)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -859,7 +859,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical]
-    internal unsafe static EvnoTec.ZaldeLix.Publishing.Publisher kph(avd* self)
+    internal unsafe static EvnoTec.ZaldeLix.Publishing.Publisher PublisherRootGet(avd* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;

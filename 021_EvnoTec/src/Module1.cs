@@ -264,40 +264,40 @@ internal partial class Module1
         // target means no manager is attached yet or it was detached, so the notification is
         // dropped rather than dereferenced.
         CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
-        if ((DisposableWrapper)jgc((iz*)handle) != null)
+        if ((DisposableWrapper)ManagerRootGet((iz*)handle) != null)
         {
             IntPtr v = new IntPtr((void*)pView);
             // The view is wrapped around the native pointer for the duration of the event, so
             // subscribers see the same view the graphics system passed in.
-            jgd((iz*)handle).FireViewWasCreated(new ViewEventArgs(View.Create(v, false, true)));
+            ManagerRootArrow((iz*)handle).FireViewWasCreated(new ViewEventArgs(View.Create(v, false, true)));
         }
     }
 
     internal static unsafe void jfb(CGsReactorImpl* self, ZcGsView* pView)
     {
         CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
-        if ((DisposableWrapper)jgc((iz*)handle) != null)
+        if ((DisposableWrapper)ManagerRootGet((iz*)handle) != null)
         {
             IntPtr v = new IntPtr((void*)pView);
-            jgd((iz*)handle).FireViewToBeDestroyed(new ViewEventArgs(View.Create(v, false, true)));
+            ManagerRootArrow((iz*)handle).FireViewToBeDestroyed(new ViewEventArgs(View.Create(v, false, true)));
         }
     }
 
     internal static unsafe void jfc(CGsReactorImpl* self, ZcGsClassFactory* pClassFactory)
     {
         CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
-        if ((DisposableWrapper)jgc((iz*)handle) != null)
+        if ((DisposableWrapper)ManagerRootGet((iz*)handle) != null)
         {
-            jgd((iz*)handle).FireGsToBeUnloaded(EventArgs.Empty);
+            ManagerRootArrow((iz*)handle).FireGsToBeUnloaded(EventArgs.Empty);
         }
     }
 
     internal static unsafe void jfd(CGsReactorImpl* self)
     {
         CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
-        if ((DisposableWrapper)jgc((iz*)handle) != null)
+        if ((DisposableWrapper)ManagerRootGet((iz*)handle) != null)
         {
-            jgd((iz*)handle).FireConfigWasModified(EventArgs.Empty);
+            ManagerRootArrow((iz*)handle).FireConfigWasModified(EventArgs.Empty);
         }
     }
 
@@ -420,7 +420,7 @@ internal partial class Module1
     /// attached later through the target setter.
     /// </summary>
     [SecuritySafeCritical, DebuggerStepThrough]
-    internal static unsafe iz* jfz(iz* self)
+    internal static unsafe iz* ManagerRootConstruct(iz* self)
     {
         GCHandle gCHandle = GCHandle.Alloc(null);
         *(int*)self = (int)(IntPtr)gCHandle;
@@ -432,7 +432,7 @@ internal partial class Module1
     /// freed handle.
     /// </summary>
     [SecurityCritical, DebuggerStepThrough]
-    internal static unsafe void jga(iz* self)
+    internal static unsafe void ManagerRootDestroy(iz* self)
     {
         IntPtr intPtr = new IntPtr(*(int*)self);
         GCHandle gCHandle = (GCHandle)intPtr;
@@ -445,7 +445,7 @@ internal partial class Module1
     /// update.
     /// </summary>
     [SecurityCritical, DebuggerStepThrough]
-    internal static unsafe iz* jgb(iz* self, Manager t)
+    internal static unsafe iz* ManagerRootAssign(iz* self, Manager t)
     {
         IntPtr intPtr = new IntPtr(*(int*)self);
         GCHandle gCHandle = (GCHandle)intPtr;
@@ -454,7 +454,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical]
-    internal static unsafe Manager jgc(iz* self)
+    internal static unsafe Manager ManagerRootGet(iz* self)
     {
         IntPtr intPtr = new IntPtr(*(int*)self);
         GCHandle gCHandle = (GCHandle)intPtr;
@@ -462,7 +462,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical]
-    internal static unsafe Manager jgd(iz* self)
+    internal static unsafe Manager ManagerRootArrow(iz* self)
     {
         IntPtr intPtr = new IntPtr(*(int*)self);
         GCHandle gCHandle = (GCHandle)intPtr;

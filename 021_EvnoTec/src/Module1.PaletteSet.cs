@@ -565,7 +565,7 @@ internal static unsafe void nav(dkb* a)
             return (byte)( ( (*(int*)((int)a + 8)) == ( 0 )) ? 1:0)!=0;
 	}
 
-    internal static unsafe void ndn(CApplicationReactorImpl* a) {
+    internal static unsafe void OnQuitAborted(CApplicationReactorImpl* a) {
         // Quit events fire only if the matching bit is set in the reactor flags: 16 for quit
         // aborted and 8 for quit will start. Without a subscriber the flag stays clear and the
         // event is skipped.
@@ -574,13 +574,13 @@ internal static unsafe void nav(dkb* a)
         }
     }
 
-	internal static unsafe void ndo(CApplicationReactorImpl* a) {
+	internal static unsafe void OnQuitWillStart(CApplicationReactorImpl* a) {
             if ((((int)(*(int*)((int)a + 8))) & 8)==8) {
                 Application.FireQuitWillStart(EventArgs.Empty);
             }
 	}
 
-	internal static unsafe void ndp(CApplicationReactorImpl* a, char* varName, int success) {		
+	internal static unsafe void OnSystemVariableChanged(CApplicationReactorImpl* a, char* varName, int success) {		
             // The changed event is raised only while bit 1 is set. A nonzero success value is
             // reported as true and zero as false.
             if ((((int)(*(int*)((int)a + 8))) & 1) == 1) {
@@ -594,7 +594,7 @@ internal static unsafe void nav(dkb* a)
             }            
 	}
 
-    internal static unsafe void ndq(CApplicationReactorImpl* a, char* varName) {
+    internal static unsafe void OnSystemVariableChanging(CApplicationReactorImpl* a, char* varName) {
         // The changing event is gated by bit 2, which is independent of the changed event's bit 1.
         if ((((int)(*(int*)((int)a + 8))) & 2) == 2) {
             Application.FireSystemVariableChanging(new EvnoTec.ZaldeLix.ApplicationServices.SystemVariableChangingEventArgs(new System.String(varName)));

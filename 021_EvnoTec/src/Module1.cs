@@ -258,7 +258,7 @@ internal partial class Module1
         return *(int*)((byte*)self + 12) == 0;
     }
 
-    internal static unsafe void jfa(CGsReactorImpl* self, ZcGsView* pView)
+    internal static unsafe void OnViewWasCreated(CGsReactorImpl* self, ZcGsView* pView)
     {
         // The event manager is reached through a GC handle stored 4 bytes into the reactor; a null
         // target means no manager is attached yet or it was detached, so the notification is
@@ -273,7 +273,7 @@ internal partial class Module1
         }
     }
 
-    internal static unsafe void jfb(CGsReactorImpl* self, ZcGsView* pView)
+    internal static unsafe void OnViewToBeDestroyed(CGsReactorImpl* self, ZcGsView* pView)
     {
         CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
         if ((DisposableWrapper)ManagerRootGet((iz*)handle) != null)
@@ -283,7 +283,7 @@ internal partial class Module1
         }
     }
 
-    internal static unsafe void jfc(CGsReactorImpl* self, ZcGsClassFactory* pClassFactory)
+    internal static unsafe void OnGsToBeUnloaded(CGsReactorImpl* self, ZcGsClassFactory* pClassFactory)
     {
         CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
         if ((DisposableWrapper)ManagerRootGet((iz*)handle) != null)
@@ -292,7 +292,7 @@ internal partial class Module1
         }
     }
 
-    internal static unsafe void jfd(CGsReactorImpl* self)
+    internal static unsafe void OnConfigWasModified(CGsReactorImpl* self)
     {
         CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
         if ((DisposableWrapper)ManagerRootGet((iz*)handle) != null)

@@ -24,11 +24,11 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
         {
         string name = referencedAssembly.GetName().Name;
         AssemblyName[] referencedAssemblies = assembly.GetReferencedAssemblies();
-        for (int num = 0; num < referencedAssemblies.Length; num++)
+        for (int i = 0; i < referencedAssemblies.Length; i++)
         {
             // Compares only simple names, ignoring case. Version, culture and public key token are
             // not compared.
-            if (string.Compare(referencedAssemblies[num].Name, name, true) == 0)
+            if (string.Compare(referencedAssemblies[i].Name, name, true) == 0)
             {
                 return true;
             }

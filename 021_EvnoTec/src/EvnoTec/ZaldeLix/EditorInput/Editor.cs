@@ -89,10 +89,10 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         // The raw block is allocated first and then constructed in place by ReactorConstructor,
         // which also receives this Editor as the target for the callbacks. If construction throws,
-        // flag1 stays false and the finally block frees the unconstructed block, so a failed
+        // constructed stays false and the finally block frees the unconstructed block, so a failed
         // constructor leaves neither a leak nor a dangling m_contextReactor.
         ZcMgInputContextReactor* pTmpReactor = (ZcMgInputContextReactor*)Interop.@new(12);
-        bool flag1 = false;
+        bool constructed = false;
         try
         {
           if (pTmpReactor != null)
@@ -101,19 +101,19 @@ namespace EvnoTec.ZaldeLix.EditorInput
             // removeInputContextEvent can then trust that a non-null m_contextReactor is fully
             // built.
             m_contextReactor = Interop.ReactorConstructor(pTmpReactor, this);
-            flag1 = true;
+            constructed = true;
           }
           else
           {
-            // When the allocation yields null, the field stays null and flag1 is still set, so the
-            // finally block has nothing to free. ReactorAddEvent then receives the null reactor.
+            // When the allocation yields null, the field stays null and constructed is still set, so
+            // the finally block has nothing to free. ReactorAddEvent then receives the null reactor.
             m_contextReactor = null;
-            flag1 = true;
+            constructed = true;
           }
         }
         finally
         {
-          if (!flag1)
+          if (!constructed)
             Interop.delete(pTmpReactor);
         }
       }

@@ -52,13 +52,13 @@ namespace EvnoTec.ZaldeLix.Windows
             }
             remove
             {
-                PalettePersistEventHandler obj2;
+                PalettePersistEventHandler remaining;
                 unsafe
                 {
                     // The remove and the null test read the same new value; the notification is
                     // turned off only when the last Load handler is gone.
-                    obj2 = (m_pLoadEvent = (PalettePersistEventHandler)Delegate.Remove(m_pLoadEvent, value));
-                    if (obj2 == null)
+                    remaining = (m_pLoadEvent = (PalettePersistEventHandler)Delegate.Remove(m_pLoadEvent, value));
+                    if (remaining == null)
                     {
                         PaletteSet.DisableNotification(this.GetImpObj(), 2);
                     }
@@ -83,13 +83,13 @@ namespace EvnoTec.ZaldeLix.Windows
             }
             remove
             {
-                PalettePersistEventHandler obj2;
+                PalettePersistEventHandler remaining;
                 unsafe
                 {
-                    obj2 = (m_pSaveEvent = (PalettePersistEventHandler)Delegate.Remove(m_pSaveEvent, value));
+                    remaining = (m_pSaveEvent = (PalettePersistEventHandler)Delegate.Remove(m_pSaveEvent, value));
                     // Notification 1 stays on while any Saving handler remains, even after the
                     // last Save handler is removed.
-                    if (obj2 == null && m_pSavingEvent == null)
+                    if (remaining == null && m_pSavingEvent == null)
                     {
                         PaletteSet.DisableNotification(this.GetImpObj(), 1);
                     }
@@ -112,11 +112,11 @@ namespace EvnoTec.ZaldeLix.Windows
             }
             remove
             {
-                PaletteSetStateEventHandler obj2;
+                PaletteSetStateEventHandler remaining;
                 unsafe
                 {
-                    obj2 = (m_pStateEvent = (PaletteSetStateEventHandler)Delegate.Remove(m_pStateEvent, value));
-                    if (obj2 == null)
+                    remaining = (m_pStateEvent = (PaletteSetStateEventHandler)Delegate.Remove(m_pStateEvent, value));
+                    if (remaining == null)
                     {
                         PaletteSet.DisableNotification(this.GetImpObj(), 4);
                     }
@@ -139,11 +139,11 @@ namespace EvnoTec.ZaldeLix.Windows
             }
             remove
             {
-                PaletteSetHelpEventHandler obj2;
+                PaletteSetHelpEventHandler remaining;
                 unsafe
                 {
-                    obj2 = (m_pHelpEvent = (PaletteSetHelpEventHandler)Delegate.Remove(m_pHelpEvent, value));
-                    if (obj2 == null)
+                    remaining = (m_pHelpEvent = (PaletteSetHelpEventHandler)Delegate.Remove(m_pHelpEvent, value));
+                    if (remaining == null)
                     {
                         PaletteSet.DisableNotification(this.GetImpObj(), 512);
                     }
@@ -166,11 +166,11 @@ namespace EvnoTec.ZaldeLix.Windows
             }
             remove
             {
-                PaletteActivatedEventHandler obj2;
+                PaletteActivatedEventHandler remaining;
                 unsafe
                 {
-                    obj2 = (m_pPaletteActivatedEvent = (PaletteActivatedEventHandler)Delegate.Remove(m_pPaletteActivatedEvent, value));
-                    if (obj2 == null)
+                    remaining = (m_pPaletteActivatedEvent = (PaletteActivatedEventHandler)Delegate.Remove(m_pPaletteActivatedEvent, value));
+                    if (remaining == null)
                     {
                         PaletteSet.DisableNotification(this.GetImpObj(), 8);
                     }
@@ -193,11 +193,11 @@ namespace EvnoTec.ZaldeLix.Windows
             }
             remove
             {
-                PaletteAddContextMenuEventHandler obj2;
+                PaletteAddContextMenuEventHandler remaining;
                 unsafe
                 {
-                    obj2 = (m_pAddContextMenuEvent = (PaletteAddContextMenuEventHandler)Delegate.Remove(m_pAddContextMenuEvent, value));
-                    if (obj2 == null)
+                    remaining = (m_pAddContextMenuEvent = (PaletteAddContextMenuEventHandler)Delegate.Remove(m_pAddContextMenuEvent, value));
+                    if (remaining == null)
                     {
                         PaletteSet.DisableNotification(this.GetImpObj(), 16);
                     }
@@ -220,11 +220,11 @@ namespace EvnoTec.ZaldeLix.Windows
             }
             remove
             {
-                PaletteSetDestroyEventHandler obj2;
+                PaletteSetDestroyEventHandler remaining;
                 unsafe
                 {
-                    obj2 = (m_pDestroyEvent = (PaletteSetDestroyEventHandler)Delegate.Remove(m_pDestroyEvent, value));
-                    if (obj2 == null)
+                    remaining = (m_pDestroyEvent = (PaletteSetDestroyEventHandler)Delegate.Remove(m_pDestroyEvent, value));
+                    if (remaining == null)
                     {
                         PaletteSet.DisableNotification(this.GetImpObj(), 64);
                     }
@@ -247,11 +247,11 @@ namespace EvnoTec.ZaldeLix.Windows
             }
             remove
             {
-                PaletteSetMoveEventHandler obj2;
+                PaletteSetMoveEventHandler remaining;
                 unsafe
                 {
-                    obj2 = (m_pMovedEvent = (PaletteSetMoveEventHandler)Delegate.Remove(m_pMovedEvent, value));
-                    if (obj2 == null)
+                    remaining = (m_pMovedEvent = (PaletteSetMoveEventHandler)Delegate.Remove(m_pMovedEvent, value));
+                    if (remaining == null)
                     {
                         PaletteSet.DisableNotification(this.GetImpObj(), 256);
                     }
@@ -274,11 +274,11 @@ namespace EvnoTec.ZaldeLix.Windows
             }
             remove
             {
-                PaletteSetShowDockBarEventHandler obj2;
+                PaletteSetShowDockBarEventHandler remaining;
                 unsafe
                 {
-                    obj2 = (m_pShowDockBarEvent = (PaletteSetShowDockBarEventHandler)Delegate.Remove(m_pShowDockBarEvent, value));
-                    if (obj2 == null)
+                    remaining = (m_pShowDockBarEvent = (PaletteSetShowDockBarEventHandler)Delegate.Remove(m_pShowDockBarEvent, value));
+                    if (remaining == null)
                     {
                         PaletteSet.DisableNotification(this.GetImpObj(), 128);
                     }
@@ -317,13 +317,13 @@ namespace EvnoTec.ZaldeLix.Windows
             }
             remove
             {
-                PalettePersistEventHandler obj2;
+                PalettePersistEventHandler remaining;
                 unsafe
                 {
-                    obj2 = (m_pSavingEvent = (PalettePersistEventHandler)Delegate.Remove(m_pSavingEvent, value));
+                    remaining = (m_pSavingEvent = (PalettePersistEventHandler)Delegate.Remove(m_pSavingEvent, value));
                     // Notification 1 is turned off only when both Save and Saving have no handlers
                     // left.
-                    if (m_pSaveEvent == null && obj2 == null)
+                    if (m_pSaveEvent == null && remaining == null)
                     {
                         PaletteSet.DisableNotification(this.GetImpObj(), 1);
                     }
@@ -346,11 +346,11 @@ namespace EvnoTec.ZaldeLix.Windows
             }
             remove
             {
-                PaletteSetSizeEventHandler obj2;
+                PaletteSetSizeEventHandler remaining;
                 unsafe
                 {
-                    obj2 = (m_pSizeEvent = (PaletteSetSizeEventHandler)Delegate.Remove(m_pSizeEvent, value));
-                    if (obj2 == null)
+                    remaining = (m_pSizeEvent = (PaletteSetSizeEventHandler)Delegate.Remove(m_pSizeEvent, value));
+                    if (remaining == null)
                     {
                         PaletteSet.DisableNotification(this.GetImpObj(), 32);
                     }

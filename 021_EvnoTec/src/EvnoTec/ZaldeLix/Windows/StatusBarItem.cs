@@ -44,25 +44,25 @@ namespace EvnoTec.ZaldeLix.Windows
 
         public event EventHandler Deleted;
         [System.Runtime.CompilerServices.SpecialName]
-        protected void raise_Deleted(object value0, EventArgs value1)
+        protected void raise_Deleted(object sender, EventArgs e)
         {
             // The handler is copied into a local first, so a handler removed between the null test
             // and the call does not cause a null call.
             EventHandler handler = Deleted;
             if (handler != null)
             {
-                handler(value0, value1);
+                handler(sender, e);
             }
         }
 
         public event StatusBarMouseDownEventHandler MouseDown;
         [System.Runtime.CompilerServices.SpecialName]
-        protected void raise_MouseDown(object value0, StatusBarMouseDownEventArgs value1)
+        protected void raise_MouseDown(object sender, StatusBarMouseDownEventArgs e)
         {
             StatusBarMouseDownEventHandler handler = MouseDown;
             if (handler != null)
             {
-                handler(value0, value1);
+                handler(sender, e);
             }
         }
 

@@ -41,22 +41,19 @@ internal partial class Module1 {
 	/// is not a counter, so one matching clear undoes any number of sets.
 	/// </summary>
 	internal static unsafe void SetFlag(ZcDnPaletteSet* a, int flag) {
-            int flags = *(int*)((int)a + 728);
-            *(int*)((int)a + 728) = (flags | flag);
+            *(int*)((int)a + 728) |= flag;
 	}
 
         [return: MarshalAsAttribute(UnmanagedType.U1)]
         internal static unsafe bool ClearFlag(ZcDnPaletteSet* a, int flag)  {
             // The flag being cleared is expected to be set already; a debug build asserts on this,
             // and a release build clears it anyway.
-            byte hasFlag = (byte)(( ( ((int)(*(int*)((int)a + 728))) & flag) == flag ) ? 1:0);
-            System.Diagnostics.Debug.Assert( hasFlag != 0);
-            int flags = *(int*)((int)a + 728);
-            *(int*)((int)a + 728) = (flags & ~flag);
+            System.Diagnostics.Debug.Assert((*(int*)((int)a + 728) & flag) == flag);
+            *(int*)((int)a + 728) &= ~flag;
             // Returns true only when no flags remain after clearing, so the caller can tell that
             // the last holder released its flag. For example, flags 0b0110 with flag 0b0010 leaves
             // 0b0100 and returns false.
-            return (byte)( ( (*(int*)((int)a + 728)) == ( 0 )) ? 1:0)!=0;
+            return *(int*)((int)a + 728) == 0;
 	}
 
         internal static unsafe int min(ZcDnPaletteSet* a, IUnknown* pUnk)  {
@@ -152,13 +149,8 @@ internal partial class Module1 {
         }
 
 	internal static unsafe int mjc(ZcDnPaletteSet* a, uint wparam, uint lparam)  {
-	    int show = 0;
             // Any nonzero wParam means show, and zero means hide. The message always returns 0.
-            if ( wparam!=0U) {
-                show = 1;
-            }
-            bool b = show!=0;
-            PaletteSetRootGet((cmg*)((int)a + 724)).FireShowDockBar(b);
+            PaletteSetRootGet((cmg*)((int)a + 724)).FireShowDockBar(wparam != 0U);
             return 0;
 	}
 
@@ -192,7 +184,7 @@ internal static unsafe cos* MenuItemsRootConstruct(cos* a)
 [System.Diagnostics.DebuggerStepThrough()]
 internal static unsafe void MenuItemsRootDestroy(cos* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             // After Free the slot is zeroed so later reads see 0 rather than a dangling handle
             // value. Converting a zero slot back to a GCHandle throws, so getters must not run
@@ -204,17 +196,17 @@ internal static unsafe void MenuItemsRootDestroy(cos* a)
 [System.Diagnostics.DebuggerStepThrough()]
 internal static unsafe cos* MenuItemsRootAssign(cos* a, List<MenuItem> t)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             // Retargets the existing handle instead of allocating a new one, so the slot value
             // stays the same and only the referenced object changes.
-            handle.Target = ( (global::System.Object)(t));
+            handle.Target = t;
             return a;
         }
         [System.Security.SecuritySafeCritical()]
 internal static unsafe List<MenuItem> MenuItemsRootGet(cos* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             // Returns null if no target has been assigned since allocation, because the handle was
             // created with a null target.
@@ -223,7 +215,7 @@ internal static unsafe List<MenuItem> MenuItemsRootGet(cos* a)
         [System.Security.SecuritySafeCritical()]
 internal static unsafe List<MenuItem> MenuItemsRootArrow(cos* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             return ( (global::System.Collections.Generic.List<EvnoTec.ZaldeLix.Windows.MenuItem>)(handle.Target));
         }
@@ -240,7 +232,7 @@ internal static unsafe cot* IntListRootConstruct(cot* a)
 [System.Security.SecurityCritical()]
 internal static unsafe void IntListRootDestroy(cot* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             handle.Free();
             *( (int*)a) = 0;
@@ -249,22 +241,22 @@ internal static unsafe void IntListRootDestroy(cot* a)
 [System.Security.SecurityCritical()]
 internal static unsafe cot* IntListRootAssign(cot* a, List<int> t)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
-            handle.Target = ( (global::System.Object)(t));
+            handle.Target = t;
             return a;
         }
         [System.Security.SecuritySafeCritical()]
 internal static unsafe List<int> IntListRootGet(cot* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             return ( (global::System.Collections.Generic.List<System.Int32>)(handle.Target));
         }
         [System.Security.SecuritySafeCritical()]
 internal static unsafe List<int> IntListRootArrow(cot* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             return ( (global::System.Collections.Generic.List<System.Int32>)(handle.Target));
         }
@@ -281,7 +273,7 @@ internal static unsafe cmg* PaletteSetRootConstruct(cmg* a)
 [System.Security.SecurityCritical()]
 internal static unsafe void PaletteSetRootDestroy(cmg* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             handle.Free();
             *( (int*)a) = 0;
@@ -290,15 +282,15 @@ internal static unsafe void PaletteSetRootDestroy(cmg* a)
 [System.Security.SecurityCritical()]
 internal static unsafe cmg* PaletteSetRootAssign(cmg* a, PaletteSet t)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
-            handle.Target = ( (global::System.Object)(t));
+            handle.Target = t;
             return a;
         }
         [System.Security.SecuritySafeCritical()]
 internal static unsafe PaletteSet PaletteSetRootGet(cmg* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             // Every palette-set callback above goes through this getter. The handle slot must hold
             // a live PaletteSet before native events arrive, or the call dereferences null.
@@ -347,7 +339,7 @@ internal static unsafe cqv* PaneRootConstruct(cqv* a)
 [System.Security.SecurityCritical()]
 internal static unsafe void PaneRootDestroy(cqv* a)
     {
-        global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+        global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
         global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
         handle.Free();
         *( (int*)a) = 0;
@@ -356,22 +348,22 @@ internal static unsafe void PaneRootDestroy(cqv* a)
 [System.Diagnostics.DebuggerStepThrough()]
 internal static unsafe cqv* PaneRootAssign(cqv* a, Pane t)
     {
-        global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+        global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
         global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
-        handle.Target = ( (global::System.Object)(t));
+        handle.Target = t;
         return a;
     }
     [System.Security.SecuritySafeCritical()]
 internal static unsafe Pane PaneRootGet(cqv* a)
     {
-        global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+        global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
         global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
         return ( (EvnoTec.ZaldeLix.Windows.Pane)(handle.Target));
     }
     [System.Security.SecuritySafeCritical()]
 internal static unsafe Pane PaneRootArrow(cqv* a)
     {
-        global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+        global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
         global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
         return ( (EvnoTec.ZaldeLix.Windows.Pane)(handle.Target));
     }
@@ -460,7 +452,7 @@ internal static unsafe Pane PaneRootArrow(cqv* a)
 	[System.Runtime.CompilerServices.SpecialName()]
 internal static unsafe dkb* nau(dkb* a, dkb* r)
 {
-            global::System.IntPtr sourcePtr = new global::System.IntPtr((int)(*( (int*)r)));
+            global::System.IntPtr sourcePtr = new global::System.IntPtr(*( (int*)r));
             global::System.Runtime.InteropServices.GCHandle source = (global::System.Runtime.InteropServices.GCHandle)sourcePtr;
 		// Copy construction allocates a new, independent handle to the same target. Each copy owns
 		// its handle and must free it separately, and freeing one copy leaves the other valid.
@@ -473,7 +465,7 @@ internal static unsafe dkb* nau(dkb* a, dkb* r)
 [System.Security.SecurityCritical()]
 internal static unsafe void nav(dkb* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             handle.Free();
             *( (int*)a) = 0;
@@ -552,17 +544,15 @@ internal static unsafe void nav(dkb* a)
 	}
 
 	internal static unsafe void SetFlag(CApplicationReactorImpl* a, int flag) {
-            int flags = *(int*)((int)a + 8);
-            *(int*)((int)a + 8) = (flags | flag);
+            *(int*)((int)a + 8) |= flag;
 	}
 
         [return: MarshalAsAttribute(UnmanagedType.U1)]
         internal static unsafe bool ClearFlag(CApplicationReactorImpl* a, int flag)  {
-            int flags = *(int*)((int)a + 8);
-            *(int*)((int)a + 8) = (flags & ~flag);
+            *(int*)((int)a + 8) &= ~flag;
             // Returns true once every reactor flag is clear, which lets the caller detect that the
             // last subscription is gone.
-            return (byte)( ( (*(int*)((int)a + 8)) == ( 0 )) ? 1:0)!=0;
+            return *(int*)((int)a + 8) == 0;
 	}
 
     internal static unsafe void OnQuitAborted(CApplicationReactorImpl* a) {
@@ -575,7 +565,7 @@ internal static unsafe void nav(dkb* a)
     }
 
 	internal static unsafe void OnQuitWillStart(CApplicationReactorImpl* a) {
-            if ((((int)(*(int*)((int)a + 8))) & 8)==8) {
+            if ((*(int*)((int)a + 8) & 8) == 8) {
                 Application.FireQuitWillStart(EventArgs.Empty);
             }
 	}
@@ -583,20 +573,14 @@ internal static unsafe void nav(dkb* a)
 	internal static unsafe void OnSystemVariableChanged(CApplicationReactorImpl* a, char* varName, int success) {		
             // The changed event is raised only while bit 1 is set. A nonzero success value is
             // reported as true and zero as false.
-            if ((((int)(*(int*)((int)a + 8))) & 1) == 1) {
-                byte changed = 0;
-                if ( (byte)( ( success == 0 ) ? 0:1)!=0) {
-                    changed = 1;
-                }
-                byte b = changed;
-                 
-                Application.FireSystemVariableChanged( new EvnoTec.ZaldeLix.ApplicationServices.SystemVariableChangedEventArgs(b != 0, new System.String(varName)));
+            if ((*(int*)((int)a + 8) & 1) == 1) {
+                Application.FireSystemVariableChanged( new EvnoTec.ZaldeLix.ApplicationServices.SystemVariableChangedEventArgs(success != 0, new System.String(varName)));
             }            
 	}
 
     internal static unsafe void OnSystemVariableChanging(CApplicationReactorImpl* a, char* varName) {
         // The changing event is gated by bit 2, which is independent of the changed event's bit 1.
-        if ((((int)(*(int*)((int)a + 8))) & 2) == 2) {
+        if ((*(int*)((int)a + 8) & 2) == 2) {
             Application.FireSystemVariableChanging(new EvnoTec.ZaldeLix.ApplicationServices.SystemVariableChangingEventArgs(new System.String(varName)));
         }
     }

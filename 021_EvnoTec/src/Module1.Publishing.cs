@@ -379,7 +379,7 @@ internal partial class Module1
         *(int*)(((sbyte*)self) + 4) = 0;
         // Bit 0 of flags selects whether this call also frees the memory; without it, the object
         // is only destroyed in place.
-        if (((uint)flags & 1u) == 0u)
+        if ((flags & 1u) == 0u)
         {
             return self;
         }
@@ -780,7 +780,7 @@ internal partial class Module1
     {
         kpj(self);
         // Cleanup always runs; the memory is deleted only when bit 0 of flags is set.
-        if (((uint)flags & 1u) == 0u)
+        if ((flags & 1u) == 0u)
         {
             return self;
         }

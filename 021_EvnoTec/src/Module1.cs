@@ -263,41 +263,41 @@ internal partial class Module1
         // The event manager is reached through a GC handle stored 4 bytes into the reactor; a null
         // target means no manager is attached yet or it was detached, so the notification is
         // dropped rather than dereferenced.
-        CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
-        if ((DisposableWrapper)ManagerRootGet((iz*)handle) != null)
+        iz* handle = (iz*)((byte*)self + 4);
+        if ((DisposableWrapper)ManagerRootGet(handle) != null)
         {
-            IntPtr v = new IntPtr((void*)pView);
+            IntPtr v = new IntPtr(pView);
             // The view is wrapped around the native pointer for the duration of the event, so
             // subscribers see the same view the graphics system passed in.
-            ManagerRootArrow((iz*)handle).FireViewWasCreated(new ViewEventArgs(View.Create(v, false, true)));
+            ManagerRootArrow(handle).FireViewWasCreated(new ViewEventArgs(View.Create(v, false, true)));
         }
     }
 
     internal static unsafe void OnViewToBeDestroyed(CGsReactorImpl* self, ZcGsView* pView)
     {
-        CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
-        if ((DisposableWrapper)ManagerRootGet((iz*)handle) != null)
+        iz* handle = (iz*)((byte*)self + 4);
+        if ((DisposableWrapper)ManagerRootGet(handle) != null)
         {
-            IntPtr v = new IntPtr((void*)pView);
-            ManagerRootArrow((iz*)handle).FireViewToBeDestroyed(new ViewEventArgs(View.Create(v, false, true)));
+            IntPtr v = new IntPtr(pView);
+            ManagerRootArrow(handle).FireViewToBeDestroyed(new ViewEventArgs(View.Create(v, false, true)));
         }
     }
 
     internal static unsafe void OnGsToBeUnloaded(CGsReactorImpl* self, ZcGsClassFactory* pClassFactory)
     {
-        CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
-        if ((DisposableWrapper)ManagerRootGet((iz*)handle) != null)
+        iz* handle = (iz*)((byte*)self + 4);
+        if ((DisposableWrapper)ManagerRootGet(handle) != null)
         {
-            ManagerRootArrow((iz*)handle).FireGsToBeUnloaded(EventArgs.Empty);
+            ManagerRootArrow(handle).FireGsToBeUnloaded(EventArgs.Empty);
         }
     }
 
     internal static unsafe void OnConfigWasModified(CGsReactorImpl* self)
     {
-        CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
-        if ((DisposableWrapper)ManagerRootGet((iz*)handle) != null)
+        iz* handle = (iz*)((byte*)self + 4);
+        if ((DisposableWrapper)ManagerRootGet(handle) != null)
         {
-            ManagerRootArrow((iz*)handle).FireConfigWasModified(EventArgs.Empty);
+            ManagerRootArrow(handle).FireConfigWasModified(EventArgs.Empty);
         }
     }
 

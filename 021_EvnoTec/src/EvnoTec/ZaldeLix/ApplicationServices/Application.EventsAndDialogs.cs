@@ -382,8 +382,8 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                 {
                     // No Icon was set, use the application's icon
                     var hIcon = Module1.ZcUiGetAppIcon(0, false);
-                    var helper10 = new WindowInteropHelper(win);
-                    System.IntPtr wndPtr = helper10.Handle;
+                    var helper = new WindowInteropHelper(win);
+                    System.IntPtr wndPtr = helper.Handle;
                     var hWnd = (void*)wndPtr;
                     var ret = Module1.SendMessageW((HWND__*)hWnd, 0x0080 /* WM_SETICON */, 0 /* Using ICON_SMALL */, hIcon);
                 }

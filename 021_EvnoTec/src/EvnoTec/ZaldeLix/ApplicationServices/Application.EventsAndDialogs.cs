@@ -311,8 +311,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                 IConfigurationSection section = UserConfigurationManager.OpenDialogSection(form);
                 try
                 {
-                    var size = form.Bounds;
-                    section.WriteProperty("Bounds", size);
+                    section.WriteProperty("Bounds", form.Bounds);
                 }
                 finally
                 {
@@ -347,8 +346,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                             if (form.FormBorderStyle != FormBorderStyle.Sizable && form.FormBorderStyle != FormBorderStyle.SizableToolWindow)
                             {
                                 // Scenario of MessageBox-like dialogs with fixed size
-                                System.Drawing.Point p = r.Location;
-                                form.Location = p;
+                                form.Location = r.Location;
                             }
                             else
                             {
@@ -383,9 +381,8 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                     // No Icon was set, use the application's icon
                     var hIcon = Module1.ZcUiGetAppIcon(0, false);
                     var helper = new WindowInteropHelper(win);
-                    System.IntPtr wndPtr = helper.Handle;
-                    var hWnd = (void*)wndPtr;
-                    var ret = Module1.SendMessageW((HWND__*)hWnd, 0x0080 /* WM_SETICON */, 0 /* Using ICON_SMALL */, hIcon);
+                    var hWnd = (HWND__*)helper.Handle.ToPointer();
+                    Module1.SendMessageW(hWnd, 0x0080 /* WM_SETICON */, 0 /* Using ICON_SMALL */, hIcon);
                 }
             }
         }

@@ -13,8 +13,7 @@ namespace EvnoTec.ZaldeLix.PlottingServices
     {
         internal unsafe ZcPlDSDEntry* GetImpObj()
         {
-            IntPtr intPtr = this.UnmanagedObject;
-            return (ZcPlDSDEntry*)(intPtr.ToPointer());
+            return (ZcPlDSDEntry*)this.UnmanagedObject.ToPointer();
         }
 
         /// <summary>

@@ -110,8 +110,7 @@ namespace EvnoTec.ZaldeLix.PlottingServices
 
         internal unsafe AcPlDSDEntryCollection* GetImpObj()
         {
-            IntPtr intPtr = this.UnmanagedObject;
-            return (AcPlDSDEntryCollection*)(intPtr.ToPointer());
+            return (AcPlDSDEntryCollection*)this.UnmanagedObject.ToPointer();
         }
 
         /// <summary>

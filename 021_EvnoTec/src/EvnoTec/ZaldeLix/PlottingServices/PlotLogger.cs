@@ -17,8 +17,7 @@ namespace EvnoTec.ZaldeLix.PlottingServices
         /// </summary>
         internal unsafe ZcPlPlotLogger* GetImpObj()
         {
-            IntPtr intPtr = this.UnmanagedObject;
-            return (ZcPlPlotLogger*)(intPtr.ToPointer());
+            return (ZcPlPlotLogger*)this.UnmanagedObject.ToPointer();
         }
 
         internal PlotLogger(IntPtr unmanagedPointer, [MarshalAs(UnmanagedType.U1)]bool autoDelete)
@@ -77,8 +76,7 @@ namespace EvnoTec.ZaldeLix.PlottingServices
 
         internal unsafe ZcPlObject* GetImpObj()
         {
-            IntPtr intPtr = this.UnmanagedObject;
-            return (ZcPlObject*)(intPtr.ToPointer());
+            return (ZcPlObject*)this.UnmanagedObject.ToPointer();
         }
     }
 }

@@ -477,49 +477,49 @@ internal partial class Module1
     {
     }
 
-    internal unsafe static ZcString* kct(ZcMg3dDwfNavigationTreeNode* self)
+    internal unsafe static ZcString* GetNavNodeName(ZcMg3dDwfNavigationTreeNode* self)
     {
         return (ZcString*)(((sbyte*)self) + 4);
     }
 
-    internal unsafe static ait* kcu(ZcMg3dDwfNavigationTreeNode* self)
+    internal unsafe static ait* GetNavNodeKeys(ZcMg3dDwfNavigationTreeNode* self)
     {
         return (ait*)(((sbyte*)self) + 16);
     }
 
-    internal unsafe static void kcv(ZcMg3dDwfNavigationTreeNode* self, ait* keys)
+    internal unsafe static void SetNavNodeKeys(ZcMg3dDwfNavigationTreeNode* self, ait* keys)
     {
         kdh((ait*)(((sbyte*)self) + 16), keys);
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal unsafe static bool kcx(ZcMg3dDwfNavigationTreeNode* self)
+    internal unsafe static bool GetNavNodeIsGroup(ZcMg3dDwfNavigationTreeNode* self)
     {
         return *(sbyte*)(((sbyte*)self) + 12) != 0;
     }
 
-    internal unsafe static aiu* kcy(ZcMg3dDwfNavigationTreeNode* self)
+    internal unsafe static aiu* GetNavNodeChildren(ZcMg3dDwfNavigationTreeNode* self)
     {
         return (aiu*)(((sbyte*)self) + 32);
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal unsafe static bool kcz(ZcMg3dDwfNavigationTreeNode* self)
+    internal unsafe static bool GetNavNodeIsBlock(ZcMg3dDwfNavigationTreeNode* self)
     {
         return *(sbyte*)(((sbyte*)self) + 13) != 0;
     }
 
-    internal unsafe static void kdc(ZcMg3dDwfNavigationTreeNode* self, ZcString* name)
+    internal unsafe static void SetNavNodeName(ZcMg3dDwfNavigationTreeNode* self, ZcString* name)
     {
         pnn((ZcString*)(((sbyte*)self) + 4), name);
     }
 
-    internal unsafe static void kdd(ZcMg3dDwfNavigationTreeNode* self, [MarshalAs(UnmanagedType.U1)] bool bIsGroup)
+    internal unsafe static void SetNavNodeIsGroup(ZcMg3dDwfNavigationTreeNode* self, [MarshalAs(UnmanagedType.U1)] bool bIsGroup)
     {
         *(bool*)(((sbyte*)self) + 12) = bIsGroup;
     }
 
-    internal unsafe static void kde(ZcMg3dDwfNavigationTreeNode* self, [MarshalAs(UnmanagedType.U1)] bool bIsBlock)
+    internal unsafe static void SetNavNodeIsBlock(ZcMg3dDwfNavigationTreeNode* self, [MarshalAs(UnmanagedType.U1)] bool bIsBlock)
     {
         *(bool*)(((sbyte*)self) + 13) = bIsBlock;
     }

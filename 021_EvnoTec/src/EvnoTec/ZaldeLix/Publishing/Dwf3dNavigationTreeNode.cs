@@ -32,7 +32,7 @@ namespace EvnoTec.ZaldeLix.Publishing
         if (pImp == null)
           throw new System.InvalidOperationException();
         // This is write-only. The flag is passed straight to the native node.
-        Module1.kde(pImp, value);
+        Module1.SetNavNodeIsBlock(pImp, value);
       }
     }
 
@@ -44,7 +44,7 @@ namespace EvnoTec.ZaldeLix.Publishing
         // Writing through a node with no native object throws InvalidOperationException.
         if (pImp == null)
           throw new System.InvalidOperationException();
-        Module1.kdd(pImp, value);
+        Module1.SetNavNodeIsGroup(pImp, value);
       }
     }
   }

@@ -70,13 +70,13 @@ internal partial class Module1
         return (EvnoTec.ZaldeLix.EditorInput.DrawJig)gCHandle.Target;
     }
 
-    internal unsafe static ZcDbDimData** jsz(xf* self, int index)
+    internal unsafe static ZcDbDimData** GetDimDataAt(xf* self, int index)
     {
         // Elements are 4-byte pointers; for example, index 3 is 12 bytes past the buffer base.
         return (ZcDbDimData**)(index * 4 + *(int*)self);
     }
 
-    internal unsafe static int jta(xf* self)
+    internal unsafe static int GetDimDataCount(xf* self)
     {
         return *(int*)(((sbyte*)self) + 8);
     }
@@ -338,12 +338,12 @@ internal partial class Module1
         }
     }
 
-    internal unsafe static ZcDbObjectId* jzb(kc* self, int index)
+    internal unsafe static ZcDbObjectId* GetObjectIdAt(kc* self, int index)
     {
         return (ZcDbObjectId*)(index * 4 + *(int*)self);
     }
 
-    internal unsafe static int jzc(kc* self)
+    internal unsafe static int GetObjectIdCount(kc* self)
     {
         return *(int*)(((sbyte*)self) + 8);
     }
@@ -438,18 +438,18 @@ internal partial class Module1
         return (EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer)gCHandle.Target;
     }
 
-    internal unsafe static ZcDbObjectId* pyp(kc* self, int index)
+    internal unsafe static ZcDbObjectId* GetObjectIdAtConst(kc* self, int index)
     {
         return (ZcDbObjectId*)(index * 4 + *(int*)self);
     }
 
-    internal unsafe static ZcDbFullSubentPath* kaz(ub* self, int index)
+    internal unsafe static ZcDbFullSubentPath* GetFullSubentPathAt(ub* self, int index)
     {
         // Each full subentity path takes 28 bytes, so index 2 starts 56 bytes past the base.
         return (ZcDbFullSubentPath*)(index * 28 + *(int*)self);
     }
 
-    internal unsafe static int kba(ub* self)
+    internal unsafe static int GetFullSubentPathCount(ub* self)
     {
         return *(int*)(((sbyte*)self) + 8);
     }
@@ -524,7 +524,7 @@ internal partial class Module1
         *(bool*)(((sbyte*)self) + 13) = bIsBlock;
     }
 
-    internal unsafe static ait* kdf(ait* self, int initPhysicalLength, int initGrowLength)
+    internal unsafe static ait* InitIntArray(ait* self, int initPhysicalLength, int initGrowLength)
     {
         *(int*)self = 0;
         *(int*)(((sbyte*)self) + 4) = initPhysicalLength;
@@ -551,7 +551,7 @@ internal partial class Module1
         return self;
     }
 
-    internal unsafe static void kdg(ait* self)
+    internal unsafe static void FreeIntArray(ait* self)
     {
         uint num2 = (uint)(*(int*)self);
         if (num2 != 0)
@@ -561,12 +561,12 @@ internal partial class Module1
         }
     }
 
-    internal unsafe static int* kdi(ait* self, int index)
+    internal unsafe static int* GetIntAt(ait* self, int index)
     {
         return (int*)(index * 4 + *(int*)self);
     }
 
-    internal unsafe static int kdj(ait* self, int* value)
+    internal unsafe static int AddInt(ait* self, int* value)
     {
         // Appending inserts at the current logical length, so the new index is the updated length
         // minus one; for example, three elements give index 3.
@@ -574,12 +574,12 @@ internal partial class Module1
         return *(int*)(((sbyte*)self) + 8) - 1;
     }
 
-    internal unsafe static int kdk(ait* self)
+    internal unsafe static int GetIntCount(ait* self)
     {
         return *(int*)(((sbyte*)self) + 8);
     }
 
-    internal unsafe static aiu* kdl(aiu* self, int initPhysicalLength, int initGrowLength)
+    internal unsafe static aiu* InitNavNodeArray(aiu* self, int initPhysicalLength, int initGrowLength)
     {
         *(int*)self = 0;
         *(int*)(((sbyte*)self) + 4) = initPhysicalLength;
@@ -602,7 +602,7 @@ internal partial class Module1
         return self;
     }
 
-    internal unsafe static void kdm(aiu* self)
+    internal unsafe static void FreeNavNodeArray(aiu* self)
     {
         uint num = (uint)(*(int*)self);
         if (num != 0)
@@ -612,23 +612,23 @@ internal partial class Module1
         }
     }
 
-    internal unsafe static Zc3dDwfNavTreeNode** kdn(aiu* self, int index)
+    internal unsafe static Zc3dDwfNavTreeNode** GetNavNodeAt(aiu* self, int index)
     {
         return (Zc3dDwfNavTreeNode**)(index * 4 + *(int*)self);
     }
 
-    internal unsafe static Zc3dDwfNavTreeNode** pyq(aiu* self, int index)
+    internal unsafe static Zc3dDwfNavTreeNode** GetNavNodeAtConst(aiu* self, int index)
     {
         return (Zc3dDwfNavTreeNode**)(index * 4 + *(int*)self);
     }
 
-    internal unsafe static int kdo(aiu* self, Zc3dDwfNavTreeNode** value)
+    internal unsafe static int AddNavNode(aiu* self, Zc3dDwfNavTreeNode** value)
     {
         kdu(self, *(int*)(((sbyte*)self) + 8), value);
         return *(int*)(((sbyte*)self) + 8) - 1;
     }
 
-    internal unsafe static aiu* kdp(aiu* self, int index)
+    internal unsafe static aiu* RemoveNavNodeAt(aiu* self, int index)
     {
         Zc3dDwfNavTreeNode** ptr;
         int num;
@@ -662,13 +662,13 @@ internal partial class Module1
         return self;
     }
 
-    internal unsafe static int kdq(aiu* self)
+    internal unsafe static int GetNavNodeCount(aiu* self)
     {
         return *(int*)(((sbyte*)self) + 8);
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal unsafe static bool kdv(aiu* self)
+    internal unsafe static bool IsNavNodeArrayEmpty(aiu* self)
     {
         return *(int*)(((sbyte*)self) + 8) == 0;
     }

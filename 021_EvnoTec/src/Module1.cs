@@ -241,7 +241,7 @@ internal partial class Module1
     /// <summary>
     /// Adds the given bits to the flag word at offset 12. Bits already set stay set.
     /// </summary>
-    internal static unsafe void jey(CGsReactorImpl* self, int flag)
+    internal static unsafe void SetFlag(CGsReactorImpl* self, int flag)
     {
         *(int*)((byte*)self + 12) = *(int*)((byte*)self + 12) | flag;
         return;
@@ -252,52 +252,52 @@ internal partial class Module1
     /// the last registration is gone.
     /// </summary>
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool jez(CGsReactorImpl* self, int flag)
+    internal static unsafe bool ClearFlag(CGsReactorImpl* self, int flag)
     {
         *(int*)((byte*)self + 12) = *(int*)((byte*)self + 12) & ~flag;
         return *(int*)((byte*)self + 12) == 0;
     }
 
-    internal static unsafe void jfa(CGsReactorImpl* self, ZcGsView* pView)
+    internal static unsafe void OnViewWasCreated(CGsReactorImpl* self, ZcGsView* pView)
     {
         // The event manager is reached through a GC handle stored 4 bytes into the reactor; a null
         // target means no manager is attached yet or it was detached, so the notification is
         // dropped rather than dereferenced.
-        CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
-        if ((DisposableWrapper)jgc((iz*)handle) != null)
+        iz* handle = (iz*)((byte*)self + 4);
+        if ((DisposableWrapper)ManagerRootGet(handle) != null)
         {
-            IntPtr v = new IntPtr((void*)pView);
+            IntPtr v = new IntPtr(pView);
             // The view is wrapped around the native pointer for the duration of the event, so
             // subscribers see the same view the graphics system passed in.
-            jgd((iz*)handle).FireViewWasCreated(new ViewEventArgs(View.Create(v, false, true)));
+            ManagerRootArrow(handle).FireViewWasCreated(new ViewEventArgs(View.Create(v, false, true)));
         }
     }
 
-    internal static unsafe void jfb(CGsReactorImpl* self, ZcGsView* pView)
+    internal static unsafe void OnViewToBeDestroyed(CGsReactorImpl* self, ZcGsView* pView)
     {
-        CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
-        if ((DisposableWrapper)jgc((iz*)handle) != null)
+        iz* handle = (iz*)((byte*)self + 4);
+        if ((DisposableWrapper)ManagerRootGet(handle) != null)
         {
-            IntPtr v = new IntPtr((void*)pView);
-            jgd((iz*)handle).FireViewToBeDestroyed(new ViewEventArgs(View.Create(v, false, true)));
+            IntPtr v = new IntPtr(pView);
+            ManagerRootArrow(handle).FireViewToBeDestroyed(new ViewEventArgs(View.Create(v, false, true)));
         }
     }
 
-    internal static unsafe void jfc(CGsReactorImpl* self, ZcGsClassFactory* pClassFactory)
+    internal static unsafe void OnGsToBeUnloaded(CGsReactorImpl* self, ZcGsClassFactory* pClassFactory)
     {
-        CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
-        if ((DisposableWrapper)jgc((iz*)handle) != null)
+        iz* handle = (iz*)((byte*)self + 4);
+        if ((DisposableWrapper)ManagerRootGet(handle) != null)
         {
-            jgd((iz*)handle).FireGsToBeUnloaded(EventArgs.Empty);
+            ManagerRootArrow(handle).FireGsToBeUnloaded(EventArgs.Empty);
         }
     }
 
-    internal static unsafe void jfd(CGsReactorImpl* self)
+    internal static unsafe void OnConfigWasModified(CGsReactorImpl* self)
     {
-        CGsReactorImpl* handle = (CGsReactorImpl*)((byte*)self + 4);
-        if ((DisposableWrapper)jgc((iz*)handle) != null)
+        iz* handle = (iz*)((byte*)self + 4);
+        if ((DisposableWrapper)ManagerRootGet(handle) != null)
         {
-            jgd((iz*)handle).FireConfigWasModified(EventArgs.Empty);
+            ManagerRootArrow(handle).FireConfigWasModified(EventArgs.Empty);
         }
     }
 
@@ -420,7 +420,7 @@ internal partial class Module1
     /// attached later through the target setter.
     /// </summary>
     [SecuritySafeCritical, DebuggerStepThrough]
-    internal static unsafe iz* jfz(iz* self)
+    internal static unsafe iz* ManagerRootConstruct(iz* self)
     {
         GCHandle gCHandle = GCHandle.Alloc(null);
         *(int*)self = (int)(IntPtr)gCHandle;
@@ -432,7 +432,7 @@ internal partial class Module1
     /// freed handle.
     /// </summary>
     [SecurityCritical, DebuggerStepThrough]
-    internal static unsafe void jga(iz* self)
+    internal static unsafe void ManagerRootDestroy(iz* self)
     {
         IntPtr intPtr = new IntPtr(*(int*)self);
         GCHandle gCHandle = (GCHandle)intPtr;
@@ -445,7 +445,7 @@ internal partial class Module1
     /// update.
     /// </summary>
     [SecurityCritical, DebuggerStepThrough]
-    internal static unsafe iz* jgb(iz* self, Manager t)
+    internal static unsafe iz* ManagerRootAssign(iz* self, Manager t)
     {
         IntPtr intPtr = new IntPtr(*(int*)self);
         GCHandle gCHandle = (GCHandle)intPtr;
@@ -454,7 +454,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical]
-    internal static unsafe Manager jgc(iz* self)
+    internal static unsafe Manager ManagerRootGet(iz* self)
     {
         IntPtr intPtr = new IntPtr(*(int*)self);
         GCHandle gCHandle = (GCHandle)intPtr;
@@ -462,7 +462,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical]
-    internal static unsafe Manager jgd(iz* self)
+    internal static unsafe Manager ManagerRootArrow(iz* self)
     {
         IntPtr intPtr = new IntPtr(*(int*)self);
         GCHandle gCHandle = (GCHandle)intPtr;

@@ -311,8 +311,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                 IConfigurationSection section = UserConfigurationManager.OpenDialogSection(form);
                 try
                 {
-                    var size = form.Bounds;
-                    section.WriteProperty("Bounds", size);
+                    section.WriteProperty("Bounds", form.Bounds);
                 }
                 finally
                 {
@@ -347,8 +346,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                             if (form.FormBorderStyle != FormBorderStyle.Sizable && form.FormBorderStyle != FormBorderStyle.SizableToolWindow)
                             {
                                 // Scenario of MessageBox-like dialogs with fixed size
-                                System.Drawing.Point p = r.Location;
-                                form.Location = p;
+                                form.Location = r.Location;
                             }
                             else
                             {
@@ -382,10 +380,9 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                 {
                     // No Icon was set, use the application's icon
                     var hIcon = Module1.ZcUiGetAppIcon(0, false);
-                    var helper10 = new WindowInteropHelper(win);
-                    System.IntPtr wndPtr = helper10.Handle;
-                    var hWnd = (void*)wndPtr;
-                    var ret = Module1.SendMessageW((HWND__*)hWnd, 0x0080 /* WM_SETICON */, 0 /* Using ICON_SMALL */, hIcon);
+                    var helper = new WindowInteropHelper(win);
+                    var hWnd = (HWND__*)helper.Handle.ToPointer();
+                    Module1.SendMessageW(hWnd, 0x0080 /* WM_SETICON */, 0 /* Using ICON_SMALL */, hIcon);
                 }
             }
         }
@@ -506,7 +503,7 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                     throw;
                 }
             }
-            Module1.ndl(m_appReactor, flag);
+            Module1.SetFlag(m_appReactor, flag);
         }
 
         /// <summary>
@@ -606,10 +603,10 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                 // A WinForms owner is attached through Form.Owner. Any other IWin32Window, or
                 // null, goes through GetSafeOwner, so a null owner falls back to the main window
                 // or its active popup.
-                Form sourcWinForm = owner as Form;
-                if (sourcWinForm != null)
+                Form ownerForm = owner as Form;
+                if (ownerForm != null)
                 {
-                    formToShow.Owner = sourcWinForm;
+                    formToShow.Owner = ownerForm;
                 }
                 else
                 {
@@ -635,8 +632,8 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
                 // Every modeless form gets the application icon, replacing any icon the caller
                 // set.
                 HICON__* hIcon = Module1.ZcUiGetAppIcon(0, false);
-                IntPtr undefinedType = new IntPtr(hIcon);
-                icon = System.Drawing.Icon.FromHandle(undefinedType);
+                IntPtr iconHandle = new IntPtr(hIcon);
+                icon = System.Drawing.Icon.FromHandle(iconHandle);
             }
             formToShow.Icon = icon;
             formToShow.Show();
@@ -740,8 +737,8 @@ namespace EvnoTec.ZaldeLix.ApplicationServices
             // The owner is set through WindowInteropHelper because the owner is a Win32 handle,
             // not a WPF Window.
             WindowInteropHelper helper = new WindowInteropHelper(formToShow);
-            IntPtr undefinedType = new IntPtr(hSafeOwner);
-            helper.Owner = undefinedType;
+            IntPtr ownerHandle = new IntPtr(hSafeOwner);
+            helper.Owner = ownerHandle;
             formToShow.Show();
         }
 

@@ -12,7 +12,7 @@ internal partial class Module1 {
         internal static unsafe bool mii(ZcDnPaletteSet* a)  {
             // Focus is released only when the base class agrees and the managed palette set does
             // not ask to keep focus. If either check fails, the palette set holds on to focus.
-            if (pqm((CZdUiPaletteSet*)a) && !mjw((cmg*)((int)a + 724)).KeepFocus) {
+            if (pqm((CZdUiPaletteSet*)a) && !PaletteSetRootGet((cmg*)((int)a + 724)).KeepFocus) {
                 return true;
             }
             return false;
@@ -21,7 +21,7 @@ internal partial class Module1 {
         internal static unsafe void mij(ZcDnPaletteSet* a)  {
             // The managed side is disconnected before the native base handler runs, so managed
             // code gets no more events during teardown. The integer at offset 88 is then set to 1.
-            mjw((cmg*)((int)a + 724)).Disconnect();
+            PaletteSetRootGet((cmg*)((int)a + 724)).Disconnect();
             pqw((CControlBar*)a);
             *(int*)((int)a + 88) = 1;
 	}
@@ -40,30 +40,27 @@ internal partial class Module1 {
 	/// Flags accumulate by OR, so setting the same flag twice is the same as setting it once. This
 	/// is not a counter, so one matching clear undoes any number of sets.
 	/// </summary>
-	internal static unsafe void mil(ZcDnPaletteSet* a, int flag) {
-            int flags = *(int*)((int)a + 728);
-            *(int*)((int)a + 728) = (flags | flag);
+	internal static unsafe void SetFlag(ZcDnPaletteSet* a, int flag) {
+            *(int*)((int)a + 728) |= flag;
 	}
 
         [return: MarshalAsAttribute(UnmanagedType.U1)]
-        internal static unsafe bool mim(ZcDnPaletteSet* a, int flag)  {
+        internal static unsafe bool ClearFlag(ZcDnPaletteSet* a, int flag)  {
             // The flag being cleared is expected to be set already; a debug build asserts on this,
             // and a release build clears it anyway.
-            byte hasFlag = (byte)(( ( ((int)(*(int*)((int)a + 728))) & flag) == flag ) ? 1:0);
-            System.Diagnostics.Debug.Assert( hasFlag != 0);
-            int flags = *(int*)((int)a + 728);
-            *(int*)((int)a + 728) = (flags & ~flag);
+            System.Diagnostics.Debug.Assert((*(int*)((int)a + 728) & flag) == flag);
+            *(int*)((int)a + 728) &= ~flag;
             // Returns true only when no flags remain after clearing, so the caller can tell that
             // the last holder released its flag. For example, flags 0b0110 with flag 0b0010 leaves
             // 0b0100 and returns false.
-            return (byte)( ( (*(int*)((int)a + 728)) == ( 0 )) ? 1:0)!=0;
+            return *(int*)((int)a + 728) == 0;
 	}
 
         internal static unsafe int min(ZcDnPaletteSet* a, IUnknown* pUnk)  {
             // Managed exceptions must not cross back into native code. A throwing handler is
             // reported to the native caller as 0 (failure), and success returns 1.
             try {
-                mjw((cmg*)((int)a + 724)).FireSaving(pUnk);
+                PaletteSetRootGet((cmg*)((int)a + 724)).FireSaving(pUnk);
             } catch (System.Exception ) {
                 return 0;
             }
@@ -72,7 +69,7 @@ internal partial class Module1 {
 
         internal static unsafe int mio(ZcDnPaletteSet* a, IUnknown* pUnk)  {
             try {
-                mjw((cmg*)((int)a + 724)).FireSave(pUnk);
+                PaletteSetRootGet((cmg*)((int)a + 724)).FireSave(pUnk);
             } catch (System.Exception ) {
                 return 0;
             }
@@ -82,7 +79,7 @@ internal partial class Module1 {
    
         internal static unsafe int mip(ZcDnPaletteSet* a, IUnknown* pUnk)  {
             try {
-                mjw((cmg*)((int)a + 724)).FireLoad(pUnk);
+                PaletteSetRootGet((cmg*)((int)a + 724)).FireLoad(pUnk);
             } catch (System.Exception ) {
                 return 0;
             }
@@ -93,14 +90,14 @@ internal partial class Module1 {
             try {
                 // Exceptions from managed handlers are swallowed here because this notification
                 // has no result to report them through.
-                mjw((cmg*)((int)a + 724)).FireTitleBarLocationChange();
+                PaletteSetRootGet((cmg*)((int)a + 724)).FireTitleBarLocationChange();
             } catch (System.Exception ) {
             }
 	}
 
 	internal static unsafe void mis(ZcDnPaletteSet* a, CZdUiPalette* pActivated, CZdUiPalette* pDeactivated)  {
 	    try {
-                mjw((cmg*)((int)a + 724)).FirePaletteActivated(pActivated, pDeactivated);
+                PaletteSetRootGet((cmg*)((int)a + 724)).FirePaletteActivated(pActivated, pDeactivated);
             } catch (System.Exception ) {
             }
 	} 
@@ -117,33 +114,33 @@ internal partial class Module1 {
             // first, so if both show and hide bits are set, only Show is raised.
             uint flags = (uint)(*(int*)((int)lpwndpos + 24));
             if (((uint)(( ((int)(flags))) & 64))!=0U) {
-                mjw((cmg*)((int)a + 724)).FireStateChange(StateEventIndex.Show);
+                PaletteSetRootGet((cmg*)((int)a + 724)).FireStateChange(StateEventIndex.Show);
             } else if ((((int)(flags)) & 128)!=0U) {
-                mjw((cmg*)((int)a + 724)).FireStateChange(StateEventIndex.Hide);
+                PaletteSetRootGet((cmg*)((int)a + 724)).FireStateChange(StateEventIndex.Hide);
             }
 	}
 
         internal static unsafe void miy(ZcDnPaletteSet* a, uint nType, int cx, int cy)  {
             // The base resize runs before the managed event, so listeners can read the new size.
             pqo((CZdUiPaletteSet*)(a), nType, cx, cy);
-            mjw((cmg*)((int)a + 724)).FireSizeChange(cx, cy);
+            PaletteSetRootGet((cmg*)((int)a + 724)).FireSizeChange(cx, cy);
 	}
 
         internal static unsafe void miz(ZcDnPaletteSet* a, int x, int y)  {
             poj((CWnd*)(a));
-            mjw((cmg*)((int)a + 724)).FireMoved(x, y);
+            PaletteSetRootGet((cmg*)((int)a + 724)).FireMoved(x, y);
 	}
 
 	internal static unsafe void mja(ZcDnPaletteSet* a)  {
             // The native base destroy runs before the managed destroy event.
             pqx((CControlBar*)(a));
-            mjw((cmg*)((int)a + 724)).FireDestroy();
+            PaletteSetRootGet((cmg*)((int)a + 724)).FireDestroy();
 	}
 
         internal static unsafe void mjb(ZcDnPaletteSet* a, uint nID)  {
            // Every menu item gets the command ID, each decides for itself whether the ID is its
            // own, and all items are visited. If the list is empty, nothing happens.
-           List<MenuItem>.Enumerator enumerator = mjl((cos*)((int)a + 732)).GetEnumerator();
+           List<MenuItem>.Enumerator enumerator = MenuItemsRootGet((cos*)((int)a + 732)).GetEnumerator();
            if (enumerator.MoveNext()) {
               do {
                  enumerator.Current.OnCommand(nID);
@@ -152,34 +149,29 @@ internal partial class Module1 {
         }
 
 	internal static unsafe int mjc(ZcDnPaletteSet* a, uint wparam, uint lparam)  {
-	    int show = 0;
             // Any nonzero wParam means show, and zero means hide. The message always returns 0.
-            if ( wparam!=0U) {
-                show = 1;
-            }
-            bool b = show!=0;
-            mjw((cmg*)((int)a + 724)).FireShowDockBar(b);
+            PaletteSetRootGet((cmg*)((int)a + 724)).FireShowDockBar(wparam != 0U);
             return 0;
 	}
 
 	internal static unsafe int mjd(ZcDnPaletteSet* a, tagHELPINFO* lpHelpInfo)  {
-            mjw((cmg*)((int)a + 724)).FireHelp();
+            PaletteSetRootGet((cmg*)((int)a + 724)).FireHelp();
             // Returning 1 tells the native side the help request was handled, so no default help
             // processing follows.
             return 1;
 	}
 
         internal static unsafe PaletteSet mjg(cmc* a) {
-           return mjw((cmg*)((int)a + 724));
+           return PaletteSetRootGet((cmg*)((int)a + 724));
         }
         
         internal static unsafe void mjh(cmc* a, PaletteSet pRCW) {
-           mjv((cmg*)((int)a + 724), pRCW);
+           PaletteSetRootAssign((cmg*)((int)a + 724), pRCW);
         }
 
 	[System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecuritySafeCritical()]
-internal static unsafe cos* mji(cos* a)
+internal static unsafe cos* MenuItemsRootConstruct(cos* a)
         {
             // Allocates a GCHandle with a null target and stores its integer value in the first
             // 32-bit slot. The object is set later through the matching setter. The slot must be
@@ -190,9 +182,9 @@ internal static unsafe cos* mji(cos* a)
 	}
         [System.Security.SecurityCritical()]
 [System.Diagnostics.DebuggerStepThrough()]
-internal static unsafe void mjj(cos* a)
+internal static unsafe void MenuItemsRootDestroy(cos* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             // After Free the slot is zeroed so later reads see 0 rather than a dangling handle
             // value. Converting a zero slot back to a GCHandle throws, so getters must not run
@@ -202,35 +194,35 @@ internal static unsafe void mjj(cos* a)
 	}
         [System.Security.SecurityCritical()]
 [System.Diagnostics.DebuggerStepThrough()]
-internal static unsafe cos* mjk(cos* a, List<MenuItem> t)
+internal static unsafe cos* MenuItemsRootAssign(cos* a, List<MenuItem> t)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             // Retargets the existing handle instead of allocating a new one, so the slot value
             // stays the same and only the referenced object changes.
-            handle.Target = ( (global::System.Object)(t));
+            handle.Target = t;
             return a;
         }
         [System.Security.SecuritySafeCritical()]
-internal static unsafe List<MenuItem> mjl(cos* a)
+internal static unsafe List<MenuItem> MenuItemsRootGet(cos* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             // Returns null if no target has been assigned since allocation, because the handle was
             // created with a null target.
             return ( (global::System.Collections.Generic.List<EvnoTec.ZaldeLix.Windows.MenuItem>)(handle.Target));
         }
         [System.Security.SecuritySafeCritical()]
-internal static unsafe List<MenuItem> mjm(cos* a)
+internal static unsafe List<MenuItem> MenuItemsRootArrow(cos* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             return ( (global::System.Collections.Generic.List<EvnoTec.ZaldeLix.Windows.MenuItem>)(handle.Target));
         }
 	 
 	[System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecuritySafeCritical()]
-internal static unsafe cot* mjn(cot* a)
+internal static unsafe cot* IntListRootConstruct(cot* a)
         {
             global::System.IntPtr handlePtr = (global::System.IntPtr)global::System.Runtime.InteropServices.GCHandle.Alloc(null);
             *( (int*)a) = (int)handlePtr;
@@ -238,40 +230,40 @@ internal static unsafe cot* mjn(cot* a)
 	}
         [System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecurityCritical()]
-internal static unsafe void mjo(cot* a)
+internal static unsafe void IntListRootDestroy(cot* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             handle.Free();
             *( (int*)a) = 0;
 	}
         [System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecurityCritical()]
-internal static unsafe cot* mjp(cot* a, List<int> t)
+internal static unsafe cot* IntListRootAssign(cot* a, List<int> t)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
-            handle.Target = ( (global::System.Object)(t));
+            handle.Target = t;
             return a;
         }
         [System.Security.SecuritySafeCritical()]
-internal static unsafe List<int> mjq(cot* a)
+internal static unsafe List<int> IntListRootGet(cot* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             return ( (global::System.Collections.Generic.List<System.Int32>)(handle.Target));
         }
         [System.Security.SecuritySafeCritical()]
-internal static unsafe List<int> mjr(cot* a)
+internal static unsafe List<int> IntListRootArrow(cot* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             return ( (global::System.Collections.Generic.List<System.Int32>)(handle.Target));
         }
 	 
 	[System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecuritySafeCritical()]
-internal static unsafe cmg* mjt(cmg* a)
+internal static unsafe cmg* PaletteSetRootConstruct(cmg* a)
         {
             global::System.IntPtr handlePtr = (global::System.IntPtr)global::System.Runtime.InteropServices.GCHandle.Alloc(null);
             *( (int*)a) = (int)handlePtr;
@@ -279,26 +271,26 @@ internal static unsafe cmg* mjt(cmg* a)
 	}
         [System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecurityCritical()]
-internal static unsafe void mju(cmg* a)
+internal static unsafe void PaletteSetRootDestroy(cmg* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             handle.Free();
             *( (int*)a) = 0;
 	}
         [System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecurityCritical()]
-internal static unsafe cmg* mjv(cmg* a, PaletteSet t)
+internal static unsafe cmg* PaletteSetRootAssign(cmg* a, PaletteSet t)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
-            handle.Target = ( (global::System.Object)(t));
+            handle.Target = t;
             return a;
         }
         [System.Security.SecuritySafeCritical()]
-internal static unsafe PaletteSet mjw(cmg* a)
+internal static unsafe PaletteSet PaletteSetRootGet(cmg* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             // Every palette-set callback above goes through this getter. The handle slot must hold
             // a live PaletteSet before native events arrive, or the call dereferences null.
@@ -332,12 +324,12 @@ internal static unsafe PaletteSet mjw(cmg* a)
     }
     
     internal static unsafe void mlm(cqu* a) {
-        mlv((cqv*)((int)a + 52)).FireDeleted(EventArgs.Empty);
+        PaneRootArrow((cqv*)((int)a + 52)).FireDeleted(EventArgs.Empty);
     }
     
     [System.Security.SecuritySafeCritical()]
 [System.Diagnostics.DebuggerStepThrough()]
-internal static unsafe cqv* mlr(cqv* a)
+internal static unsafe cqv* PaneRootConstruct(cqv* a)
     {
         global::System.IntPtr handlePtr = (global::System.IntPtr)global::System.Runtime.InteropServices.GCHandle.Alloc(null);
         *( (int*)a) = (int)handlePtr;
@@ -345,33 +337,33 @@ internal static unsafe cqv* mlr(cqv* a)
     }
     [System.Diagnostics.DebuggerStepThrough()]
 [System.Security.SecurityCritical()]
-internal static unsafe void mls(cqv* a)
+internal static unsafe void PaneRootDestroy(cqv* a)
     {
-        global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+        global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
         global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
         handle.Free();
         *( (int*)a) = 0;
     }
     [System.Security.SecurityCritical()]
 [System.Diagnostics.DebuggerStepThrough()]
-internal static unsafe cqv* mlt(cqv* a, Pane t)
+internal static unsafe cqv* PaneRootAssign(cqv* a, Pane t)
     {
-        global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+        global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
         global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
-        handle.Target = ( (global::System.Object)(t));
+        handle.Target = t;
         return a;
     }
     [System.Security.SecuritySafeCritical()]
-internal static unsafe Pane mlu(cqv* a)
+internal static unsafe Pane PaneRootGet(cqv* a)
     {
-        global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+        global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
         global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
         return ( (EvnoTec.ZaldeLix.Windows.Pane)(handle.Target));
     }
     [System.Security.SecuritySafeCritical()]
-internal static unsafe Pane mlv(cqv* a)
+internal static unsafe Pane PaneRootArrow(cqv* a)
     {
-        global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+        global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
         global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
         return ( (EvnoTec.ZaldeLix.Windows.Pane)(handle.Target));
     }
@@ -460,7 +452,7 @@ internal static unsafe Pane mlv(cqv* a)
 	[System.Runtime.CompilerServices.SpecialName()]
 internal static unsafe dkb* nau(dkb* a, dkb* r)
 {
-            global::System.IntPtr sourcePtr = new global::System.IntPtr((int)(*( (int*)r)));
+            global::System.IntPtr sourcePtr = new global::System.IntPtr(*( (int*)r));
             global::System.Runtime.InteropServices.GCHandle source = (global::System.Runtime.InteropServices.GCHandle)sourcePtr;
 		// Copy construction allocates a new, independent handle to the same target. Each copy owns
 		// its handle and must free it separately, and freeing one copy leaves the other valid.
@@ -473,7 +465,7 @@ internal static unsafe dkb* nau(dkb* a, dkb* r)
 [System.Security.SecurityCritical()]
 internal static unsafe void nav(dkb* a)
         {
-            global::System.IntPtr handlePtr = new global::System.IntPtr((int)(*( (int*)a)));
+            global::System.IntPtr handlePtr = new global::System.IntPtr(*( (int*)a));
             global::System.Runtime.InteropServices.GCHandle handle = (global::System.Runtime.InteropServices.GCHandle)handlePtr;
             handle.Free();
             *( (int*)a) = 0;
@@ -551,21 +543,19 @@ internal static unsafe void nav(dkb* a)
 	internal static unsafe void ndi(ZcEditorReactor2* a) {
 	}
 
-	internal static unsafe void ndl(CApplicationReactorImpl* a, int flag) {
-            int flags = *(int*)((int)a + 8);
-            *(int*)((int)a + 8) = (flags | flag);
+	internal static unsafe void SetFlag(CApplicationReactorImpl* a, int flag) {
+            *(int*)((int)a + 8) |= flag;
 	}
 
         [return: MarshalAsAttribute(UnmanagedType.U1)]
-        internal static unsafe bool ndm(CApplicationReactorImpl* a, int flag)  {
-            int flags = *(int*)((int)a + 8);
-            *(int*)((int)a + 8) = (flags & ~flag);
+        internal static unsafe bool ClearFlag(CApplicationReactorImpl* a, int flag)  {
+            *(int*)((int)a + 8) &= ~flag;
             // Returns true once every reactor flag is clear, which lets the caller detect that the
             // last subscription is gone.
-            return (byte)( ( (*(int*)((int)a + 8)) == ( 0 )) ? 1:0)!=0;
+            return *(int*)((int)a + 8) == 0;
 	}
 
-    internal static unsafe void ndn(CApplicationReactorImpl* a) {
+    internal static unsafe void OnQuitAborted(CApplicationReactorImpl* a) {
         // Quit events fire only if the matching bit is set in the reactor flags: 16 for quit
         // aborted and 8 for quit will start. Without a subscriber the flag stays clear and the
         // event is skipped.
@@ -574,29 +564,23 @@ internal static unsafe void nav(dkb* a)
         }
     }
 
-	internal static unsafe void ndo(CApplicationReactorImpl* a) {
-            if ((((int)(*(int*)((int)a + 8))) & 8)==8) {
+	internal static unsafe void OnQuitWillStart(CApplicationReactorImpl* a) {
+            if ((*(int*)((int)a + 8) & 8) == 8) {
                 Application.FireQuitWillStart(EventArgs.Empty);
             }
 	}
 
-	internal static unsafe void ndp(CApplicationReactorImpl* a, char* varName, int success) {		
+	internal static unsafe void OnSystemVariableChanged(CApplicationReactorImpl* a, char* varName, int success) {		
             // The changed event is raised only while bit 1 is set. A nonzero success value is
             // reported as true and zero as false.
-            if ((((int)(*(int*)((int)a + 8))) & 1) == 1) {
-                byte changed = 0;
-                if ( (byte)( ( success == 0 ) ? 0:1)!=0) {
-                    changed = 1;
-                }
-                byte b = changed;
-                 
-                Application.FireSystemVariableChanged( new EvnoTec.ZaldeLix.ApplicationServices.SystemVariableChangedEventArgs(b != 0, new System.String(varName)));
+            if ((*(int*)((int)a + 8) & 1) == 1) {
+                Application.FireSystemVariableChanged( new EvnoTec.ZaldeLix.ApplicationServices.SystemVariableChangedEventArgs(success != 0, new System.String(varName)));
             }            
 	}
 
-    internal static unsafe void ndq(CApplicationReactorImpl* a, char* varName) {
+    internal static unsafe void OnSystemVariableChanging(CApplicationReactorImpl* a, char* varName) {
         // The changing event is gated by bit 2, which is independent of the changed event's bit 1.
-        if ((((int)(*(int*)((int)a + 8))) & 2) == 2) {
+        if ((*(int*)((int)a + 8) & 2) == 2) {
             Application.FireSystemVariableChanging(new EvnoTec.ZaldeLix.ApplicationServices.SystemVariableChangingEventArgs(new System.String(varName)));
         }
     }

@@ -12,7 +12,7 @@ using Microsoft.Win32.SafeHandles;
 internal partial class Module1
 {
     [SecuritySafeCritical]
-    internal unsafe static EvnoTec.ZaldeLix.EditorInput.Jig jsu(xi* self)
+    internal unsafe static EvnoTec.ZaldeLix.EditorInput.Jig JigRootGet(xi* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -24,7 +24,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical, DebuggerStepThrough]
-    internal unsafe static xj* jsv(xj* self)
+    internal unsafe static xj* DrawJigRootConstruct(xj* self)
     {
         IntPtr intPtr;
         // The handle is allocated with no target so the native object owns a valid slot before any
@@ -35,7 +35,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecurityCritical]
-    internal unsafe static void jsw(xj* self)
+    internal unsafe static void DrawJigRootDestroy(xj* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -48,7 +48,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecurityCritical]
-    internal unsafe static xj* jsx(xj* self, EvnoTec.ZaldeLix.EditorInput.DrawJig target)
+    internal unsafe static xj* DrawJigRootAssign(xj* self, EvnoTec.ZaldeLix.EditorInput.DrawJig target)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -61,7 +61,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical]
-    internal unsafe static EvnoTec.ZaldeLix.EditorInput.DrawJig jsy(xj* self)
+    internal unsafe static EvnoTec.ZaldeLix.EditorInput.DrawJig DrawJigRootGet(xj* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -70,13 +70,13 @@ internal partial class Module1
         return (EvnoTec.ZaldeLix.EditorInput.DrawJig)gCHandle.Target;
     }
 
-    internal unsafe static ZcDbDimData** jsz(xf* self, int index)
+    internal unsafe static ZcDbDimData** GetDimDataAt(xf* self, int index)
     {
         // Elements are 4-byte pointers; for example, index 3 is 12 bytes past the buffer base.
         return (ZcDbDimData**)(index * 4 + *(int*)self);
     }
 
-    internal unsafe static int jta(xf* self)
+    internal unsafe static int GetDimDataCount(xf* self)
     {
         return *(int*)(((sbyte*)self) + 8);
     }
@@ -338,12 +338,12 @@ internal partial class Module1
         }
     }
 
-    internal unsafe static ZcDbObjectId* jzb(kc* self, int index)
+    internal unsafe static ZcDbObjectId* GetObjectIdAt(kc* self, int index)
     {
         return (ZcDbObjectId*)(index * 4 + *(int*)self);
     }
 
-    internal unsafe static int jzc(kc* self)
+    internal unsafe static int GetObjectIdCount(kc* self)
     {
         return *(int*)(((sbyte*)self) + 8);
     }
@@ -379,7 +379,7 @@ internal partial class Module1
         *(int*)(((sbyte*)self) + 4) = 0;
         // Bit 0 of flags selects whether this call also frees the memory; without it, the object
         // is only destroyed in place.
-        if (((uint)flags & 1u) == 0u)
+        if ((flags & 1u) == 0u)
         {
             return self;
         }
@@ -388,7 +388,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical, DebuggerStepThrough]
-    internal unsafe static agu* kas(agu* self)
+    internal unsafe static agu* ResultBufferRootConstruct(agu* self)
     {
         IntPtr intPtr;
         intPtr = (IntPtr)GCHandle.Alloc(null);
@@ -397,7 +397,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecurityCritical]
-    internal unsafe static void kat(agu* self)
+    internal unsafe static void ResultBufferRootDestroy(agu* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -408,7 +408,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecurityCritical]
-    internal unsafe static agu* kau(agu* self, EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer target)
+    internal unsafe static agu* ResultBufferRootAssign(agu* self, EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer target)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -419,7 +419,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical]
-    internal unsafe static EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer kav(agu* self)
+    internal unsafe static EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer ResultBufferRootGet(agu* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -429,7 +429,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical]
-    internal unsafe static EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer kaw(agu* self)
+    internal unsafe static EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer ResultBufferRootArrow(agu* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -438,18 +438,18 @@ internal partial class Module1
         return (EvnoTec.ZaldeLix.DatabaseServices.ResultBuffer)gCHandle.Target;
     }
 
-    internal unsafe static ZcDbObjectId* pyp(kc* self, int index)
+    internal unsafe static ZcDbObjectId* GetObjectIdAtConst(kc* self, int index)
     {
         return (ZcDbObjectId*)(index * 4 + *(int*)self);
     }
 
-    internal unsafe static ZcDbFullSubentPath* kaz(ub* self, int index)
+    internal unsafe static ZcDbFullSubentPath* GetFullSubentPathAt(ub* self, int index)
     {
         // Each full subentity path takes 28 bytes, so index 2 starts 56 bytes past the base.
         return (ZcDbFullSubentPath*)(index * 28 + *(int*)self);
     }
 
-    internal unsafe static int kba(ub* self)
+    internal unsafe static int GetFullSubentPathCount(ub* self)
     {
         return *(int*)(((sbyte*)self) + 8);
     }
@@ -477,54 +477,54 @@ internal partial class Module1
     {
     }
 
-    internal unsafe static ZcString* kct(ZcMg3dDwfNavigationTreeNode* self)
+    internal unsafe static ZcString* GetNavNodeName(ZcMg3dDwfNavigationTreeNode* self)
     {
         return (ZcString*)(((sbyte*)self) + 4);
     }
 
-    internal unsafe static ait* kcu(ZcMg3dDwfNavigationTreeNode* self)
+    internal unsafe static ait* GetNavNodeKeys(ZcMg3dDwfNavigationTreeNode* self)
     {
         return (ait*)(((sbyte*)self) + 16);
     }
 
-    internal unsafe static void kcv(ZcMg3dDwfNavigationTreeNode* self, ait* keys)
+    internal unsafe static void SetNavNodeKeys(ZcMg3dDwfNavigationTreeNode* self, ait* keys)
     {
         kdh((ait*)(((sbyte*)self) + 16), keys);
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal unsafe static bool kcx(ZcMg3dDwfNavigationTreeNode* self)
+    internal unsafe static bool GetNavNodeIsGroup(ZcMg3dDwfNavigationTreeNode* self)
     {
         return *(sbyte*)(((sbyte*)self) + 12) != 0;
     }
 
-    internal unsafe static aiu* kcy(ZcMg3dDwfNavigationTreeNode* self)
+    internal unsafe static aiu* GetNavNodeChildren(ZcMg3dDwfNavigationTreeNode* self)
     {
         return (aiu*)(((sbyte*)self) + 32);
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal unsafe static bool kcz(ZcMg3dDwfNavigationTreeNode* self)
+    internal unsafe static bool GetNavNodeIsBlock(ZcMg3dDwfNavigationTreeNode* self)
     {
         return *(sbyte*)(((sbyte*)self) + 13) != 0;
     }
 
-    internal unsafe static void kdc(ZcMg3dDwfNavigationTreeNode* self, ZcString* name)
+    internal unsafe static void SetNavNodeName(ZcMg3dDwfNavigationTreeNode* self, ZcString* name)
     {
         pnn((ZcString*)(((sbyte*)self) + 4), name);
     }
 
-    internal unsafe static void kdd(ZcMg3dDwfNavigationTreeNode* self, [MarshalAs(UnmanagedType.U1)] bool bIsGroup)
+    internal unsafe static void SetNavNodeIsGroup(ZcMg3dDwfNavigationTreeNode* self, [MarshalAs(UnmanagedType.U1)] bool bIsGroup)
     {
         *(bool*)(((sbyte*)self) + 12) = bIsGroup;
     }
 
-    internal unsafe static void kde(ZcMg3dDwfNavigationTreeNode* self, [MarshalAs(UnmanagedType.U1)] bool bIsBlock)
+    internal unsafe static void SetNavNodeIsBlock(ZcMg3dDwfNavigationTreeNode* self, [MarshalAs(UnmanagedType.U1)] bool bIsBlock)
     {
         *(bool*)(((sbyte*)self) + 13) = bIsBlock;
     }
 
-    internal unsafe static ait* kdf(ait* self, int initPhysicalLength, int initGrowLength)
+    internal unsafe static ait* InitIntArray(ait* self, int initPhysicalLength, int initGrowLength)
     {
         *(int*)self = 0;
         *(int*)(((sbyte*)self) + 4) = initPhysicalLength;
@@ -551,7 +551,7 @@ internal partial class Module1
         return self;
     }
 
-    internal unsafe static void kdg(ait* self)
+    internal unsafe static void FreeIntArray(ait* self)
     {
         uint num2 = (uint)(*(int*)self);
         if (num2 != 0)
@@ -561,12 +561,12 @@ internal partial class Module1
         }
     }
 
-    internal unsafe static int* kdi(ait* self, int index)
+    internal unsafe static int* GetIntAt(ait* self, int index)
     {
         return (int*)(index * 4 + *(int*)self);
     }
 
-    internal unsafe static int kdj(ait* self, int* value)
+    internal unsafe static int AddInt(ait* self, int* value)
     {
         // Appending inserts at the current logical length, so the new index is the updated length
         // minus one; for example, three elements give index 3.
@@ -574,12 +574,12 @@ internal partial class Module1
         return *(int*)(((sbyte*)self) + 8) - 1;
     }
 
-    internal unsafe static int kdk(ait* self)
+    internal unsafe static int GetIntCount(ait* self)
     {
         return *(int*)(((sbyte*)self) + 8);
     }
 
-    internal unsafe static aiu* kdl(aiu* self, int initPhysicalLength, int initGrowLength)
+    internal unsafe static aiu* InitNavNodeArray(aiu* self, int initPhysicalLength, int initGrowLength)
     {
         *(int*)self = 0;
         *(int*)(((sbyte*)self) + 4) = initPhysicalLength;
@@ -602,7 +602,7 @@ internal partial class Module1
         return self;
     }
 
-    internal unsafe static void kdm(aiu* self)
+    internal unsafe static void FreeNavNodeArray(aiu* self)
     {
         uint num = (uint)(*(int*)self);
         if (num != 0)
@@ -612,23 +612,23 @@ internal partial class Module1
         }
     }
 
-    internal unsafe static Zc3dDwfNavTreeNode** kdn(aiu* self, int index)
+    internal unsafe static Zc3dDwfNavTreeNode** GetNavNodeAt(aiu* self, int index)
     {
         return (Zc3dDwfNavTreeNode**)(index * 4 + *(int*)self);
     }
 
-    internal unsafe static Zc3dDwfNavTreeNode** pyq(aiu* self, int index)
+    internal unsafe static Zc3dDwfNavTreeNode** GetNavNodeAtConst(aiu* self, int index)
     {
         return (Zc3dDwfNavTreeNode**)(index * 4 + *(int*)self);
     }
 
-    internal unsafe static int kdo(aiu* self, Zc3dDwfNavTreeNode** value)
+    internal unsafe static int AddNavNode(aiu* self, Zc3dDwfNavTreeNode** value)
     {
         kdu(self, *(int*)(((sbyte*)self) + 8), value);
         return *(int*)(((sbyte*)self) + 8) - 1;
     }
 
-    internal unsafe static aiu* kdp(aiu* self, int index)
+    internal unsafe static aiu* RemoveNavNodeAt(aiu* self, int index)
     {
         Zc3dDwfNavTreeNode** ptr;
         int num;
@@ -662,13 +662,13 @@ internal partial class Module1
         return self;
     }
 
-    internal unsafe static int kdq(aiu* self)
+    internal unsafe static int GetNavNodeCount(aiu* self)
     {
         return *(int*)(((sbyte*)self) + 8);
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal unsafe static bool kdv(aiu* self)
+    internal unsafe static bool IsNavNodeArrayEmpty(aiu* self)
     {
         return *(int*)(((sbyte*)self) + 8) == 0;
     }
@@ -780,7 +780,7 @@ internal partial class Module1
     {
         kpj(self);
         // Cleanup always runs; the memory is deleted only when bit 0 of flags is set.
-        if (((uint)flags & 1u) == 0u)
+        if ((flags & 1u) == 0u)
         {
             return self;
         }
@@ -791,44 +791,44 @@ internal partial class Module1
     /// <summary>
     /// Flags are combined with OR, so setting one that is already set changes nothing.
     /// </summary>
-    internal unsafe static void kof(EvnoTec.ZaldeLix.Publishing.MgDwfMetadataManagerReactor* self, int flag)
+    internal unsafe static void SetFlag(EvnoTec.ZaldeLix.Publishing.MgDwfMetadataManagerReactor* self, int flag)
     {
         *(int*)(((sbyte*)self) + 4) |= flag;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal unsafe static bool kog(EvnoTec.ZaldeLix.Publishing.MgDwfMetadataManagerReactor* self, int flag)
+    internal unsafe static bool ClearFlag(EvnoTec.ZaldeLix.Publishing.MgDwfMetadataManagerReactor* self, int flag)
     {
         *(int*)(((sbyte*)self) + 4) &= ~flag;
         return *(int*)(((sbyte*)self) + 4) == 0;
     }
 
-    internal unsafe static void koo(EvnoTec.ZaldeLix.Publishing.MgPublishReactor* self, int flag)
+    internal unsafe static void SetFlag(EvnoTec.ZaldeLix.Publishing.MgPublishReactor* self, int flag)
     {
         *(int*)(((sbyte*)self) + 4) |= flag;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal unsafe static bool kop(EvnoTec.ZaldeLix.Publishing.MgPublishReactor* self, int flag)
+    internal unsafe static bool ClearFlag(EvnoTec.ZaldeLix.Publishing.MgPublishReactor* self, int flag)
     {
         *(int*)(((sbyte*)self) + 4) &= ~flag;
         return *(int*)(((sbyte*)self) + 4) == 0;
     }
 
-    internal unsafe static void kpb(EvnoTec.ZaldeLix.Publishing.MgPublishUIReactor* self, int flag)
+    internal unsafe static void SetFlag(EvnoTec.ZaldeLix.Publishing.MgPublishUIReactor* self, int flag)
     {
         *(int*)(((sbyte*)self) + 4) |= flag;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal unsafe static bool kpc(EvnoTec.ZaldeLix.Publishing.MgPublishUIReactor* self, int flag)
+    internal unsafe static bool ClearFlag(EvnoTec.ZaldeLix.Publishing.MgPublishUIReactor* self, int flag)
     {
         *(int*)(((sbyte*)self) + 4) &= ~flag;
         return *(int*)(((sbyte*)self) + 4) == 0;
     }
 
     [DebuggerStepThrough, SecuritySafeCritical]
-    internal unsafe static avd* kpe(avd* self)
+    internal unsafe static avd* PublisherRootConstruct(avd* self)
     {
         IntPtr intPtr;
         intPtr = (IntPtr)GCHandle.Alloc(null);
@@ -837,7 +837,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecurityCritical]
-    internal unsafe static void kpf(avd* self)
+    internal unsafe static void PublisherRootDestroy(avd* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -848,7 +848,7 @@ internal partial class Module1
     }
 
     [DebuggerStepThrough, SecurityCritical]
-    internal unsafe static avd* kpg(avd* self, EvnoTec.ZaldeLix.Publishing.Publisher target)
+    internal unsafe static avd* PublisherRootAssign(avd* self, EvnoTec.ZaldeLix.Publishing.Publisher target)
     {
         IntPtr intPtr;
         GCHandle gCHandle;
@@ -859,7 +859,7 @@ internal partial class Module1
     }
 
     [SecuritySafeCritical]
-    internal unsafe static EvnoTec.ZaldeLix.Publishing.Publisher kph(avd* self)
+    internal unsafe static EvnoTec.ZaldeLix.Publishing.Publisher PublisherRootGet(avd* self)
     {
         IntPtr intPtr;
         GCHandle gCHandle;

@@ -189,7 +189,7 @@ Dim i1 As Integer
             ICTEC(kr) = ICTEC(kr + 1)
             Cka_Tryb(kr) = Cka_Tryb(kr + 1)
             Cka_H(kr) = Cka_H(kr + 1)
-            NOMKOL(kr) = CStr(0)
+            NOMKOL(kr) = "0"
             NOMPG(kr) = 0
             G(kr) = G(kr + 1)
             IG(kr) = IG(kr + 1)

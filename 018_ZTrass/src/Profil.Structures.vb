@@ -73,7 +73,7 @@ Partial Module Profil
             tw3(1) = tw1(1) + 0.1
             tw4(0) = tw2(0) + 0.1
             tw4(1) = tw2(1) - 0.1
-            ent(0) = TryCast(ThisDrawing.ModelSpace.AddLine(tw3, tw4), ZWCAD.ZcadEntity)
+            ent(0) = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
 
             'Как струна
             tw1(0) = (PAB(n_t) + (Dl_co(i) - Lev_dl_co(i)) * 0.001 * AX) * 10
@@ -86,7 +86,7 @@ Partial Module Profil
             tw3(1) = tw1(1) - 0.1
             tw4(0) = tw2(0) + 0.1
             tw4(1) = tw2(1) - 0.1
-            ent(1) = TryCast(ThisDrawing.ModelSpace.AddLine(tw3, tw4), ZWCAD.ZcadEntity)
+            ent(1) = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
 
             tw2(0) = tw1(0)
             tw2(1) = tw1(1)
@@ -102,7 +102,7 @@ Partial Module Profil
             tw4(0) = tw2(0) - 0.1
             tw4(1) = tw2(1) - 0.1
 
-            ent(2) = TryCast(ThisDrawing.ModelSpace.AddLine(tw3, tw4), ZWCAD.ZcadEntity)
+            ent(2) = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
 
             tw2(0) = (PAB(n_t) - Lev_dl_co(i) * 0.001 * AX) * 10
             tw2(1) = (OKT(n_t) - DLOK(Nse(n_t), 1) * 0.5 + dkah - 1) * 10
@@ -115,7 +115,7 @@ Partial Module Profil
             tw4(0) = tw2(0) + 0.1
             tw4(1) = tw2(1) + 0.1
 
-            ent(3) = TryCast(ThisDrawing.ModelSpace.AddLine(tw3, tw4), ZWCAD.ZcadEntity)
+            ent(3) = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
 
             hatchT = "Solid"
 

@@ -31,7 +31,7 @@ Module Profil
 
     Public ReadOnly Property ThisDrawing() As ZcadDocument
         Get
-            Return CType(EvnoTec.ZaldeLix.ApplicationServices.Application.DocumentManager.MdiActiveDocument.ZcadDocument, ZcadDocument)
+            Return EvnoTec.ZaldeLix.ApplicationServices.Application.DocumentManager.MdiActiveDocument.ZcadDocument
         End Get
     End Property
     '==============================================

@@ -250,7 +250,7 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
                     ' Every edge is added twice. lineLi is the visible line that gets the
                     ' lineweight, and the Pust1 entry is a separate entity kept as a hatch
                     ' boundary.
-                    Pust1(0) = CType(ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3), ZcadEntity)
+                    Pust1(0) = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
 
                     Massivy.lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt080
 
@@ -258,14 +258,14 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
                     Massivy.tw2(1) = Massivy.tw3(1) + Val(Common5.Cto_iz(i, 3))
 
                     Massivy.lineLi = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
-                    Pust1(1) = CType(ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3), ZcadEntity)
+                    Pust1(1) = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
 
                     Massivy.lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt080
 
                     Massivy.tw3(0) = Massivy.tw2(0) - Val(Common5.Cto_iz(i, 4))
                     Massivy.tw3(1) = Massivy.tw2(1)
                     Massivy.lineLi = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
-                    Pust1(2) = CType(ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3), ZcadEntity)
+                    Pust1(2) = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
 
                     Massivy.lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt080
 
@@ -273,7 +273,7 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
                     Massivy.tw2(1) = Massivy.tw3(1) - Val(Common5.Cto_iz(i, 3))
 
                     Massivy.lineLi = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
-                    Pust1(3) = CType(ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3), ZcadEntity)
+                    Pust1(3) = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
 
                     Hatch2.AppendOuterLoop(Pust1)
 
@@ -292,7 +292,7 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
                     ' in another channel's loop.
                     ReDim Pust2(3)
                     Massivy.lineLi = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
-                    Pust2(0) = CType(ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3), ZcadEntity)
+                    Pust2(0) = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
 
 
                     Massivy.lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt080
@@ -301,7 +301,7 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
                     Massivy.tw2(1) = Massivy.tw3(1) + Val(Common5.Cto_iz(i, 3)) + Val(Common5.Cto_iz(i, 6)) + Val(Common5.Cto_iz(i, 7))
 
                     Massivy.lineLi = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
-                    Pust2(1) = CType(ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3), ZcadEntity)
+                    Pust2(1) = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
 
 
                     Massivy.lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt080
@@ -310,7 +310,7 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
                     Massivy.tw3(1) = Massivy.tw2(1)
 
                     Massivy.lineLi = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
-                    Pust2(2) = CType(ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3), ZcadEntity)
+                    Pust2(2) = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
 
 
                     Massivy.lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt080
@@ -319,7 +319,7 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
                     Massivy.tw3(1) = Massivy.tw2(1) - Val(Common5.Cto_iz(i, 3)) - Val(Common5.Cto_iz(i, 6)) - Val(Common5.Cto_iz(i, 7))
 
                     Massivy.lineLi = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
-                    Pust2(3) = CType(ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3), ZcadEntity)
+                    Pust2(3) = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
 
                     Massivy.lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt080
                     Hatch2.AppendInnerLoop(Pust2)

@@ -235,7 +235,7 @@ m6:
                 ' The arc runs from 240° to 300°, which are exactly the points where the two legs
                 ' meet the circle. It is offset 5 units outside the pipe.
                 Arc = ThisDrawing.ModelSpace.AddArc( _
-                tw2, rradius + 5.0#, 3.14159265358979 * 4.0# / 3.0#, 3.14159265358979 * 5.0# / 3.0#)
+                tw2, rradius + 5.0#, Pi0 * 4.0# / 3.0#, Pi0 * 5.0# / 3.0#)
                 lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt040
                 ' The inner circle is reduced by the wall thickness (col 6), and the outer one is
                 ' grown by the insulation (col 7) with a thin line.
@@ -246,10 +246,10 @@ m6:
 
                 ' The diameter is measured along a 45° chord, from the lower-left to the
                 ' upper-right point of the pipe.
-                tw3(0) = tw2(0) - rradius * Math.Sin(3.14159265358979 / 4.0#)
-                tw3(1) = tw2(1) - rradius * Math.Cos(3.14159265358979 / 4.0#)
-                tw4(0) = tw2(0) + rradius * Math.Sin(3.14159265358979 / 4.0#)
-                tw4(1) = tw2(1) + rradius * Math.Cos(3.14159265358979 / 4.0#)
+                tw3(0) = tw2(0) - rradius * Math.Sin(Pi0 / 4.0#)
+                tw3(1) = tw2(1) - rradius * Math.Cos(Pi0 / 4.0#)
+                tw4(0) = tw2(0) + rradius * Math.Sin(Pi0 / 4.0#)
+                tw4(1) = tw2(1) + rradius * Math.Cos(Pi0 / 4.0#)
                 ddimD = ThisDrawing.ModelSpace.AddDimDiametric(tw3, tw4, 0.0#)
                 ddimD.TextHeight = 40.0#
 onc:

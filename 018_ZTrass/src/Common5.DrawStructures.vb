@@ -44,8 +44,8 @@ Partial Module Common5
 
                 ' This places the dimension text 10 units off the side's midpoint, at 45 degrees
                 ' past the plan direction. angel_s is in radians.
-                tw3(0) = (tw1(0) + tw2(0)) * 0.5 + 10 * Math.Cos(angel_s + 3.14159265358979 / 4)
-                tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 10 * Math.Sin(angel_s + 3.14159265358979 / 4)
+                tw3(0) = (tw1(0) + tw2(0)) * 0.5 + 10 * Math.Cos(angel_s + Pi0 / 4)
+                tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 10 * Math.Sin(angel_s + Pi0 / 4)
                 Dim angle As Double = lineLi.Angle
 
                 Shtrih = ThisDrawing.ModelSpace.AddDimAligned(tw1, tw2, tw3)
@@ -70,8 +70,8 @@ Partial Module Common5
                 lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt040
                 lineLi.TrueColor = Color_GEN
 
-                tw3(0) = (tw1(0) + tw2(0)) * 0.5 + 10 * Math.Cos(angel_s + 3.14159265358979 / 4)
-                tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 10 * Math.Sin(angel_s + 3.14159265358979 / 4)
+                tw3(0) = (tw1(0) + tw2(0)) * 0.5 + 10 * Math.Cos(angel_s + Pi0 / 4)
+                tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 10 * Math.Sin(angel_s + Pi0 / 4)
 
                 Shtrih = ThisDrawing.ModelSpace.AddDimAligned(tw1, tw2, tw3)
                 Shtrih.TextHeight = 0.5

@@ -156,8 +156,8 @@ Partial Module Common5
                     lineObj.Delete()
                     ' The dimension line sits 10 units from the midpoint, in a direction 45
                     ' degrees from the segment.
-                    tw3(0) = (tw1(0) + tw2(0)) * 0.5 + 10 * Cos(Ygol + 3.14159265358979 * 0.25)    'Текст у вытаскиваний
-                    tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 10 * Sin(Ygol + 3.14159265358979 * 0.25)
+                    tw3(0) = (tw1(0) + tw2(0)) * 0.5 + 10 * Cos(Ygol + Pi0 * 0.25)    'Текст у вытаскиваний
+                    tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 10 * Sin(Ygol + Pi0 * 0.25)
 
 
                     DimA = ThisDrawing.ModelSpace.AddDimAligned(tw1, tw2, tw3)

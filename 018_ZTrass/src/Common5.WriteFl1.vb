@@ -210,8 +210,8 @@ Partial Module Common5
     Dim Ygol As Object = Massivy.Ygol
     ' Angles above pi are folded by pi and the base moves to T2, so the labels never read upside
     ' down.
-    If Massivy.Ygol > 3.14159265358979 Then
-      Ygol = Massivy.Ygol - 3.14159265358979
+    If Massivy.Ygol > Pi0 Then
+      Ygol = Massivy.Ygol - Pi0
       Massivy.dt3(0) = Massivy.T2(0)
       Massivy.dt3(1) = Massivy.T2(1)
     Else

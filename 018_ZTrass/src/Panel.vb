@@ -377,8 +377,8 @@ Module Panel
             Cir.TrueColor = Color
             ' The label sits 2 units from the point at i * 3 degrees, so neighbouring labels turn
             ' away from each other.
-            tw2(0) = tw1(0) + 2 * Math.Cos(i * 3 / 180 * 3.14159265358979)
-            tw2(1) = tw1(1) + 2 * Math.Sin(i * 3 / 180 * 3.14159265358979)
+            tw2(0) = tw1(0) + 2 * Math.Cos(i * 3 / 180 * Pi0)
+            tw2(1) = tw1(1) + 2 * Math.Sin(i * 3 / 180 * Pi0)
             qText = ThisDrawing.ModelSpace.AddText(Str(i), tw2, 2)
             qText.TrueColor = Color
             qText.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt030

@@ -129,7 +129,7 @@ M_20:
 
             ' When h is below the pipe bottom, the block is rotated by π. Ш_Канала then goes
             ' negative, so the marker sits above h and its label equals the pipe bottom.
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.3 * AX * 5, М_Верха_Канала - h(kaj), 1, 3.14159265358979, 1, 1, 1, 1)
+            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.3 * AX * 5, М_Верха_Канала - h(kaj), 1, Pi0, 1, 1, 1, 1)
             Ш_Канала = -М_Верха_Канала + h(kaj)
 M_70:
             ' The marker stands at elevation h - Ш_Канала. For example, h = 105.0 with 2.6 gives

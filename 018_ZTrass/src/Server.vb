@@ -598,13 +598,13 @@ L2:
             Ygol = Math.Atan((b1 - b) / (1 + b1 * b))
         End If
 
-        Ygolgr = (Ygol * 180 / 3.14159265358979)
+        Ygolgr = (Ygol * 180 / Pi0)
 
 999:
         ' Negating a negative degree value leaves Ygol holding the size of the angle in radians;
         ' -0.5 becomes 0.5.
         If Ygol < 0 Then Ygolgr = -Ygolgr
-        Ygol = (Ygolgr / 180) * 3.14159265358979
+        Ygol = (Ygolgr / 180) * Pi0
 
 99:
         Exit Sub
@@ -632,7 +632,7 @@ L2:
             Ygol = Math.Atan((b1 - b) / (1 + b1 * b))
         End If
 
-        Ygolgr = Ygol * 180 / 3.14159265358979
+        Ygolgr = Ygol * 180 / Pi0
         ' Negative angles are moved into 0..180, so -30 becomes 150.
         If Ygolgr < 0 Then Ygolgr = 180 + Ygolgr
     End Sub
@@ -669,7 +669,7 @@ L2:
             Ygol = Math.Atan((mm - m) / (1 + m * mm))
         End If
 
-        ii = (Ygol * 180 / 3.14159265358979)
+        ii = (Ygol * 180 / Pi0)
 999:
         ' The result is signed degrees, and 0 after any error.
         OprYg = ii

@@ -96,8 +96,8 @@ Partial Public Class frmGeoPodocnov
         Circus.Update()
         ' n2 gives two decimals with group separators, so 1234.567 is labelled "1,234.57" in
         ' invariant formatting.
-        Dim Obj = String.Format("{0:n2}", tw1(2))
-        Dim QText = ThisDrawing.ModelSpace.AddText(Obj, tw1, 0.2)
+        Dim ElevationText = String.Format("{0:n2}", tw1(2))
+        Dim QText = ThisDrawing.ModelSpace.AddText(ElevationText, tw1, 0.2)
         QText.color = ZWCAD.ZCAD_COLOR.zcRed
 
         '===============================================================================================
@@ -123,8 +123,8 @@ Partial Public Class frmGeoPodocnov
             Circus.color = ZWCAD.ZCAD_COLOR.zcRed
             Circus.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt020
             Circus.Update()
-            Obj = String.Format("{0:n2}", tw1(2))
-            QText = ThisDrawing.ModelSpace.AddText(Obj, tw1, 0.2)
+            ElevationText = String.Format("{0:n2}", tw1(2))
+            QText = ThisDrawing.ModelSpace.AddText(ElevationText, tw1, 0.2)
             QText.color = ZWCAD.ZCAD_COLOR.zcRed
 
 
@@ -295,8 +295,8 @@ Partial Public Class frmGeoPodocnov
             Circus.color = ZWCAD.ZCAD_COLOR.zcRed
             Circus.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt020
             Circus.Update()
-            Dim Obj = String.Format("{0:n2}", tw1(2))
-            QText = ThisDrawing.ModelSpace.AddText(Obj, tw1, 0.2)
+            Dim ElevationText = String.Format("{0:n2}", tw1(2))
+            QText = ThisDrawing.ModelSpace.AddText(ElevationText, tw1, 0.2)
             QText.color = ZWCAD.ZCAD_COLOR.zcRed
             QText.Update()
 

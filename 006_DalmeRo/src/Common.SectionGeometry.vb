@@ -50,7 +50,7 @@ Partial Module Common
             tw4(1) = tw3(1)
             tw2(1) = tw3(1) - 0.1 * Y_mash
             lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
-            Stroka = CStr(XX) & ".00"
+            Stroka = XX & ".00"
             Dim ATO As AcadText
             ATO = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 0.28 * Y_mash)
         Next XX

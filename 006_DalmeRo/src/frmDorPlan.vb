@@ -238,7 +238,7 @@ met1:
         J = Npic : d = Rast
         l1 = Npic * 100 + Rast
 
-        VedK(2) = " " + CStr(Ntr) : VedK(3) = "  Начало " : VedK(4) = "трассы "
+        VedK(2) = " " + Ntr : VedK(3) = "  Начало " : VedK(4) = "трассы "
         VedK(5) = String.Format("{0:n2}", KoordXc(1)) : VedK(6) = String.Format("{0:n2}", KoordYc(1))
         Call Put_VedK(1)
         For N = 1 To N_tras - 1

@@ -138,7 +138,7 @@ Partial Module Common
             Loop
 
 789:
-            FileClose({1})
+            FileClose(1)
             ' The last vertex is the route end, so it carries no transitions or radius.
             LL1(N_tras) = 0 : LL2(N_tras) = 0 : Radius(N_tras) = 0
 
@@ -171,7 +171,7 @@ Partial Module Common
             PrintLine(1, KoordXc(i), KoordYc(i), KoordX(i), KoordY(i), LL1(i), LL2(i), Radius(i), Uchirenie(i))
 15:
         Next i
-        FileClose({1})
+        FileClose(1)
 
     End Sub
 

@@ -662,8 +662,6 @@ met3:
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
 
         Dim El, ModSP As Object
-        Dim str1 As String
-        str1 = DirR + Names + "_PlanTrass.dwg"
 
         Call OpenNamesDwg("_PlanTrass.dwg")
 

@@ -82,10 +82,7 @@ Dim j As Integer
                     stroka = LineInput(1)
                 Next i
             End If
-            Dim l(0) As Integer
-            l(0) = 1
-            ' FileClose takes the file numbers as an array, so this closes file 1.
-            FileClose(l)
+            FileClose(1)
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -149,16 +146,14 @@ FileOpen(5, FolderWork & "\Final.node", OpenMode.Output)
         For i = 0 To n_Str - 1
             Print(5, i, DataGridView1.Rows(i).Cells(1).Value, DataGridView1.Rows(i).Cells(2).Value, vbCrLf)
         Next i
-        Dim l(0) As Integer
-        l(0) = 5
-        FileClose(l)
+        FileClose(5)
         ' Same points again, this time with the height as a third value.
         FileOpen(5, DirR & "Black.pnt", OpenMode.Output)
         Print(5, n_Str, vbCrLf)
         For i = 0 To n_Str - 1
             Print(5, i, DataGridView1.Rows(i).Cells(1).Value, DataGridView1.Rows(i).Cells(2).Value, DataGridView1.Rows(i).Cells(3).Value, vbCrLf)
         Next i
-        FileClose(l)
+        FileClose(5)
     End Sub
 
     Private Sub Button12_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
@@ -237,9 +232,7 @@ FileOpen(1, DirR + "Слои.txt", OpenMode.Output)
             Next n
             PrintLine(1, "_____________________")
         Next i
-        Dim l(0) As Integer
-        l(0) = 1
-        FileClose(l)
+        FileClose(1)
     End Sub
 
 

@@ -579,7 +579,7 @@ Partial Module Common
             Else
                 MTextPoper.TrueColor = Color
             End If
-            MTextPoper.Rotate(tw1, 1.570796326794895)
+            MTextPoper.Rotate(tw1, ang_90)
         Next
 
         DLMashNac = 0
@@ -613,7 +613,7 @@ Partial Module Common
             Else
                 MTextPoper.TrueColor = Color
             End If
-            MTextPoper.Rotate(tw1, 1.570796326794895)
+            MTextPoper.Rotate(tw1, ang_90)
         Next
         ' Only the section at x = 0 gets the scale captions, the elevation scale and the FP.dwg
         ' block, e.g. Mass_y = 5 prints "1 : 200".

@@ -70,10 +70,10 @@ Module Klotoida
         ' This is the quadrant-aware direction of the first straight. Beta then turns the frame so
         ' that this straight points along +Y from StKl, which becomes the origin.
         If U_a - Betas5 > 0.0R Then Psi = Math.Atan((U_b - Alfas5) / (U_a - Betas5))
-        If U_a - Betas5 < 0.0R Then Psi = 3.14159265358979 + Math.Atan((U_b - Alfas5) / (U_a - Betas5))
-        If Betas5 = U_a And Alfas5 < U_b Then Psi = 3.14159265358979 / 2
-        If Betas5 = U_a And Alfas5 > U_b Then Psi = -3.14159265358979 / 2
-        Beta = 3.14159265358979 / 2 - Psi
+        If U_a - Betas5 < 0.0R Then Psi = Pi + Math.Atan((U_b - Alfas5) / (U_a - Betas5))
+        If Betas5 = U_a And Alfas5 < U_b Then Psi = Pi / 2
+        If Betas5 = U_a And Alfas5 > U_b Then Psi = -Pi / 2
+        Beta = Pi / 2 - Psi
         Cosu = Math.Cos(Beta)
         Sinu = Math.Sin(Beta)
         Xa1 = (Cosu * Betas5 - Sinu * Alfas5)
@@ -90,7 +90,7 @@ Module Klotoida
         ' 0.
         If Xa1 < Xa3 Then
             Napr1 = 1
-            Razn = -1 : PsiQ = 3.14159265358979 + Math.Atan(Q) _
+            Razn = -1 : PsiQ = Pi + Math.Atan(Q) _
         : H1 = -Math.Cos(Math.Atan(Q)) : H2 = -Math.Sin(Math.Atan(Q)) : United = 1
         End If
         If Xa1 > Xa3 Then
@@ -102,8 +102,8 @@ Module Klotoida
         ' RR0 is the radius at which the two transitions use up the whole deflection, since each
         ' turns the tangent by L/(2R). The denominator is twice the deflection. With Q = 0 (a 90°
         ' turn) it is π, so LL1 = LL2 = 60 gives RR0 = 120/π ≈ 38.2.
-        If Napr1 = 1 Then RR0 = (LL1 + LL2) / (3.14159265358979 - 2 * Math.Atan(Q))
-        If Napr1 = 2 Then RR0 = (LL1 + LL2) / (3.14159265358979 + 2 * Math.Atan(Q))
+        If Napr1 = 1 Then RR0 = (LL1 + LL2) / (Pi - 2 * Math.Atan(Q))
+        If Napr1 = 2 Then RR0 = (LL1 + LL2) / (Pi + 2 * Math.Atan(Q))
         ' With priznak = 1 only Napr(n1) is kept. RR0 is local and is dropped.
         If priznak = 1 Then Exit Sub
         ' A smaller radius would leave a negative circular arc, so Rada is raised to RR0. LL1 and

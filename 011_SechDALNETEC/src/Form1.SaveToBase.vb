@@ -259,7 +259,7 @@ Partial Public Class Form1
         n_Row = e.RowIndex
         ' Header clicks report row -1.
         If n_Row < 0 Then Exit Sub
-        Dim i8 As Object
+        Dim hashPos As Object
         TextBox2.Text = " %%C " & Me.DataGridView3.Rows(n_Row).Cells(3).Value
         TextBox3.Text = " "
         ' A blank section cell keeps the previous nom_Sec, so the captions land on the last
@@ -271,28 +271,28 @@ Partial Public Class Form1
         ' TextBox5 and TextBox6. Boxes not reached keep their previous text, and anything after a
         ' third "#" is dropped.
         Stroka = Me.DataGridView3.Rows(n_Row).Cells(16).Value
-        i8 = InStr(Stroka, "#")
-        If i8 = 0 Then
+        hashPos = InStr(Stroka, "#")
+        If hashPos = 0 Then
             TextBox4.Text = Stroka + " "
             GoTo 1
         Else
-            TextBox4.Text = Mid(Stroka, 1, i8 - 1)
+            TextBox4.Text = Mid(Stroka, 1, hashPos - 1)
         End If
-        Stroka = Mid(Stroka, i8 + 1)
-        i8 = InStr(Stroka, "#")
-        If i8 = 0 Then
+        Stroka = Mid(Stroka, hashPos + 1)
+        hashPos = InStr(Stroka, "#")
+        If hashPos = 0 Then
             TextBox5.Text = Stroka
             GoTo 1
         Else
-            TextBox5.Text = Mid(Stroka, 1, i8 - 1)
+            TextBox5.Text = Mid(Stroka, 1, hashPos - 1)
         End If
-        Stroka = Mid(Stroka, i8 + 1)
-        i8 = InStr(Stroka, "#")
-        If i8 = 0 Then
+        Stroka = Mid(Stroka, hashPos + 1)
+        hashPos = InStr(Stroka, "#")
+        If hashPos = 0 Then
             TextBox6.Text = Stroka + " "
             GoTo 1
         Else
-            TextBox6.Text = Mid(Stroka, 1, i8 - 1)
+            TextBox6.Text = Mid(Stroka, 1, hashPos - 1)
         End If
 1:
 

@@ -238,7 +238,7 @@ met1:
         J = Npic : d = Rast
         l1 = Npic * 100 + Rast
 
-        VedK(2) = " " + CStr(Ntr) : VedK(3) = "  Начало " : VedK(4) = "трассы "
+        VedK(2) = " " + Ntr : VedK(3) = "  Начало " : VedK(4) = "трассы "
         VedK(5) = String.Format("{0:n2}", KoordXc(1)) : VedK(6) = String.Format("{0:n2}", KoordYc(1))
         Call Put_VedK(1)
         For N = 1 To N_tras - 1
@@ -662,8 +662,6 @@ met3:
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
 
         Dim El, ModSP As Object
-        Dim str1 As String
-        str1 = DirR + Names + "_PlanTrass.dwg"
 
         Call OpenNamesDwg("_PlanTrass.dwg")
 

@@ -57,7 +57,7 @@ Partial Public Class frmDralatoOBOR
     Dim _lengthDeltas(999) As Integer
     Dim _latitudes(999) As Integer
 
-    Dim _areaSum As Double = 0.001
+    Dim _scale As Double = 0.001
 
     Dim _lengthSet(20) As Double
     Dim Name_Row(30) As String

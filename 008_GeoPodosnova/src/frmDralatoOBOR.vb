@@ -79,7 +79,7 @@ Partial Public Class frmDralatoOBOR
     ''' Doubles start at 0.0, so an unset direction reads as a zero vector instead of raising an
     ''' error.
     ''' </summary>
-    Dim _voltage, DirectionX, DirectionY, DirectionZ As Double
+    Dim _pickDistance, DirectionX, DirectionY, DirectionZ As Double
     Dim dobax, ViewMode As Object
     ''' <summary>
     ''' These counts are Public, so code outside the form can read and change them. They start at 0.
@@ -101,7 +101,7 @@ Partial Public Class frmDralatoOBOR
     Dim Disk As String
     Dim DirR As String
     Dim Names As String
-    Dim _rowValue As String
+    Dim _rus As String
     Dim _nodeNumber As String
     Dim Stroka As String
     Dim _volumeBase, _volumeCo As Integer

@@ -69,9 +69,9 @@ Partial Public Class frmDralatoOBOR
             DataGridView13.Rows(I_ctr).Cells(3).Value = TextBox12.Text
             DataGridView13.Rows(I_ctr).Cells(4).Value = ComboBox11.Text
             Dlina2 = ((Val(TextBox10.Text) - Val(TextBox16.Text)) ^ 2 + (Val(TextBox11.Text) - Val(TextBox17.Text)) ^ 2 + (Val(TextBox12.Text) - Val(TextBox18.Text)) ^ 2) ^ 0.5
-            DataGridView13.Rows(I_ctr).Cells(5).Value = TextBox10.Text - _areaSum * Ox * DirectionX
-            DataGridView13.Rows(I_ctr).Cells(6).Value = TextBox11.Text - _areaSum * Ox * DirectionY
-            DataGridView13.Rows(I_ctr).Cells(7).Value = TextBox12.Text - _areaSum * Ox * DirectionZ
+            DataGridView13.Rows(I_ctr).Cells(5).Value = TextBox10.Text - _scale * Ox * DirectionX
+            DataGridView13.Rows(I_ctr).Cells(6).Value = TextBox11.Text - _scale * Ox * DirectionY
+            DataGridView13.Rows(I_ctr).Cells(7).Value = TextBox12.Text - _scale * Ox * DirectionZ
             DataGridView13.Rows(I_ctr).Cells(8).Value = ComboBox10.Text
             DataGridView13.Rows(I_ctr).Cells(9).Value = LineAngle
             DataGridView13.Rows(I_ctr).Cells(10).Value = Val(TextBox15.Text)
@@ -80,23 +80,23 @@ Partial Public Class frmDralatoOBOR
             ' direction is (0.6, 0.8, 0). If the points coincide, the Double division gives NaN
             ' rather than an error, so On Error Resume Next does not step in and NaN reaches the
             ' cells below.
-            _voltage = ((Massivy.T2(0) - Massivy.T1(0)) ^ 2 + (Massivy.T2(1) - Massivy.T1(1)) ^ 2 + _
+            _pickDistance = ((Massivy.T2(0) - Massivy.T1(0)) ^ 2 + (Massivy.T2(1) - Massivy.T1(1)) ^ 2 + _
               (Massivy.T2(2) - Massivy.T1(2)) ^ 2) ^ 0.5
-            DirectionX = (Massivy.T2(0) - Massivy.T1(0)) / _voltage
-            DirectionY = (Massivy.T2(1) - Massivy.T1(1)) / _voltage
-            DirectionZ = (Massivy.T2(2) - Massivy.T1(2)) / _voltage
+            DirectionX = (Massivy.T2(0) - Massivy.T1(0)) / _pickDistance
+            DirectionY = (Massivy.T2(1) - Massivy.T1(1)) / _pickDistance
+            DirectionZ = (Massivy.T2(2) - Massivy.T1(2)) / _pickDistance
 
             ' String + Double converts the text to a number, so these add rather than concatenate.
-            ' With a start of (1000,0,0), _areaSum = 1, Ox = 100 and direction (1,0,0), the result
+            ' With a start of (1000,0,0), _scale = 1, Ox = 100 and direction (1,0,0), the result
             ' is (1100,0,0).
-            DataGridView13.Rows(I_ctr).Cells(11).Value = TextBox10.Text + _areaSum * Ox * DirectionX
-            DataGridView13.Rows(I_ctr).Cells(12).Value = TextBox11.Text + _areaSum * Ox * DirectionY
-            DataGridView13.Rows(I_ctr).Cells(13).Value = TextBox12.Text + _areaSum * Ox * DirectionZ
+            DataGridView13.Rows(I_ctr).Cells(11).Value = TextBox10.Text + _scale * Ox * DirectionX
+            DataGridView13.Rows(I_ctr).Cells(12).Value = TextBox11.Text + _scale * Ox * DirectionY
+            DataGridView13.Rows(I_ctr).Cells(13).Value = TextBox12.Text + _scale * Ox * DirectionZ
             DataGridView13.Rows(I_ctr).Cells(14).Value = ComboBox11.Text
 
-            DataGridView13.Rows(I_ctr).Cells(15).Value = TextBox10.Text + _areaSum * Ox * DirectionX
-            DataGridView13.Rows(I_ctr).Cells(16).Value = TextBox11.Text + _areaSum * Ox * DirectionY
-            DataGridView13.Rows(I_ctr).Cells(17).Value = TextBox12.Text + _areaSum * Ox * DirectionZ
+            DataGridView13.Rows(I_ctr).Cells(15).Value = TextBox10.Text + _scale * Ox * DirectionX
+            DataGridView13.Rows(I_ctr).Cells(16).Value = TextBox11.Text + _scale * Ox * DirectionY
+            DataGridView13.Rows(I_ctr).Cells(17).Value = TextBox12.Text + _scale * Ox * DirectionZ
             tw1(0) = DataGridView13.Rows(I_ctr).Cells(15).Value
             tw1(1) = DataGridView13.Rows(I_ctr).Cells(16).Value
             tw1(2) = DataGridView13.Rows(I_ctr).Cells(17).Value
@@ -151,18 +151,18 @@ Partial Public Class frmDralatoOBOR
         Dlina2 = Sqrt((DataGridView13.Rows(I_ctr).Cells(1).Value - DataGridView13.Rows(I_ctr).Cells(5).Value) ^ 2 + (DataGridView13.Rows(I_ctr).Cells(2).Value - _
                   DataGridView13.Rows(I_ctr).Cells(6).Value) ^ 2 + (DataGridView13.Rows(I_ctr).Cells(3).Value - _
                   DataGridView13.Rows(I_ctr).Cells(7).Value) ^ 2)
-        ' Insertion point: the row start moved _areaSum * Ox along the current unit direction.
-        tw1(0) = DataGridView13.Rows(I_ctr).Cells(1).Value + _areaSum * Ox * DirectionX
-        tw1(1) = DataGridView13.Rows(I_ctr).Cells(2).Value + _areaSum * Ox * DirectionY
-        tw1(2) = DataGridView13.Rows(I_ctr).Cells(3).Value + _areaSum * Ox * DirectionZ
+        ' Insertion point: the row start moved _scale * Ox along the current unit direction.
+        tw1(0) = DataGridView13.Rows(I_ctr).Cells(1).Value + _scale * Ox * DirectionX
+        tw1(1) = DataGridView13.Rows(I_ctr).Cells(2).Value + _scale * Ox * DirectionY
+        tw1(2) = DataGridView13.Rows(I_ctr).Cells(3).Value + _scale * Ox * DirectionZ
 
         DataGridView13.Rows(I_ctr).Cells(15).Value = tw1(0)
         DataGridView13.Rows(I_ctr).Cells(16).Value = tw1(1)
         DataGridView13.Rows(I_ctr).Cells(17).Value = tw1(2)
 
-        DataGridView13.Rows(I_ctr).Cells(11).Value = DataGridView13.Rows(I_ctr).Cells(1).Value + _areaSum * Ox * DirectionX
-        DataGridView13.Rows(I_ctr).Cells(12).Value = DataGridView13.Rows(I_ctr).Cells(2).Value + _areaSum * Ox * DirectionY
-        DataGridView13.Rows(I_ctr).Cells(13).Value = DataGridView13.Rows(I_ctr).Cells(3).Value + _areaSum * Ox * DirectionZ
+        DataGridView13.Rows(I_ctr).Cells(11).Value = DataGridView13.Rows(I_ctr).Cells(1).Value + _scale * Ox * DirectionX
+        DataGridView13.Rows(I_ctr).Cells(12).Value = DataGridView13.Rows(I_ctr).Cells(2).Value + _scale * Ox * DirectionY
+        DataGridView13.Rows(I_ctr).Cells(13).Value = DataGridView13.Rows(I_ctr).Cells(3).Value + _scale * Ox * DirectionZ
         DataGridView13.Rows(I_ctr).Cells(14).Value = ComboBox11.Text
 
         If ComboBox10.Text <> "Тройник" Then GoTo 11
@@ -193,21 +193,21 @@ Partial Public Class frmDralatoOBOR
         Dim ww As Object
         ww = DataGridView13.Rows(I_ctr).Cells(1).Value
         MsgBox(ww)
-        ' 2 * ... * 0.5 gives the same value as _areaSum * Ox * DirectionX.
-        ww = Str(2 * _areaSum * Ox * DirectionX * 0.5)
+        ' 2 * ... * 0.5 gives the same value as _scale * Ox * DirectionX.
+        ww = Str(2 * _scale * Ox * DirectionX * 0.5)
         MsgBox(ww)
 
-        tw1(0) = DataGridView13.Rows(I_ctr).Cells(1).Value + _areaSum * Ox * DirectionX
-        tw1(1) = DataGridView13.Rows(I_ctr).Cells(2).Value + _areaSum * Ox * DirectionY
-        tw1(2) = DataGridView13.Rows(I_ctr).Cells(3).Value + _areaSum * Ox * DirectionZ
+        tw1(0) = DataGridView13.Rows(I_ctr).Cells(1).Value + _scale * Ox * DirectionX
+        tw1(1) = DataGridView13.Rows(I_ctr).Cells(2).Value + _scale * Ox * DirectionY
+        tw1(2) = DataGridView13.Rows(I_ctr).Cells(3).Value + _scale * Ox * DirectionZ
 
         DataGridView13.Rows(I_ctr).Cells(15).Value = tw1(0)
         DataGridView13.Rows(I_ctr).Cells(16).Value = tw1(1)
         DataGridView13.Rows(I_ctr).Cells(17).Value = tw1(2)
 
-        DataGridView13.Rows(I_ctr).Cells(11).Value = DataGridView13.Rows(I_ctr).Cells(1).Value + _areaSum * Ox * DirectionX
-        DataGridView13.Rows(I_ctr).Cells(12).Value = DataGridView13.Rows(I_ctr).Cells(2).Value + _areaSum * Ox * DirectionY
-        DataGridView13.Rows(I_ctr).Cells(13).Value = DataGridView13.Rows(I_ctr).Cells(3).Value + _areaSum * Ox * DirectionZ
+        DataGridView13.Rows(I_ctr).Cells(11).Value = DataGridView13.Rows(I_ctr).Cells(1).Value + _scale * Ox * DirectionX
+        DataGridView13.Rows(I_ctr).Cells(12).Value = DataGridView13.Rows(I_ctr).Cells(2).Value + _scale * Ox * DirectionY
+        DataGridView13.Rows(I_ctr).Cells(13).Value = DataGridView13.Rows(I_ctr).Cells(3).Value + _scale * Ox * DirectionZ
 
 
         I_ctr = DataGridView13.Rows.Add
@@ -229,12 +229,12 @@ Partial Public Class frmDralatoOBOR
         DataGridView13.Rows(I_ctr).Cells(10).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(10).Value
         DataGridView13.Rows(I_ctr).Cells(10).Value = Val(TextBox15.Text)
         _angleVertical = Val(TextBox15.Text) * Pi / 180
-        ' Branch end: tw1 moved _areaSum * Oy along the horizontal direction at LineAngle + 90
+        ' Branch end: tw1 moved _scale * Oy along the horizontal direction at LineAngle + 90
         ' degrees. Cos of the vertical angle scales the horizontal part and Sin gives Z. With
-        ' LineAngle = 0, no tilt, Oy = 50 and _areaSum = 1, the end is tw1 + (0, 50, 0).
-        DataGridView13.Rows(I_ctr).Cells(11).Value = tw1(0) + _areaSum * Oy * Cos(LineAngle + Pi * 0.5) * Cos(_angleVertical)
-        DataGridView13.Rows(I_ctr).Cells(12).Value = tw1(1) + _areaSum * Oy * Sin(LineAngle + Pi * 0.5) * Cos(_angleVertical)
-        DataGridView13.Rows(I_ctr).Cells(13).Value = tw1(2) + _areaSum * Oy * Sin(_angleVertical)
+        ' LineAngle = 0, no tilt, Oy = 50 and _scale = 1, the end is tw1 + (0, 50, 0).
+        DataGridView13.Rows(I_ctr).Cells(11).Value = tw1(0) + _scale * Oy * Cos(LineAngle + Pi * 0.5) * Cos(_angleVertical)
+        DataGridView13.Rows(I_ctr).Cells(12).Value = tw1(1) + _scale * Oy * Sin(LineAngle + Pi * 0.5) * Cos(_angleVertical)
+        DataGridView13.Rows(I_ctr).Cells(13).Value = tw1(2) + _scale * Oy * Sin(_angleVertical)
         DataGridView13.Rows(I_ctr).Cells(14).Value = ComboBox11.Text
 
         DataGridView13.Rows(I_ctr).Cells(15).Value = tw1(0)
@@ -270,15 +270,15 @@ Partial Public Class frmDralatoOBOR
         DataGridView13.Rows(I_ctr).Cells(10).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(10).Value
 
 
-        DataGridView13.Rows(I_ctr).Cells(11).Value = DataGridView13.Rows(I_ctr).Cells(1).Value + _areaSum * Ox * DirectionX
-        DataGridView13.Rows(I_ctr).Cells(12).Value = DataGridView13.Rows(I_ctr).Cells(2).Value + _areaSum * Ox * DirectionY
-        DataGridView13.Rows(I_ctr).Cells(13).Value = DataGridView13.Rows(I_ctr).Cells(3).Value + _areaSum * Ox * DirectionZ
+        DataGridView13.Rows(I_ctr).Cells(11).Value = DataGridView13.Rows(I_ctr).Cells(1).Value + _scale * Ox * DirectionX
+        DataGridView13.Rows(I_ctr).Cells(12).Value = DataGridView13.Rows(I_ctr).Cells(2).Value + _scale * Ox * DirectionY
+        DataGridView13.Rows(I_ctr).Cells(13).Value = DataGridView13.Rows(I_ctr).Cells(3).Value + _scale * Ox * DirectionZ
 
         ' For the cross, tw1 follows LineAngle and _angleVertical rather than the Direction
         ' vector.
-        tw1(0) = DataGridView13.Rows(I_ctr).Cells(1).Value + _areaSum * Ox * Cos(LineAngle) * Cos(_angleVertical)
-        tw1(1) = DataGridView13.Rows(I_ctr).Cells(2).Value + _areaSum * Ox * Sin(LineAngle) * Cos(_angleVertical)
-        tw1(2) = DataGridView13.Rows(I_ctr).Cells(3).Value + _areaSum * Ox * Sin(_angleVertical)
+        tw1(0) = DataGridView13.Rows(I_ctr).Cells(1).Value + _scale * Ox * Cos(LineAngle) * Cos(_angleVertical)
+        tw1(1) = DataGridView13.Rows(I_ctr).Cells(2).Value + _scale * Ox * Sin(LineAngle) * Cos(_angleVertical)
+        tw1(2) = DataGridView13.Rows(I_ctr).Cells(3).Value + _scale * Ox * Sin(_angleVertical)
         DataGridView13.Rows(I_ctr).Cells(14).Value = ComboBox11.Text
         DataGridView13.Rows(I_ctr).Cells(15).Value = tw1(0)
         DataGridView13.Rows(I_ctr).Cells(16).Value = tw1(1)
@@ -333,11 +333,11 @@ Partial Public Class frmDralatoOBOR
         DataGridView13.Rows(I_ctr).Cells(9).Value = Val(DataGridView13.Rows(n_CtR_Tryb).Cells(9).Value) - 90
         DataGridView13.Rows(I_ctr).Cells(10).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(10).Value
 
-        DataGridView13.Rows(I_ctr).Cells(11).Value = DataGridView13.Rows(I_ctr).Cells(1).Value + _areaSum * Ox * Cos(LineAngle) * Cos(_angleVertical) + _
+        DataGridView13.Rows(I_ctr).Cells(11).Value = DataGridView13.Rows(I_ctr).Cells(1).Value + _scale * Ox * Cos(LineAngle) * Cos(_angleVertical) + _
             Oy * Cos(LineAngle - Pi * 0.5) * Cos(_angleVertical)
-        DataGridView13.Rows(I_ctr).Cells(12).Value = DataGridView13.Rows(I_ctr).Cells(2).Value + _areaSum * Ox * Sin(LineAngle) * Cos(_angleVertical) + _
+        DataGridView13.Rows(I_ctr).Cells(12).Value = DataGridView13.Rows(I_ctr).Cells(2).Value + _scale * Ox * Sin(LineAngle) * Cos(_angleVertical) + _
             Oy * Sin(LineAngle - Pi * 0.5) * Cos(_angleVertical)
-        DataGridView13.Rows(I_ctr).Cells(13).Value = DataGridView13.Rows(I_ctr).Cells(3).Value + _areaSum * (Ox ^ 2 + Oy ^ 2) ^ 0.5 * Sin(_angleVertical)
+        DataGridView13.Rows(I_ctr).Cells(13).Value = DataGridView13.Rows(I_ctr).Cells(3).Value + _scale * (Ox ^ 2 + Oy ^ 2) ^ 0.5 * Sin(_angleVertical)
 
         DataGridView13.Rows(I_ctr).Cells(14).Value = ComboBox11.Text
         DataGridView13.Rows(I_ctr).Cells(15).Value = tw1(0)
@@ -368,56 +368,56 @@ Partial Public Class frmDralatoOBOR
         tw5(2) = DataGridView13.Rows(I_ctr).Cells(13).Value
         _angleVertical = Val(TextBox19.Text) * Pi / 180
 
-        ' One copy (1 row, 1 column) of the library drawing at tw1, with uniform scale _areaSum
+        ' One copy (1 row, 1 column) of the library drawing at tw1, with uniform scale _scale
         ' and rotation LineAngle in radians.
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, _areaSum, _areaSum, _areaSum, LineAngle, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, _scale, _scale, _scale, LineAngle, 1, 1, 1, 1)
         If ComboBox10.Text = "Тройник" Then GoTo 911
         If ComboBox10.Text = "Крест" Then GoTo 912
         GoTo 914
 911:
-        ' First tee dimension: along the pipe from tw3, with length 2 * Ox * _areaSum.
-        tw5(0) = tw3(0) + 2 * Ox * _areaSum * Cos(LineAngle) * Cos(_angleVertical)
-        tw5(1) = tw3(1) + 2 * Ox * _areaSum * Sin(LineAngle) * Cos(_angleVertical)
-        tw5(2) = tw3(2) + 2 * Ox * _areaSum * Sin(_angleVertical)
+        ' First tee dimension: along the pipe from tw3, with length 2 * Ox * _scale.
+        tw5(0) = tw3(0) + 2 * Ox * _scale * Cos(LineAngle) * Cos(_angleVertical)
+        tw5(1) = tw3(1) + 2 * Ox * _scale * Sin(LineAngle) * Cos(_angleVertical)
+        tw5(2) = tw3(2) + 2 * Ox * _scale * Sin(_angleVertical)
         ' tw0 only positions the dimension line. The measured value is the distance between tw3
         ' and tw5.
-        tw0(0) = (tw3(0) + tw5(0)) / 2 + _areaSum * 5 * Sin(LineAngle)
-        tw0(1) = (tw3(1) + tw5(1)) / 2 + _areaSum * 5 * Cos(LineAngle)
-        tw0(2) = (tw3(2) + tw5(2)) / 2 + _areaSum * 5 * Sin(_angleVertical)
+        tw0(0) = (tw3(0) + tw5(0)) / 2 + _scale * 5 * Sin(LineAngle)
+        tw0(1) = (tw3(1) + tw5(1)) / 2 + _scale * 5 * Cos(LineAngle)
+        tw0(2) = (tw3(2) + tw5(2)) / 2 + _scale * 5 * Sin(_angleVertical)
         DimlineL = ThisDrawing.ModelSpace.AddDimAligned(tw3, tw5, tw0)
         DimlineL.Arrowhead1Type = AcDimArrowheadType.acArrowArchTick
         DimlineL.Arrowhead2Type = AcDimArrowheadType.acArrowArchTick
-        ' Text and arrow sizes scale with _areaSum. At 1 they are 50 and 20.
-        DimlineL.TextHeight = _areaSum * 50
-        DimlineL.ArrowheadSize = _areaSum * 20
+        ' Text and arrow sizes scale with _scale. At 1 they are 50 and 20.
+        DimlineL.TextHeight = _scale * 50
+        DimlineL.ArrowheadSize = _scale * 20
         DimlineL.TextColor = ACAD_COLOR.acRed
 
-        ' Second tee dimension: along the -90 branch, with length _areaSum * Oy.
-        tw5(0) = tw3(0) + _areaSum * Oy * Cos(LineAngle - Pi * 0.5) * Cos(_angleVertical)
-        tw5(1) = tw3(1) + _areaSum * Oy * Sin(LineAngle - Pi * 0.5) * Cos(_angleVertical)
-        tw5(2) = tw3(2) + _areaSum * Oy * Sin(_angleVertical)
-        tw0(0) = (tw3(0) + tw5(0)) / 2 + _areaSum * 500 * Sin(LineAngle)
-        tw0(1) = (tw3(1) + tw5(1)) / 2 + _areaSum * 500 * Cos(LineAngle)
-        tw0(2) = (tw3(2) + tw5(2)) / 2 + _areaSum * 500 * Sin(_angleVertical)
+        ' Second tee dimension: along the -90 branch, with length _scale * Oy.
+        tw5(0) = tw3(0) + _scale * Oy * Cos(LineAngle - Pi * 0.5) * Cos(_angleVertical)
+        tw5(1) = tw3(1) + _scale * Oy * Sin(LineAngle - Pi * 0.5) * Cos(_angleVertical)
+        tw5(2) = tw3(2) + _scale * Oy * Sin(_angleVertical)
+        tw0(0) = (tw3(0) + tw5(0)) / 2 + _scale * 500 * Sin(LineAngle)
+        tw0(1) = (tw3(1) + tw5(1)) / 2 + _scale * 500 * Cos(LineAngle)
+        tw0(2) = (tw3(2) + tw5(2)) / 2 + _scale * 500 * Sin(_angleVertical)
         DimlineL = ThisDrawing.ModelSpace.AddDimAligned(tw3, tw5, tw0)
         DimlineL.Arrowhead1Type = AcDimArrowheadType.acArrowArchTick
         DimlineL.Arrowhead2Type = AcDimArrowheadType.acArrowArchTick
-        DimlineL.TextHeight = _areaSum * 50
-        DimlineL.ArrowheadSize = _areaSum * 20
+        DimlineL.TextHeight = _scale * 50
+        DimlineL.ArrowheadSize = _scale * 20
         DimlineL.TextColor = ACAD_COLOR.acRed
         GoTo 915
 912:
 914:
         ' Crosses and other equipment get one dimension, from the row start (tw3) to its end
         ' (tw5).
-        tw0(0) = (tw3(0) + tw5(0)) / 2 + _areaSum * 500 * Sin(LineAngle)
-        tw0(1) = (tw3(1) + tw5(1)) / 2 + _areaSum * 500 * Cos(LineAngle)
-        tw0(2) = (tw3(2) + tw5(2)) / 2 + _areaSum * 500 * Sin(_angleVertical)
+        tw0(0) = (tw3(0) + tw5(0)) / 2 + _scale * 500 * Sin(LineAngle)
+        tw0(1) = (tw3(1) + tw5(1)) / 2 + _scale * 500 * Cos(LineAngle)
+        tw0(2) = (tw3(2) + tw5(2)) / 2 + _scale * 500 * Sin(_angleVertical)
         DimlineL = ThisDrawing.ModelSpace.AddDimAligned(tw3, tw5, tw0)
         DimlineL.Arrowhead1Type = AcDimArrowheadType.acArrowArchTick
         DimlineL.Arrowhead2Type = AcDimArrowheadType.acArrowArchTick
-        DimlineL.TextHeight = _areaSum * 50
-        DimlineL.ArrowheadSize = _areaSum * 20
+        DimlineL.TextHeight = _scale * 50
+        DimlineL.ArrowheadSize = _scale * 20
         DimlineL.TextColor = ACAD_COLOR.acRed
 915:
         ' A temporary line from tw1 to tw4 is created only to read its length and angle, then
@@ -497,7 +497,7 @@ Partial Public Class frmDralatoOBOR
 
         _angleVertical = Val(TextBox15.Text) * Pi / 180
         ' The bend is inserted turned 90 degrees less than the line angle.
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, _areaSum, _areaSum, _areaSum, LineAngle - Pi * 0.5, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, _scale, _scale, _scale, LineAngle - Pi * 0.5, 1, 1, 1, 1)
 
         ' A nonzero TextBox26 mirrors the bend across tw1-tw4, and the inserted block is then
         ' deleted.

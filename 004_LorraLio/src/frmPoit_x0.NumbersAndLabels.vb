@@ -15,7 +15,7 @@ Partial Public Class frmPoit_x0
 
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
-        Dim qCommonlt As Long
+        Dim patternType As Long
         Dim rasst As Double
         Dim nsd As Double = 99999
         Dim iU As Integer
@@ -85,13 +85,13 @@ Partial Public Class frmPoit_x0
             qText = ThisDrawing.ModelSpace.AddText(Str(i), tw1, 2)
             qText.TrueColor = Color
             'печать точки
-            Dim acHatchPatternType As System.String = "solid"
+            Dim patternName As System.String = "solid"
             Dim acHatchAssociativity As System.Boolean = True
             Dim acHatch As ZcadHatch
 
             acHatch =
-                ThisDrawing.ModelSpace.AddHatch(qCommonlt,
-                                                acHatchPatternType,
+                ThisDrawing.ModelSpace.AddHatch(patternType,
+                                                patternName,
                                                 acHatchAssociativity)
 
             Dim arr = New ZcadEntity(0) {}
@@ -196,7 +196,7 @@ Partial Public Class frmPoit_x0
     End Sub
 
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
-        Dim qCommonlt As Long
+        Dim patternType As Long
         Dim NmN As Integer = 0
         Dim Rad As Double
 
@@ -234,15 +234,15 @@ Partial Public Class frmPoit_x0
 
             Cir.TrueColor = Color
 
-            Dim acHatchPatternType As System.String = "solid"
+            Dim patternName As System.String = "solid"
             Dim acHatchAssociativity As System.Boolean = True
 
 
             Dim acHatch As ZcadHatch
 
             acHatch =
-                ThisDrawing.ModelSpace.AddHatch(qCommonlt,
-                                                acHatchPatternType,
+                ThisDrawing.ModelSpace.AddHatch(patternType,
+                                                patternName,
                                                 acHatchAssociativity)
 
             Dim arr = New ZcadEntity(0) {}

@@ -20,7 +20,7 @@ Partial Public Class frmPoit_x0
         УкажитеТочку(nac)
         Stroka = " "
         Dim i As Object, sm As Double
-        Dim ichr As Long, hat0 As String, flag As Boolean, myHatch As ZcadHatch
+        Dim patternType As Long, patternName As String, associative As Boolean, myHatch As ZcadHatch
 
         ' In a single-line If, the Else covers both statements after it, so TextBox2 is filled
         ' only when TextBox1 is empty.
@@ -47,7 +47,7 @@ Partial Public Class frmPoit_x0
         If NOMKOL(nac) <> " " Then
             tw3(0) = tw1(0) + 1 : tw3(1) = tw1(1) + 1
             Cir = ThisDrawing.ModelSpace.AddCircle(tw1, sm) : Cir.TrueColor = Massivy.Color
-            hat0 = "solid" : flag = True : myHatch = ThisDrawing.ModelSpace.AddHatch(ichr, hat0, flag)
+            patternName = "solid" : associative = True : myHatch = ThisDrawing.ModelSpace.AddHatch(patternType, patternName, associative)
             Dim DimObj(0) As ZcadEntity
             DimObj(0) = ThisDrawing.ModelSpace.AddCircle(tw1, sm) : myHatch.AppendOuterLoop(DimObj)
             qText = ThisDrawing.ModelSpace.AddText(NOMKOL(nac), tw1, 2)
@@ -193,10 +193,10 @@ Partial Public Class frmPoit_x0
 
     Private Sub Button5_Click(sender As System.Object, e As System.EventArgs) Handles Button5.Click
         Dim j As Integer, i
-        Dim KoordX1, MinDxy As Double
+        Dim Detour, MinDxy As Double
         Dim NpPrOb As Integer, Mas() As Double
         Dim n As Integer, objs As ZcadObject, Pline As Zcad3DPolyline
-        Dim ichr As Long, hat0 As String, flag As Boolean, myHatch As ZcadHatch
+        Dim patternType As Long, patternName As String, associative As Boolean, myHatch As ZcadHatch
         ' Any error jumps to 999, so opacity is restored and the markers are still redrawn.
         On Error GoTo 999
         Hide()
@@ -210,9 +210,9 @@ Partial Public Class frmPoit_x0
             ' then sum to its length. Example: a segment of length 10 picked 3 units off its
             ' middle gives 2*Sqrt(25+9) - 10 = 1.66. The smallest value wins, and nac is set to
             ' the point before that segment.
-            KoordX1 = Abs(Sqrt((KoordX(i) - KoordXc(i)) ^ 2 + (KoordY(i) - KoordYc(i)) ^ 2) - Sqrt((KoordX(i) - tw1(0)) ^ 2 + (KoordY(i) - tw1(1)) ^ 2) - Sqrt((KoordXc(i) - tw1(0)) ^ 2 + (KoordYc(i) - tw1(1)) ^ 2))
-            If KoordX1 < MinDxy Then
-                MinDxy = KoordX1
+            Detour = Abs(Sqrt((KoordX(i) - KoordXc(i)) ^ 2 + (KoordY(i) - KoordYc(i)) ^ 2) - Sqrt((KoordX(i) - tw1(0)) ^ 2 + (KoordY(i) - tw1(1)) ^ 2) - Sqrt((KoordXc(i) - tw1(0)) ^ 2 + (KoordYc(i) - tw1(1)) ^ 2))
+            If Detour < MinDxy Then
+                MinDxy = Detour
                 nac = i - 1
             End If
         Next i
@@ -256,7 +256,7 @@ Partial Public Class frmPoit_x0
             tw1(0) = KoordX(i) : tw1(1) = KoordY(i) : Cir = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
             Cir.TrueColor = Massivy.Color
             qText = ThisDrawing.ModelSpace.AddText(Str(i), tw1, 2) : qText.TrueColor = Massivy.Color
-            hat0 = "solid" : flag = True : myHatch = ThisDrawing.ModelSpace.AddHatch(ichr, hat0, flag)
+            patternName = "solid" : associative = True : myHatch = ThisDrawing.ModelSpace.AddHatch(patternType, patternName, associative)
             Dim DimObj(0) As ZcadEntity
             DimObj(0) = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4) : myHatch.AppendOuterLoop(DimObj)
         Next

@@ -12,7 +12,7 @@ Partial Public Class frmKanal
         Handles Button9.Click
 
         'просмотр и создание образа цтсечения
-        Dim LayerHatch As Long
+        Dim PatternType As Long
 
         Dim I, J, KOL As Integer
         Dim OPAK As Boolean
@@ -174,7 +174,7 @@ Partial Public Class frmKanal
                 If Val(Cto_iz(I, 4)) < 1 Then GoTo 299 'проверка нет ли нулевых размеров сечения
                     If Val(Cto_iz(I, 4)) * Val(Cto_iz(I, 3)) < 1 Then GoTo 299
 
-                    hat1 = ThisDrawing.ModelSpace.AddHatch(LayerHatch, "ANSI31", OPAK)
+                    hat1 = ThisDrawing.ModelSpace.AddHatch(PatternType, "ANSI31", OPAK)
                     hat1.PatternScale = 25
                     Tw2(0) = Tw1(0) + Val(Cto_iz(I, 1)) : Tw2(1) = Tw1(1)
                     Tw3(0) = Tw2(0) + Val(Cto_iz(I, 4)) : Tw3(1) = Tw2(1)

@@ -153,7 +153,7 @@ Circle5:
     ' Протолкнуть поверхность
     Sub Ris_Surface(ByVal dlin)
 
-        Dim j As Long, qqq
+        Dim j As Long, ent
 
         Dim p1(2) As Double, p2(2) As Double, p3(2) As Double
 
@@ -163,8 +163,8 @@ Circle5:
 
         ' Faces already on the layer are deleted first, so repeated calls replace the surface
         ' instead of stacking copies.
-        For Each qqq In ThisDrawing.ModelSpace
-            If qqq.Layer = "trian" Then qqq.Delete()
+        For Each ent In ThisDrawing.ModelSpace
+            If ent.Layer = "trian" Then ent.Delete()
         Next
 
         If dlin = 0 Then dlin = 2500
@@ -202,15 +202,15 @@ Circle5:
     End Sub
 
     Sub Ris_Surface_red(ByVal dlin)
-        Dim j As Long, qqq
+        Dim j As Long, ent
 
         Dim p1(2) As Double, p2(2) As Double, p3(2) As Double
 
 
         Color.SetRGB(255, 127, 127)
         Call Load_Surface()
-        For Each qqq In ThisDrawing.ModelSpace
-            If qqq.Layer = "trian_Red" Then qqq.Delete()
+        For Each ent In ThisDrawing.ModelSpace
+            If ent.Layer = "trian_Red" Then ent.Delete()
         Next
 
         Call Sloi_Active("trian_Red")
@@ -483,44 +483,44 @@ L0:
     Public Sub ReadChisla(ByRef Rezul As String)
         Rezul = ""
         On Error GoTo L0
-        Dim obj1, k1, obj2
+        Dim pickedEnt, charCode, lastSemicolon
         Dim k As Integer
         Dim tmparr As Object = ""
         Dim tmp As Object
-        obj1 = ThisDrawing
+        pickedEnt = ThisDrawing
 
-        ThisDrawing.Utility.GetEntity(obj1, tmparr, "Укажите надпись")
+        ThisDrawing.Utility.GetEntity(pickedEnt, tmparr, "Укажите надпись")
         ' Matching "ext" accepts both AcDbText and AcDbMText.
-        If (InStr(obj1.ObjectName, "ext")) Then
+        If (InStr(pickedEnt.ObjectName, "ext")) Then
 
-            tmp = obj1.TextString
+            tmp = pickedEnt.TextString
             tw5(0) = tmparr(0)
             tw5(1) = tmparr(1)
 
             tmpdbl = 0
             ' Only the text after the last semicolon is kept, which drops a formatting prefix
             ' ending in ";".
-            obj2 = InStrRev(tmp, ";", , vbTextCompare)
+            lastSemicolon = InStrRev(tmp, ";", , vbTextCompare)
 
-            tmp = Mid(tmp, obj2 + 1)
+            tmp = Mid(tmp, lastSemicolon + 1)
 
             Rezul = ""
             For k = 1 To Len(tmp)
-                k1 = Asc(Mid(tmp, k, 1))
+                charCode = Asc(Mid(tmp, k, 1))
 
                 ' Codes 48 to 57 are digits, and 46 and 44 (point and comma) both become ".".
                 ' Example: "12,35 m" gives "12.35".
-                If (k1 > 47 And k1 < 58) Then
+                If (charCode > 47 And charCode < 58) Then
                     Rezul = Rezul & Mid(tmp, k, 1)
                 End If
-                If (k1 = 46 Or k1 = 44) Then
+                If (charCode = 46 Or charCode = 44) Then
                     Rezul = Rezul & "."
                 End If
 
             Next k
         End If
 L1:
-        obj1 = Nothing
+        pickedEnt = Nothing
         Exit Sub
 
 L0:

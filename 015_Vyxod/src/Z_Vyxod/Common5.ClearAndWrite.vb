@@ -233,13 +233,13 @@ Kon:
         Next i
     End Sub
     Public Sub RisPlan_Fyt(ByVal li1 As Object)
-        Dim ob1 As ZWCAD.ZcadLine
+        Dim tempLine As ZWCAD.ZcadLine
         Dim Angle As Object
         Dim a1 As Object
         Dim p1 As Double
         Dim Stroka As Object
-        ob1 = ThisDrawing.ModelSpace.AddLine(T1, T2)
-        Ygol = ob1.Angle
+        tempLine = ThisDrawing.ModelSpace.AddLine(T1, T2)
+        Ygol = tempLine.Angle
         Angle = Ygol
         ' Angles above pi are turned by pi and the anchor moves to T2, so the labels keep the same
         ' reading direction; an angle of 4.0 becomes about 0.858.
@@ -251,8 +251,8 @@ Kon:
             dt3(0) = T1(0)
             dt3(1) = T1(1)
         End If
-        a1 = ob1.Length
-        ob1.Delete()
+        a1 = tempLine.Length
+        tempLine.Delete()
         p1 = 1.0
         ' The point is offset along the normal (-sin, cos), 5 units times Koef_mas for the length
         ' label and 3.5 for the diameter.

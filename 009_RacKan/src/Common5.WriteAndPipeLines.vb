@@ -274,7 +274,7 @@ n3:
             Dim hatchtype As String = "solid"
             Dim associativity As Boolean = True
             Dim biu2 As Autodesk.AutoCAD.Interop.Common.AcadCircle
-            biu = CType(ThisDrawing.ModelSpace.AddHatch(n1, hatchtype, associativity), Autodesk.AutoCAD.Interop.Common.AcadHatch)
+            biu = ThisDrawing.ModelSpace.AddHatch(n1, hatchtype, associativity)
             ReDim ob(0)
             ' The hatch boundary is a second circle at 98% of the radius, so radius 1 gives 0.98,
             ' and the fill stays inside the outline.

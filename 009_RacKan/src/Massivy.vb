@@ -312,7 +312,7 @@ Public Podpic_Внимание As Integer
             ' Matching is by substring of the window title, so a Ddd.dwg from any folder counts as
             ' already open.
             If InStr(Acaddoc.WindowTitle, "Ddd.dwg") <> 0 Then
-                If Acaddoc.Active <> CStr("true") Then
+                If Acaddoc.Active <> "true" Then
                     Acaddoc.Activate()
                 End If
                 GoTo 202
@@ -340,7 +340,7 @@ Public Podpic_Внимание As Integer
                 ' The title is matched on "основа.dwg", so any open drawing whose name ends that
                 ' way is taken as the base map.
                 If InStr(Acaddoc.WindowTitle, "основа.dwg") <> 0 Then
-                    If Acaddoc.Active <> CStr("true") Then
+                    If Acaddoc.Active <> "true" Then
                         Acaddoc.Activate()
                     End If
                     GoTo 202

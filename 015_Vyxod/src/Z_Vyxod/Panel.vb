@@ -120,7 +120,7 @@ Namespace Z_Vyxod
         Sub Pan_ВставитьКолодцы()
 
             Call ThisDrawing.Utility.GetEntity(El, T1, " Укажите линию ")
-            Dim Stroka As String = CStr(0)
+            Dim Stroka As String = "0"
 
             If El.ObjectName = "AcDb3dPolyline" Then
                 Dim Coord() As Double = El.Coordinates

@@ -170,7 +170,7 @@ myErr:
 
     Public Sub Picek_NomR(ByVal Y_kor As Double)
         Dim ss, Copper As Double
-        Dim s0, s1, s2, style, V_pic As String
+        Dim s1, s2, V_pic As String
         Dim catalog As Double
         Dim Circl As Object
         Dim Ok As Integer
@@ -178,15 +178,13 @@ myErr:
 
         tw2(1) = Верх_Табл + Y_kor
         tw3(1) = tw2(1)
-        s0 = GetSetting("ZaldaTra", "Startup", "Nom_pic", "")
-        style = GetSetting("ZaldaTra", "Startup", "Vel_pic", "")
+        s1 = GetSetting("ZaldaTra", "Startup", "Nom_pic", "")
+        V_pic = GetSetting("ZaldaTra", "Startup", "Vel_pic", "")
         ' The sign of TipPic sets the chainage direction: positive adds segment lengths, negative
         ' subtracts them, and zero draws no marks.
         Ok = Val(GetSetting("ZaldaTra", "Startup", "TipPic", ""))
         If Ok = 0 Then Exit Sub
-        s1 = s0
         s2 = s1
-        V_pic = style
         ' Chainage in metres is the station number times 100 plus the offset. For example, Nom_pic
         ' "12" and Vel_pic "35" give 1235, labelled "ПК 12+35.00".
         catalog = Val(s1) * 100 + Val(V_pic)

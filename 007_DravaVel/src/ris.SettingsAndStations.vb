@@ -169,11 +169,11 @@ myErr:
     End Sub
 
     Public Sub Picek_NomR(ByVal Y_kor As Double)
-        Dim ss, Copper As Double
+        Dim prevX, prevChainage As Double
         Dim s1, s2, V_pic As String
-        Dim catalog As Double
+        Dim chainage As Double
         Dim Circl As Object
-        Dim Ok As Integer
+        Dim direction As Integer
         Dim d As Integer
 
         tw2(1) = Верх_Табл + Y_kor
@@ -182,28 +182,28 @@ myErr:
         V_pic = GetSetting("ZaldaTra", "Startup", "Vel_pic", "")
         ' The sign of TipPic sets the chainage direction: positive adds segment lengths, negative
         ' subtracts them, and zero draws no marks.
-        Ok = Val(GetSetting("ZaldaTra", "Startup", "TipPic", ""))
-        If Ok = 0 Then Exit Sub
+        direction = Val(GetSetting("ZaldaTra", "Startup", "TipPic", ""))
+        If direction = 0 Then Exit Sub
         s2 = s1
         ' Chainage in metres is the station number times 100 plus the offset. For example, Nom_pic
         ' "12" and Vel_pic "35" give 1235, labelled "ПК 12+35.00".
-        catalog = Val(s1) * 100 + Val(V_pic)
-        Copper = catalog
-        ss = tw2(0)
+        chainage = Val(s1) * 100 + Val(V_pic)
+        prevChainage = chainage
+        prevX = tw2(0)
         For j = 1 To Nz
             If dl(j - 1) > 0.01 Then
                 tw2(0) = PAB(j) * 10
-                If Ok > 0 Then catalog = catalog + dl(j - 1)
-                If Ok < 0 Then catalog = catalog - dl(j - 1)
-                s1 = Str(Int(catalog / 100))
-                V_pic = String.Format("{0:n2}", (catalog - (Int(catalog / 100) * 100)))
+                If direction > 0 Then chainage = chainage + dl(j - 1)
+                If direction < 0 Then chainage = chainage - dl(j - 1)
+                s1 = Str(Int(chainage / 100))
+                V_pic = String.Format("{0:n2}", (chainage - (Int(chainage / 100) * 100)))
                 Stroka = "ПК" & s1 & "+" & V_pic
                 tw2(1) = Верх_Табл + Y_kor + 1
                 Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 1.8)
                 Text.Rotate(tw2, Pi / 2)
             Else
                 ' A segment of 0.01 or less resets the chainage to zero.
-                catalog = 0
+                chainage = 0
                 s1 = "0"
                 V_pic = "0"
                 Stroka = "ПК" & s1 & "+" & V_pic
@@ -211,15 +211,15 @@ myErr:
                 Text.Rotate(tw2, Pi / 2)
             End If
         Next j
-        catalog = 0
+        chainage = 0
         For j = 1 To Nz
             tw2(0) = PAB(j) * 10
             If dl(j - 1) > 0.01 Then
-                If Ok > 0 Then catalog = catalog + dl(j - 1)
-                If Ok < 0 Then catalog = catalog - dl(j - 1)
-                s1 = Str(Int(catalog / 100))
+                If direction > 0 Then chainage = chainage + dl(j - 1)
+                If direction < 0 Then chainage = chainage - dl(j - 1)
+                s1 = Str(Int(chainage / 100))
             Else
-                catalog = 0
+                chainage = 0
                 s1 = "0"
             End If
             If j = 1 Then GoTo 3
@@ -229,7 +229,7 @@ myErr:
             ' Straight-line interpolation of where the round station falls between the previous
             ' and current point. For example, chainage 1280 at x=100 and 1320 at x=140 puts
             ' station 1300 at x=120.
-            tw3(0) = ss + ((tw2(0) - ss) / (catalog - Copper)) * ((Int(catalog / 100) * 100) - Copper)
+            tw3(0) = prevX + ((tw2(0) - prevX) / (chainage - prevChainage)) * ((Int(chainage / 100) * 100) - prevChainage)
             Stroka = "ПК" & s1
             tw3(1) = Верх_Табл + Y_kor + 6
             tw1(0) = tw3(0) : tw1(1) = tw3(1) - 3
@@ -252,8 +252,8 @@ myErr:
             tw3(0) = tw3(0) + 1
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw3)
 3:          s2 = s1
-            Copper = catalog
-            ss = tw2(0)
+            prevChainage = chainage
+            prevX = tw2(0)
         Next j
     End Sub
 

@@ -1,17 +1,17 @@
 Partial Module Profil
     Sub Рисование_канала()
         Dim y22, tipSech, y44, y55
-        Dim swapVar
-        swapVar = 0
+        Dim startLevel
+        startLevel = 0
         For i = NaCris + 1 To Konris
             tw1(0) = PAB(i - 1) * 10
             tw2(0) = PAB(i) * 10
             y22 = DLOK(Nse(i - 1), 6) / 2 + DLOK(Nse(i - 1), 8)
-            swapVar = OKT(i - 1)
-            tw1(1) = (swapVar + dkah) * 10
+            startLevel = OKT(i - 1)
+            tw1(1) = (startLevel + dkah) * 10
             ' The end elevation adds slope times length. For example, OKT=50, Ykl=0.005 and dl=40
             ' give 50.2, drawn at (50.2 + dkah) * 10.
-            tw2(1) = (swapVar + Ykl(i - 1) * dl(i - 1) + dkah) * 10
+            tw2(1) = (startLevel + Ykl(i - 1) * dl(i - 1) + dkah) * 10
             ' Spans shorter than 0.001 draw nothing. Every later line of the span shares this x
             ' range.
             If Not (dl(i - 1) < 0.001) Then
@@ -19,8 +19,8 @@ Partial Module Profil
                 lineLi.LinetypeScale = 0.3
                 lineLi.Lineweight = 0
                 tipSech = Nse(i - 1)
-                tw1(1) = (swapVar - DLOK(tipSech, 6) / 2 + dkah) * 10
-                tw2(1) = (swapVar - DLOK(tipSech, 6) / 2 + Ykl(i - 1) * dl(i - 1) + dkah) * 10
+                tw1(1) = (startLevel - DLOK(tipSech, 6) / 2 + dkah) * 10
+                tw2(1) = (startLevel - DLOK(tipSech, 6) / 2 + Ykl(i - 1) * dl(i - 1) + dkah) * 10
                 If dl(i - 1) < 0.001 Then
                     Continue For
                 End If
@@ -28,36 +28,36 @@ Partial Module Profil
                 ' Lineweights are in hundredths of a millimetre. The lines at ±DLOK(,6)/2 are 0.20
                 ' mm, the next pair out are 0, and the outermost pair are 0.40 mm.
                 lineLi.Lineweight = 20
-                tw1(1) = (swapVar + DLOK(tipSech, 6) / 2 + dkah) * 10
-                tw2(1) = (swapVar + DLOK(tipSech, 6) / 2 + Ykl(i - 1) * dl(i - 1) + dkah) * 10
+                tw1(1) = (startLevel + DLOK(tipSech, 6) / 2 + dkah) * 10
+                tw2(1) = (startLevel + DLOK(tipSech, 6) / 2 + Ykl(i - 1) * dl(i - 1) + dkah) * 10
                 If dl(i - 1) < 0.001 Then
                     Continue For
                 End If
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                 lineLi.Lineweight = 20
-                tw1(1) = (swapVar - DLOK(tipSech, 6) / 2 - DLOK(tipSech, 7) + dkah) * 10
-                tw2(1) = (swapVar - DLOK(tipSech, 6) / 2 - DLOK(tipSech, 7) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
+                tw1(1) = (startLevel - DLOK(tipSech, 6) / 2 - DLOK(tipSech, 7) + dkah) * 10
+                tw2(1) = (startLevel - DLOK(tipSech, 6) / 2 - DLOK(tipSech, 7) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
                 If dl(i - 1) < 0.001 Then
                     Continue For
                 End If
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                 lineLi.Lineweight = 0
-                tw1(1) = (swapVar + DLOK(tipSech, 6) / 2 + DLOK(tipSech, 7) + dkah) * 10
-                tw2(1) = (swapVar + DLOK(tipSech, 6) / 2 + DLOK(tipSech, 7) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
+                tw1(1) = (startLevel + DLOK(tipSech, 6) / 2 + DLOK(tipSech, 7) + dkah) * 10
+                tw2(1) = (startLevel + DLOK(tipSech, 6) / 2 + DLOK(tipSech, 7) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
                 If dl(i - 1) < 0.001 Then
                     Continue For
                 End If
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                 lineLi.Lineweight = 0
-                tw1(1) = (swapVar - DLOK(tipSech, 6) / 2 - DLOK(tipSech, 7) - DLOK(tipSech, 8) + dkah) * 10
-                tw2(1) = (swapVar - DLOK(tipSech, 6) / 2 - DLOK(tipSech, 7) - DLOK(tipSech, 8) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
+                tw1(1) = (startLevel - DLOK(tipSech, 6) / 2 - DLOK(tipSech, 7) - DLOK(tipSech, 8) + dkah) * 10
+                tw2(1) = (startLevel - DLOK(tipSech, 6) / 2 - DLOK(tipSech, 7) - DLOK(tipSech, 8) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
                 If dl(i - 1) < 0.001 Then
                     Continue For
                 End If
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                 lineLi.Lineweight = 40
-                tw1(1) = (swapVar + DLOK(tipSech, 6) / 2 + DLOK(tipSech, 7) + DLOK(tipSech, 8) + dkah) * 10
-                tw2(1) = (swapVar + DLOK(tipSech, 6) / 2 + DLOK(tipSech, 7) + DLOK(tipSech, 8) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
+                tw1(1) = (startLevel + DLOK(tipSech, 6) / 2 + DLOK(tipSech, 7) + DLOK(tipSech, 8) + dkah) * 10
+                tw2(1) = (startLevel + DLOK(tipSech, 6) / 2 + DLOK(tipSech, 7) + DLOK(tipSech, 8) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
                 If dl(i - 1) < 0.001 Then
                     Continue For
                 End If
@@ -74,8 +74,8 @@ Partial Module Profil
                 lineLi.Lineweight = 40
                 tw1(1) = 79 - Cm_y
                 tw2(1) = tw1(1)
-                tw1(1) = (swapVar - DLOK(Nse(i - 1), 5) + dkah) * 10
-                tw2(1) = (swapVar - DLOK(Nse(i - 1), 5) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
+                tw1(1) = (startLevel - DLOK(Nse(i - 1), 5) + dkah) * 10
+                tw2(1) = (startLevel - DLOK(Nse(i - 1), 5) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                 lineLi.Lineweight = 0
                 ' When h(i) is below OKT(i), the line just drawn gets a longer dash and the
@@ -83,23 +83,23 @@ Partial Module Profil
                 If h(i) < OKT(i) Then lineLi.LinetypeScale = 1.2
                 If h(i) < OKT(i) Then Continue For
                 tw2(0) = PAB(i) * 10
-                tw1(1) = (swapVar + DLOK(tipSech, 1) - DLOK(tipSech, 5) + dkah) * 10
-                tw2(1) = (swapVar + DLOK(tipSech, 1) - DLOK(tipSech, 5) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
+                tw1(1) = (startLevel + DLOK(tipSech, 1) - DLOK(tipSech, 5) + dkah) * 10
+                tw2(1) = (startLevel + DLOK(tipSech, 1) - DLOK(tipSech, 5) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                 lineLi.Lineweight = 0
                 lineLi.LinetypeScale = 0.3
                 tw2(0) = PAB(i) * 10
-                tw1(1) = (swapVar + DLOK(Nse(i - 1), 1) - DLOK(Nse(i - 1), 5) + DLOK(Nse(i - 1), 4) + dkah) * 10
-                tw2(1) = (swapVar + DLOK(Nse(i - 1), 1) - DLOK(Nse(i - 1), 5) + DLOK(Nse(i - 1), 4) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
+                tw1(1) = (startLevel + DLOK(Nse(i - 1), 1) - DLOK(Nse(i - 1), 5) + DLOK(Nse(i - 1), 4) + dkah) * 10
+                tw2(1) = (startLevel + DLOK(Nse(i - 1), 1) - DLOK(Nse(i - 1), 5) + DLOK(Nse(i - 1), 4) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                 lineLi.LinetypeScale = 0.3
-                tw1(1) = (swapVar - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 3) + dkah) * 10
-                tw2(1) = (swapVar - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 3) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
+                tw1(1) = (startLevel - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 3) + dkah) * 10
+                tw2(1) = (startLevel - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 3) + Ykl(i - 1) * dl(i - 1) + dkah) * 10
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                 lineLi.Lineweight = 0
                 lineLi.LinetypeScale = 0.3
-                tw1(1) = (swapVar - DLOK(tipSech, 6) / 2 - DLOK(Nse(i - 1), 7) - DLOK(Nse(i - 1), 8) - DLOK(Nse(i - 1), 11) + dkah) * 10
-                tw2(1) = (swapVar - DLOK(tipSech, 6) / 2 - DLOK(Nse(i - 1), 7) - DLOK(Nse(i - 1), 8) + Ykl(i - 1) * dl(i - 1) - DLOK(Nse(i - 1), 11) + dkah) * 10
+                tw1(1) = (startLevel - DLOK(tipSech, 6) / 2 - DLOK(Nse(i - 1), 7) - DLOK(Nse(i - 1), 8) - DLOK(Nse(i - 1), 11) + dkah) * 10
+                tw2(1) = (startLevel - DLOK(tipSech, 6) / 2 - DLOK(Nse(i - 1), 7) - DLOK(Nse(i - 1), 8) + Ykl(i - 1) * dl(i - 1) - DLOK(Nse(i - 1), 11) + dkah) * 10
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                 lineLi.Lineweight = 0
                 lineLi.LinetypeScale = 0.3

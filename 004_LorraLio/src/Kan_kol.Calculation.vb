@@ -90,6 +90,7 @@ Partial Class Kan_kol
                 If Int(DataGridView4.Rows(i).Cells(6).Value) < Int(DataGridView1.Rows(q).Cells(4).Value) Then GoTo 2022
                 If Int(DataGridView4.Rows(i).Cells(6).Value) <> Int(DataGridView1.Rows(q).Cells(4).Value) Then GoTo 202
 2022:           If h_int_otv <> Int(DataGridView1.Rows(q).Cells(2).Value) Then GoTo 202
+                If Err.Number <> 0 Then Err.Clear() : GoTo 202
 
                 DataGridView3.Rows(k_r).Cells(1).Value = "Сух"
                 ' Val turns non-numeric text into 0, which gives Сух.
@@ -178,7 +179,7 @@ Partial Class Kan_kol
 
             DataGridView3.Columns(37).HeaderText = "Гидро- изоляция"
             DataGridView3.Rows(k_r).Cells(37).Value = "Нет"
-            If DataGridView1.Rows(k_r).Cells(1).Value = 1 Then DataGridView3.Rows(k_r).Cells(37).Value = "Есть"
+            If DataGridView4.Rows(i).Cells(1).Value = 1 Then DataGridView3.Rows(k_r).Cells(37).Value = "Есть"
 
 
 8888:   Next i

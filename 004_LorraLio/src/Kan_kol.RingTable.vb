@@ -17,6 +17,7 @@ Partial Public Class Kan_kol
         DataGridView3.Visible = True
 
         DataGridView3.Rows.Clear()
+        DataGridView5.Rows.Clear()
 
         For k = 0 To DataGridView4.Rows.Count - 2
             ' Rows are written by index k, so DataGridView5 must hold no data rows before this
@@ -87,15 +88,14 @@ Partial Public Class Kan_kol
 
             ' Int drops the fraction: a total of 2550 gives 2550 / 300 = 8.5, stored as 8.
             DataGridView5.Rows(k).Cells(35).Value = Int(DataGridView5.Rows(k).Cells(8).Value / 300)
-            ' DataGridView1 must have at least as many rows as DataGridView4 minus one.
-            If DataGridView1.Rows(k).Cells(1).Value = 1 Then
+            If DataGridView4.Rows(k).Cells(1).Value = 1 Then
                 DataGridView5.Rows(k).Cells(37).Value = "Есть"
             End If
             ' автомат кабельный 
 
             Dim s As Integer
 
-            For s = 1 To 11
+            For s = 2 To 11
                 DataGridView5.Rows(k).Cells(10 + s).Value = 0
             Next s
 
@@ -220,7 +220,6 @@ Partial Public Class Kan_kol
                 Massivy.MText.Height = 2
             End If
 
-            Massivy.MText.Height = 2
             Massivy.tw3(0) = l4
             Massivy.tw4(0) = Massivy.tw3(0)
             ' поворот

@@ -102,6 +102,7 @@ Partial Public Class Kan_kol
                 End If
 2022:
                 If ln_nomer <> Int(DataGridView1.Rows(j).Cells(2).Value) Then GoTo 202
+                If Err.Number <> 0 Then Err.Clear() : GoTo 202
                 DataGridView3.Rows(stroka).Cells(1).Value = "Сух"
                 ' A cell 1 value above 1 marks the well wet. Otherwise it stays dry.
                 If Val(DataGridView4.Rows(k).Cells(1).Value) > 1 Then DataGridView3.Rows(stroka).Cells(1).Value = "Мокр"

@@ -109,6 +109,7 @@ Partial Public Class Kan_kol
                         ' Only the catalog row whose column 2 equals the snapped height fills this
                         ' result row.
                         If Vysh_trub <> Int(DataGridView1.Rows(i).Cells(2).Value) Then GoTo 202
+                        If Err.Number <> 0 Then Err.Clear() : GoTo 202
 
                         DataGridView3.Rows(j).Cells(1).Value = "Сух"
                         ' A value above 1 in input column 1 marks the manhole as wet.

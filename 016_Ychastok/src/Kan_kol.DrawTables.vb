@@ -145,8 +145,6 @@ m1:
             End If
 
 
-            MText.Height = 2
-
             tw3(0) = x
             tw4(0) = tw3(0)
             tw4(1) = y0 - kolstr * 5 + 3

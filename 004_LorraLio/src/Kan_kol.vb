@@ -87,6 +87,8 @@ Partial Public Class Kan_kol
 
         Loop
 1765:
+        On Error GoTo -1
+        On Error Resume Next
         n_D2_ctorok = n
         FileClose(1)
         FileOpen(1, Nastr.DirR & "Kan_kol.txt", OpenMode.Input)
@@ -122,7 +124,7 @@ Partial Public Class Kan_kol
             If Mid(str, 1, 2) <> pk Then GoTo 3
 2:
             ' A listed network with no .fl1 file ends the load here.
-            If Dir(Nastr.DirR & Nastr.Names & ".fl1") = "" Then Return
+            If Dir(Nastr.DirR & Nastr.Names & ".fl1") = "" Then GoTo 4765
             FileOpen(1, Nastr.DirR & Nastr.Names & ".fl1", OpenMode.Input)
             read11()
             FileClose(1)

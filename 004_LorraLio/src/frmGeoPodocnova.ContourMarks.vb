@@ -59,7 +59,7 @@ Partial Public Class frmGeoPodocnova
                     Kol_p_R = Kol_p_R + 1
                 Next
             Else
-                For B = 0 To Ver_P - 3 Step 3
+                For B = 0 To Ver_P - 2 Step 3
                     tw1(0) = Coord(B)
                     tw1(1) = Coord(B + 1)
                     tw1(2) = Coord(B + 2)
@@ -163,7 +163,7 @@ Partial Public Class frmGeoPodocnova
                 Circus.Color = ZWCAD.ZCAD_COLOR.zcBlue
                 tw1(0) = tw1(0) + 0.5
                 QText = ThisDrawing.ModelSpace.AddText(Me.TextBox2.Text, tw1, 0.2)
-                Kol_p_R = Kol_p_R + 1
+                Kol_p_B = Kol_p_B + 1
             Next
         Else
             For B = 0 To Ver_P Step 3
@@ -173,7 +173,7 @@ Partial Public Class frmGeoPodocnova
                 Circus.Color = ZWCAD.ZCAD_COLOR.zcBlue
                 tw1(0) = tw1(0) + 0.5
                 QText = ThisDrawing.ModelSpace.AddText(TextBox2.Text, tw1, 0.2)
-                Kol_p_R = Kol_p_R + 1
+                Kol_p_B = Kol_p_B + 1
             Next
         End If
 1234:       Me.Show()

@@ -66,7 +66,12 @@ Partial Public Class frmGeoPodocnova
         Dim ErrorPL : ErrorPL = ""
         Me.Hide()
         El = ThisDrawing
-        ThisDrawing.Utility.GetEntity(El, ErrorPL, " Укажите красную горизонталь")
+        Try
+            ThisDrawing.Utility.GetEntity(El, ErrorPL, " Укажите красную горизонталь")
+        Catch
+            Me.Show()
+            Exit Sub
+        End Try
         Dim Ind
         Ind = InStr(El.ObjectName, "polyline")
         If Ind = 0 Then Ind = InStr(El.ObjectName, "Polyline")

@@ -73,6 +73,7 @@ Partial Public Class frmGeoPodocnova
             Err().Clear()
         Next
         ' Конец определения координат на слое KrasnyeOtmetki
+        On Error GoTo 0
 
         ' Удаляем двойные точки
         For account = 0 To aa - 1
@@ -91,7 +92,7 @@ Partial Public Class frmGeoPodocnova
         ' Считаем количество реальный точек на слое
         account1 = 0
         For F = 0 To aa - 1
-            If allpoints(F * 4) + allpoints(F * 4 + 1) = 0 Then
+            If Abs(allpoints(F * 4)) + Abs(allpoints(F * 4 + 1)) = 0 Then
 
             Else
                 account1 = account1 + 1
@@ -111,7 +112,7 @@ Partial Public Class frmGeoPodocnova
         ' matching the count written in the headers.
         account1 = 0
         For idx = 0 To aa - 1
-            If allpoints(idx * 4) + allpoints(idx * 4 + 1) = 0 Then
+            If Abs(allpoints(idx * 4)) + Abs(allpoints(idx * 4 + 1)) = 0 Then
             Else
                 Print(4, account1, allpoints(idx * 4), allpoints(idx * 4 + 1), allpoints(idx * 4 + 2), vbNewLine)
                 ' Final.node gets only X and Y; Z goes to Red.pnt under the same index.

@@ -85,7 +85,7 @@ Partial Public Class frmGeoPodocnova
         Dim QCircus As ZWCAD.ZcadText
         Dim Snum
         Me.Hide()
-        On Error Resume Next
+        On Error GoTo 1
         Sloi_Active("KrasnyeOtmetki")
         ' The first pick is kept in T2. It is the closing target for the outline and the base
         ' point for the rubber band of every later pick.
@@ -253,9 +253,13 @@ Partial Public Class frmGeoPodocnova
             Input(6, Li)
             allpoints(i * 4 + 2) = Val(Li)
         End While
-99:     KolT = i
+99:     KolT = i + 1
         MsgBox(Str(i))
         FileClose(6)
+        Kol = 0
+        For i = 0 To KolT - 1
+            If allpoints(i * 4) + allpoints(i * 4 + 1) <> 0 Then Kol = Kol + 1
+        Next
         FileOpen(5, Nastr.FolderWork & "\Final.node", OpenMode.Output)
         Print(5, Kol, 2, 0, 0, vbCrLf)
         FileOpen(4, Nastr.DirR & "Red.pnt", OpenMode.Output)
@@ -313,7 +317,12 @@ Partial Public Class frmGeoPodocnova
 
         Me.Hide()
         ' T1 is used as the opposite corner, both for the rubber band and for the zoom window.
-        T2 = ThisDrawing.Utility.GetPoint(T1, "Укажите правый верхний угол")
+        Try
+            T2 = ThisDrawing.Utility.GetPoint(T1, "Укажите правый верхний угол")
+        Catch ex As Exception
+            Me.Show()
+            Exit Sub
+        End Try
         X_maxg = T2(0)
         Y_maxg = T2(1)
         ' These buttons and the tab control are enabled only after the upper-right corner has been

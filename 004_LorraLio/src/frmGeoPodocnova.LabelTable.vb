@@ -196,6 +196,7 @@ pp:
         Dim Nomstroki As Integer
 
         Nomstroki = e.RowIndex
+        If Nomstroki < 0 Then Exit Sub
 
         DataGridView6.Rows(Nomstroki).Cells(4).Value = Nom_poz
         DataGridView6.Rows(Nomstroki).Cells(5).Value = N_Gryp

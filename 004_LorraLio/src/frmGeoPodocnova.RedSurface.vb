@@ -258,7 +258,7 @@ Partial Public Class frmGeoPodocnova
         FileClose(6)
         Kol = 0
         For i = 0 To KolT - 1
-            If allpoints(i * 4) + allpoints(i * 4 + 1) <> 0 Then Kol = Kol + 1
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) <> 0 Then Kol = Kol + 1
         Next
         FileOpen(5, Nastr.FolderWork & "\Final.node", OpenMode.Output)
         Print(5, Kol, 2, 0, 0, vbCrLf)
@@ -267,8 +267,8 @@ Partial Public Class frmGeoPodocnova
 
         Kol = 0
         For i = 0 To KolT - 1
-            ' Points whose x + y equals 0 are skipped and get no number.
-            If allpoints(i * 4) + allpoints(i * 4 + 1) = 0 Then Continue For
+            ' Points at x = y = 0 are skipped and get no number.
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) = 0 Then Continue For
             Print(4, Kol, allpoints(i * 4), allpoints(i * 4 + 1), allpoints(i * 4 + 2), vbCrLf)
             Print(5, Kol, allpoints(i * 4), allpoints(i * 4 + 1), vbCrLf)
             tw1(0) = allpoints(i * 4)

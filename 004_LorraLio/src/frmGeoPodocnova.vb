@@ -125,13 +125,14 @@ Ofib:
 
         For i = 0 To KolT - 1
 
-            ' An entry whose X+Y is zero counts as removed. The count pass and both write passes
+            ' An entry at X = Y = 0 counts as removed. The count pass and both write passes
             ' use this same test, so each file's header count matches the lines written after it.
-            If allpoints(i * 4) + allpoints(i * 4 + 1) = 0 Then GoTo 9999
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) = 0 Then GoTo 9999
             KolP = KolP + 1
 9999:
         Next
 
+        On Error GoTo 0
         FileOpen(5, FolderWork + "\Final.node", OpenMode.Output)
         ' Header fields are the point count, 2 for two coordinates, and two zero fields.
         Print(5, KolP, 2, 0, 0, vbCrLf)
@@ -141,7 +142,7 @@ Ofib:
 
 
         For i = 0 To KolT - 1
-            If allpoints(i * 4) + allpoints(i * 4 + 1) = 0 Then GoTo ogo2
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) = 0 Then GoTo ogo2
             Print(5, KolP, allpoints(i * 4), allpoints(i * 4 + 1), vbCrLf)
 
             KolP = KolP + 1
@@ -156,7 +157,7 @@ ogo2:
         KolP = 0
 
         For i = 0 To KolT - 1
-            If allpoints(i * 4) + allpoints(i * 4 + 1) = 0 Then GoTo ogo1
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) = 0 Then GoTo ogo1
             Print(4, KolP, allpoints(i * 4), allpoints(i * 4 + 1), allpoints(i * 4 + 2), vbCrLf)
 
             KolP = KolP + 1

@@ -97,9 +97,10 @@ Partial Public Class frmPoit_x0
 
         For i = 1 To Nz
             If i = nac Then Continue For
-            ' Within 1 unit of nac. Only a No answer skips the copy.
+            ' Within 1 unit of nac. A No answer skips the copy; Cancel stops the check.
             If (KoordX(i) - KoordX(nac)) ^ 2 + (KoordY(i) - KoordY(nac)) ^ 2 <= 1 Then
                 Otvet = MsgBox(" Точка " + Str(i) + " и точка " + Str(nac) + " имеют близкие координаты. Записать одинаковые реквезиты?", vbInformation + vbYesNoCancel, "ИНЖКАД")
+                If Otvet = vbCancel Then Exit For
                 If Otvet = vbNo Then Continue For
                 No(i) = No(nac) : NOMKOL(i) = NOMKOL(nac) : NOMPG(i) = NOMPG(nac)
             End If
@@ -132,8 +133,11 @@ Partial Public Class frmPoit_x0
         Hide()
         Dim objs As ZcadObject
         For Each objs In ThisDrawing.ModelSpace
-            If objs.Layer = "RazmetkaTrass" Then objs.Delete()
-            If objs.Layer = Names + "_Trass" Then objs.Delete()
+            If objs.Layer = "RazmetkaTrass" Then
+                objs.Delete()
+            ElseIf objs.Layer = Names + "_Trass" Then
+                objs.Delete()
+            End If
         Next
 
         frmVidISH = New frmVidISH0
@@ -240,6 +244,7 @@ Partial Public Class frmPoit_x0
 2:          NpPrOb = i - 1 : If i = Nz Then NpPrOb = Nz
             ' One x, y, z triple per vertex from j + 1 to NpPrOb. Example: j = 0 and NpPrOb = 4
             ' give Mas(0..11), four vertices at z = 0.
+            If NpPrOb - j < 2 Then j = NpPrOb : Continue For
             ReDim Mas(NpPrOb * 3 - 1 - j * 3)
             For n = j + 1 To NpPrOb
                 Mas(n * 3 - 3 - j * 3) = KoordX(n)
@@ -251,6 +256,7 @@ Partial Public Class frmPoit_x0
 234:
         Next
 999:    Opacity = 1
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbExclamation, "ИНЖКАД")
 
         For i = 1 To Nz
             tw1(0) = KoordX(i) : tw1(1) = KoordY(i) : Cir = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)

@@ -51,6 +51,20 @@ Public Class FrmPoitTests
     End Sub
 
     <Fact>
+    Public Sub CancelInTheClosePointsQuestionCopiesNothing()
+        NewFolder("poit_cancel")
+        Route({1000, 500}, {1040, 500}, {1000.6, 500.6})
+        Dim form = PointForm()
+        Console.SetIn(New StringReader("1000,500"))
+        form.Button1.PerformClick()
+        form.TextBox1.Text = "К-9"
+        Dim asked = Answering(Sub() form.Button2.PerformClick(), DialogResult.Cancel)
+        Assert.Single(asked)
+        Assert.Equal({"К-9", "", ""}, Numbers(3))
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub AllWellsAlikeShareANumberWithinOneUnit()
         NewFolder("poit_all")
         Route({1000, 500}, {1040, 500}, {1000.9, 500.9}, {1041.5, 500})

@@ -211,9 +211,10 @@ Public Class MDIParent1
     End Sub
 
     Private Sub ToolStripMenuItem8_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem8.Click
-        ' Shell is called with Wait set to False, so the copies below start at once and use the
-        ' DirR value already held, not one the launched program may store.
-        Shell(Disk + "\san\prof\VyborDir.exe", AppWinStyle.NormalFocus, False)
+        ' Shell is called with Wait set to True, so the copies below start only after the
+        ' launched program closes, and DirR is read again to take the value it may store.
+        Shell(Disk + "\san\prof\VyborDir.exe", AppWinStyle.NormalFocus, True)
+        DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         ' Each template is copied only when the target is absent, so files already in the project
         ' folder are never overwritten. DirR is joined without a separator and must end in a
         ' backslash, e.g. "D:\Proj\" + "IDFL.mdb".
@@ -241,10 +242,11 @@ Public Class MDIParent1
     End Sub
 
     ''' <summary>
-    ''' Checked is not tested, so this also runs when the button is cleared by choosing
+    ''' Checked is tested, so nothing is done when the button is cleared by choosing
     ''' RadioButton2.
     ''' </summary>
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
+        If Not RadioButton1.Checked Then Exit Sub
         SaveSetting("ZaldaTra", "Startup", "AcadCivil", "Acad")
         AcCiv = "Acad"
         GroupBox2.Visible = True

@@ -4,13 +4,13 @@ Module Nastr
     Public Sub ReName()
         FolderWork = GetSetting("ZaldaTra", "Startup", "FolderWork")
         Disk = GetSetting("ZaldaTra", "Startup", "Disk")
+        If Disk = "" Then Disk = CurDir()
         ChDir(Disk & "\")
         ru = ""
         VidAcad = GetSetting("ZaldaTra", "Startup", "VidAcad")
         Names = GetSetting("ZaldaTra", "Startup", "Names")
         cmd = ""
         DirR = GetSetting("ZaldaTra", "Startup", "DirR")
-        If Disk = "" Then Disk = CurDir()
         If Dir(DirR) = "" Then DirR = "C:\"
         DKLK4(1)
         Ms_mas = 1
@@ -28,8 +28,9 @@ Module Nastr
         Rs1 = New Recordset
     End Sub
     Public Sub OpenHCI_ID()
-        ' DirR is read again here, so ReName's C:\ fallback does not apply.
+        ' DirR is read again here, with the same C:\ fallback as in ReName.
         DirR = GetSetting("ZaldaTra", "Startup", "DirR")
+        If Dir(DirR) = "" Then DirR = "C:\"
         cmd1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL.mdb"
         cn1 = New ConnectionClass
         With cn1
@@ -40,6 +41,7 @@ Module Nastr
     End Sub
     Public Sub OpenHCI_Z()
         DirR = GetSetting("ZaldaTra", "Startup", "DirR")
+        If Dir(DirR) = "" Then DirR = "C:\"
         cmd2 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL.mdb"
         cn2 = New ConnectionClass
         With cn2

@@ -48,7 +48,6 @@ m99:
         aa = ""
         FolderWork = GetSetting("ZaldaTra", "Startup", "FolderWork", "")
         Disk = GetSetting("ZaldaTra", "Startup", "Disk", "")
-        ChDir(Disk & "\")
         Vidacad = GetSetting("ZaldaTra", "Startup", "Vidacad", "")
         Names = GetSetting("ZaldaTra", "Startup", "Names", "")
         ru = GetSetting("ZaldaTra", "Startup", "Rus", "")
@@ -56,6 +55,7 @@ m99:
         If Disk = "" Then
             Disk = CurDir()
         End If
+        ChDir(Disk & "\")
         If Dir(DirR, vbNormal) = "" Then DirR = "C:\"
         Ms_mas = 1
         i = 1

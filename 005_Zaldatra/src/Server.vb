@@ -189,7 +189,7 @@ L12:
     ''' at plan point (Xt, Yt). Each comes from the first triangle found to contain the point.
     ''' Load_Surface must already have filled the arrays.
     ''' </summary>
-    Sub Klient_Land_Serv(Nom_port As Integer, Xt#, Yt#, Z1#, z2#)
+    Sub Klient_Land_Serv(Nom_port As Integer, Xt#, Yt#, ByRef Z1#, ByRef z2#)
         Z1# = 0
         z2# = 0
 
@@ -207,7 +207,7 @@ L12:
             x1 = X_pnt_bl(Treug_bl(Treug, 1)) : y1 = y_pnt_bl(Treug_bl(Treug, 1)) : zp1 = Z_pnt_bl(Treug_bl(Treug, 1))
             x2 = X_pnt_bl(Treug_bl(Treug, 2)) : y2 = y_pnt_bl(Treug_bl(Treug, 2)) : zp2 = Z_pnt_bl(Treug_bl(Treug, 2))
 
-            If Treug = Kol_f_B Then
+            If Treug > Kol_f_B Then
                 Exit For
             Else
                 ymax = -99999999999999.0 : ymin = 99999999999999.0
@@ -265,7 +265,7 @@ L12:
             x1 = X_pnt_red(Treug_red(Treug, 1)) : y1 = y_pnt_red(Treug_red(Treug, 1)) : zp1 = Z_pnt_red(Treug_red(Treug, 1))
             x2 = X_pnt_red(Treug_red(Treug, 2)) : y2 = y_pnt_red(Treug_red(Treug, 2)) : zp2 = Z_pnt_red(Treug_red(Treug, 2))
 
-            If Treug = Kol_f_R Then
+            If Treug > Kol_f_R Then
                 Exit For
             Else
                 ymax = -99999999999999.0 : ymin = 99999999999999.0
@@ -340,7 +340,7 @@ L12:
         Kill(FolderWork + "\final.node")
     End Sub 'Создание файла "Поверхность с вытянутыми треугольниками"
 
-    Sub ReadChisla(Rezul As String)
+    Sub ReadChisla(ByRef Rezul As String)
         Dim Infr, O As Integer
         Dim AccObj As AcadObject
         Dim tmp2, posn, ss1 As Object
@@ -386,7 +386,7 @@ ShowError:
         ' Any error in the pick or the read yields -999.
         Rezul = -999
     End Sub
-    Sub ReadText(Rezul As String)
+    Sub ReadText(ByRef Rezul As String)
         Dim AccObj As AcadObject, tmp2, posn, ss1 As Object
         Dim AcadUtility As Autodesk.AutoCAD.Interop.AcadUtility
 
@@ -471,9 +471,9 @@ StartLable:
             AccObj.Update()
             nn = UBound(Koord, 1)
             N_toch_lin = 0
-            ' With 4 vertices, UBound is 7 and i takes 1, 3 and 5, so three points are written.
+            ' With 4 vertices, UBound is 7 and i takes 1, 3, 5 and 7, so four points are written.
             ' Every point gets tw1(2) as its Z, not the vertex's own.
-            For i = 1 To (nn - 2) Step 2
+            For i = 1 To nn Step 2
                 Stroka = Koord(i - 1) & "," & Koord(i) & "," & tw1(2)
                 ' One "x,y,z" line per point goes to the already open file number nom, and
                 ' N_toch_lin counts them.
@@ -507,7 +507,7 @@ StartLable:
             AccObj.Update()
             nn = UBound(Koord, 1)
             N_toch_lin = 0
-            For i = 1 To (nn - 3) Step 3
+            For i = 1 To (nn - 1) Step 3
                 Stroka = Koord(i - 1) & "," & Koord(i) & "," & tw1(2)
                 Print(nom, Stroka, BkPs)
                 N_toch_lin = N_toch_lin + 1
@@ -541,20 +541,20 @@ ShowError:
             .Open(sql1, cn1, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockOptimistic)
 
             While Not Rs1.EOF
-                ii = Rs1.Fields("ИмяСети").Value.TextString
+                ii = Rs1.Fields("ИмяСети").Value
                 ' Only rows with the current network name and a nonzero plan flag are drawn.
                 If ii <> Names Then GoTo CheckEndLable1
-                ii = Rs1.Fields("План").Value.TextString
+                ii = Rs1.Fields("План").Value
                 If ii = 0 Then GoTo CheckEndLable1
-                ii = Rs1.Fields("Х_плана").Value.TextString
+                ii = Rs1.Fields("Х_плана").Value
                 tw1(0) = ii
-                ii = Rs1.Fields("У_плана").Value.TextString
+                ii = Rs1.Fields("У_плана").Value
                 tw1(1) = ii
-                ii = Rs1.Fields("Х_Выноски").Value.TextString
+                ii = Rs1.Fields("Х_Выноски").Value
                 tw2(0) = ii
-                ii = Rs1.Fields("У_выноски").Value.TextString
+                ii = Rs1.Fields("У_выноски").Value
                 tw2(1) = ii
-                ii = Rs1.Fields("Угол_Выноски").Value.TextString
+                ii = Rs1.Fields("Угол_Выноски").Value
                 ' For a large angle, the text is moved 80 units left, so the leader's tail ends at
                 ' the original X instead of starting there.
                 If ii > 1.6 Then
@@ -569,7 +569,7 @@ ShowError:
                 tw3(3) = tw2(0) : tw3(4) = tw2(1) : tw3(5) = 0
                 tw3(6) = tw2(0) + 80 : tw3(7) = tw2(1) : tw3(8) = 0
 
-                ii = Rs1.Fields("ТекстВыноски").Value.TextString
+                ii = Rs1.Fields("ТекстВыноски").Value
                 MText = ThisDrawing.ModelSpace.AddMText(tw2, 80, ii)
                 MText.Height = 2
                 PlanAC = MText
@@ -582,6 +582,9 @@ CheckEndLable1:
         Rs1 = Nothing : cn1.Close() : cn1 = Nothing
         Exit Sub
 EndLable:
+        If Rs1 IsNot Nothing AndAlso Rs1.State = ObjectStateEnum.adStateOpen Then Rs1.Close()
+        If cn1 IsNot Nothing AndAlso cn1.State = ObjectStateEnum.adStateOpen Then cn1.Close()
+        Rs1 = Nothing : cn1 = Nothing
         Exit Sub
     End Sub 'Вычерчивание выносок текста
     ''' <summary>

@@ -514,8 +514,8 @@ Module Server
             CountVert = UBound(arvertex)
             N_toch_lin = 0
             ' Lightweight polyline coordinates come in x,y pairs. For three vertices UBound is 5,
-            ' so I1 takes 1 and 3 and two points are written.
-            For I1 = 1 To CountVert - 2 Step 2
+            ' so I1 takes 1, 3 and 5 and three points are written.
+            For I1 = 1 To CountVert Step 2
                 Stroka = arvertex(I1 - 1) & "," & arvertex(I1) & "," & tw1(2)
                 PrintLine(nom, Stroka)
                 N_toch_lin = N_toch_lin + 1
@@ -532,8 +532,8 @@ Module Server
             CountVert = UBound(arvertex)
             N_toch_lin = 0
             ' 2D and 3D polyline coordinates come in x,y,z triples. For three vertices UBound is
-            ' 8, so I1 takes 1 and 4.
-            For I1 = 1 To CountVert - 3 Step 3
+            ' 8, so I1 takes 1, 4 and 7.
+            For I1 = 1 To CountVert - 1 Step 3
                 Stroka = arvertex(I1 - 1) & "," & arvertex(I1) & "," & tw1(2)
                 PrintLine(nom, Stroka)
                 N_toch_lin = N_toch_lin + 1
@@ -549,7 +549,7 @@ Module Server
 
             CountVert = UBound(arvertex)
             N_toch_lin = 0
-            For I1 = 1 To CountVert - 3 Step 3
+            For I1 = 1 To CountVert - 1 Step 3
                 Stroka = arvertex(I1 - 1) & "," & arvertex(I1) & "," & tw1(2)
                 PrintLine(nom, Stroka)
                 N_toch_lin = N_toch_lin + 1

@@ -67,6 +67,7 @@ m2:
             Err.Clear()
         Next
 
+        On Error GoTo 9990
         ' With no markers the files are left untouched and the message reports 0 points.
         If Kol_nod = 0 Then GoTo 912
 
@@ -139,6 +140,11 @@ m2:
             Shell(Stroka, 1, False)
             ChDir(Disk)
         End If
+        Exit Sub
+9990:
+        FileClose(4)
+        FileClose(5)
+        MsgBox(Err.Description)
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
@@ -254,7 +260,7 @@ m2:
                     Kol_p_R = Kol_p_R + 1
                 Next
             Else
-                For k = 0 To Nn - 3 Step 3
+                For k = 0 To Nn - 2 Step 3
 
                     tw1(0) = xx(k)
                     tw1(1) = xx(k + 1)
@@ -318,7 +324,7 @@ M1:
         Kol_p_B = Kol_p_B + 1
 
         GoTo 10
-9913:
+9913:   Me.Show()
     End Sub
 
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
@@ -644,6 +650,7 @@ M1:
 m2:
             Err.Clear()
         Next
+        On Error GoTo 9990
         For I = 0 To Kol_nod - 1 Step 1
             For j = I + 1 To Kol_nod Step 1
                 If Math.Abs((allpoints(I * 4) - allpoints(j * 4))) + Math.Abs((allpoints(I * 4 + 1) - allpoints(j * 4 + 1))) > 0.01 Then GoTo 909
@@ -712,6 +719,11 @@ m2:
         Stroka = Chr(34) & FolderWork & "\" & "triangulation2.exe" & Chr(34) & " -" & "PQ" & " final"
         Shell(Stroka, 1, False)
         ChDir(Disk)
+        Exit Sub
+9990:
+        FileClose(4)
+        FileClose(5)
+        MsgBox(Err.Description)
     End Sub
 
     Private Sub Button18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button18.Click

@@ -342,7 +342,7 @@ L12:
 
     Sub ReadChisla(ByRef Rezul As String)
         Dim Infr, O As Integer
-        Dim AccObj As AcadObject
+        Dim AccObj As Object
         Dim tmp2, posn, ss1 As Object
         Dim AcadUtility As Autodesk.AutoCAD.Interop.AcadUtility
 
@@ -387,7 +387,7 @@ ShowError:
         Rezul = -999
     End Sub
     Sub ReadText(ByRef Rezul As String)
-        Dim AccObj As AcadObject, tmp2, posn, ss1 As Object
+        Dim AccObj As Object, tmp2, posn, ss1 As Object
         Dim AcadUtility As Autodesk.AutoCAD.Interop.AcadUtility
 
         Rezul = ""
@@ -415,7 +415,7 @@ ShowError:
         posn = MsgBox("Повторите, пожалуйста, указание надписи.", vbInformation, "ИНЖКАД")
     End Sub
     Sub ReadLine() ' выбор линии и запись ее фрагментов в текст
-        Dim AccObj As AcadObject, StartPoint, tmp2, i
+        Dim AccObj As Object, StartPoint, tmp2, i
         Dim nn As Long
         Dim SsLine As Double, tmp1
 
@@ -491,7 +491,7 @@ StartLable:
             AccObj.Update()
             nn = UBound(Koord, 1)
             N_toch_lin = 0
-            For i = 1 To (nn - 3) Step 3
+            For i = 1 To (nn - 1) Step 3
                 Stroka = Koord(i - 1) & "," & Koord(i) & "," & tw1(2)
                 Print(nom, Stroka, BkPs)
                 N_toch_lin = N_toch_lin + 1

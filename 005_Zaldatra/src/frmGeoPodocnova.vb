@@ -84,10 +84,10 @@ m2:
 
         'расчёт Kol_final - числа уникальных точек
         Kol_final = 0
-        ' A point counts as removed whenever x+y is 0. Every pass below must use this same test so
+        ' A point counts as removed whenever x and y are both 0. Every pass below must use this same test so
         ' the count and the indexes stay in step.
         For I = 0 To Kol_nod - 1 Step 1
-            If allpoints(I * 4) + allpoints(I * 4 + 1) <> 0 Then Kol_final = Kol_final + 1
+            If Math.Abs(allpoints(I * 4)) + Math.Abs(allpoints(I * 4 + 1)) <> 0 Then Kol_final = Kol_final + 1
 9999:
         Next I
 
@@ -100,7 +100,7 @@ m2:
         ' duplicates; the header already holds the total.
         Kol_final = 0
         For j = 0 To Kol_nod - 1 Step 1
-            If allpoints(j * 4) + allpoints(j * 4 + 1) <> 0 Then
+            If Math.Abs(allpoints(j * 4)) + Math.Abs(allpoints(j * 4 + 1)) <> 0 Then
                 Print(5, Kol_final, allpoints(j * 4), allpoints(j * 4 + 1), BkPs)
                 Kol_final = Kol_final + 1
             End If
@@ -115,7 +115,7 @@ m2:
         Print(4, Kol_final, BkPs)
         Kol_final = 0
         For k1 = 0 To Kol_nod - 1 Step 1
-            If allpoints(k1 * 4) + allpoints(k1 * 4 + 1) <> 0 Then
+            If Math.Abs(allpoints(k1 * 4)) + Math.Abs(allpoints(k1 * 4 + 1)) <> 0 Then
                 Print(4, Kol_final, allpoints(k1 * 4), allpoints(k1 * 4 + 1), allpoints(k1 * 4 + 2), BkPs)
                 Kol_final = Kol_final + 1
             End If
@@ -157,7 +157,7 @@ m2:
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
-        Dim objectObj As Common.AcadObject
+        Dim objectObj As Common.AcadEntity
         ' Four passes remove every entity on the trian_Red, trian, marker and KrasnyeOtmetki
         ' layers.
         For Each objectObj In ThisDrawing.ModelSpace
@@ -197,7 +197,7 @@ m2:
 
         Dim entityO As AcadPolyline, k As Object
         Dim I3 As Object
-        Dim myObject As Common.AcadObject
+        Dim myObject As Common.AcadEntity
         Dim xx() As Double, Nn As Object, ElevationOb As Object
         Dim ispis As String
         Kol_p_R = 0
@@ -331,7 +331,7 @@ M1:
         'Button8 - указать черную горизонталь с отметкой, заданной в окне
 
         Dim dZ, K, K1
-        Dim xxs() As Double, Myobjectb As Common.AcadObject
+        Dim xxs() As Double, Myobjectb As Object
         Dim xx1, sm3 As Object, I1a As String
         dZ = Val(TextBox2.Text)
         ' 0 is treated as "not set", so a contour at elevation 0 cannot be entered here.
@@ -558,7 +558,7 @@ M1:
     Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
         'Button13 - задать красную горизонталь 2D полилинией
         Dim dZ, K1, K2 As Object
-        Dim xxs() As Double, Myobjectb As Common.AcadObject, I1a, sm3, Nn3 As Object
+        Dim xxs() As Double, Myobjectb As Object, I1a, sm3, Nn3 As Object
         Dim Line1 As AcadLine
         dZ = Val(TextBox4.Text)
         If dZ = 0 Then I1a = MsgBox("Внимание!Задайте отметку кр.горизонтали в окне", , "ИНЖКАД") : Exit Sub
@@ -663,7 +663,7 @@ m2:
         'расчёт Kol_final - числа уникальных точек
         Kol_final = 0
         For I = 0 To Kol_nod - 1 Step 1
-            If allpoints(I * 4) + allpoints(I * 4 + 1) <> 0 Then Kol_final = Kol_final + 1
+            If Math.Abs(allpoints(I * 4)) + Math.Abs(allpoints(I * 4 + 1)) <> 0 Then Kol_final = Kol_final + 1
 9999:
         Next I
 
@@ -688,7 +688,7 @@ m2:
         ' One pass writes both files and draws the markers, so the indexes in Red.pnt and
         ' Final.node match point for point.
         For k1 = 0 To Kol_nod - 1 Step 1
-            If allpoints(k1 * 4) + allpoints(k1 * 4 + 1) <> 0 Then
+            If Math.Abs(allpoints(k1 * 4)) + Math.Abs(allpoints(k1 * 4 + 1)) <> 0 Then
                 Print(4, Kol_final, allpoints(k1 * 4), allpoints(k1 * 4 + 1), allpoints(k1 * 4 + 2), BkPs)
 
                 Print(5, Kol_final, allpoints(k1 * 4), allpoints(k1 * 4 + 1), BkPs)

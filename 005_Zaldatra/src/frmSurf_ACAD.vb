@@ -273,6 +273,7 @@ Inherits System.Windows.Forms.Form
                 Else
                     GoTo 1
                 End If
+                xx = Nothing
                 If Me.ComboBox3.Text = "Окружность" Then
                     If objEnti.ObjectName = "AcDbCircle" Then
                         If (objEnti.Diameter <= CDbl(Me.TextBox8.Text)) Then
@@ -295,7 +296,7 @@ Inherits System.Windows.Forms.Form
                 ElseIf Me.ComboBox3.Text = "Точка" Then
                     If objEnti.ObjectName = "AcDbPoint" Then
                         objEnti.Update()
-                        If objEnti.length <= Me.TextBox8.Text Then xx = objEnti.Coordinates
+                        xx = objEnti.Coordinates
                     End If
                 ElseIf Me.ComboBox3.Text = "Блок" Then
                     If objEnti.ObjectName = "AcDbBlockReference" Then
@@ -310,7 +311,7 @@ Inherits System.Windows.Forms.Form
                     Exit Sub
                 End If
                 ' Pairing is attempted only when the entity was read without error.
-                If Err.Number = 0 Then AcozPointText()
+                If Err.Number = 0 AndAlso Not IsNothing(xx) Then AcozPointText()
 1:
                 Err.Clear()
             Next
@@ -510,10 +511,8 @@ Inherits System.Windows.Forms.Form
                 ElseIf Me.ComboBox3.Text = "Точка" Then
                     If obj.ObjectName = "AcDbPoint" Then
                         obj.Update()
-                        If obj.length <= Me.TextBox8.Text Then
-                            xx = obj.Coordinates
-                            GoTo 2
-                        End If
+                        xx = obj.Coordinates
+                        GoTo 2
 
                     End If
                 ElseIf Me.ComboBox3.Text = "Блок" Then
@@ -533,10 +532,8 @@ Inherits System.Windows.Forms.Form
                 Else
                     Exit Sub
                 End If
-                If Not Err.Number = 0 Then
-                    GoTo 1
-
-                End If
+                ' Reached only when no marker matched or reading it failed.
+                GoTo 1
 2:
 
                 ' Same height range as SaveTexts: lower bound excluded, upper bound included.
@@ -632,7 +629,8 @@ Inherits System.Windows.Forms.Form
         ' The count is rebuilt from what is actually drawn. Records with slot 3 = 0 (unpaired
         ' labels) are skipped.
         Scita = 0
-        For tz As Integer = 0 To KolT - 1
+        Dim tz0 As Integer = If(Me.CheckBox7.Checked, 0, 1)
+        For tz As Integer = tz0 To KolT - 1 + tz0
             If allpoints(tz * 4 + 3) = 0 Then GoTo 1
             tw1(0) = allpoints(tz * 4)
             tw1(1) = allpoints(tz * 4 + 1)
@@ -675,7 +673,7 @@ Inherits System.Windows.Forms.Form
         Me.CheckBox7.Checked = False
     End Sub
     Private Sub CommandButton28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CommandButton28.Click
-        Dim objEnti As AcadObject
+        Dim objEnti As AcadEntity
         Dim oModelSpace As AcadModelSpace : oModelSpace = ThisDrawing.ModelSpace
         ' Deletes every model-space entity on layer "trian" and on the layer this form draws its
         ' marks into.

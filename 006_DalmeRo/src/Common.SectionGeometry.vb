@@ -80,7 +80,7 @@ Partial Module Common
         tw3(1) = Y_so + 0.5 * Y_mash
         tw4(0) = X_so
         tw4(1) = tw3(1)
-        For XX = Z_min + 5 To Z_max + 1
+        For XX = Z_min + 5 To Z_max + 9
             lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
             tw3(1) = tw3(1) + 1 * Y_mash
             tw4(1) = tw3(1)
@@ -106,6 +106,7 @@ Partial Module Common
         ' This reads line by line rather than as XML. Each value needs its opening and closing
         ' tags on one line, and file number 2 must be free.
         FileOpen(2, DirR & "SetiSu.xml", OpenMode.Input)
+        Try
         XX = 0
         While Not EOF(2)
             Str = LineInput(2)
@@ -154,6 +155,10 @@ Partial Module Common
             End If
         End While
         n_per = n_p
+        Catch
+            FileClose(2)
+            Throw
+        End Try
 1:      FileClose(2)
         n_per = n_p
     End Sub
@@ -215,7 +220,7 @@ metkaZL:
         ' by |slope|·width when the previous point is above the ground elevation and rises by that
         ' amount otherwise.
         If Dor_Haim_P(I7) = "Откос" Then
-            If Z_P(I7 - 1) > Z_hat_P(I7 - 1) Then
+            If Z_P(I7 - 1) + Dor_VertRazm_P(I7 - 1) > Z_hat_P(I7 - 1) Then
                 Z_P(I7) = Z_P(I7 - 1) + Dor_VertRazm_P(I7 - 1) - Math.Abs(Dor_Uklon_P(I7)) * PrivyazkiP(I7)
             Else
                 Z_P(I7) = Z_P(I7 - 1) + Dor_VertRazm_P(I7 - 1) + Math.Abs(Dor_Uklon_P(I7)) * PrivyazkiP(I7)
@@ -483,10 +488,8 @@ metka3:
                 Y_peresechenia = (ee * bb - a1 * aa) / c1
 
                 'проверки на принадлежность точек отрезкам
-                If (X_L(K_Polos_l) - X_peresechenia) * (X_P(K_Polos_P) - X_peresechenia) >= 0 Then GoTo m_per
-                If (X1_per(I7) - X_peresechenia) * (X2_per(I7) - X_peresechenia) >= 0 Then GoTo m_per
-                If (Y_L(K_Polos_l) - Y_peresechenia) * (Y_P(K_Polos_P) - Y_peresechenia) >= 0 Then GoTo m_per
-                If (Y1_per(I7) - Y_peresechenia) * (Y2_per(I7) - Y_peresechenia) >= 0 Then GoTo m_per
+                If (X_L(K_Polos_l) - X_peresechenia) * (X_P(K_Polos_P) - X_peresechenia) + (Y_L(K_Polos_l) - Y_peresechenia) * (Y_P(K_Polos_P) - Y_peresechenia) >= 0 Then GoTo m_per
+                If (X1_per(I7) - X_peresechenia) * (X2_per(I7) - X_peresechenia) + (Y1_per(I7) - Y_peresechenia) * (Y2_per(I7) - Y_peresechenia) >= 0 Then GoTo m_per
 
                 'вычисляем расстояния
                 len_poper = Math.Sqrt((X_L(K_Polos_l) - X_P(K_Polos_P)) ^ 2 + (Y_L(K_Polos_l) - Y_P(K_Polos_P)) ^ 2)
@@ -494,7 +497,7 @@ metka3:
                 L1_osi = Math.Sqrt((X_L(K_Polos_l) - X_osi) ^ 2 + (Y_L(K_Polos_l) - Y_osi) ^ 2)
                 L1_cur = Math.Sqrt((X_peresechenia - X_osi) ^ 2 + (Y_peresechenia - Y_osi) ^ 2)
 
-                Z_peresechenia = Z2_per(I7) - ((Z2_per(I7) - Z1_per(I7)) * len_cur / len_poper)
+                Z_peresechenia = Z1_per(I7) + ((Z2_per(I7) - Z1_per(I7)) * Math.Sqrt((X_peresechenia - X1_per(I7)) ^ 2 + (Y_peresechenia - Y1_per(I7)) ^ 2) / Math.Sqrt((X2_per(I7) - X1_per(I7)) ^ 2 + (Y2_per(I7) - Y1_per(I7)) ^ 2))
                 ' The offset turns negative when the crossing is nearer the left edge than the
                 ' axis is.
                 If L1_osi > len_cur Then L1_cur = -L1_cur

@@ -420,6 +420,7 @@ Partial Module Common
 
             tw3(0) = tw2(0)
             tw3(1) = HH1
+            LineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
             LineLi.TrueColor = Color
             DZ = Abs(X_Pred - tw2(0)) / mash_x
             tw3(1) = HH1 - 39
@@ -440,6 +441,8 @@ Partial Module Common
             End If
             TWPoper8(0) = tw2(0)
             TWPoper9(0) = tw2(0)
+            LineLi = ThisDrawing.ModelSpace.AddLine(TWPoper8, TWPoper9)
+            LineLi.TrueColor = Color
             ' The distance label goes about midway between the two labelled points (half the gap
             ' less 3, at least 0.2). Narrow gaps use fixed offsets and a higher row.
             DZ = (tw2(0) - X_Pred) / 2 - 3
@@ -495,11 +498,11 @@ Partial Module Common
             LineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
             LineLi.TrueColor = Color
             DZ = Abs(X_Pred - tw2(0)) / mash_x
+            tw3(1) = HH1 - 39
             If DZ < 0.1 Then
                 tw3(1) = HH1 - 30
                 tw3(0) = tw3(0) - 1
             End If
-            tw3(1) = HH1 - 39
             str_ = String.Format("{0:n2}", Z_L_Z(k))
             If k = 1 Or k = Jjj OrElse Abs(Z_L_Z(k) - Z_L_Z(k - 1)) >= 0.01 Then
                 MTextPoper = ThisDrawing.ModelSpace.AddText(str_, tw3, 2)
@@ -657,7 +660,7 @@ Partial Module Common
                     VesNac = VesNac + ((V(k1) - DLNul) * Abs(V2(1 + k1))) * 0.5
                 End If
             Else
-                If V2(k1 + 1) > 0 Then
+                If V2(k1 + 1) >= 0 Then
                     VesNac = VesNac + (V(k1) * Abs(V2(k1) + V2(1 + k1))) * 0.5
                     Continue For
                 End If

@@ -219,7 +219,7 @@ Module Klotoida
 4:      '----------------------------------------------------------------
         '   ПОСЧИТАЕМ КООРДИНАТЫ ТОЧЕК НА ПРАВОЙ ПЕРЕХОДНОЙ КРИВОЙ:
         '----------------------------------------------------------------
-        If LL2 < 0.01 Then GoTo 6
+        If LL2 < 0.01 Then GoTo 5
         moshtyd = LL2 / (2 * Rada) / Alfa
         For I1 = 1 To Alfa + 1
             eps = (Alfa + 1 - I1) * moshtyd
@@ -232,7 +232,7 @@ Module Klotoida
             xil(i_ras) = U_b * Xi2 + Xke
             etal(i_ras) = U_b * Eta2 + Yke
         Next I1
-        For I1 = 1 To i_ras
+5:      For I1 = 1 To i_ras
             Xklot(I1) = Cosu * xil(I1) + Sinu * etal(I1) + StKl(1)
             Yklot(I1) = -Sinu * xil(I1) + Cosu * etal(I1) + StKl(2)
         Next I1
@@ -398,7 +398,7 @@ Module Klotoida
         Klatoida(0, n1)
         ' Per holds flat x, y, z triples: 41 vertices in indices 0..122.
         Dim Per(N_klot * 3 - 1) As Double
-        If LL1(n1) < 0.01 Then GoTo 2
+        If LL1(n1) < 0.01 Then GoTo 3
         '------------------------------------------
         '   Радиус со входным. переходной кривой
         '------------------------------------------
@@ -411,12 +411,13 @@ Module Klotoida
         oLwP1 = ThisDrawing.ModelSpace.AddPolyline(Per)
         oLwP1.Lineweight = Acad.ACAD_LWEIGHT.acLnWt040
         oLwP1.TrueColor = Color_Gen
-        '------------------------------------------
+3:      '------------------------------------------
         '   Радиус с выходной. переходной кривой
         '------------------------------------------
+        If LL2(n1) < 0.01 Then GoTo 2
         For k1 = 1 To N_klot
-            Per(-3 + 3 * k1) = Xklot(k1 + N_klot)
-            Per(-2 + 3 * k1) = Yklot(k1 + N_klot)
+            Per(-3 + 3 * k1) = Xklot(k1 + If(LL1(n1) < 0.01, 0, N_klot))
+            Per(-2 + 3 * k1) = Yklot(k1 + If(LL1(n1) < 0.01, 0, N_klot))
             Per(-1 + 3 * k1) = 0
         Next
         Dim oLwP2 As Acad.AcadPolyline
@@ -428,11 +429,13 @@ Module Klotoida
         '--------------------------------------------------------
         Dim P2 As Double()
         Dim Ugol1 As Acad.AcadArc
+        Dim Rada_ugol As Double
         If Radius(n1) < 0.01 Then GoTo 4
         tw1(0) = Xl1(n1) : tw1(1) = Yl1(n1)
         tw3(0) = Xl2(n1) : tw3(1) = Yl2(n1)
         P2 = New Double(2) {}
         P2(0) = Xokr(n1) : P2(1) = Yokr(n1) : P2(2) = tw3(2)
+        Rada_ugol = Math.Sqrt((Xl1(n1) - Xokr(n1)) ^ 2 + (Yl1(n1) - Yokr(n1)) ^ 2)
         ' The temporary lines only supply the angles from the centre to the tangent points and are
         ' deleted straight away.
         lineLi = ThisDrawing.ModelSpace.AddLine(P2, tw1)
@@ -441,13 +444,13 @@ Module Klotoida
         lineLi = ThisDrawing.ModelSpace.AddLine(P2, tw3)
         ugolKonec = lineLi.Angle
         lineLi.Delete()
-        Ugol1 = ThisDrawing.ModelSpace.AddArc(P2, Radius(n1), ugolNachalo, ugolKonec)
+        Ugol1 = ThisDrawing.ModelSpace.AddArc(P2, Rada_ugol, ugolNachalo, ugolKonec)
         Ugol1.TrueColor = Color
         ' AddArc runs counterclockwise from the start angle to the end angle. An arc longer than
         ' LLokr went round the far side, so it is redrawn with the angles swapped.
         If Ugol1.ArcLength > LLokr(n1) + 0.001 Then
             Ugol1.Delete()
-            Ugol1 = ThisDrawing.ModelSpace.AddArc(P2, Radius(n1), ugolKonec, ugolNachalo)
+            Ugol1 = ThisDrawing.ModelSpace.AddArc(P2, Rada_ugol, ugolKonec, ugolNachalo)
             Ugol1.TrueColor = Color
         End If
         Ugol1.Lineweight = Acad.ACAD_LWEIGHT.acLnWt040
@@ -458,11 +461,11 @@ Module Klotoida
     Sub RisOci_Otrezki_V()
         Dim i As Integer
         ' Heights become (h − Z_min) · Mass_y, so 152.4 with Z_min = 150 and Mass_y = 10 plots at
-        ' 24. X is not scaled here.
-        tw1(0) = KoordXc(1) : tw1(1) = (KoordYc(1) - Z_min) * Mass_y : tw1(2) = 0
+        ' 24. X is scaled by Mass_x.
+        tw1(0) = KoordXc(1) * Mass_x : tw1(1) = (KoordYc(1) - Z_min) * Mass_y : tw1(2) = 0
         If N_tras = 1 Then GoTo 2
         For i = 1 To N_tras - 1
-            tw2(0) = Xp(i) : tw2(1) = (Yp(i) - Z_min) * Mass_y : tw2(2) = 0
+            tw2(0) = Xp(i) * Mass_x : tw2(1) = (Yp(i) - Z_min) * Mass_y : tw2(2) = 0
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = Acad.ACAD_LWEIGHT.acLnWt020
             lineLi.Color = Acad.ACAD_COLOR.acByLayer
@@ -471,7 +474,7 @@ Module Klotoida
                 RisKlot_V(i)
             End If
         Next
-2:      tw2(0) = KoordX(N_tras) : tw2(1) = (KoordY(N_tras) - Z_min) * Mass_y
+2:      tw2(0) = KoordX(N_tras) * Mass_x : tw2(1) = (KoordY(N_tras) - Z_min) * Mass_y
         lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
         lineLi.Color = Acad.ACAD_COLOR.acByLayer
         lineLi.Lineweight = Acad.ACAD_LWEIGHT.acLnWt040
@@ -489,6 +492,9 @@ Module Klotoida
                 KoordX(i) = Xp(i) : KoordY(i) = Yp(i)
             End If
         Next
+        For i = 1 To N_tras - 1
+            If Radius(i) > 0 Then RisKlot_V(i)
+        Next
         For i = 1 To N_tras
             tw1(0) = KoordXc(i) * Mass_x : tw1(1) = (KoordYc(i) - Z_min) * Mass_y
             tw2(0) = KoordX(i) * Mass_x : tw2(1) = (KoordY(i) - Z_min) * Mass_y
@@ -505,7 +511,7 @@ Module Klotoida
             tw2(0) = KoordXc(i + 1) * Mass_x : tw2(1) = 0
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.TrueColor = Color_Gen
-10:         If Radius(i) > 0 And i < N_tras Then RisKlot_V(i)
+10:
         Next
     End Sub
     Sub RisKlot_V(ByVal n1)

@@ -83,9 +83,9 @@ Module Raznoe
         End If
         For I = 50 To N_pic + 100 Step 100
             Nstr = "+50"
-            tw1(0) = -3 + I + AtAttribut
+            tw1(0) = -3 + I + 1 + AtAttribut
             AcadText = ThisDrawing.ModelSpace.AddText(Nstr, tw1, 2.5)
-            tw2(0) = I + AtAttribut : tw3(0) = I + AtAttribut
+            tw2(0) = I + 1 + AtAttribut : tw3(0) = I + 1 + AtAttribut
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
         Next
         tw1(0) = 0 : tw2(0) = Dl_Z(Kol_Tzemli) * Mass_x
@@ -127,7 +127,7 @@ Module Raznoe
                 ' 101.5. Only one level is kept per step.
                 Z2 = Int(L1) / 2
                 If L0 > L1 Then Z2 = Int(L0) / 2
-                Dlina = L_pic(i - 1) + (Z2 - Z_pic(i - 1)) / (Z_pic(i) - Z_pic(i - 1))
+                Dlina = L_pic(i - 1) + (Z2 - Z_pic(i - 1)) / (Z_pic(i) - Z_pic(i - 1)) * (L_pic(i) - L_pic(i - 1))
             End If
             Zvev = 1
 20:
@@ -167,6 +167,7 @@ Module Raznoe
         For I = 1 To Kol_Tzemli
             If Math.Abs(Dl_Z(I) - L) < 0.01 Then
                 Otm_Z(I) = Otmetka
+                I = I + 1
                 GoTo 10
             End If
         Next

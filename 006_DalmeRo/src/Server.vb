@@ -251,8 +251,6 @@ l1:
             y3 = y_pnt_bl(Treug_bl(i, 2))
             d1 = Z_pnt_bl(Treug_bl(i, 2))
 
-            If i = Kol_f_B Then Exit For
-
             ' The bounding box is reset for every face. It is a cheap reject before the area test.
             y1_max = -99999999999999.0
             y1_min = 99999999999999.0
@@ -320,8 +318,6 @@ l1:
             X3 = X_pnt_red(Treug_red(i, 2))
             y3 = y_pnt_red(Treug_red(i, 2))
             d1 = Z_pnt_red(Treug_red(i, 2))
-
-            If i = Kol_f_R Then Exit For
 
             y1_max = -99999999999999.0
             y1_min = 99999999999999.0
@@ -411,7 +407,7 @@ ErrorClospp:
         ' Any failure, including a cancelled pick, returns the string "-999".
         Rezul = -999
     End Sub
-    Public Sub ReadText(ByVal Rezul As String)
+    Public Sub ReadText(ByRef Rezul As String)
         Dim obj
         Dim t
         Dim str As String

@@ -22,6 +22,7 @@ Public Class frmDorPlan
     Dim El As Object
     Dim ModSP As AcadModelSpace
     Dim Fi As Double
+    Private KoordOk As Boolean
 
     Public ReadOnly Property ThisDrawing() As Autodesk.AutoCAD.Interop.AcadDocument
         Get
@@ -48,7 +49,7 @@ Public Class frmDorPlan
         Uchirenie(N) = Val(ComboBox2.Text)
 
         'Ввод координат точки
-        On Error GoTo met2
+        On Error GoTo met999
 met2:
         Prompt = vbCrLf + "Укажите точку отрезка:"
         T1 = ThisDrawing.Utility.GetPoint(, Prompt)
@@ -197,7 +198,7 @@ met1:
     End Sub
     '--------------------------------Ведомости---------------------------------
     Private Sub Vedomosti(ByVal Ntabl)
-        Dim N, J, mp As Integer
+        Dim N, J As Integer, mp As Double
         Dim i As Object
         Dim n_kil As Integer
         Dim l1, d As Double
@@ -313,14 +314,14 @@ met1:
         VedU(4) = String.Format("{0:n2}", d)
         VedU(5) = " Начало " : VedU(6) = "трассы "
         Call Put_VedU(1)
-        l1 = 0.0
+        l1 = Rast + Npic * Pas
         For N = 1 To N_tras - 1
             For J = 1 To 19 : VedU(J) = " " : Next J
             ' Running route length: straight, first transition, circular part and second
             ' transition of every segment.
             l1 = l1 + LLotr(N) + LL1(N) + LLokr(N) + LL2(N)
 
-            If N > 1 Then mp = Sqrt((Yp(N - 1) - Yp(N)) ^ 2 + (Xp(N - 1) - Xp(N)) ^ 2)
+            If N > 1 Then mp = Sqrt((Yp(N - 1) - Yp(N)) ^ 2 + (Xp(N - 1) - Xp(N)) ^ 2) Else mp = Sqrt((KoordYc(N) - Yp(N)) ^ 2 + (KoordXc(N) - Xp(N)) ^ 2)
 
             ' Kilometre of the vertex from its picket text and plus, e.g. Vug "25", VugP "40"
             ' gives 2540 m, which is km 3.
@@ -984,7 +985,7 @@ met3:
         N_tras = N_tras - 1
         LL1(V - 1) = 0.0 : LL2(V - 1) = 0.0 : Radius(V - 1) = 0.0
 
-        If V <> N_tras Then
+        If V <= N_tras + 1 Then
             ' Later segments are shifted down one place to close the gap.
             For N = V To N_tras
                 KoordXc(N) = KoordXc(N + 1) : KoordYc(N) = KoordYc(N + 1)
@@ -1029,7 +1030,21 @@ met3:
 
         End If
 
+        On Error GoTo met1
+        KoordOk = False
         Call KoordXY(V + 1)
+met1:
+        If Not KoordOk Then
+            For N = V + 1 To N_tras - 1
+                KoordXc(N) = KoordXc(N + 1) : KoordYc(N) = KoordYc(N + 1)
+                KoordX(N) = KoordX(N + 1) : KoordY(N) = KoordY(N + 1)
+                LL1(N) = LL1(N + 1) : LL2(N) = LL2(N + 1)
+                Radius(N) = Radius(N + 1)
+            Next N
+            KoordXc(N) = 0.0 : KoordYc(N) = 0.0 : KoordX(N) = 0.0 : KoordY(N) = 0.0
+            LL1(N) = 0.0 : LL2(N) = 0.0 : Radius(N) = 0.0
+            N_tras = N_tras - 1
+        End If
 
         ComboBox1.Items.Clear()
         For N = 1 To N_tras
@@ -1037,7 +1052,7 @@ met3:
 
         Next N
 
-        ComboBox1.Text = CType(V, String) + " - " + CType(V - 1, String)
+        ComboBox1.Text = CType(V - 1, String) + " - " + CType(V, String)
     End Sub '  Вставка прямой
 
     Private Sub KoordXY(ByVal nu)
@@ -1092,6 +1107,7 @@ met112:
         KoordY(nu) = T2(1)
         ' New coordinates void the transition and radius entered for this segment.
         LL1(nu) = 0.0 : LL2(nu) = 0.0 : Radius(nu) = 0.0
+        KoordOk = True
 
         ComboBox1.Text = CType(nu - 1, String) + " - " + CType(nu, String)
 

@@ -55,6 +55,22 @@ Public Class DorPlanTests
     End Sub
 
     <Fact>
+    Public Sub ACornerWithOnlyAnExitClothoidDrawsIt()
+        NewFolder("exitonly")
+        Dim form = Open(Of frmDorPlan)("DorPlan")
+        Try
+            form.TextBox1.Text = "" : form.TextBox2.Text = "50"
+            form.Button8.PerformClick()
+            Dim leave = CType(Drawn("PlanOsi", "AcDb2dPolyline").Single().Coordinates, Double())
+            Assert.Equal(41 * 3, leave.Length)
+            ' It ends on the second straight, which runs through the corner (1240,1320) across (0.6,0.8).
+            Assert.Equal(0, (leave(120) - 1240) * 0.6 + (leave(121) - 1320) * 0.8, 3)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ThePlanOfTheRouteGoesIntoItsOwnDrawingWithStationsAndTheCurveElements()
         Dim dir = NewFolder("plantrass")
         Dim form = Open(Of frmDorPlan)("DorPlan")
@@ -88,6 +104,9 @@ Public Class DorPlanTests
             Assert.Single(t, Function(s) s.StartsWith(" K.тр ПК"))
             Assert.Equal({"  101", " 1004", "0.00"}, t.SkipWhile(Function(s) s <> "  101").Take(3))
             Dim ungrouped = t.Select(Function(s) s.Replace(Globalization.NumberFormatInfo.CurrentInfo.NumberGroupSeparator, ""))
+            ' The angle statement: 400 m from the start to the corner; the end at km 101, ПК1007+13.14.
+            Assert.Equal("400.00", ungrouped.SkipWhile(Function(s) s <> "  101").Skip(3).First(Function(s) s.Trim() <> ""))
+            Assert.Equal({" 101.00", "1007.00", "13.14", "  Конец "}, ungrouped.SkipWhile(Function(s) s <> " 101.00").Take(4))
             Assert.Superset(New HashSet(Of String) From {"1240.00", "1320.00", "1560.00", "1080.00"}, New HashSet(Of String)(ungrouped))
             Assert.Equal({"VedK", "VedU", "VedPK"}, Drawn("vedomosti", "AcDbMInsertBlock").Select(Function(e) e.Name).Where(Function(n) n.StartsWith("Ved")))
         Finally
@@ -125,6 +144,60 @@ Public Class DorPlanTests
             Dim rows = File.ReadAllLines(dir & "D1.mpl").Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)))
             Assert.Equal({"1000 1000 1240 1320 50 50 200 0", "1240 1320 1560 1080 0 0 0 0"}, rows)
         Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CancellingTheSegmentPickBringsTheFormBack()
+        NewFolder("cancelpick")
+        Dim form = Open(Of frmDorPlan)("DorPlan")
+        Try
+            Picking(Sub() form.Button1.PerformClick())
+            Assert.True(form.Visible)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DeletingTheLastButOneSegmentLeavesTheOthers()
+        Dim dir = NewFolder("delete", "D1.mpl", "D1.pic")
+        Dim form = Open(Of frmDorPlan)("DorPlan")
+        Try
+            Picking(Sub() form.Button4.PerformClick(), "1000,1000", "1240,1320")
+            form.Button5.PerformClick()
+            Picking(Sub() form.Button4.PerformClick(), "1240,1320", "1560,1080")
+            form.Button5.PerformClick()
+            Picking(Sub() form.Button4.PerformClick(), "1560,1080", "1700,1200")
+            form.Button5.PerformClick()
+            form.ComboBox1.Text = "2 - 3"
+            TestKit.Kit.Answering(Sub() form.Button2.PerformClick(), Windows.Forms.DialogResult.Yes)
+            form.Button6.PerformClick()
+            Assert.Equal({"1000 1000 1240 1320 0 0 0 0", "1240 1320 1560 1080 0 0 0 0"}, Rows(dir & "D1.mpl"))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnInsertedSegmentWhosePointLiesOffTheGroundIsTakenBackAndTheRouteSavedUnchanged()
+        Dim dir = NewFolder("insert")
+        Dim form = Open(Of frmDorPlan)("DorPlan")
+        Dim oldIn = Console.In
+        Try
+            Console.SetIn(New StringReader("100,100" & vbLf))
+            Dim asked = TestKit.Kit.Answering(Sub() form.Button3.PerformClick(), Windows.Forms.DialogResult.Yes, Windows.Forms.DialogResult.OK)
+            Assert.Equal("Точка игнорируется,лежит вне зоны триангуляции", asked.Last())
+            Assert.Equal(2, form.ComboBox1.Items.Count)
+            Assert.Equal("0 - 1", form.ComboBox1.Text)
+            form.Button6.PerformClick()
+            Dim saved = Rows(dir & "D1.mpl")
+            Assert.Equal(2, saved.Length)
+            Assert.StartsWith("1000 1000 ", saved(0))
+            Assert.Contains(" 1560 1080 ", saved(1))
+        Finally
+            Console.SetIn(oldIn)
             form.Close()
         End Try
     End Sub

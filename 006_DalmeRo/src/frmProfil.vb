@@ -90,8 +90,8 @@ Public Class frmProfil
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
-        Me.Hide()
         If N_tras < 2 Then Exit Sub
+        Me.Hide()
 
         Prompt = Chr(13) & Chr(10) & "Укажите точку отрезка:" : T1 = ThisDrawing.Utility.GetPoint(, Prompt)
 
@@ -520,6 +520,7 @@ lpr1:
         Dim S, z As Object, jm1, j1 As Integer, kz As Integer
         Dim DL As AcadText
         ''''''Заполняем землей
+        If Dir(DirR & Names & "_Profi_Kr_Zemlya.dli") = "" Then Exit Sub
         FileOpen(3, DirR & Names & "_Profi_Kr_Zemlya.dli", OpenMode.Input)
         Input(3, Jmm)
         ReDim L_R(Jmm), Z_R(Jmm) : Jmm = 0
@@ -645,14 +646,11 @@ lp1:
                 bn = (dy1 * dx3 - dy2 * dx4) / opr : cn = (dx4 * dx2 - dx3 * dx1) / opr
 
                 ' Проверяем наличие пересечения на данных участках       
-                If (X_pic(I - 1) - bn) * (X_pic(I) - bn) >= 0 Then Continue For
-                If (X1_per(J) - bn) * (X2_per(J) - bn) >= 0 Then Continue For
-
-                If (Y_pic(I - 1) - cn) * (Y_pic(I) - cn) >= 0 Then Continue For
-                If (Y1_per(J) - cn) * (Y2_per(J) - cn) >= 0 Then Continue For
+                If (X_pic(I - 1) - bn) * (X_pic(I) - bn) + (Y_pic(I - 1) - cn) * (Y_pic(I) - cn) >= 0 Then Continue For
+                If (X1_per(J) - bn) * (X2_per(J) - bn) + (Y1_per(J) - cn) * (Y2_per(J) - cn) >= 0 Then Continue For
                 PO1 = Math.Sqrt((X1_per(J) - bn) ^ 2 + (Y1_per(J) - cn) ^ 2)
                 PO2 = Math.Sqrt((X1_per(J) - X2_per(J)) ^ 2 + (Y1_per(J) - Y2_per(J)) ^ 2)
-                Otm_per = Z2_per(J) - (Z2_per(J) - Z1_per(J)) * PO1 / PO2
+                Otm_per = Z1_per(J) + (Z2_per(J) - Z1_per(J)) * PO1 / PO2
                 ' PO2 is reused here as the chainage of the crossing: the chainage at the previous
                 ' vertex plus the distance from it.
                 PO2 = L_pic(I - 1) + Math.Sqrt((X_pic(I - 1) - bn) ^ 2 + (Y_pic(I - 1) - cn) ^ 2)
@@ -1493,7 +1491,7 @@ lp34:
         Prompt = Chr(13) & Chr(10) & "Укажите вторую точку отрезка   :" : T2 = ThisDrawing.Utility.GetPoint(T1, Prompt)
         If N_tec > 1 Then TochkaPeresech(N_tec - 1)
         If T2(0) = 0 And T2(1) = 0 Then GoTo lp34
-        If T2(0) / Mass_x > L_pic(N_pic) Then T2(0) = L_pic(N_pic)
+        If T2(0) / Mass_x > L_pic(N_pic) Then T2(0) = L_pic(N_pic) * Mass_x
 
         ' Nothing is stored in the _isx arrays or the file here. Button3 saves the point, and the
         ' new line's curve is cleared.

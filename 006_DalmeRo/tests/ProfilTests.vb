@@ -22,7 +22,7 @@ Public Class ProfilTests
         Try
             Assert.Equal("Красный профиль D1", form.Text)
             Assert.Superset(New HashSet(Of String) From {"90.00", "Масштаб верт. 1 : 200", "Масштаб гор.  1 : 1000"}, New HashSet(Of String)(Texts()))
-            Dim pipe = Drawn(Nothing, "AcDbText").Single(Function(e) e.TextString = "K197.27 %%C300")
+            Dim pipe = Drawn(Nothing, "AcDbText").Single(Function(e) e.TextString = "K197.73 %%C300")
             Assert.Equal(90.909, CType(pipe.InsertionPoint, Double())(0), 3)
             Dim curve = CType(Drawn("R28", "AcDb2dPolyline").Single().Coordinates, Double())
             Assert.Equal({288.41, (107.73 - 85) * 5}, curve.Take(2).ToArray(), New Near(0.01))
@@ -112,6 +112,48 @@ Public Class ProfilTests
             Dim scale = Texts("Hkala").Where(Function(s) s Like "###.00").ToList()
             Assert.Equal({"106.00", "129.00"}, {scale.First(), scale.Last()})
             Assert.Contains("K.тр ПК2+43.52", Texts())
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A pipe along x = 1100 (98 at y 1000, 97 at y 1300) crosses the first straight at (1100,1133.33),
+    ''' 4/9 along the pipe (97.56) and 166.67 along the road.
+    ''' </summary>
+    <Fact>
+    Public Sub APipeAlongAPlanAxisIsShownWhereItCrossesTheRoad()
+        Dim dir = NewFolder("axispipe")
+        File.WriteAllText(dir & "SetiSu.xml", String.Join(vbCrLf, {"<Proekt>", "<SetiSu>", "<NamR>K1</NamR>", "<diam_su>0.3</diam_su>",
+            "<X1>1100</X1>", "<Y1>1000</Y1>", "<OtmN_kom1>98</OtmN_kom1>", "<X2>1100</X2>", "<Y2>1300</Y2>", "<OtmN_kom2>97</OtmN_kom2>", "</SetiSu>", "</Proekt>"}))
+        Dim form = Open(Of frmProfil)("Profil")
+        Try
+            Dim pipe = Drawn(Nothing, "AcDbText").Single(Function(e) e.TextString = "K197.56 %%C300")
+            Assert.Equal(166.667, CType(pipe.InsertionPoint, Double())(0), 2)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PickingALineBeforeThereAreTwoGradesLeavesTheFormOnScreen()
+        NewFolder("nograde", "D1_Vert.mpl")
+        Dim form = Open(Of frmProfil)("Profil")
+        Try
+            form.Button1.PerformClick()
+            Assert.True(form.Visible)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheSheetIsDrawnBeforeTheRedLineIsStored()
+        NewFolder("nofill", "D1_Profi_Kr_Zemlya.dli")
+        Dim form = Open(Of frmProfil)("Profil")
+        Try
+            form.Button5.PerformClick()
+            Assert.Contains("R=900 K=23.17", Drawn("R28", "AcDbMText").Select(Function(e) e.TextString))
         Finally
             form.Close()
         End Try

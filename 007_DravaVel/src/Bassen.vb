@@ -91,7 +91,7 @@ Public Class Bassen
         tw1(0) = T1(0)
         tw1(1) = T1(1)
         For k = 1 To N_xyz
-            tw1(2) = P_Z(N_xyz)
+            tw1(2) = P_Z(k)
             If (P_X(k) - tw1(0)) ^ 2 + (P_Y(k) - tw1(1)) ^ 2 < 5 ^ 2 Then GoTo 4
         Next
         N_xyz = N_xyz + 1

@@ -131,8 +131,8 @@ Module Common
 
     Public Sub cloi(n)
         Sloi_Active(n)
-        If Mid(Nastr.Names, 1, 1) = "C" Then Color = 230
         ЦВЕТ(Nastr.Names)
+        If Mid(Nastr.Names, 1, 1) = "C" Then Color = 230
     End Sub
 
     Public Sub Sloi_Color(Krasnyy As Long, Zelenyy As Long, Goluboy As Long)
@@ -146,7 +146,7 @@ Module Common
         Dim k As Long
         Dim ik As Integer
         k = ThisDrawing.ModelSpace.Count - 1
-        If k - SelObj <= 0 Then Exit Sub
+        If k - SelObj < 0 Then Exit Sub
         ReDim Sel(k - SelObj)
         Stroka = TimeOfDay
         SelSet = ThisDrawing.SelectionSets.Add(Stroka)

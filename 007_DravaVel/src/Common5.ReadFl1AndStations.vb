@@ -201,9 +201,9 @@ metka:
 565:        NewLine = ThisDrawing.ModelSpace.AddLine(T1, T2)
             Ygol = NewLine.Angle
             ' A text with a comma third from the end and a fraction other than ",00" gets no
-            ' marker or tick, only its label. A text shorter than two characters makes Mid fail,
-            ' which ends the whole loop through metka.
-            If Mid(Ty, Len(Ty) - 2, 1) = "," Then
+            ' marker or tick, only its label. A text shorter than three characters skips
+            ' this test.
+            If Len(Ty) > 2 AndAlso Mid(Ty, Len(Ty) - 2, 1) = "," Then
                 If Mid(Ty, Len(Ty) - 2, 3) <> ",00" Then GoTo 897
             End If
 
@@ -216,7 +216,7 @@ metka:
             If Math.Sqrt(((T1(0)) - tw4(0)) ^ 2 + ((T1(1)) - tw4(1)) ^ 2) < (10) Then DDP = 7
 
 543:        tw4(0) = T1(0) : tw4(1) = T1(1)
-            tw1(0) = p1 + (DDP) * Math.Sin(Ygol) : tw1(1) = p2 + (DDP) * Math.Cos(Ygol)
+            tw1(0) = p1 - (DDP) * Math.Sin(Ygol) : tw1(1) = p2 + (DDP) * Math.Cos(Ygol)
             T2(0) = tw1(0) : T2(1) = tw1(1)
             NewLine = ThisDrawing.ModelSpace.AddLine(T1, T2)
             T1(0) = T2(0) - 5 : T1(1) = T2(1)

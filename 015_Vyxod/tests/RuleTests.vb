@@ -39,4 +39,20 @@ Public Class RuleTests
         Nastroyka()
         Assert.Equal("K1", Names)
     End Sub
+
+    <Fact>
+    Public Sub PiketDrawsTheLeaderAcrossTheRouteAndLeavesNoHelperLine()
+        NewFolder("piket")
+        WriteRoute()
+        ' the stretch ending at point 2 runs at 45 degrees, from (1000, 500) to (1040, 540)
+        KoordX(2) = 1040 : KoordY(2) = 540 : tw4(0) = -999 : tw1 = New Double(2) {} : T1 = New Double(2) {} : T2 = New Double(2) {}
+        File.WriteAllText(DirR & Names & ".pik", "1030,530,""ПК1""" & vbCrLf)
+        Dim d = CadHost.Drawing.OpenFile(DirR & "Zaldatra.dwg")
+        layerObj = d.Layers.Add("pik")
+        Common5.Piket()
+        Dim lines = d.ModelSpace.Cast(Of Object)().Where(Function(e) e.ObjectName = "AcDbLine").Select(Function(e) CType(e.StartPoint, Double()).Concat(CType(e.EndPoint, Double())).Select(Function(v) Math.Round(v, 2)).ToArray()).ToList()
+        ' the 5 units long leader starts at the picket and runs square to the route, to the left
+        Assert.Contains(lines, Function(l) l(0) = 1030 AndAlso l(1) = 530 AndAlso l(3) = 1026.46 AndAlso l(4) = 533.54)
+        Assert.DoesNotContain(lines, Function(l) l(0) = 1000 AndAlso l(1) = 500)
+    End Sub
 End Class

@@ -232,7 +232,7 @@ Partial Module Common5
         Next
 
         For I = 2 To Nz    'определяем уклоны участков
-            If dl(I - 1) < 0.01 Then
+            If dl(I - 1) >= 0.01 Then
                 Ykl(I - 1) = (oci(I) - oci(I - 1)) / dl(I - 1)
             End If
         Next I

@@ -35,6 +35,7 @@ Partial Module Common5
 
         'Чтение списка К толщеline
         If Dir(Nastr.DirR & "Kanal.sec") = "" Then GoTo 1
+        On Error GoTo L0
         FileOpen(1, Nastr.DirR & "Kanal.sec", OpenMode.Input)
         ' The first line gives the highest field index, so each record below is n_Ctol + 1 lines
         ' long. The header lines are skipped.
@@ -50,13 +51,13 @@ Partial Module Common5
         ost = 0
         Do Until EOF(1)
             For ix = 0 To n_Ctol
-                Cto_iz(ix, ost) = LineInput(1)
+                Cto_iz(ost, ix) = LineInput(1)
             Next
             ' Horizontal sizes are stretched by 1 / Cos(angel_s). For example, at 0.5236 rad a
             ' width of 1000 becomes about 1154.7, and at 0 it stays 1000.
-            Cto_iz(1, ost) = Cto_iz(1, ost) / Cos(angel_s)
-            Cto_iz(4, ost) = Cto_iz(4, ost) / Cos(angel_s)
-            Cto_iz(5, ost) = Cto_iz(5, ost) / Cos(angel_s)
+            Cto_iz(ost, 1) = Cto_iz(ost, 1) / Cos(angel_s)
+            Cto_iz(ost, 4) = Cto_iz(ost, 4) / Cos(angel_s)
+            Cto_iz(ost, 5) = Cto_iz(ost, 5) / Cos(angel_s)
 
 
             ost = ost + 1
@@ -70,6 +71,7 @@ L0:
         'Чтение сечений
 
         On Error GoTo L5
+        ost = 0
         If Dir(Nastr.DirR & "Kanal.tryb") = "" Then GoTo L5
         FileOpen(1, Nastr.DirR & "Kanal.tryb", OpenMode.Input)
 
@@ -77,7 +79,7 @@ L0:
         ' replaced by the record count.
         Nom_Sech = LineInput(1)
 
-        For ix = 0 To n_Ctol
+        For ix = 0 To Nom_Sech
             Stroka = LineInput(1)
         Next
         Stroka = LineInput(1)
@@ -85,11 +87,11 @@ L0:
         ost = 0
         Do Until EOF(1)
             For ix = 0 To Nom_Sech
-                TRyb(ix, ost) = LineInput(1)
+                TRyb(ost, ix) = LineInput(1)
             Next
             ' Field 3 is overwritten by the line that follows the record, and the next line is
             ' skipped as a separator.
-            TRyb(3, ost) = LineInput(1)
+            TRyb(ost, 3) = LineInput(1)
             ost = ost + 1
             Stroka = LineInput(1)
 L2:
@@ -146,9 +148,9 @@ L5:
 2:
             Next
 
-            ' Exactly one collected point ends this position and all the remaining ones, and goes
-            ' straight to the zoom.
-            If Nom_An_Tol = 0 Then GoTo L8
+            ' Exactly one collected point needs no sorting or hatching, so it goes straight to the
+            ' hole drawing for this position.
+            If Nom_An_Tol = 0 Then GoTo L7
 
             ' Сортировка по возрастанию
             For ix = 0 To Nom_An_Tol - 1
@@ -166,6 +168,7 @@ l3:
             Next
 
             osP1 = "ANSI31"
+            NomLine = 1
 
             ' штриховка - ответная клетка
             For ix = 0 To Nom_ost

@@ -61,7 +61,7 @@ Partial Module Common5
                 Dim1 = ThisDrawing.ModelSpace.AddDimAligned(tw1, tw2, tw3)
                 Dim1.TextHeight = 0.5
                 Dim1.Lineweight = 20
-                Dim1.ScaleFactor = 1
+                Dim1.LinearScaleFactor = 1000
 
                 Rotate_Text = lineLi.Angle
                 Dim1.TextRotation = Rotate_Text

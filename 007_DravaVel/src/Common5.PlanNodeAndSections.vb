@@ -15,7 +15,6 @@ Partial Module Common5
             layerObj = ThisDrawing.Layers.Item(i% - 1)
             layerObj.Lock = False
         Next i%
-        lineLi = ThisDrawing.ModelSpace.AddLine(T1, T2)
         ' Index nac1+1 is read only while a next node exists, so it never passes Nz.
         If nac1 < Nz Then
             tw3(0) = KoordX(nac1 + 1)
@@ -94,7 +93,7 @@ lconter2:
     ''' Keeps Enter, minus, backspace and digits. "+" passes unchanged, "/" becomes 0, "." and ","
     ''' become Rzdlt, and every other key becomes 0.
     ''' </summary>
-    Sub KeyAs(ByVal KeyAscii As Integer)
+    Sub KeyAs(ByRef KeyAscii As Integer)
         Select Case KeyAscii
             Case 13
                 Exit Sub
@@ -120,7 +119,7 @@ lconter2:
     ''' <summary>
     ''' Same rules as KeyAs.
     ''' </summary>
-    Sub KeyAs1(ByVal KeyAscii As Integer)
+    Sub KeyAs1(ByRef KeyAscii As Integer)
         Select Case KeyAscii
             Case 13
                 Exit Sub

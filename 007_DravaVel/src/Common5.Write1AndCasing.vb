@@ -206,9 +206,11 @@ Partial Module Common5
         ' characters, giving 1.625.
         dlsi = Len(Tt1) / 8
         If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(dt4, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol1)
-        If Not Mid(Names, 1, 1) = "T" Then TextObj = ThisDrawing.ModelSpace.AddText(Tt1, dt4, koef * Koef_mas)
-        TextObj.Rotate(dt4, Ygol1)
-        TextObj.Lineweight = 60
+        If Not Mid(Names, 1, 1) = "T" Then
+            TextObj = ThisDrawing.ModelSpace.AddText(Tt1, dt4, koef * Koef_mas)
+            TextObj.Rotate(dt4, Ygol1)
+            TextObj.Lineweight = 60
+        End If
         dt4(0) = dt3(0) - 3.5 * koef * Koef_mas * Math.Sin(Ygol1)
         dt4(1) = dt3(1) + 3.5 * koef * Koef_mas * Math.Cos(Ygol1)
         ' формируем текст характеристики лежачей вторая строка

@@ -237,12 +237,11 @@ Partial Module Common5
     Massivy.dlsi = Len(Hol_Kv) / 8
     If Massivy.Ris_Te = 1 Then Massivy.NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(Massivy.dt4, "text", Massivy.dlsi * Massivy.Koef_mas, 0.6 * Massivy.Koef_mas, 1, Ygol, 1, 1, 1, 1)
     If Mid(Nastr.Names, 1, 1) <> "T" Then
-      ' When Names starts with "T", no new text is added. The rotate below then acts on the
-      ' TextObj already held.
+      ' When Names starts with "T", no new text is added.
       Massivy.TextObj = ThisDrawing.ModelSpace.AddText(Hol_Kv, Massivy.dt4, Kvo * Massivy.Koef_mas)
+      Massivy.TextObj.Rotate(Massivy.dt4, Ygol)
+      Massivy.TextObj.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt060
     End If
-    Massivy.TextObj.Rotate(Massivy.dt4, Ygol)
-    Massivy.TextObj.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt060
 
     ' Uses an offset of 3.5, so the diameter label sits between the line and the length label.
     Massivy.dt4(0) = Massivy.dt3(0) - 3.5 * Kvo * Massivy.Koef_mas * Sin(Ygol)

@@ -270,9 +270,11 @@ Kon:
                                                                0.6 * Koef_mas, 1.0, Angle, _
                                                                1, 1, 1, 1)
         End If
-        If Not Mid(Nastr.Names, 1, 1) = "T" Then TextObj = ThisDrawing.ModelSpace.AddText(Stroka, dt4, p1 * Koef_mas)
-        TextObj.Rotate(dt4, Angle)
-        TextObj.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt060
+        If Not Mid(Nastr.Names, 1, 1) = "T" Then
+            TextObj = ThisDrawing.ModelSpace.AddText(Stroka, dt4, p1 * Koef_mas)
+            TextObj.Rotate(dt4, Angle)
+            TextObj.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt060
+        End If
         dt4(0) = dt3(0) - 3.5 * p1 * Koef_mas * Math.Sin(Angle)
         dt4(1) = dt3(1) + 3.5 * p1 * Koef_mas * Math.Cos(Angle)
         ' %%C draws the diameter sign. Column 9 is turned back into thousandths, so 0.53 prints as

@@ -217,6 +217,8 @@ Partial Module Common5
             dimObj = ThisDrawing.ModelSpace.AddDimAligned(tw2, tw3, tw5)
             dimObj.Lineweight = 20
             '*
+            If uug1 - uug > Pi Then uug = uug + 2 * Pi
+            If uug - uug1 > Pi Then uug = uug - 2 * Pi
             t1 = Abs(uug1 - uug)
             ' Turn angle in whole degrees. A straight run gives 180 and no note, and a 30-degree
             ' turn gives 150. The added 0.01 lets a computed 29.995 count as 30.
@@ -224,7 +226,6 @@ Partial Module Common5
 
             Otmetka = ""
             If NOMKOL(i) <> "0" Then Otmetka = NOMKOL(i)
-            Otmetka = NOMKOL(i)
 
             Stroka1 = ""
 
@@ -244,7 +245,7 @@ Partial Module Common5
                 Pul = String.Format("{0:n2}", Put - Int(Put / 100) * 100)
             Else
                 Put = 0
-                Puk = "0"
+                Puk = Str(0)
                 Pul = "0"
             End If
 

@@ -19,6 +19,7 @@ Partial Module Common5
             Dim imia2 As Integer
             ' File layout: count n, then n+2 header values, then records of section number, type
             ' string and n further values.
+            On Error GoTo 998
             FileOpen(1, DirR + "Kanal" + Mid(Names, 1, 1) + ".tryb", OpenMode.Input)
             Input(1, n)
             For i = 0 To n + 1
@@ -97,6 +98,8 @@ Partial Module Common5
                 If dlinia < 9.9 Then GoTo 400
                 If tw1(0) > tw2(0) Then tw3(0) = (tw1(0) + tw2(0)) * 0.5 - 1.75 * Math.Sin(Ygol)
                 If tw1(0) > tw2(0) Then tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 1.75 * Math.Cos(Ygol)
+                tw5(0) = tw3(0)
+                tw5(1) = tw3(1)
                 If DLOK(Nse(i), 1) < 0.001 Then Stroka = "L=" & String.Format("{0:n1}", dlinia)
                 If DLOK(Nse(i), 1) > 0.0009 Then
                     If Mid(Names, 1, 1) = "W" Then
@@ -133,6 +136,10 @@ Partial Module Common5
 402:
         Next i
 999:
+        Exit Sub
+998:
+        FileClose(1)
+        Throw Err.GetException()
     End Sub
 
 End Module

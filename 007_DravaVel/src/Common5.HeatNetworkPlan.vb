@@ -152,7 +152,7 @@ Sled_I1:
         read12()
         Sloi_Active("0")
         Name_Plan_cet = Mid(Nastr.Names, 1, 2)
-        If Mid(Nastr.Names, 1, 4) = "_" Then Name_Plan_cet = Mid(Nastr.Names, 1, 3)
+        If Mid(Nastr.Names, 4, 1) = "_" Then Name_Plan_cet = Mid(Nastr.Names, 1, 3)
         ' The bare code is kept before the prefix is added, so the second name list builds from it
         ' rather than from the prefixed name.
         Dim name1 As String = Name_Plan_cet
@@ -160,8 +160,8 @@ Sled_I1:
         If Mid(Nastr.Names, 1, 2) = "K1" Then Name_Plan_cet = "_ПР_Канализация_бытовая " & Name_Plan_cet
         ' K12 and K13 also match the K1 test above. These later tests overwrite it, so they must
         ' stay after it.
-        If Mid(Nastr.Names, 1, 3) = "K12" Then Name_Plan_cet = "_ПР_Канализация_ОС " & Name_Plan_cet
-        If Mid(Nastr.Names, 1, 3) = "K13" Then Name_Plan_cet = "_ПР_ Канализация_дренаж " & Name_Plan_cet
+        If Mid(Nastr.Names, 1, 3) = "K12" Then Name_Plan_cet = "_ПР_Канализация_ОС " & name1
+        If Mid(Nastr.Names, 1, 3) = "K13" Then Name_Plan_cet = "_ПР_ Канализация_дренаж " & name1
         If Mid(Nastr.Names, 1, 2) = "K2" Then Name_Plan_cet = "_ПР_ Канализация_ливневая " & Name_Plan_cet
         If Mid(Nastr.Names, 1, 2) = "B1" Then Name_Plan_cet = "_ПР_ Водопровод " & Name_Plan_cet
         If Mid(Nastr.Names, 1, 2) = "B2" Then Name_Plan_cet = "_ПР_ Водопровод_Н " & Name_Plan_cet

@@ -26,7 +26,7 @@ Partial Module Common5
 
                 ' The temporary line is always drawn from the left point to the right point, so
                 ' Ygol keeps the label text from reading upside down.
-                If tw1(0) < tw2(0) Then
+                If tw1(0) <= tw2(0) Then
                     lineObj = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
                     Ygol = lineObj.Angle
                     PN3 = lineObj.length
@@ -34,12 +34,13 @@ Partial Module Common5
                 End If
                 ' The label sits 14.25 units off the section midpoint, at right angles to it. For
                 ' example, with Ygol = 0 it sits at the midpoint plus (0, 14.25).
-                If tw1(0) < tw2(0) Then tw3(0) = (tw1(0) + tw2(0)) * 0.5 - 14.25 * Math.Sin(Ygol)
-                If tw1(0) < tw2(0) Then tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 14.25 * Math.Cos(Ygol)
+                If tw1(0) <= tw2(0) Then tw3(0) = (tw1(0) + tw2(0)) * 0.5 - 14.25 * Math.Sin(Ygol)
+                If tw1(0) <= tw2(0) Then tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 14.25 * Math.Cos(Ygol)
                 If tw1(0) > tw2(0) Then
                     lineObj = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                     If Mid(Names, 1, 1) = "T" Then lineObj.Color = Color
                     Ygol = lineObj.Angle
+                    PN3 = lineObj.length
                 End If
                 If tw1(0) > tw2(0) Then tw3(0) = (tw1(0) + tw2(0)) * 0.5 - 14.25 * Math.Sin(Ygol)
                 If tw1(0) > tw2(0) Then tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 14.25 * Math.Cos(Ygol)

@@ -106,7 +106,7 @@ M3:
         End If
 206:
     End Sub
-    Public Sub GranYzl(nac1, Dob_y)
+    Public Sub GranYzl(nac1, ByRef Dob_y)
         Dim Pt1(2) As Double
         ' Dob_y is 1 for the same No ranges that YzlPlan_Abt_1 labels, without its NOMKOL check.
         Dob_y = 0

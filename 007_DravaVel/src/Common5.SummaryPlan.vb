@@ -31,9 +31,10 @@ Partial Module Common5
             ЦВЕТ(Names)
             Stroka = Mid(Names, 1, 2)
             nom = FreeFile()
-            If Dir$(DirR + Names + ".fl1") = "" Then GoTo metka3
+            If Dir$(DirR + Names + ".fl1") = "" Then GoTo metka2
             FileOpen(nom, DirR + Names + ".fl1", OpenMode.Input)
             read11()  'Входной файл
+            FileClose(nom)
             Piket()
             Чтение_OGraw()
             FnGT = FreeFile()

@@ -142,7 +142,7 @@ met:
 		SelObj = GetSetting("ZaldaTra", "Startup", "SelObj", "")
 		' Objects from index SelObj to the end of model space are erased and earlier ones are
 		' kept.
-		If (ThisDrawing.ModelSpace.Count - 1 - SelObj) > 0 Then
+		If (ThisDrawing.ModelSpace.Count - 1 - SelObj) >= 0 Then
 			Dim psel(ThisDrawing.ModelSpace.Count - 1 - SelObj) As Object
 			' The time of day names the selection set, so separate calls use different names.
 			Stroka = TimeOfDay
@@ -162,7 +162,7 @@ met:
 			T2(0) = Tn(0) : T2(1) = Tn(1) : T2(2) = Tn(2)
 			' With no centre coordinates, T1 equals T2, so the point is its own start.
 			If KoordXc(n) = 0 Or KoordYc(n) = 0 Then
-				T1 = T2
+				T1(0) = T2(0) : T1(1) = T2(1) : T1(2) = T2(2)
 			Else
 				Dim Tc(2) As Double
 				Tc(0) = KoordXc(n) : Tc(1) = KoordYc(n) : Tc(2) = 0
@@ -170,7 +170,6 @@ met:
 			End If
 
 			RisPlan(n)
-			Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 0.2)
 			Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 0.2)
 			Ccir.Lineweight = 30
 			Ccir.color = 1

@@ -55,4 +55,16 @@ Public Class RuleTests
         Assert.Contains(lines, Function(l) l(0) = 1030 AndAlso l(1) = 530 AndAlso l(3) = 1026.46 AndAlso l(4) = 533.54)
         Assert.DoesNotContain(lines, Function(l) l(0) = 1000 AndAlso l(1) = 500)
     End Sub
+
+    <Fact>
+    Public Sub PererisovkaErasesASingleEntityLeftFromTheLastRedraw()
+        NewFolder("redraw")
+        WriteRoute()
+        Dim d = CadHost.Drawing.Activate(New CadHost.Drawing())
+        d.ModelSpace.AddCircle(New Double() {0, 0, 0}, 77)
+        Setting("SelObj", CStr(d.ModelSpace.Count - 1))
+        T1 = New Double(2) {} : T2 = New Double(2) {}
+        Common5.Pererisovka(1)
+        Assert.DoesNotContain(d.ModelSpace.Cast(Of Object)(), Function(e) e.ObjectName = "AcDbCircle" AndAlso e.Radius = 77)
+    End Sub
 End Class

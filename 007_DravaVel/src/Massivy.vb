@@ -536,7 +536,6 @@ Module Massivy
         ThisDrawing.Application.Documents.Open(DirR & "Подоснова.dwg")
 
         For Each doc In ThisDrawing.Application.Documents
-            If doc.WindowTitle <> "Подоснова.dwg" Then ThisDrawing.Close()
             If InStr(doc.WindowTitle, "основа.dwg") Then : doc.Activate() : End If
         Next
 15:
@@ -621,6 +620,7 @@ Module Massivy
         nom = FreeFile()
 9012:   Exit Sub
 22:     rr = MsgBox("Ошибка при чтении исходных данных по сети  " & Names, MsgBoxStyle.OkOnly, "Инжкад")
+        FileClose(1)
 
     End Sub
 

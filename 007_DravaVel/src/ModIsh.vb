@@ -31,8 +31,10 @@ Module ModIsh
             If Dir(DirR & Stroka & ".fl1") = "" Then GoTo 12004
             If Stroka = Names Then GoTo 12004 ' название текущего профиля не анализируем
             kob = kob + 1
-            ' cet has indexes 0 to 50, so at most 50 other profiles can be listed.
+            ' cet is enlarged when more profiles are listed than it holds.
+            If kob > UBound(cet) Then ReDim Preserve cet(kob)
             cet(kob) = Stroka
+            OgrawKod(kob) = 0
             ' Only restriction entries with codes of 4000 or more are matched. The 2-character
             ' prefix is tried before the 3-character one, and the first matching entry wins.
             For ia = 1 To Razmer
@@ -45,8 +47,8 @@ Module ModIsh
 12001:
                     If Mid(Stroka, 1, 3) <> EckHaim(ia) Then GoTo 12002
                     OgrawKod(kob) = Kod_ogr(ia)
+                    GoTo 12004
                 End If
-                GoTo 12004
 12002:          Next
 12004:      Loop
 
@@ -145,9 +147,9 @@ Module ModIsh
                     If Math.Abs(h(i) - Ho(i)) > 10 Then Ho(i) = 0
 
                     DLYS(i) = 0
-                    A = Math.Sqrt((KoordXc(i) - KoordX(i)) ^ 2 + (KoordYc(i) - KoordY(i)) ^ 2)
+                    A = Math.Sqrt((KoordXc(i) - KoordX(i + 1)) ^ 2 + (KoordYc(i) - KoordY(i + 1)) ^ 2)
                     B = Math.Sqrt((KoordXc(i) - Xp) ^ 2 + (KoordYc(i) - Yp) ^ 2)
-                    ADL(i) = A
+                    ADL(i) = B
                     HAT(i) = HAT(i - 1) + (HAT(i + 1) - HAT(i - 1)) / A * B
                     h(i) = h(i - 1) + (h(i + 1) - h(i - 1)) / A * B
                     ' Carries the previous segment's slope to the crossing. Example:
@@ -193,8 +195,8 @@ Module ModIsh
         If ii = 1 Then Diam = DLOKr(Nser(ii), 1)
 
         ' DIAMETR trubky na posledním úseku
-        If ii = Nz Then Diam = DLOKr(Nser(ii - 1), 1)
-        If ii <> 1 And ii <> Nz Then  ' DIAMETR trubky
+        If ii = Nzr Then Diam = DLOKr(Nser(ii - 1), 1)
+        If ii <> 1 And ii <> Nzr Then  ' DIAMETR trubky
 
             Diam = DLOKr(Nser(ii), 1)
             'jestliže je délka úseku pod 0.1 m
@@ -218,8 +220,8 @@ Module ModIsh
         If Itr = 1 Then Diam = DLOKr(Nser(Itr), 1)
 
         ' DIAMETR trubky na posledním úseku
-        If Itr = Nz Then Diam = DLOKr(Nser(Itr - 1), 1)
-        If Itr <> 1 And Itr <> Nz Then  ' DIAMETR trubky
+        If Itr = Nzr Then Diam = DLOKr(Nser(Itr - 1), 1)
+        If Itr <> 1 And Itr <> Nzr Then  ' DIAMETR trubky
 
             Diam = DLOKr(Nser(Itr), 1)
 
@@ -241,8 +243,8 @@ Module ModIsh
         If ii = 1 Then Diam = DLOKr(Nser(ii), 1)
 
         ' DIAMETR trubky na posledním úseku
-        If ii = Nz Then Diam = DLOKr(Nser(ii - 1), 1)
-        If ii <> 1 And ii <> Nz Then  ' DIAMETR trubky
+        If ii = Nzr Then Diam = DLOKr(Nser(ii - 1), 1)
+        If ii <> 1 And ii <> Nzr Then  ' DIAMETR trubky
 
             Diam = DLOKr(Nser(ii), 1)
             'jestliže je délka úseku pod 0.1 m
@@ -265,8 +267,8 @@ Module ModIsh
         ' DIAMETR trubky 1
         If ii = 1 Then Diam = DLOKr(Nser(ii), 5)
         ' DIAMETR trubky na posledním úseku
-        If ii = Nz Then Diam = DLOKr(Nser(ii - 1), 5)
-        If ii <> 1 And ii <> Nz Then  ' DIAMETR trubky
+        If ii = Nzr Then Diam = DLOKr(Nser(ii - 1), 5)
+        If ii <> 1 And ii <> Nzr Then  ' DIAMETR trubky
 
             Diam = DLOKr(Nser(ii), 5)
             'jestliže je délka úseku pod 0.1 m
@@ -379,7 +381,7 @@ Module ModIsh
                 If Dog(j) < 0.001 Then Dog(j) = 0
                 A = Math.Sqrt((KoordXcr(c) - Xp) ^ 2 + (KoordYcr(c) - Yp) ^ 2)
                 B = Math.Sqrt((KoordXcr(c) - KoordXr(c)) ^ 2 + (KoordYcr(c) - KoordYr(c)) ^ 2)
-                Ho(j) = OKTr(c) + (OKTr(c) - OKTr(c)) / B * A
+                Ho(j) = ONTr(c) + (OKTr(c) - ONTr(c)) / B * A
                 If Math.Abs(h(j) - Ho(j)) > 10 Then Ho(j) = 0
                 DLYS(j) = 0
 
@@ -771,6 +773,7 @@ Module ModIsh
             HAT(I) = HAT(I + 1)
             h(I) = h(I + 1)
             ont(I) = ont(I + 1)
+            dl(I) = dl(I + 1)
             OKT(I) = OKT(I + 1)
             HHT(I) = HHT(I + 1)
             oci(I) = oci(I + 1)

@@ -82,7 +82,7 @@ Module Panel
 		Next
 		' The line is replaced by a new entity, which gets a new handle.
 		Polyl.Delete()
-		Punkt = ThisDrawing.ModelSpace.AddPolyline(Sk)
+		Punkt = ThisDrawing.ModelSpace.Add3DPoly(Sk)
 		Call запись()
 
 999:
@@ -267,10 +267,11 @@ Module Panel
 				Pr = Pr + 1
 			Next i_vertex
 		Next i_layer
+		If isv Is Nothing Then Exit Sub
 		i = 0
 		H1 = 9999999
 		H_min = 0
-		For i_vertex = 0 To N_vertex_end Step 3
+		For i_vertex = 0 To N_vertex_end Step 2
 			i = i + 1
 			If H1 < Math.Sqrt(((isv(i_vertex) - tw1(0)) ^ 2 + (isv(i_vertex + 1) - tw1(1)) ^ 2)) Then Continue For
 			H_min = i
@@ -279,9 +280,9 @@ Module Panel
 
 		I_min = H_min
 
-		Nz = Int((N_vertex_end + 1) / 3)
+		Nz = Int((N_vertex_end + 1) / 2)
 		ii = 1
-		For i_vertex = 0 To N_vertex_end Step 3
+		For i_vertex = 0 To N_vertex_end Step 2
 			KoordX(ii) = isv(i_vertex)
 			KoordY(ii) = isv(i_vertex + 1)
 			KoordXc(ii) = KoordX(ii)

@@ -94,7 +94,7 @@ Module PodprofilnyPlan
         For i = NaCris To Konris - 1
             No_k(No(i))
             If Mid$(haim(No_i), 1, 9) <> "Начало от" Then GoTo 11
-            For j = i + NaCris To Konris
+            For j = i + 1 To Konris
 
                 No_k(No(j))
                 If Mid$(haim(No_i), 1, 8) = "Конец от" Then GoTo 10
@@ -102,7 +102,7 @@ Module PodprofilnyPlan
 11:
             If Mid$(haim(No_i), 1, 8) <> "Конец от" Then GoTo 20
 
-            For j = i + NaCris To Konris
+            For j = i + 1 To Konris
                 No_k(No(j))
                 If Mid$(haim(No_i), 1, 8) = "Конец от" Then GoTo 20
                 If Mid$(haim(No_i), 1, 9) = "Начало от" Then GoTo 10

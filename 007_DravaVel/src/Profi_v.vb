@@ -115,8 +115,8 @@ Module Profi_v
                 If OKT(i) > h(i) Then OKT(i) = h(i) - 1
                 If oci(i) < h(i) - 7 Then oci(i) = h(i) - 7
                 If OKT(i) < h(i) - 7 Then OKT(i) = h(i) - 7
-                If dl(i) > 0.01 Then
-                    Ykl(i) = (oci(i) - oci(i - 1)) / dl(i)
+                If i > nac AndAlso dl(i - 1) > 0.01 Then
+                    Ykl(i - 1) = (oci(i) - oci(i - 1)) / dl(i - 1)
                 End If
             Next i
         Next nac1z
@@ -135,7 +135,7 @@ Module Profi_v
                     For k = i + 1 To j - 1
                         Ykl(k) = Ykl(i)
                     Next k
-                    i = j
+                    i = j - 1
                     GoTo 2008
                 End If
                 Dlina = dl(j) + Dlina
@@ -425,6 +425,7 @@ Module Profi_v
 
                 End If
             Next
+            TKON = 0
             For jj = NT1 To NT2 - 1
                 ' Holds the segment end at most 5 below the ground level h.
                 If h(NT2) - OKTZ(NT2) > 5 Then OKTZ(NT2) = h(NT2) - 5

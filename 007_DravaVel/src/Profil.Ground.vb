@@ -127,7 +127,7 @@ Partial Module Profil
                 Red_zem(kv2) = Red2
                 kv2 = kv2 + 1
                 '----------------------------------
-                tw4(0) = tw3(0) + (tw2(0) - tw1(0)) / Kk
+                tw4(0) = tw1(0) + i * (tw2(0) - tw1(0)) / (Kk - 1)
                 ' Elevations plus dkah, times 10, give drawing Y.
                 tw3(1) = (BL1 + dkah) * 10
                 tw4(1) = (BL2 + dkah) * 10

@@ -134,6 +134,7 @@ Partial Module Profil
 			lineLi = ThisDrawing.ModelSpace.AddLine(Tw2, Tw1)
 			lineLi.Lineweight = 40
 			lineLi.Color = Color_gen
+			Tw1(0) = (PAB(K) - 0.5 * AX) * 10
 			Tw1(1) = (h(K) + dkah -0.8) * 10
 			Tw2(1) = (h(K) - 0.8 + dkah) * 10
 			lineLi = ThisDrawing.ModelSpace.AddLine(Tw2, Tw1)

@@ -16,7 +16,7 @@ Partial Module Profil
         FileOpen(nom, Disk & "\san\BAS\rus\Normativtxt\ОбщПроф.txt", OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
         ' The first letter of Names selects how many lines of ОбщПроф.txt to skip. Any other
         ' letter skips none.
-        If Mid(Names, 1, 1) = "W" Then IP = 22
+        If Mid(Names, 1, 1) = "W" Then IP = 7
         If Mid(Names, 1, 1) = "B" Then IP = 7
         If Mid(Names, 1, 1) = "K" Then IP = 12
         If Mid(Names, 1, 1) = "T" Then IP = 17
@@ -43,8 +43,8 @@ Partial Module Profil
         nom = FreeFile()
         B_minProf = 0 ' Расчет минимального размера над нулевой точкой
         SelObj = ThisDrawing.ModelSpace.Count - 1
-        ' Existing entities are erased only when model space holds at least two of them.
-        If SelObj > 0 Then
+        ' Existing entities are erased whenever model space holds at least one of them.
+        If SelObj >= 0 Then
             Dim ent(0 To SelObj) As Object
             Stroka = CStr(TimeOfDay)
             ssetObj = ThisDrawing.SelectionSets.Add(Stroka)
@@ -53,6 +53,7 @@ Partial Module Profil
             Next j
             ssetObj.AddItems(ent)
             ssetObj.Erase()
+            ssetObj.Delete()
         End If
 991:
         '=== Начальное разбиение участка
@@ -132,14 +133,14 @@ Partial Module Profil
         Dim Tbb As String
         If Mid(Names, 1, 1) <> "K" Then GoTo 360
         If Kv <> "TD" Then GoTo 360
-        MsgBox("Надо читать сеть теплотрассы ", MsgBoxStyle.YesNo + MsgBoxStyle.Information)
+        Tbb = CStr(CInt(MsgBox("Надо читать сеть теплотрассы ", MsgBoxStyle.YesNo + MsgBoxStyle.Information)))
         If Tbb = 7 Then GoTo 360
         FileOpen(1, DirR & "obekt.pro", OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
         ' The first line starting with "T" has its network's .fl1 copied to this network's file.
         Do While EOF(1) <> True
             T_str = LineInput(1)
             If Mid(T_str, 1, 1) <> "T" Then GoTo 101
-            MsgBox("Вы проектируете дренаж к сети " & T_str, MsgBoxStyle.YesNo + MsgBoxStyle.Information)
+            Tbb = CStr(CInt(MsgBox("Вы проектируете дренаж к сети " & T_str, MsgBoxStyle.YesNo + MsgBoxStyle.Information)))
             If Tbb = 7 Then GoTo 101
             FileCopy(DirR + T_str & ".fl1", DirR + Names & ".fl1")
             Dren_k = 1
@@ -167,6 +168,7 @@ Partial Module Profil
         FileOpen(1, Disk & "\san\BAS\rus\NormativTxt\ОбщПроф.txt", OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
         LineInput(1)
         LineInput(1)
+        FileClose(1)
         AX = 0.2
         For i = 1 To Nz
             ' A HAT within 0.1 of zero counts as missing, so h and HAT are interpolated by plan

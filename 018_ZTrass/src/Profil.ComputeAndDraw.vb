@@ -10,7 +10,7 @@ Partial Module Profil
         nom = FreeFile()
         FileOpen(nom, Disk & "\san\BAS\rus\Normativtxt\ОбщПроф.txt", OpenMode.Input)
         If Mid(Names, 1, 1) = "W" Then
-            mm = 22
+            mm = 7
         End If
         If Mid(Names, 1, 1) = "B" Then
             mm = 7

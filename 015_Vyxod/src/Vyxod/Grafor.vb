@@ -27,9 +27,9 @@ Module grafor
         nom = FreeFile()
         B_minProf = 0
         ' This empties the model space of the template before drawing. The selection set is named
-        ' after the current time.
+        ' after the current time and is deleted after the erase.
         SelObj = ThisDrawing.ModelSpace.Count - 1
-        If SelObj > 0 Then
+        If SelObj >= 0 Then
             Dim Objs(SelObj) As AcadEntity
             Stroka = TimeOfDay
             ssetObj = ThisDrawing.SelectionSets.Add(Stroka)
@@ -38,6 +38,7 @@ Module grafor
             Next i
             ssetObj.AddItems(Objs)
             ssetObj.Erase()
+            ssetObj.Delete()
         End If
 991:
 34442:

@@ -17,6 +17,7 @@ Partial Module Profil
 			No_k(No(ii))
 			If No(ii) < 3000 Then
 				'----------------------------------------------------------------------------------------
+				Stroka = ""
 				LenStr = Len(haim(No_i))
 				If LenStr > 2 Then
 					Stroka = haim(No_i)
@@ -85,7 +86,7 @@ Partial Module Profil
 					End If
 
 					tw1(1) = tw1(1) + 10
-					tw1(2) = tw1(1) + 8
+					tw2(1) = tw1(1) + 8
 					lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
 					lineLi.color = Color
 					lineLi.Lineweight() = 100

@@ -47,7 +47,9 @@ Partial Module Profil
     Public Sub Вставка_перелома_земли()
         Dim i, n, m As Integer
         Dim l, k, x1c, y1c, Xc, Yc, y0, y1, y2 As Double
-        For i = NaCris + 1 To Konris
+        i = NaCris
+        Do While i < Konris
+            i = i + 1
             nac = i
             ' Segment length from the previous point to the current point; segments shorter than
             ' 0.1 are not sampled.
@@ -104,7 +106,7 @@ Partial Module Profil
                     End If
                 Next m
             End If
-        Next i
+        Loop
         PAB(1) = 0
         For i = 2 To Nz
             k = 0

@@ -180,8 +180,8 @@ lin:
             x4 = X_pnt_bl(Treug_bl(NN, 1)) : Y4 = y_pnt_bl(Treug_bl(NN, 1)) : S = Z_pnt_bl(Treug_bl(NN, 1))
             x5 = X_pnt_bl(Treug_bl(NN, 2)) : Y5 = y_pnt_bl(Treug_bl(NN, 2)) : S23 = Z_pnt_bl(Treug_bl(NN, 2))
 
-            ' The search stops before testing the face at the final index.
-            If NN = Kol_f_B Then GoTo ed
+            ' The search tests every face up to the final index.
+            If NN > Kol_f_B Then GoTo ed
             ymax = -99999999999999.0 : ymin = 99999999999999.0 : xmin = 99999999999999.0 : xmax = -99999999999999.0
             If x < xmin Then xmin = x
             If x4 < xmin Then xmin = x4
@@ -237,7 +237,7 @@ ed:
             x4 = X_pnt_red(Treug_red(NN, 1)) : Y4 = y_pnt_red(Treug_red(NN, 1)) : S = Z_pnt_red(Treug_red(NN, 1))
             x5 = X_pnt_red(Treug_red(NN, 2)) : Y5 = y_pnt_red(Treug_red(NN, 2)) : S23 = Z_pnt_red(Treug_red(NN, 2))
 
-            If NN = Kol_f_R Then GoTo ed2
+            If NN > Kol_f_R Then GoTo ed2
             ymax = -99999999999999.0 : ymin = 99999999999999.0 : xmin = 99999999999999.0 : xmax = -99999999999999.0
             If x < xmin Then xmin = x
             If x4 < xmin Then xmin = x4
@@ -330,6 +330,7 @@ ed2:
             Sr = Asc(Mid(St, i, 1))
             If Sr > 47 And Sr < 58 Then Rezul = Rezul & Mid(St, i, 1)
             If Sr = 46 Or Sr = 44 Then Rezul = Rezul & "."
+            If Sr = 45 Then Rezul = Rezul & "-"
         Next
 28:
         slb = Nothing
@@ -383,6 +384,8 @@ ed2:
         slb = Nothing
         Exit Sub
 9913:
+        On Error GoTo -1
+        On Error Resume Next
         Rezul = slb.TextString
         Rezul = -999
     End Sub
@@ -426,8 +429,8 @@ ed2:
             N_toch_lin = 0
             ' Lightweight polyline coordinates come as X,Y pairs. Each vertex is written as
             ' "x,y,z" to file nom, with the height taken from tw1(2).
-            For ii = 1 To i - 2 Step 2
-                Stroka = vert(ii - 1) + "," + vert(ii) + "," + tw1(2)
+            For ii = 1 To i Step 2
+                Stroka = vert(ii - 1) & "," & vert(ii) & "," & tw1(2)
                 PrintLine(nom, Stroka)
                 N_toch_lin += 1
             Next
@@ -442,8 +445,8 @@ ed2:
             N_toch_lin = 0
             ' 2D and 3D polyline coordinates come as X,Y,Z triples. Only X and Y are used and the
             ' height is again tw1(2).
-            For ii = 1 To i - 3 Step 3
-                Stroka = vert(ii - 1) + "," + vert(ii) + "," + tw1(2)
+            For ii = 1 To i - 1 Step 3
+                Stroka = vert(ii - 1) & "," & vert(ii) & "," & tw1(2)
 
                 PrintLine(nom, Stroka)
                 N_toch_lin += 1
@@ -457,8 +460,8 @@ ed2:
             Lay.Update()
             i = UBound(vert)
             N_toch_lin = 0
-            For ii = 1 To i - 3 Step 3
-                Stroka = vert(ii - 1) + "," + vert(ii) + "," + tw1(2)
+            For ii = 1 To i - 1 Step 3
+                Stroka = vert(ii - 1) & "," & vert(ii) & "," & tw1(2)
 
                 PrintLine(nom, Stroka)
                 N_toch_lin += 1

@@ -508,7 +508,8 @@ L0:
             For k = 1 To Len(tmp)
                 charCode = Asc(Mid(tmp, k, 1))
 
-                ' Codes 48 to 57 are digits, and 46 and 44 (point and comma) both become ".".
+                ' Codes 48 to 57 are digits, and 46 and 44 (point and comma) both become "."; 45, the
+                ' minus sign, is kept.
                 ' Example: "12,35 m" gives "12.35".
                 If (charCode > 47 And charCode < 58) Then
                     Rezul = Rezul & Mid(tmp, k, 1)
@@ -516,6 +517,7 @@ L0:
                 If (charCode = 46 Or charCode = 44) Then
                     Rezul = Rezul & "."
                 End If
+                If charCode = 45 Then Rezul = Rezul & "-"
 
             Next k
         End If
@@ -573,7 +575,6 @@ L2:
         Exit Sub
 
 ll2:
-        Rezul = entObj.TextString
         Rezul = -999
     End Sub
 
@@ -620,9 +621,8 @@ L1:
             N_toch_lin = 0
 
             ' Lightweight polyline coordinates are X, Y pairs. Each vertex is written as "X,Y,Z",
-            ' with Z taken from tw1(2) rather than from the vertex. The bound m - 2 stops before
-            ' the last pair, so N_toch_lin ends one below the vertex count.
-            For k1 = 1 To m - 2 Step 2
+            ' with Z taken from tw1(2) rather than from the vertex.
+            For k1 = 1 To m Step 2
                 Stroka = lwp(k1 - 1) & "," & lwp(k1) & "," & tw1(2)
 
                 PrintLine(nom, Stroka)
@@ -641,9 +641,8 @@ L1:
             Dim m As Long = UBound(lwp, 1)
             N_toch_lin = 0
 
-            ' 2D polyline coordinates come in X, Y, Z triples, so the step is 3. As above, the
-            ' last vertex is not written.
-            For k1 = 1 To m - 3 Step 3
+            ' 2D polyline coordinates come in X, Y, Z triples, so the step is 3.
+            For k1 = 1 To m - 1 Step 3
                 Stroka = lwp(k1 - 1) & "," & lwp(k1) & "," & tw1(2)
 
                 PrintLine(nom, Stroka)
@@ -660,7 +659,7 @@ L1:
             Dim m As Long = UBound(lwp, 1)
             N_toch_lin = 0
 
-            For k1 = 1 To m - 3 Step 3
+            For k1 = 1 To m - 1 Step 3
                 Stroka = lwp(k1 - 1) & "," & lwp(k1) & "," & tw1(2)
 
                 PrintLine(nom, Stroka)

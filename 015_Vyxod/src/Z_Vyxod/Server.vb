@@ -256,6 +256,7 @@ Module server
 
                 If Kod > 47 And Kod < 58 Then Rezul = Rezul + Mid(Tekst, j, 1)
                 If Kod = 46 Or Kod = 44 Then Rezul = Rezul + "."
+                If Kod = 45 Then Rezul = Rezul + "-"
             Next j
         End If
 28:     smb = Nothing : Exit Sub
@@ -292,7 +293,7 @@ Module server
 28:
         SelS = Nothing
         Exit Sub
-9913:   Rezul = SelS.TextString : Rezul = -999
+9913:   Rezul = -999
     End Sub
 
     Public Sub ReadLine()
@@ -322,8 +323,8 @@ Module server
             SelS.Update()
             Dim i_max As Long = UBound(Crdnt)
             N_toch_lin = 0
-            For i = 1 To i_max - 2 Step 2
-                Stroka = Crdnt(i - 1) + "," + Crdnt(i) + "," + tw1(2)
+            For i = 1 To i_max Step 2
+                Stroka = Crdnt(i - 1) & "," & Crdnt(i) & "," & tw1(2)
                 PrintLine(nom, Stroka)
                 N_toch_lin = N_toch_lin + 1
             Next
@@ -336,8 +337,8 @@ Module server
             SelS.Update()
             Dim i_max As Long = UBound(Crdnt)
             N_toch_lin = 0
-            For i = 1 To i_max - 3 Step 3
-                Stroka = Crdnt(i - 1) + "," + Crdnt(i) + "," + tw1(2)
+            For i = 1 To i_max - 1 Step 3
+                Stroka = Crdnt(i - 1) & "," & Crdnt(i) & "," & tw1(2)
                 PrintLine(nom, Stroka)
                 N_toch_lin = N_toch_lin + 1
             Next
@@ -350,8 +351,8 @@ Module server
             SelS.Update()
             Dim i_max As Long = UBound(Crdnt)
             N_toch_lin = 0
-            For i = 1 To i_max - 3 Step 3
-                Stroka = Crdnt(i - 1) + "," + Crdnt(i) + "," + tw1(2)
+            For i = 1 To i_max - 1 Step 3
+                Stroka = Crdnt(i - 1) & "," & Crdnt(i) & "," & tw1(2)
                 PrintLine(nom, Stroka)
                 N_toch_lin = N_toch_lin + 1
             Next

@@ -69,7 +69,12 @@ Public Class frmGeo0
         ' this handler.
         Me.Hide()
         Prompt = vbCrLf + "Укажите точку   " + CStr(nac1) + ":"
-        T1 = ThisDrawing.Utility.GetPoint(, Prompt)
+        Try
+            T1 = ThisDrawing.Utility.GetPoint(, Prompt)
+        Catch
+            Me.Show()
+            Exit Sub
+        End Try
         TextBox1.Enabled = True
 
 
@@ -111,12 +116,15 @@ Public Class frmGeo0
                 Nomm1 = i
             End If
         Next
+        ComboBox1.Items.Clear()
         ComboBox1.Text = " 0"
+        pod = 0
         For i = 1 To 100
             ComboBox1.Items.Add(String.Format("{0:n2}", pod))
             pod = pod - 0.1
         Next
 
+        ComboBox3.Items.Clear()
         ComboBox3.Text = "0"
 
         ' The first bottom-depth list runs 0.00, -0.10 … -9.90 m.
@@ -131,7 +139,7 @@ Public Class frmGeo0
     End Sub
 
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
-        NomCloy(1) = Val(Mid(ComboBox2.Text, 1, 2))
+        NomCloy(1) = NomGeo(nnGeo(1))
         ComboBox2.Enabled = True
 
 
@@ -160,6 +168,7 @@ Public Class frmGeo0
 
     Private Sub ComboBox3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox3.SelectedIndexChanged
         ' The next depth box starts at this bottom and only lists deeper values.
+        ComboBox5.Items.Clear()
         ComboBox5.Text = ComboBox3.Text
 
         pod = -Math.Abs(Val(ComboBox3.Text))
@@ -197,6 +206,7 @@ Public Class frmGeo0
     End Sub
 
     Private Sub ComboBox5_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox5.SelectedIndexChanged
+        ComboBox7.Items.Clear()
         ComboBox7.Text = ComboBox5.Text
         pod = -Math.Abs(Val(ComboBox5.Text))
         NizCloy(2) = T1(1) + pod * 10
@@ -228,6 +238,7 @@ Public Class frmGeo0
     End Sub
 
     Private Sub ComboBox7_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox7.SelectedIndexChanged
+        ComboBox9.Items.Clear()
         ComboBox9.Text = ComboBox7.Text
 
         pod = -Math.Abs(Val(ComboBox7.Text))
@@ -257,6 +268,7 @@ Public Class frmGeo0
     End Sub
 
     Private Sub ComboBox9_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox9.SelectedIndexChanged
+        ComboBox11.Items.Clear()
         ComboBox11.Text = ComboBox9.Text
 
         pod = -Math.Abs(Val(ComboBox9.Text))
@@ -285,7 +297,7 @@ Public Class frmGeo0
 
     Private Sub ComboBox11_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox11.SelectedIndexChanged
         ComboBox13.SelectAll()
-        ComboBox13.Items.Remove(ComboBox13.SelectedItem)
+        ComboBox13.Items.Clear()
 
         ComboBox13.Text = ComboBox11.Text
         pod = -Math.Abs(Val(ComboBox13.Text))
@@ -295,6 +307,7 @@ Public Class frmGeo0
             ComboBox13.Items.Add(String.Format("{0:n2}", pod))
             pod = pod - 0.1
         Next
+        ComboBox12.Enabled = True
         ComboBox13.Enabled = True
 
 
@@ -343,7 +356,7 @@ Public Class frmGeo0
         tw3(0) = T1(0)
         tw3(0) = T1(0)
 
-        T3 = T1
+        T3 = T1.Clone()
         pType = 0
         a = True
         T3(1) = T1(1) + 10
@@ -354,7 +367,7 @@ Public Class frmGeo0
         Black = ThisDrawing.ModelSpace.AddText(TextBox1.Text, T3, 2.0)
 
         T2 = T1
-        T3 = T1
+        T3 = T1.Clone()
         T4 = T1
 
         pod = -Math.Abs(Val(ComboBox1.Text)) * 10.0

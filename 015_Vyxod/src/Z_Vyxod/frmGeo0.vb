@@ -112,6 +112,7 @@ w2:
             End If
         Next n
         ' ---------- Получение отметки низа слоя грунта -------------
+        ComboBox1.Items.Clear()
         ComboBox1.Text = " 0"
         pod = -Abs(Val(ComboBox1.Text))
         ' Fills 100 depths from 0.00 down to -9.90 in 0.1 steps, shown with two decimals.
@@ -119,6 +120,7 @@ w2:
             ComboBox1.Items.Add(String.Format("{0:n2}", pod))
             pod = pod - 0.1
         Next
+        ComboBox3.Items.Clear()
         ComboBox3.Text = "0"
         pod = -Abs(Val(ComboBox3.Text))
         ' The bottom elevation is the ground mark of the nearest borehole plus a negative depth.
@@ -134,7 +136,7 @@ w2:
     End Sub
 
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
-        NomCloy(1) = Val(Mid(ComboBox2.Text, 1, 2))
+        NomCloy(1) = NomGeo(nnGeo(1))
         ComboBox2.Enabled = True
 
         ComboBox3.Enabled = False
@@ -160,6 +162,7 @@ w2:
     Private Sub ComboBox3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox3.SelectedIndexChanged
         ' The next layer's depth list starts at this layer's bottom, so deeper layers are offered
         ' only values below it.
+        ComboBox5.Items.Clear()
         ComboBox5.Text = ComboBox3.Text
         pod = -Abs(Val(ComboBox3.Text))
         NizCloy(1) = HAT(Nomm1) + pod
@@ -195,6 +198,7 @@ w2:
     End Sub
 
     Private Sub ComboBox5_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox5.SelectedIndexChanged
+        ComboBox7.Items.Clear()
         ComboBox7.Text = ComboBox5.Text
         pod = -Abs(Val(ComboBox5.Text))
         NizCloy(2) = HAT(Nomm1) + pod
@@ -228,6 +232,7 @@ w2:
     End Sub
 
     Private Sub ComboBox7_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox7.SelectedIndexChanged
+        ComboBox9.Items.Clear()
         ComboBox9.Text = ComboBox7.Text
         pod = -Abs(Val(ComboBox7.Text))
         NizCloy(3) = HAT(Nomm1) + pod
@@ -283,7 +288,7 @@ w2:
 
     Private Sub ComboBox11_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox11.SelectedIndexChanged
         ComboBox13.SelectAll()
-        ComboBox13.Items.Remove(ComboBox13.SelectedItem)
+        ComboBox13.Items.Clear()
         ComboBox13.Text = ComboBox11.Text
         pod = -Abs(Val(ComboBox13.Text))
         NizCloy(5) = HAT(Nomm1) + pod
@@ -291,6 +296,7 @@ w2:
             ComboBox13.Items.Add(String.Format("{0:n2}", pod))
             pod = pod - 0.1
         Next
+        ComboBox12.Enabled = True
         ComboBox13.Enabled = True
 
 
@@ -339,7 +345,7 @@ w2:
         tw3(0) = T1(0)
         tw3(0) = T1(0)
 
-        T3 = T1
+        T3 = T1.Clone()
         ip = 0
         verhLoop = True
         T3(1) = T1(1) + 10
@@ -348,7 +354,7 @@ w2:
         objText = ThisDrawing.ModelSpace.AddText(TextBox1.Text, T3, 2)
 
         T2 = T1
-        T3 = T1
+        T3 = T1.Clone()
         T4 = T1
 
         ' - Уровень грунтовых вод --

@@ -17,6 +17,7 @@ Partial Public Class frmGeoPodocnova
             Exit Sub
         End If
 
+        On Error GoTo 9999
         If Zd < CDbl(TextBox9.Text) Or Zd > CDbl(TextBox10.Text) Then
             Str_Polyline = MsgBox("Внимание!Заданная отметка не в диапазоне отметок", , "ИНЖКАД")
             Exit Sub
@@ -66,7 +67,7 @@ Partial Public Class frmGeoPodocnova
                 ' The label starts 0.5 right of the vertex, clear of the 0.2-radius circle.
                 tw1(0) = tw1(0) + 0.5
                 QText = ThisDrawing.ModelSpace.AddText(TextBox2.Text, tw1, 0.2)
-                Kol_p_R = Kol_p_R + 1
+                Kol_p_B = Kol_p_B + 1
             Next
         Else
             For i = 0 To N Step 3
@@ -76,7 +77,7 @@ Partial Public Class frmGeoPodocnova
                 Circus.color = 5
                 tw1(0) = tw1(0) + 0.5
                 QText = ThisDrawing.ModelSpace.AddText(TextBox2.Text, tw1, 0.2)
-                Kol_p_R = Kol_p_R + 1
+                Kol_p_B = Kol_p_B + 1
             Next
         End If
 

@@ -94,12 +94,12 @@ Partial Public Class frmGeoPodocnova
         layerObj.Color = AcColor.acMagenta
         layerObj.Lineweight = ACAD_LWEIGHT.acLnWt040
         Dim c = Val(TextBox2.Text)
+        On Error GoTo 9913
         If c < CDbl(TextBox9.Text) Or c > CDbl(TextBox10.Text) Then
             MsgBox("Внимание!Заданная отметка не в диапазоне отметок", , "ИНЖКАД") : Exit Sub
         End If
         ' GetPoint raises an error when the user cancels. That error is the only way out of the
         ' GoTo 10 loop.
-        On Error GoTo 9913
         Dim Q As Double = 1
 10:
         Prompt = vbCrLf & "Укажите точку :"
@@ -125,6 +125,7 @@ Partial Public Class frmGeoPodocnova
         Dim H = Val(TextBox2.Text)
         ' Val returns 0 for empty or non-numeric text, so zero is read as "no elevation entered".
         If H = 0 Then n = MsgBox("Внимание!Задайте отметку черной горизонтали в окне", , "ИНЖКАД") : Exit Sub
+        On Error GoTo 9999
         If H < CDbl(TextBox9.Text) Or H > CDbl(TextBox10.Text) Then
             n = MsgBox("Внимание!Заданная отметка не в диапазоне отметок", , "ИНЖКАД") : Exit Sub
         End If
@@ -156,7 +157,7 @@ Partial Public Class frmGeoPodocnova
                 Circus.color = ACAD_COLOR.acBlue
                 tw1(0) = tw1(0) + 0.5
                 QText = ThisDrawing.ModelSpace.AddText(TextBox2.Text, tw1, 0.2)
-                Kol_p_R = Kol_p_R + 1
+                Kol_p_B = Kol_p_B + 1
             Next
         Else
 
@@ -168,7 +169,7 @@ Partial Public Class frmGeoPodocnova
                 Circus.color = ACAD_COLOR.acBlue
                 tw1(0) = tw1(0) + 0.5
                 QText = ThisDrawing.ModelSpace.AddText(TextBox2.Text, tw1, 0.2)
-                Kol_p_R = Kol_p_R + 1
+                Kol_p_B = Kol_p_B + 1
             Next
         End If
 1234:

@@ -31,7 +31,12 @@ Partial Public Class frmGeoPodocnova
         Me.Hide()
 
         ObjectName = ThisDrawing
-        ThisDrawing.Utility.GetEntity(ObjectName, sh, " Укажите красную горизонталь")
+        Try
+            ThisDrawing.Utility.GetEntity(ObjectName, sh, " Укажите красную горизонталь")
+        Catch
+            Me.Show()
+            Exit Sub
+        End Try
         eIdle = InStr(ObjectName.ObjectName, "polyline")
         If eIdle = 0 Then
             eIdle = InStr(ObjectName.ObjectName, "Polyline")

@@ -82,7 +82,7 @@ Partial Public Class frmGeoPodocnova
                 If Abs(allpoints(i * 4) - allpoints(j * 4)) + Abs(allPoints(i * 4 + 1) - allPoints(j * 4 + 1)) > 0.01 Then
                 Else
                     ' Zeroing X and Y marks the point as removed. Every later pass skips points
-                    ' whose X+Y is zero.
+                    ' whose X and Y are both zero.
                     allpoints(j * 4) = 0
                     allpoints(j * 4 + 1) = 0
                 End If
@@ -92,7 +92,7 @@ Partial Public Class frmGeoPodocnova
 
         kras = 0
         For i = 0 To alls - 1
-            If allpoints(i * 4) + allpoints(i * 4 + 1) = 0 Then
+            If Abs(allpoints(i * 4)) + Abs(allpoints(i * 4 + 1)) = 0 Then
             Else
                 kras = kras + 1
             End If
@@ -110,7 +110,7 @@ Partial Public Class frmGeoPodocnova
         ' Rows are renumbered from 0 over surviving points only.
         kras = 0
         For i = 0 To alls - 1
-            If allpoints(i * 4) + allpoints(i * 4 + 1) = 0 Then Continue For
+            If Abs(allpoints(i * 4)) + Abs(allpoints(i * 4 + 1)) = 0 Then Continue For
             Print(4, kras, allPoints(i * 4), allpoints(i * 4 + 1), allPoints(i * 4 + 2), vbCrLf)
             Print(5, kras, allpoints(i * 4), allpoints(i * 4 + 1), vbCrLf)
             tw1(0) = allpoints(i * 4) : tw1(1) = allpoints(i * 4 + 1) : tw1(2) = allpoints(i * 4 + 2)

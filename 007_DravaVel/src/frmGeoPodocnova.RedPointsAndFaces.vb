@@ -72,7 +72,9 @@ Partial Public Class frmGeoPodocnova
         On Error Resume Next
         Sloi_Active("KrasnyeOtmetki")
         Prompt = vbCrLf & "Укажите точку на грание." & 1 & "|"
+        Err.Clear()
         T2 = ThisDrawing.Utility.GetPoint(, Prompt)
+        If Err.Number <> 0 Then GoTo 1
         Dim x1 As Double = T2(0)
         Dim y1 As Double = T2(1)
         Dim Z1, Z2 As Double
@@ -97,7 +99,9 @@ Partial Public Class frmGeoPodocnova
             Prompt = vbCrLf & "Укажите точку на грание.Окончание- замкните контур в 1-й точке" & i + 1 & "|"
             ' Passing T2 as the base point draws the rubber-band line from the first pick, not
             ' from the previous one.
+            Err.Clear()
             T1 = ThisDrawing.Utility.GetPoint(T2, Prompt)
+            If Err.Number <> 0 Then Exit For
             x1 = T1(0)
             y1 = T1(1)
             ' The contour closes when a pick lands within 1 drawing unit of the first point. That
@@ -235,11 +239,15 @@ Partial Public Class frmGeoPodocnova
             allpoints(K * 4 + 2) = Val(X1)
 
         Loop
+        K += 1
 99:
         KolT = K
         MsgBox(Str(K))
         FileClose(6)
         Dim SK As Integer
+        For K = 0 To KolT - 1
+            If Abs(allpoints(K * 4)) + Abs(allpoints(K * 4 + 1)) <> 0 Then SK += 1
+        Next
 
         FileOpen(5, Nastr.FolderWork & "\Final.node", OpenMode.Output)
         Print(5, SK, 2, 0, 0, vbCrLf)

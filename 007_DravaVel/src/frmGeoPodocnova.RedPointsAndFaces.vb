@@ -257,8 +257,8 @@ Partial Public Class frmGeoPodocnova
         SK = 0
         For K = 0 To KolT - 1
 
-            ' Points whose X and Y add up to 0 are skipped, and they get no number.
-            If allpoints(K * 4) + allpoints(K * 4 + 1) = 0 Then Continue For
+            ' Points whose X and Y are both 0 are skipped, and they get no number.
+            If Abs(allpoints(K * 4)) + Abs(allpoints(K * 4 + 1)) = 0 Then Continue For
             Print(4, SK, allpoints(K * 4), allpoints(K * 4 + 1), allpoints(K * 4 + 2), vbCrLf)
 
             Print(5, SK, allpoints(K * 4), allpoints(K * 4 + 1), vbCrLf)

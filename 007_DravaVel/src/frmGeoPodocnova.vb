@@ -60,7 +60,7 @@ Partial Public Class frmGeoPodocnova
                 ' first is kept.
                 If (Math.Abs(allpoints(Gi * 4) - allpoints(Gj * 4)) + Math.Abs(allpoints(Gi * 4 + 1) - allpoints(Gj * 4 + 1))) > 0.01 Then GoTo 909
                 ' A dropped point is marked by zeroing X and Y. Every later loop skips any point
-                ' whose X+Y is zero.
+                ' whose X and Y are both zero.
                 allpoints(Gj * 4) = 0
                 allpoints(Gj * 4 + 1) = 0
 909:
@@ -71,10 +71,11 @@ Partial Public Class frmGeoPodocnova
         ' The kept points are counted first because the Final.node header needs the count before
         ' the vertex lines.
         For Gi = 0 To KolT - 1
-            If (allpoints(Gi * 4) + allpoints(Gi * 4 + 1)) = 0 Then GoTo 9999
+            If (Math.Abs(allpoints(Gi * 4)) + Math.Abs(allpoints(Gi * 4 + 1))) = 0 Then GoTo 9999
             Kol_p_B = Kol_p_B + 1
 9999:
         Next Gi
+        Err.Clear()
         FileOpen(5, Nastr.FolderWork & "\Final.node", OpenMode.Output)
         ' Header line: vertex count, 2 dimensions, then two zero fields.
         Print(5, Kol_p_B, 2, 0, 0, vbCrLf)
@@ -83,7 +84,7 @@ Partial Public Class frmGeoPodocnova
         For Gi = 0 To KolT - 1
             ' Final.node and Black.pnt must skip the same points in the same order, so that a
             ' point's index means the same vertex in both files.
-            If (allpoints(Gi * 4) + allpoints(Gi * 4 + 1)) = 0 Then GoTo 111
+            If (Math.Abs(allpoints(Gi * 4)) + Math.Abs(allpoints(Gi * 4 + 1))) = 0 Then GoTo 111
             Print(5, Kol_p_B, allpoints(Gi * 4), allpoints(Gi * 4 + 1), vbCrLf)
             Kol_p_B = Kol_p_B + 1
 111:
@@ -94,17 +95,24 @@ Partial Public Class frmGeoPodocnova
         Print(4, Kol_p_B, vbCrLf)
         Kol_p_B = 0
         For Gi = 0 To KolT - 1
-            If (allpoints(Gi * 4) + allpoints(Gi * 4 + 1)) = 0 Then GoTo 777
+            If (Math.Abs(allpoints(Gi * 4)) + Math.Abs(allpoints(Gi * 4 + 1))) = 0 Then GoTo 777
             Print(4, Kol_p_B, allpoints(Gi * 4), allpoints(Gi * 4 + 1), allpoints(Gi * 4 + 2), vbCrLf)
             Kol_p_B = Kol_p_B + 1
 777:
         Next
         FileClose(4)
+        If Err.Number <> 0 Then
+            N = MsgBox("Ошибка записи файлов отметок: " & Err.Description, 16, "ИНЖКАД")
+            Err.Clear()
+            GoTo 9001
+        End If
 9000:
         N = MsgBox("Cчитаны и сохранены oтметки поверхности в количестве " & Kol_p_B & "  штук", 64, "ИНЖКАД")
+9001:
 
         Me.Opacity = 1
         Me.Button2.Text = ("Запомнить черные.отметки в среде ИНЖКАД ")
+        Me.Button2.Enabled = True
         Me.Button31.Enabled = True
     End Sub
     Private Sub Button31_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button31.Click
@@ -238,7 +246,7 @@ Partial Public Class frmGeoPodocnova
                 Next i
             Else
                 ''        'формируем ОТМЕТКИ
-                For j = 0 To KolVozv - 3 Step 3
+                For j = 0 To KolVozv - 2 Step 3
                     ' Other polylines give X,Y,Z triples. A zero Z falls back to Elevation.
                     tw1(0) = A(j)
                     tw1(1) = A(j + 1)
@@ -273,12 +281,12 @@ Partial Public Class frmGeoPodocnova
         Sloi_Active("ИЗВЛЕЧЁННЫЕ_ОТМЕТКИ")
         layerObj.color = 222
         Vs = Val(TextBox2.Text)
+        On Error GoTo 9913
         ' The mark must lie within the range given by TextBox9 and TextBox10.
         If Vs < CDbl(TextBox9.Text) Or Vs > CDbl(TextBox10.Text) Then
             KolS = MsgBox("Внимание!Заданная отметка не в диапазоне отметок", , "ИНЖКАД")
             Exit Sub
         End If
-        On Error GoTo 9913
         PickPoint = 1.0
 
 10:

@@ -55,7 +55,7 @@ Partial Public Class frmPodprof
         Massivy.Gnv = 1
         Massivy.Tpv = 1
         Massivy.Tnv = 1
-        Massivy.Komp_St = 10
+        Massivy.Komp_St = 1
         ' The scale starts at 500. Text height, spacing and line length each start at 1.
         Massivy.Koef_mas = 500
         Massivy.H_srift = 1

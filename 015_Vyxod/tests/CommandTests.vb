@@ -81,7 +81,7 @@ Public Class CommandTests
         form.Button10.PerformClick()
         form.Button11.PerformClick()
         Dim written = File.ReadAllLines(dir & "Podprf.pro")
-        Assert.Equal("1, 2,1,1,1,1, 10, 500", written(0))
+        Assert.Equal("1, 2,1,1,1,1, 1, 500", written(0))
         Assert.Equal(written, File.ReadAllLines(disk & "san/BAS/Podprf.pro "))
         ReadPodPrf()
         Assert.Equal("2", Kv)

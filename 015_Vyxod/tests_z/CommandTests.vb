@@ -82,7 +82,7 @@ Public Class CommandTests
         form.Buttonk2.PerformClick()
         form.Button10.PerformClick()
         form.Button11.PerformClick()
-        Assert.Equal("1, 2,1,1,1,1, 10, 500", File.ReadAllLines(dir & "Podprf.pro")(0))
+        Assert.Equal("1, 2,1,1,1,1, 1, 500", File.ReadAllLines(dir & "Podprf.pro")(0))
         Assert.True(File.Exists(disk & "san/BAS/Podprf.pro "))
         ReadPodPrf()
         Assert.Equal("2", Kv)

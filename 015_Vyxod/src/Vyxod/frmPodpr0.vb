@@ -52,9 +52,7 @@ Partial Public Class frmPodpr0
         Gnv = 1
         Tpv = 1
         Tnv = 1
-        ' The compaction stage starts at 10, which none of its three buttons (" 1" to " 3") can
-        ' set.
-        Komp_St = 10
+        Komp_St = 1
         ' The scale starts at 500.0. The text height, spacing and line options all start at 1.
         Koef_mas = 500.0
         H_srift = 1

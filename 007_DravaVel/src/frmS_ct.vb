@@ -75,6 +75,7 @@ Public Class frmS_ct
     ''' </summary>
     Private Sub DataGridView1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
 
+        If e.RowIndex < 0 Then Exit Sub
         N_STV = e.RowIndex
     End Sub
 
@@ -123,7 +124,7 @@ Public Class frmS_ct
         T(2) = Val(TextBox1.Text)
 112:
         i4 = 2
-        ' Any run-time error from here on, including one raised by GetPoint, jumps to 2. That step
+        ' Any run-time error until the outline closes, including one raised by GetPoint, jumps to 2. That step
         ' closes the outline on the first point with the typed elevation.
         On Error GoTo 2
 1:
@@ -172,6 +173,7 @@ Public Class frmS_ct
         i4 = i4 + 3
 
 3:
+        On Error GoTo 0
         ' i4 + 1 is always a multiple of three, so the copy holds whole x, y, z triples for
         ' AddPolyline.
         ReDim T_Obb(0 To i4)
@@ -205,7 +207,7 @@ Public Class frmS_ct
         Button1.Text = "Добавить створ "
         'Выписывает полную сумму всех площадей
         Dim AdB As Double = 0
-        For i = 0 To N_STV
+        For i = 0 To DataGridView1.RowCount - 1
             AdB = AdB + Val(DataGridView1.Rows(i).Cells(1).Value)
         Next i
         Label4.Text = String.Format("{0:n2}", AdB)
@@ -254,6 +256,7 @@ Public Class frmS_ct
         ' for each row.
         FileOpen(1, Nastr.DirR & Nastr.Names & ".RBA", OpenMode.Output)
         N_STV = DataGridView1.RowCount - 1
+        If DataGridView1.NewRowIndex >= 0 Then N_STV = N_STV - 1
         PrintLine(1, N_STV)
         For i = 0 To N_STV
             PrintLine(1, DataGridView1.Rows(i).Cells(0).Value)

@@ -85,7 +85,7 @@ Public Class frmS_ctTests
 
         form.Button3.PerformClick()
         Assert.True(form.IsDisposed)
-        Assert.Equal({"2", "1", "0", "2", "1.00", "", ""}, File.ReadAllLines(dir & "K1.RBA").Select(Function(l) l.Trim()))
+        Assert.Equal({"1", "1", "0", "2", "1.00"}, File.ReadAllLines(dir & "K1.RBA").Select(Function(l) l.Trim()))
     End Sub
 
     <Fact>
@@ -102,6 +102,20 @@ Public Class frmS_ctTests
         Picking(Sub() form.Button2.PerformClick(), "180,50")
         Assert.Equal("Добавить створ  2", form.Button1.Text)
         Assert.Equal(101.8, Val(form.TextBox1.Text), 6)
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TheTotalCountsTheLaterRowsWhenAnEarlierSectionIsOutlined()
+        Dim dir = Route()
+        File.WriteAllLines(dir & "K1.RBA", {" 1 ", " 1 ", "0.50", " 2 ", "1.00"})
+        Dim form = RaZ_Bas()
+        form.TextBox1.Text = "101"
+        Picking(Sub() form.Button2.PerformClick(), "10,50")
+        Picking(Sub() form.Button1.PerformClick(), "0,0", "100,0", "100,100", "0,100", "0,0")
+
+        Assert.Equal({"1.00", "1"}, Cells(form, 1))
+        Assert.Equal("2.00", form.Label4.Text)
         form.Close()
     End Sub
 

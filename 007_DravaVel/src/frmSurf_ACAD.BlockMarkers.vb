@@ -110,8 +110,8 @@ NextAttr:
                 If InStr(Obj.ObjectName, "Polyline") = 0 Then GoTo PP
                 D = Obj.Coordinates
                 Obj.Update() : uiz = UBound(D)
-                tw1(2) = Obj.elevation
-                If tw1(2) <= TextBox9.Text Or tw1(2) > TextBox10.Text Then GoTo PP
+                If Obj.ObjectName <> "AcDb3dPolyline" Then tw1(2) = Obj.elevation
+                If Obj.ObjectName <> "AcDb3dPolyline" AndAlso (tw1(2) <= TextBox9.Text Or tw1(2) > TextBox10.Text) Then GoTo PP
                 ' 3D polylines store X,Y,Z per vertex; the others store X,Y, so the elevation
                 ' comes from the object.
                 If Obj.ObjectName = "AcDb3dPolyline" Then ty = 3
@@ -119,6 +119,8 @@ NextAttr:
                 If Obj.ObjectName = "AcDb2dPolyline" Then ty = 2
                 For ui = 0 To uiz Step ty
                     tw1(0) = D(ui) : tw1(1) = D(ui + 1)
+                    If ty = 3 Then tw1(2) = D(ui + 2)
+                    If tw1(2) <= TextBox9.Text Or tw1(2) > TextBox10.Text Then Continue For
                     allpoints(KolT * 4) = D(ui) : allpoints(KolT * 4 + 1) = D(ui + 1)
                     allpoints(KolT * 4 + 2) = tw1(2) : allpoints(KolT * 4 + 3) = tw1(2)
                     KolT = KolT + 1

@@ -104,9 +104,9 @@ Partial Public Class frmSurf_ACAD
 
                     nD = UBound(D)
 
-                    Massivy.tw1(2) = i.elevation
+                    If i.ObjectName <> "AcDb3dPolyline" Then Massivy.tw1(2) = i.elevation
 
-                    If Massivy.tw1(2) <= TextBox9.Text Or Massivy.tw1(2) > TextBox10.Text Then GoTo net2
+                    If i.ObjectName <> "AcDb3dPolyline" AndAlso (Massivy.tw1(2) <= TextBox9.Text Or Massivy.tw1(2) > TextBox10.Text) Then GoTo net2
 
                     Dim a1 As Integer
 
@@ -115,11 +115,13 @@ Partial Public Class frmSurf_ACAD
                     If i.ObjectName = "AcDb2dPolyline" Then a1 = 2
 
                     ' The step is 3 for 3D polylines (x, y, z) and 2 for the others (x, y). For
-                    ' example, a 3D polyline with 2 vertices gives UBound 5, so r = 0 and 3. Every
-                    ' vertex gets the polyline's elevation as Z.
+                    ' example, a 3D polyline with 2 vertices gives UBound 5, so r = 0 and 3. A 3D
+                    ' vertex keeps its own Z; the others get the polyline's elevation as Z.
                     For r = 0 To nD Step a1
                         Massivy.tw1(0) = D(r)
                         Massivy.tw1(1) = D(r + 1)
+                        If a1 = 3 Then Massivy.tw1(2) = D(r + 2)
+                        If Massivy.tw1(2) <= TextBox9.Text Or Massivy.tw1(2) > TextBox10.Text Then Continue For
                         allpoints(KolT * 4) = D(r)
                         allpoints(KolT * 4 + 1) = D(r + 1)
                         allpoints(KolT * 4 + 2) = Massivy.tw1(2)

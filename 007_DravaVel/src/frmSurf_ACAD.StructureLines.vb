@@ -20,7 +20,7 @@ Partial Public Class frmSurf_ACAD
         If nP_Str = 0 Then
             ' Marks where the current string starts in allpoints, so Button3 can collect only the
             ' points entered since the last polyline was drawn.
-            Nach_to = KolT * 4
+            Nach_to = KolT
 
             otm_N = Val(TextBox2.Text)
             ' Val returns 0 for empty or non-numeric text, so 0 means "no elevation entered" and a
@@ -86,11 +86,11 @@ Partial Public Class frmSurf_ACAD
         ' Three coordinates per point, counted by nP_Str.
         ReDim p_pol(0 To nP_Str * 3 - 1)
         p_pol_i = 0
-        For i = Nach_to To KolT
+        For i = Nach_to To KolT - 1
             p_pol(p_pol_i) = allpoints(i * 4)
             p_pol(p_pol_i + 1) = allpoints(i * 4 + 1)
             p_pol(p_pol_i + 2) = allpoints(i * 4 + 2)
-            p_pol_i = p_pol_i + 1
+            p_pol_i = p_pol_i + 3
         Next i
 
         poly3D = ThisDrawing.ModelSpace.AddPolyline(p_pol)
@@ -230,8 +230,8 @@ Partial Public Class frmSurf_ACAD
                 MsgBox(" Внимание!!! Не задана последняя отметка линии")
                 GoTo 9999
             End If
-            ' From here on, errors are skipped silently.
-            On Error Resume Next
+            ' From here on, an error stops the calculation with a message.
+            On Error GoTo 9998
             Dim matrix
             Dim Kol_Poi As Integer
             Dim allpoints2() As Double
@@ -247,7 +247,7 @@ Partial Public Class frmSurf_ACAD
             polylineNew = ThisDrawing.ModelSpace.AddPolyline(allpoints2)
             polylineNew.Lineweight = 40
             polylineNew.Color = Common.Color
-            polylineNew.Delete()
+            polylineNew.Update()
             Color_gen = 1
             polylineNew.Color = Color_gen
             matrix = polylineNew.Coordinates 'матрца координат точек (2 мерная) новая отметка воздуха 
@@ -284,7 +284,7 @@ Partial Public Class frmSurf_ACAD
             Next i
             ' выводим линию на экран
             For i = 0 To N_poi
-                allpoints2(i * 3 - 1) = Z_st(i) + Val(TextBox5.Text)
+                allpoints2(i * 3 + 2) = Z_st(i) + Val(TextBox5.Text)
             Next i
             For i = 1 To N_poi
                 ' Conversion to Integer rounds, so 11 / 2 = 5.5 becomes 6 markers at 0, 2, ...,
@@ -300,6 +300,9 @@ Partial Public Class frmSurf_ACAD
             Next i
         End If
 
+        Exit Sub
+9998:
+        MsgBox(" Внимание!!! Ошибка расчета линии: " & Err.Description)
 9999:
     End Sub
 
@@ -331,6 +334,15 @@ Partial Public Class frmSurf_ACAD
         Else : GoTo 1
         End If
         matrix = T1.Coordinates ' координаты 
+        If T1.ObjectName = "AcDbPolyline" Then
+            ' Lightweight polylines give X, Y pairs; spread them into X, Y, Z triples.
+            Dim m2() As Double = matrix
+            ReDim matrix(0 To (UBound(m2) + 1) \ 2 * 3 - 1)
+            For i = 0 To UBound(m2) \ 2
+                matrix(i * 3) = m2(i * 2)
+                matrix(i * 3 + 1) = m2(i * 2 + 1)
+            Next i
+        End If
         Dim N2 As Long 'размерность строк в матрице
         N2 = UBound(matrix, 1) 'Ubound-количество строк массива 
 

@@ -106,7 +106,7 @@ Partial Public Class frmSurf_ACAD
 8:
         Next
         For i = 0 To N_poi
-            Pointsline(3 * i - 1) = Z_st(i) + Val(TextBox5.Text)
+            Pointsline(3 * i + 2) = Z_st(i) + Val(TextBox5.Text)
         Next
 
         For i = 1 To N_poi
@@ -148,6 +148,15 @@ Partial Public Class frmSurf_ACAD
         If Not Obj.ObjectName = "AcDbPolyline" Then GoTo L1
 1:
         Pointsline = Obj.Coordinates
+        If Obj.ObjectName = "AcDbPolyline" Then
+            ' Lightweight polylines give X, Y pairs; spread them into X, Y, Z triples.
+            Dim m2() As Double = Pointsline
+            ReDim Pointsline(0 To (UBound(m2) + 1) \ 2 * 3 - 1)
+            For j As Integer = 0 To UBound(m2) \ 2
+                Pointsline(j * 3) = m2(j * 2)
+                Pointsline(j * 3 + 1) = m2(j * 2 + 1)
+            Next
+        End If
         Dim k As Long : k = UBound(Pointsline, 1)
 
         For i = 0 To N_poi

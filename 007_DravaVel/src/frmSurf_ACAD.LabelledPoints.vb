@@ -40,6 +40,7 @@ Partial Public Class frmSurf_ACAD
         Exit Sub
 
 999:
+        Me.Show()
         MsgBox(" Указанная отметка лежит за границей диапазона отметок. Запись не производится. Повторите!!!")
     End Sub
 
@@ -63,7 +64,7 @@ Partial Public Class frmSurf_ACAD
         t = Mid(t, tmpdbl + 1)
 
         Rezul = ""
-        ' Keeps the digits 0–9 and turns both "." and "," into ".", so "H=12,50" becomes "12.50"
+        ' Keeps the digits 0–9 and the minus sign, and turns both "." and "," into ".", so "H=12,50" becomes "12.50"
         ' for Val.
         For i = 1 To Len(t)
             r1 = Asc(Mid(t, i, 1))
@@ -72,6 +73,9 @@ Partial Public Class frmSurf_ACAD
             End If
             If r1 = Asc(Chr(46)) Or r1 = Asc(Chr(44)) Then
                 Rezul = Rezul & "."
+            End If
+            If r1 = Asc(Chr(45)) Then
+                Rezul = Rezul & "-"
             End If
         Next
 
@@ -102,8 +106,8 @@ Partial Public Class frmSurf_ACAD
         Me.Hide()
 
         Dim AcFace1
+        On Error GoTo 1
         ThisDrawing.Utility.GetEntity(AcFace1, T1, "Укажите грань")
-        AcFace1.Update()
 
         If AcFace1 Is Nothing Then GoTo 1
         AcFace1.Update()

@@ -242,8 +242,8 @@ L1:     Me.Show()
             ' kept.
             tex1 = Mid(tex1, pon1 + 1)
             Rezul = ""
-            ' Only digits survive, and either a dot or a comma becomes a dot for Val. For example,
-            ' "h=12,35" yields "12.35", and a minus sign is dropped.
+            ' Only digits and a minus sign survive, and either a dot or a comma becomes a dot for
+            ' Val. For example, "h=12,35" yields "12.35" and "h=-1,5" yields "-1.5".
             For i = 1 To Len(tex1)
                 el1 = Asc(Mid(tex1, i, 1))
                 If (el1 > 47 And el1 < 58) Then
@@ -252,6 +252,7 @@ L1:     Me.Show()
                 If el1 = 46 Or el1 = 44 Then
                     Rezul = Rezul + "."
                 End If
+                If el1 = 45 Then Rezul = Rezul + "-"
             Next i
         End If
         xx = Komp.insertionPoint
@@ -277,8 +278,8 @@ L0:
         Me.Hide()
         Dim Obj1 As Object = " "
         Dim pos1 As ZWCAD.ZcadModelSpace
+        On Error GoTo 1
         ThisDrawing.Utility.GetEntity(Obj1, T1, "Укажите грань")
-        Obj1.Update()
         If Obj1 Is Nothing Then GoTo 999
         Obj1.Update()
         If Not Obj1.ObjectName = "AcDbFace" Then GoTo 999
@@ -318,7 +319,7 @@ L0:
             If met_surf = "red" Then Stron.color = ZWCAD.ZCAD_COLOR.zcRed
             Stron.Update()
         Next i
-        Me.Show()
+1:      Me.Show()
     End Sub
 
     Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click

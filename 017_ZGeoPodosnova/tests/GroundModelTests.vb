@@ -151,6 +151,19 @@ Public Class GroundModelTests
     End Sub
 
     <Fact>
+    Public Sub CancellingTheFacePickBringsTheMarkerFormBack()
+        Dim dir = "", disk = ""
+        Dim form = Podgot(dir, disk)
+        Picking(Sub() Press(form.Button33), "0,0")
+        Picking(Sub() Press(form.Button34), "1000,1000")
+        Press(form.Button1)
+        Dim pick = OpenForm(Of frmSurf_ACAD)()
+        Picking(Sub() Press(pick.Button12))
+        Assert.True(pick.Visible)
+        Assert.Empty(Drawn("AcDbCircle"))
+    End Sub
+
+    <Fact>
     Public Sub TheRedPickWaitsForTheZoneAndMarksOnlyTheHeightsInsideIt()
         Dim dir = "", disk = ""
         Dim form = Podgot(dir, disk)

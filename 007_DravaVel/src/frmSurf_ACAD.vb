@@ -34,10 +34,10 @@ Partial Public Class frmSurf_ACAD
         On Error Resume Next
         Me.Hide() '---эта операция необходима - чтобы горела кнопка выбора объекта
         'цель следующей комманды определить объект принадлежащий слою по которому будет определяться верхний диапазон в форме
-        M = ThisDrawing
+        M = Nothing
         ThisDrawing.Utility.GetEntity(M, " ", "Укажите объект, принадлежащий искомому слою")
         M.Update()
-        MsgBox(M.ObjectName)
+        System.Diagnostics.Debug.Print(M.ObjectName)
         If M Is Nothing Then
         Else
             M.Update()
@@ -70,10 +70,11 @@ LayerFound:
                     ' Yes takes the insertion Z as the elevation and skips reading attributes.
                     If dz = vbYes Then GoTo u
 
+                Else
+                    TT = "1.Число             "
+                    dz = MsgBox(TT + Str(xx(2)) + vbCrLf + " соответствует указанной Вами на чертеже отметке?", vbYesNo, "ИНЖКАД")
+                    If dz = vbYes Then GoTo u
                 End If
-                TT = "1.Число             "
-                dz = MsgBox(TT + Str(xx(2)) + vbCrLf + " соответствует указанной Вами на чертеже отметке?", vbYesNo, "ИНЖКАД")
-                If dz = vbYes Then GoTo u
                 yy = M.GetAttributes
                 ' If the block has no attributes, or reading them fails, the insertion Z is used.
                 If Err.Number <> 0 Then GoTo u
@@ -100,14 +101,16 @@ LayerFound:
                         Errors = Kol
                         TextBox8.Text = M.Name
                         ModSP = ThisDrawing.ModelSpace
-                        ' M is reused as the loop variable, so after the loop it holds the last
-                        ' model space object, not the picked block.
+                        ' M is reused as the loop variable, so the picked block is kept in Picked
+                        ' and put back in M after the loop.
+                        Dim Picked As Object = M
                         For Each M In ModSP
 
                             If M.ObjectName <> "AcDbBlockReference" Then GoTo 19000
                             If TextBox8.Text <> M.Name Then GoTo 19000
                             xx = M.insertionPoint
                             yy = M.GetAttributes
+                            If Errors > UBound(yy, 1) Then GoTo 19000
                             Stroka = yy(Errors).TextString
 
                             n = Len(Stroka)
@@ -152,8 +155,10 @@ LayerFound:
                             allpoints(KolT * 4 + 2) = Massivy.tw1(2)
                             allpoints(KolT * 4 + 3) = Massivy.tw1(2)
 19000:                  Next
+                        M = Picked
+                        Exit For
                     End If
-                    If xx(2) <> 0 Then
+                    If dz <> vbNo And xx(2) <> 0 Then
                         TT = "2.Число          "
                         dz = MsgBox(TT + Str(xx(2)) + vbCrLf + " соответствует указанной Вами на чертеже отметке?", vbYesNo, "ИНЖКАД")
                         If dz = vbYes Then
@@ -219,7 +224,9 @@ LayerFound:
 ' An elevation of 0.001 or less counts as no mark found. In that case the checkbox is hidden and
 ' manual entry is shown.
 u:          If xx(2) > 0.001 Then
-                If xx(2) < CDbl(TextBox9.Text) Then
+                Dim OutLow As Boolean = False, OutHigh As Boolean = False
+                OutLow = xx(2) < CDbl(TextBox9.Text)
+                If OutLow Then
 
                     MsgBox("Внимание! указанная только что величина отметки превышает нижний диапазон допустимых значений " + vbCrLf + "Нижняя граница автоматически изменена. ", vbInformation, "ИНЖКАД")
                     ' Out-of-range values widen the range by a margin. With 152.34 and a lower
@@ -227,7 +234,8 @@ u:          If xx(2) > 0.001 Then
                     ' of 200 makes the upper bound 260.
                     TextBox9.Text = xx(2) - 20
                 End If
-                If xx(2) > CDbl(TextBox10.Text) Then
+                OutHigh = xx(2) > CDbl(TextBox10.Text)
+                If OutHigh Then
                     MsgBox("Внимание! указанная только что величина отметки превышает верхний диапазон допустимых значений " + vbCrLf + "Верхняя граница автоматически изменена. ", vbInformation, "ИНЖКАД")
                     TextBox10.Text = xx(2) + 50
 

@@ -66,6 +66,7 @@ yuyu2:
         ' Every model space block with exactly this name is imported at once. Each takes its
         ' elevation from attribute i and is drawn with a circle and a label.
         Dim acadModelSpace As Autodesk.AutoCAD.Interop.Common.AcadModelSpace = ThisDrawing.ModelSpace
+        Dim Picked As Object = Obj
         For Each Obj In acadModelSpace
 
             If Obj.ObjectName <> "AcDbBlockReference" Then GoTo plp
@@ -104,7 +105,7 @@ yuyu2:
             Obj.Update()
 plp:
         Next
-        MsgBox("1111 " + Str(KolT))
+        Obj = Picked
 dddd:
         Err.Number = 0
         If Obj.ObjectName = "AcDbCircle" Then
@@ -765,17 +766,17 @@ chur12:
                     Next
                 End If
 
-                ' Every vertex is stored with the single polyline elevation. The step is 3 for 3D
-                ' polylines and 2 for the other two types. Polyline points are stored here but not
-                ' drawn, unlike the path at yan12.
+                ' A 3D polyline vertex keeps its own Z; the other two types store the single polyline
+                ' elevation. The step is 3 for 3D polylines and 2 for the other two types. Polyline
+                ' points are stored here but not drawn, unlike the path at yan12.
                 If InStr(ip.ObjectName, "Polyline") Then
                     D = ip.Coordinates
 
                     ip.Update()
 
                     Dim oyuk As Object = UBound(D)
-                    tw1(2) = ip.elevation
-                    If (tw1(2) <= TextBox9.Text) Or (tw1(2) > TextBox10.Text) Then GoTo guy2
+                    If ip.ObjectName <> "AcDb3dPolyline" Then tw1(2) = ip.elevation
+                    If ip.ObjectName <> "AcDb3dPolyline" AndAlso ((tw1(2) <= TextBox9.Text) Or (tw1(2) > TextBox10.Text)) Then GoTo guy2
 
                     Dim mov As Integer
 
@@ -796,6 +797,8 @@ chur12:
                     For ii = 0 To oyuk Step mov
                         tw1(0) = D(ii)
                         tw1(1) = D(ii + 1)
+                        If mov = 3 Then tw1(2) = D(ii + 2)
+                        If tw1(2) <= TextBox9.Text Or tw1(2) > TextBox10.Text Then Continue For
                         allpoints(KolT * 4) = D(ii)
                         allpoints(KolT * 4 + 1) = D(ii + 1)
                         allpoints(KolT * 4 + 2) = tw1(2)
@@ -881,7 +884,7 @@ guy2:
     ''' </summary>
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         If nP_Str = 0 Then
-            Nach_to = KolT * 4
+            Nach_to = KolT
             otm_N = Val(TextBox2.Text)
 
             If otm_N <> 0 Then
@@ -951,11 +954,11 @@ helya:
         ReDim p_pol(nP_Str * 3 - 1)
         Dim ee As Integer = 0
         Dim kk As Long
-        For kk = Nach_to To KolT
+        For kk = Nach_to To KolT - 1
             p_pol(ee) = allpoints(kk * 4)
             p_pol(ee + 1) = allpoints(kk * 4 + 1)
             p_pol(ee + 2) = allpoints(kk * 4 + 2)
-            ee = ee + 1
+            ee = ee + 3
         Next
         poly3D = ThisDrawing.ModelSpace.AddPolyline(p_pol)
         poly3D.TrueColor = Massivy.Color
@@ -1153,7 +1156,7 @@ helya:
 
 
         For ii = 0 To N_poi
-            ll(ii * 3 - 1) = Z_st(ii) + Val(TextBox5.Text)
+            ll(ii * 3 + 2) = Z_st(ii) + Val(TextBox5.Text)
         Next
 
         For ii = 1 To N_poi
@@ -1195,6 +1198,15 @@ helya:
         If Obj.ObjectName <> "AcDbPolyline" Then GoTo 999
 1:
         optt = Obj.Coordinates
+        If Obj.ObjectName = "AcDbPolyline" Then
+            ' Lightweight polylines give X, Y pairs; spread them into X, Y, Z triples.
+            Dim m2() As Double = optt
+            ReDim optt(0 To (UBound(m2) + 1) \ 2 * 3 - 1)
+            For k As Integer = 0 To UBound(m2) \ 2
+                optt(k * 3) = m2(k * 2)
+                optt(k * 3 + 1) = m2(k * 2 + 1)
+            Next
+        End If
 
         Dim etta As Long
         Dim ei As Object
@@ -1269,8 +1281,8 @@ goya:
     End Sub
 
     ''' <summary>
-    ''' Returns the digits of a picked text as a dot-decimal string. A non-text pick returns "" and
-    ''' any error "-999"; both give a Val of 0 or less and fail a positive lower bound.
+    ''' Returns the digits and minus sign of a picked text as a dot-decimal string. A non-text pick
+    ''' returns "" and any error "-999"; both give a Val of 0 or less and fail a positive lower bound.
     ''' </summary>
     Private Sub ReadChisla_Z(ByRef Rezul As String)
         Rezul = ""
@@ -1299,6 +1311,7 @@ goya:
             If den1 > 47 And den1 < 58 Then Rezul = Rezul + Mid(res1, iuy, 1)
             ' Both separators become a dot, so "12,5" gives "12.5".
             If den1 = 46 Or den1 = 44 Then Rezul = Rezul + "."
+            If den1 = 45 Then Rezul = Rezul + "-"
 
         Next
 
@@ -1332,8 +1345,8 @@ Tovarish:
 
         Dim Obj As Object
         Obj = ThisDrawing.ModelSpace
+        On Error GoTo 1
         ThisDrawing.Utility.GetEntity(Obj, T1, "Укажите грань")
-        Obj.Update()
         If Obj Is Nothing Then
             GoTo 999
         Else
@@ -1402,7 +1415,7 @@ Tovarish:
 
             Stron.Update()
         Next
-        Me.Show()
+1:      Me.Show()
     End Sub
 
     Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click

@@ -7,9 +7,10 @@ Public Class frmtab1
     Dim dobax
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' Any error in this handler jumps to L0, which is the next line, so execution carries on
-        ' from the pick.
-        On Error GoTo L0
+        Dim retried As Boolean
+        ' The first error in this handler resumes at L0, the line before the pick, so the pick is
+        ' asked again; a second one (a second cancel) shows the form again without a point.
+        On Error GoTo L1
 L0:
 981:
 
@@ -33,6 +34,11 @@ L0:
         RadioButton5.Enabled = True
 
         Me.Show()
+        Exit Sub
+L1:
+        If retried Then Me.Show() : Exit Sub
+        retried = True
+        Resume L0
     End Sub
 
     ''' <summary>
@@ -83,15 +89,15 @@ L0:
 
         Dim DATA(99) As String
 
-        If Iw = 1 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\Tryb", OpenMode.Input)
-        If Iw = 2 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\PODOSN.PRO ", OpenMode.Input)
-        If Iw = 3 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\Tryb", OpenMode.Input)
-        If Iw = 4 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\pokr", OpenMode.Input)
-        If Iw = 5 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\prim", OpenMode.Input)
-        If Iw = 6 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\grunt", OpenMode.Input)
+        If Iw = 1 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\Tryb", OpenMode.Append)
+        If Iw = 2 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\PODOSN.PRO ", OpenMode.Append)
+        If Iw = 3 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\Tryb", OpenMode.Append)
+        If Iw = 4 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\pokr", OpenMode.Append)
+        If Iw = 5 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\prim", OpenMode.Append)
+        If Iw = 6 Then FileOpen(nom, Disk & "\san\bas\" & ru & "\tab\grunt", OpenMode.Append)
 
         Stroka = ComboBox1.Text
-        Print(nom, Stroka)
+        PrintLine(nom, Stroka)
 
         FileClose(nom)
 
@@ -167,6 +173,7 @@ L0:
 333:
 
         ComboBox1.Text = " "
+        ComboBox1.Items.Clear()
 
         For i = 1 To 999
 
@@ -239,6 +246,7 @@ L0:
         ' Notes write the whole prim file, one line every 6 units downward, instead of the chosen
         ' item.
         If Iw = 5 Then GoTo 234
+        If ComboBox1.Items.Count = 0 Then Exit Sub
 
 
         A = ComboBox1.SelectedIndex
@@ -252,7 +260,8 @@ L0:
         T1(1) = T1(1) - 3
         Dim HIG = 2.5
         Dpt1 = ThisDrawing.ModelSpace.AddText(T, DATA, 2.5)
-        T = ComboBox1.Text
+        T = ""
+        If A + 1 < ComboBox1.Items.Count Then T = ComboBox1.Items(A + 1)
         ' A leading "#" marks a continuation line: the "#" is dropped and the text goes 3 units
         ' lower.
         If Mid(T, 1, 1) = "#" Then
@@ -261,7 +270,8 @@ L0:
             Dpt1 = ThisDrawing.ModelSpace.AddText(T, DATA, 2.5)
         End If
 
-        T = ComboBox1.Items(A + 2)
+        T = ""
+        If A + 2 < ComboBox1.Items.Count AndAlso Mid(ComboBox1.Items(A + 1), 1, 1) = "#" Then T = ComboBox1.Items(A + 2)
 
         If Mid(T, 1, 1) = "#" Then
             T = Mid(T, 2)

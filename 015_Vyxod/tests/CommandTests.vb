@@ -99,7 +99,36 @@ Public Class CommandTests
         form.ComboBox1.SelectedIndex = 0
         form.Button2.PerformClick()
         form.Close()
-        Assert.Equal({"Футляр стальной d325x8", "L=12.0 м"}, Texts())
+        Assert.Equal({"Футляр стальной d325x8"}, Texts())
+    End Sub
+
+    <Fact>
+    Public Sub TabTextWritesTheContinuationLineOfTheChosenEntryAfterASwitchOfList()
+        NewFolder("tabcont")
+        WriteRoute()
+        RunCommand(App, "TabText")
+        Dim form = OpenForm(Of frmtab1)()
+        Console.SetIn(New StringReader("100,50"))
+        form.Button1.PerformClick()
+        form.RadioButton4.Checked = True
+        form.RadioButton1.Checked = True
+        form.ComboBox1.SelectedIndex = 1
+        form.Button2.PerformClick()
+        form.Close()
+        Assert.Equal({"Труба ПВХ d200 SN8", "L=12.0 м"}, Texts())
+    End Sub
+
+    <Fact>
+    Public Sub TabTextShowsTheFormAgainWhenThePickIsCancelledTwice()
+        NewFolder("tabcancel")
+        WriteRoute()
+        RunCommand(App, "TabText")
+        Dim form = OpenForm(Of frmtab1)()
+        Console.SetIn(New StringReader(""))
+        form.Button1.PerformClick()
+        Assert.True(form.Visible)
+        Assert.False(form.RadioButton1.Enabled)
+        form.Close()
     End Sub
 
     <Fact>

@@ -101,8 +101,24 @@ Public Class CommandTests
         form.ComboBox1.SelectedIndex = 0
         form.Button2.PerformClick()
         form.Close()
-        Assert.Equal({"Футляр стальной d325x8", "L=12.0 м"}, Texts())
+        Assert.Equal({"Футляр стальной d325x8"}, Texts())
         Assert.Equal({102.0, 45.0}, CType(Entities("AcDbText")(0).InsertionPoint, Double()).Take(2).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub TabTextWritesTheContinuationLineOfTheChosenEntryAfterASwitchOfList()
+        NewFolder("tabcont")
+        WriteRoute()
+        RunCommand(Plugin, "TabText")
+        Dim form = OpenForm(Of frmtab1)()
+        Console.SetIn(New StringReader("100,50"))
+        form.Button1.PerformClick()
+        form.RadioButton4.Checked = True
+        form.RadioButton1.Checked = True
+        form.ComboBox1.SelectedIndex = 1
+        form.Button2.PerformClick()
+        form.Close()
+        Assert.Equal({"Труба ПВХ d200 SN8", "L=12.0 м"}, Texts())
     End Sub
 
     <Fact>

@@ -16,9 +16,11 @@ Public Class frmtab1
     Private pod
     Private dobax
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Dim retried As Boolean
         Hide()
-        ' Any error below returns to the prompt, and the form stays hidden meanwhile.
-        On Error GoTo L0
+        ' The first error below returns to the prompt, and the form stays hidden meanwhile; a
+        ' second one (a second cancel) shows the form again without a point.
+        On Error GoTo L1
 L0:
 981:
         Prompt = vbNewLine & "Укажите точку 1   :"
@@ -34,6 +36,11 @@ L0:
         RadioButton4.Enabled = True
         RadioButton5.Enabled = True
         Show()
+        Exit Sub
+L1:
+        If retried Then Show() : Exit Sub
+        retried = True
+        Resume L0
     End Sub
 
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
@@ -162,6 +169,7 @@ L0:
 15:
         'вствка списка файла
         ComboBox1.Text = " "
+        ComboBox1.Items.Clear()
         Dim i3 As Integer
         For i3 = 1 To 999
             If EOF(nom) Then Exit For
@@ -223,6 +231,7 @@ L0:
         If Iw = 5 Then
             GoTo l1
         End If
+        If ComboBox1.Items.Count = 0 Then Exit Sub
         stroka = ComboBox1.SelectedIndex
         ' With nothing selected, the first list item is written.
         If stroka < 0 Then stroka = 0
@@ -234,15 +243,16 @@ L0:
         korzona = 2.5
         text5 = ThisDrawing.ModelSpace.AddText(Stroka1, T5, 2.5)
 
-        Stroka1 = ComboBox1.Text
+        Stroka1 = ""
+        If stroka + 1 < ComboBox1.Items.Count Then Stroka1 = ComboBox1.Items(stroka + 1)
         ' A leading "#" marks a continuation line. It is written 3 units lower without the "#".
         If Mid$(Stroka1, 1, 1) = "#" Then
             Stroka1 = Mid$(Stroka1, 2)
             T5(1) = T5(1) - 3
             text5 = ThisDrawing.ModelSpace.AddText(Stroka1, T5, 2.5)
         End If
-        ' The list must hold an item two past the chosen one.
-        Stroka1 = ComboBox1.Items(stroka + 2)
+        Stroka1 = ""
+        If stroka + 2 < ComboBox1.Items.Count AndAlso Mid$(ComboBox1.Items(stroka + 1), 1, 1) = "#" Then Stroka1 = ComboBox1.Items(stroka + 2)
         If Mid$(Stroka1, 1, 1) = "#" Then
             Stroka1 = Mid$(Stroka1, 2)
             T5(1) = T5(1) - 3

@@ -160,6 +160,7 @@ L0:
             T3(0) = PAB(Nomm2) * 10 + 40
         End If
         ComboBox1.Text = " "
+        ComboBox1.Items.Clear()
 
         ' At most 999 lines are read, and each is cut to 80 characters; the first line becomes the
         ' default text.
@@ -216,6 +217,7 @@ L0:
         RadioButton4.Enabled = False
         RadioButton5.Enabled = False
         If Iw <> 5 Then
+            If ComboBox1.Items.Count = 0 Then Exit Sub
             Dim jj = ComboBox1.SelectedIndex
             If jj < 0 Then jj = 0
             Dim lineText As String = ComboBox1.Items(jj)
@@ -225,7 +227,8 @@ L0:
             T1(1) -= 3    'Уменьшение расстояния по оси y
             Dim thikness As Double = 2.5
             ThisDrawing.ModelSpace.AddText(lineText, ip2, 2.5)
-            lineText = ComboBox1.Text
+            lineText = ""
+            If jj + 1 < ComboBox1.Items.Count Then lineText = ComboBox1.Items(jj + 1)
             ' A leading "#" marks a continuation line; it is stripped and the line is written 3
             ' units lower.
             If Mid(lineText, 1, 1) = "#" Then
@@ -234,7 +237,8 @@ L0:
                 ThisDrawing.ModelSpace.AddText(lineText, ip2, 2.5)
 
             End If
-            lineText = ComboBox1.Items(jj + 2)
+            lineText = ""
+            If jj + 2 < ComboBox1.Items.Count AndAlso Mid(ComboBox1.Items(jj + 1), 1, 1) = "#" Then lineText = ComboBox1.Items(jj + 2)
             If Mid(lineText, 1, 1) = "#" Then
                 lineText = Mid(lineText, 2)
                 ip2(1) = ip2(1) - 3 'Уменьшение расстояния по оси y 

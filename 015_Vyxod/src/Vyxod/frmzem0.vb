@@ -39,7 +39,7 @@ Public Class frmzem0
 
         FileOpen(nom, Nastr.DirR + Nastr.Names + "_OR.txt", OpenMode.Input)
         Do While Not EOF(nom)
-            Input(nom, S1)
+            S1 = LineInput(nom)
             Dim x = Len(S1)
             tw1(0) = ps(0) : tw2(0) = ps(0) : tw3(0) = ps(0)
             tw1(1) = ps(1) : tw2(1) = ps(1) + 3.8 : tw3(1) = ps(1) - 3.8
@@ -94,9 +94,10 @@ Public Class frmzem0
         For i = 1 To Razmer
             HHT(i) = OKT(i)
         Next i
-        ' Tran reads the list's SelectedIndex directly, not tip_gryn. With nothing selected this
-        ' gives 0, and row 0 of dkr is all zeros, so the slope term drops out.
+        ' Tran reads the list's SelectedIndex directly, not tip_gryn. With nothing selected it
+        ' falls back to type 1, since row 0 of dkr is all zeros.
         Tip_gr = ListBox1.SelectedIndex + 1
+        If Tip_gr < 1 Then Tip_gr = 1
         tw1(1) = -304 : tw2(1) = -300 : tw3(1) = -300
         ' Stops at Nz - 1 because every section also reads its end point i + 1.
         For i = 1 To Nz - 1
@@ -226,7 +227,7 @@ m:
                 Stroka = String.Format("{0:n1}", v11) : tw1(0) = 187
                 qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.8)
 
-                Stroka = String.Format("{0:n1}", v12) : tw1(0) = 208
+                Stroka = String.Format("{0:n2}", glp) : tw1(0) = 208
                 qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.8)
                 Stroka = String.Format("{0:n1}", v13) : tw1(0) = 223
                 qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.8)

@@ -39,8 +39,7 @@ Public Class frmzem0
         nom = FreeFile()
         FileOpen(nom, Nastr.DirR + Nastr.Names + "_OR.txt", OpenMode.Input)
         Do Until EOF(nom)
-            ' Input reads one comma-delimited field, not a whole line.
-            Input(nom, text11)
+            text11 = LineInput(nom)
             Dim Dlina As Object = Len(text11)
             tw1(0) = POX(0)
             tw2(0) = POX(0)
@@ -122,9 +121,10 @@ Public Class frmzem0
             ' Depths below are taken relative to HHT, which starts here as a copy of OKT.
             HHT(i) = OKT(i)
         Next i
-        ' With nothing selected, SelectedIndex is -1, so Tip_gr is 0. Every Kt lookup then hits
-        ' row 0, which is never set, and the slope is 0 (vertical walls).
+        ' With nothing selected, SelectedIndex is -1; Tip_gr then falls back to type 1, since row 0
+        ' of Kt is never set.
         Tip_gr = ListBox1.SelectedIndex + 1
+        If Tip_gr < 1 Then Tip_gr = 1
         tw1(1) = -304
 
         tw2(1) = -300
@@ -295,7 +295,7 @@ Public Class frmzem0
                 Stroka = String.Format("{0:n1}", v11)
                 tw1(0) = 187
                 qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.8)
-                Stroka = String.Format("{0:n1}", v12)
+                Stroka = String.Format("{0:n2}", glp)
                 tw1(0) = 208
                 qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.8)
                 Stroka = String.Format("{0:n1}", v13)

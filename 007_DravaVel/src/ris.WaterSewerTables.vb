@@ -9,7 +9,7 @@ Partial Module ris
         ' this one.
         Pas_t = 0
         Dli_t = 0
-        Stroka = Disk + "\san\BAS\rus\BK_2.dwg"
+        Stroka = Disk + "\san\BAS\" + ru + "\BK_2.dwg"
         ' The template's insertion point is the table's top-left corner. All row offsets below are
         ' negative distances down from Верх_Табл.
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
@@ -277,7 +277,7 @@ Partial Module ris
         Pas_t = 0
         Dli_t = 0
 
-        Stroka = Disk + "\san\BAS\rus\BK_7.dwg"
+        Stroka = Disk + "\san\BAS\" + ru + "\BK_7.dwg"
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
 
         For njc = NaCris To Konris
@@ -357,6 +357,7 @@ Partial Module ris
                 otm = Profil.НизТрубыG(i - 1) + (Profil.НизТрубыG(i) - Profil.НизТрубыG(i - 1)) * (tw1(0) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
                 ZapOtmet_piket(otm, z_НизТрубыG)
 88:
+                On Error GoTo -1
             End If
         Next
 99:
@@ -388,9 +389,9 @@ Partial Module ris
             ZapRassto(-80, 20)
 
             ZapPlanOTR(-100)
-            Подпись_Футляра(-5, -100)
+            If njc = Konris Then Подпись_Футляра(-5, -100)
             ZapPlan(-100)
-            ZapUgol(-100)
+            If njc <> Konris Then ZapUgol(-100)
             LinePazm(-60)
             LinePazm(-70)
             LinePazm(-80)

@@ -57,6 +57,7 @@ Partial Module ris
             Otm = НизТрубыG(Ind - 1) + (НизТрубыG(Ind) - НизТрубыG(Ind - 1)) * (tw1(0) * 0.1 - PAB(Ind - 1)) / (PAB(Ind) - PAB(Ind - 1))
             ZapOtmet_piket(Otm, z_НизТрубыG)
 88:
+            On Error GoTo -1
         Next NP
 99:
     End Sub
@@ -112,11 +113,11 @@ Partial Module ris
             ZapPlanOTR(-100)
 
 
-            Подпись_Футляра(-5, -100)
+            If njc = Konris Then Подпись_Футляра(-5, -100)
 
             ZapPlan(-100)
 
-            ZapUgol(-100)
+            If njc <> Konris Then ZapUgol(-100)
 
             LinePazm(-60)
             LinePazm(-70)

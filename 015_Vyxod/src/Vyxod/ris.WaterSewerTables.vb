@@ -62,8 +62,7 @@ Partial Module ris
     Sub ZapTabBK_1(ByVal Razph)
         Razph = 100
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0 : Pas_t = 0 : Dli_t = 0
-        ' This template path always uses the "rus" folder, not ru.
-        Stroka = Disk + "\san\BAS\rus\BK_1.dwg"
+        Stroka = Disk + "\san\BAS\" + ru + "\BK_1.dwg"
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1.0, 1.0, 1.0, 0, 1, 1, 1, 1)
 
         For njc = NaCris To Konris
@@ -92,7 +91,7 @@ Partial Module ris
     Sub ZapTabBK_2(ByVal Razph)
         Razph = 120
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0 : Pas_t = 0 : Dli_t = 0
-        Stroka = Disk + "\san\BAS\rus\BK_2.dwg"
+        Stroka = Disk + "\san\BAS\" + ru + "\BK_2.dwg"
 
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1.0, 1.0, 1.0, 0, 1, 1, 1, 1)
 
@@ -284,7 +283,7 @@ Partial Module ris
     Sub ZapTabBK_7(ByVal Razph)
         Razph = 100
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0 : Pas_t = 0 : Dli_t = 0
-        Stroka = Disk + "\san\BAS\rus\BK_7.dwg"
+        Stroka = Disk + "\san\BAS\" + ru + "\BK_7.dwg"
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1.0, 1.0, 1.0, 0, 1, 1, 1, 1)
 
         For njc = NaCris To Konris

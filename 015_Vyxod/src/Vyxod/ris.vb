@@ -382,7 +382,7 @@ Nast:
         Pas_t = 0
         Dli_t = 0
 
-        Stroka = Disk & "\san\BAS\rus\Wc1.dwg"
+        Stroka = Disk & "\san\BAS\" & ru & "\Wc1.dwg"
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
 
         For i As Integer = NaCris To Konris

@@ -10,7 +10,7 @@ Partial Module ris
         ' Reset so nothing carries over from a previously drawn table.
         Pas_t = 0 : Dli_t = 0
 
-        Stroka = Disk + "\san\BAS\rus\BK_2.dwg"
+        Stroka = Disk + "\san\BAS\" + ru + "\BK_2.dwg"
         ' Inserts the template once, at scale 1 with no rotation, as a 1 by 1 array. Its top-left
         ' corner is at x -5 on Верх_Табл.
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
@@ -317,7 +317,7 @@ Partial Module ris
         Razph = 100
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
-        Stroka = Disk + "\san\BAS\rus\BK_7.dwg"
+        Stroka = Disk + "\san\BAS\" + ru + "\BK_7.dwg"
 
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
 
@@ -403,6 +403,7 @@ l:
                 ZapOtmet_piket(h1, z_НизТрубыG)
 e2:
 88:
+                On Error GoTo -1
             Else
                 ' Entries after the first non-"П" one are never reached.
                 Exit For
@@ -436,9 +437,9 @@ e2:
             ZapDlina(-70, 10)
             ZapRassto(-80, 20)
             ZapPlanOTR(-100)
-            Подпись_Футляра(-5, -100)
+            If njc = Konris Then Подпись_Футляра(-5, -100)
             ZapPlan(-100)
-            ZapUgol(-100)
+            If njc <> Konris Then ZapUgol(-100)
 
             LinePazm(-60)
             LinePazm(-70)

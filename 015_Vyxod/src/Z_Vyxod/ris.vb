@@ -325,7 +325,7 @@ Partial Module ris
         tw1(2) = 0
         Pas_t = 0
         Dli_t = 0
-        Stroka = Disk & "\san\BAS\rus\Wc1.dwg"
+        Stroka = Disk & "\san\BAS\" & ru & "\Wc1.dwg"
 
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
         For a As Integer = NaCris To Konris
@@ -381,7 +381,7 @@ Partial Module ris
         tw1(2) = 0
         Pas_t = 0
         Dli_t = 0
-        Stroka = Disk & "\san\BAS\rus\BK_1.dwg"
+        Stroka = Disk & "\san\BAS\" & ru & "\BK_1.dwg"
 
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
         For a As Integer = NaCris To Konris

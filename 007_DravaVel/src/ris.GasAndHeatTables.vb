@@ -80,8 +80,8 @@ Partial Module ris
                 ZapOtmet(ВерхТрубыG(njc) + _
                           (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, _
                           -60, 20, 0, ox53)
-                ' The left-hand depth takes the previous point's pipe bottom, not this point's.
-                ZapOtmet(HAT(njc) - НизТрубыG(njc - 1) + _
+                ' The left-hand depth is measured to the left-hand pipe bottom written above.
+                ZapOtmet(HAT(njc) - НизТрубыG(njc) - _
                          (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, _
                          -75, 20, 0, ox55)
             End If
@@ -171,9 +171,10 @@ Partial Module ris
                     tw3(1) = -65
                     lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
                     ' This moves the second depth value 3 units right of the tick just drawn at
-                    ' the point's x. The shift stays in tw1(0) for the rest of this pass.
+                    ' the point's x. The shift is taken back out of tw1(0) afterwards.
                     tw1(0) = tw1(0) + 3
                     ZapOtmet1(h(njc) - НизТрубыG(njc), -75, 24, 0, ox55)
+                    tw1(0) = tw1(0) - 3
                 End If
             End If
             ZapDlina(-110, 10)

@@ -269,7 +269,7 @@ Partial Module ris
                 ' and 0.3 add 0.1.
                 ZapOtmet(НизТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -45, 20, 0, ox54)
                 ZapOtmet(ВерхТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -60, 20, 0, ox53)
-                ZapOtmet(HAT(njc) - НизТрубыG(njc - 1) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -75, 20, 0, ox55)
+                ZapOtmet(HAT(njc) - НизТрубыG(njc) - (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -75, 20, 0, ox55)
 
             End If
 
@@ -418,7 +418,7 @@ Partial Module ris
                     tw1(0) = tw1(0) + 3
 
                     ZapOtmet1(h(njc) - НизТрубыG(njc), -75, 24, 0, ox55)
-
+                    tw1(0) = tw1(0) - 3
                 End If
             End If
 

@@ -86,9 +86,8 @@ Partial Module ris
             ' values, e.g. 0.5 before and 0.3 after gives +0.1.
             ZapOtmet(НизТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -45, 20, 0, ox54)
             ZapOtmet(ВерхТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -60, 20, 0, ox53)
-            ' This depth is measured from the current HAT down to the previous point's pipe
-            ' bottom.
-            ZapOtmet(HAT(njc) - НизТрубыG(njc - 1) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -75, 20, 0, ox55)
+            ' The depth is measured to the shifted pipe bottom written above.
+            ZapOtmet(HAT(njc) - НизТрубыG(njc) - (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -75, 20, 0, ox55)
 112:        '
             ' The Zap and Line routines read their X from the shared Tw1, so Tw1(0) is put back on
             ' the point after the shifted transition marks.
@@ -184,6 +183,7 @@ Partial Module ris
                     lineLi = ThisDrawing.ModelSpace.AddLine(Tw2, Tw3)
                     Tw1(0) = Tw1(0) + 3
                     ZapOtmet1(h(njc) - НизТрубыG(njc), -75, 24, 0, ox55)
+                    Tw1(0) = Tw1(0) - 3
                 End If
             End If
             '

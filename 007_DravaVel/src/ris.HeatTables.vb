@@ -277,6 +277,7 @@ Partial Module ris
                 tw1(0) = tw1(0) - 2
                 Stroka = NOMKOL(njc)
                 QText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.8)
+                tw1(0) = tw1(0) + 2
 
 
             End If
@@ -346,6 +347,7 @@ Partial Module ris
                 tw1(1) = -140
                 Stroka = Mid(Pod_pic_tryb(Nse(1), 2), 1, NiziHn - 1)
                 QText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.3)
+                Exit For
 
 
             Else

@@ -279,6 +279,7 @@ Partial Module ris
                     tw1(0) = tw1(0) - 2
                     Stroka = NOMKOL(njc)
                     qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.8)
+                    tw1(0) = tw1(0) + 2
                 End If
             End If
             Call LinePazm(-10)
@@ -333,6 +334,7 @@ Partial Module ris
                 tw1(1) = -140
                 Stroka = Mid(Pod_pic_tryb(Nse(1), 2), 1, i - 1)
                 qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.3)     'конечная
+                Exit For
             Else
             End If
         Next

@@ -284,7 +284,7 @@ Partial Module ris
 
                 Stroka = NOMKOL(njc)
                 qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.8)
-
+                tw1(0) = tw1(0) + 2
             End If
             '---------------
             LinePazm(-10)
@@ -363,7 +363,7 @@ Partial Module ris
                 tw1(1) = -140
                 Stroka = Mid(Pod_pic_tryb(Nse(1), 2), 1, m - 1)
                 qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.3)
-
+                Exit For
             Else
 
             End If

@@ -206,11 +206,14 @@ Partial Module ris
         ' must hold Razmer pairs, or Input hits end of file.
         If Dir(DirR & Names & ".abl") = "" Then GoTo mt11
         FileOpen(1, DirR & Names & ".abl", OpenMode.Input)
-        For ch = 1 To Razmer
-            Input(1, Abris_to(ch))
-            Input(1, Osnov_to(ch))
-        Next ch
-        FileClose(1)
+        Try
+            For ch = 1 To Razmer
+                Input(1, Abris_to(ch))
+                Input(1, Osnov_to(ch))
+            Next ch
+        Finally
+            FileClose(1)
+        End Try
 mt11:
         Razph = 180
         Zsm = 0

@@ -209,11 +209,14 @@ Partial Module ris
         FileOpen(NomF, DirR & Names & ".abl", OpenMode.Input, OpenAccess.Default, OpenShare.Default)
         ' The file must hold two values per point, abris then base, for points 1 to Razmer.
         ' Reading past its end raises an error.
-        For i As Integer = 1 To Razmer
-            Input(1, Abris_to(i))
-            Input(1, Osnov_to(i))
-        Next i
-        FileClose(NomF)
+        Try
+            For i As Integer = 1 To Razmer
+                Input(NomF, Abris_to(i))
+                Input(NomF, Osnov_to(i))
+            Next i
+        Finally
+            FileClose(NomF)
+        End Try
 1:
         Razph = 210
         tw1(0) = -5

@@ -471,10 +471,13 @@ Partial Module ris
             FileOpen(1, DirR + Names + ".abl", OpenMode.Input)
             ' Reads Razmer value pairs into indices 1..Razmer, so the file must hold at least that
             ' many pairs.
-            For nc = 1 To Razmer
-                Input(1, Abris_to(nc)) : Input(1, Osnov_to(nc))
-            Next nc
-            FileClose(1)
+            Try
+                For nc = 1 To Razmer
+                    Input(1, Abris_to(nc)) : Input(1, Osnov_to(nc))
+                Next nc
+            Finally
+                FileClose(1)
+            End Try
 
         End If
 

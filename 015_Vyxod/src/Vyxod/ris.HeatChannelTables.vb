@@ -200,11 +200,14 @@ Partial Module ris
 		If Dir(DirR & Names & ".abl", FileAttribute.Normal) <> "" Then
 			ss = FreeFile()
 			FileOpen(CInt(ss), DirR & Names & ".abl", OpenMode.Input)
-			For i As Integer = 1 To Razmer
-				Input(1, Abris_to(i))
-				Input(1, Osnov_to(i))
-			Next i
-			FileClose(CInt(ss))
+			Try
+				For i As Integer = 1 To Razmer
+					Input(CInt(ss), Abris_to(i))
+					Input(CInt(ss), Osnov_to(i))
+				Next i
+			Finally
+				FileClose(CInt(ss))
+			End Try
 		End If
 		
 		Razph = 210
@@ -303,11 +306,14 @@ Partial Module ris
 		If Dir(DirR & Names & ".abl", FileAttribute.Normal) <> "" Then
 			ss = FreeFile()
 			FileOpen(CInt(ss), DirR & Names & ".abl", OpenMode.Input)
-			For i As Integer = 1 To Razmer
-				Input(1, Abris_to(i))
-				Input(1, Osnov_to(i))
-			Next i
-			FileClose(CInt(ss))
+			Try
+				For i As Integer = 1 To Razmer
+					Input(CInt(ss), Abris_to(i))
+					Input(CInt(ss), Osnov_to(i))
+				Next i
+			Finally
+				FileClose(CInt(ss))
+			End Try
 		End If
 		
 		Razph = -260

@@ -224,11 +224,14 @@ Partial Module ris
         ' pairs, note then base, for entries 1 to Razmer, on file number 1.
         If Dir(DirR & Names & ".abl") <> "" Then
             FileOpen(1, DirR & Names & ".abl", OpenMode.Input)
-            For li As Integer = 1 To Razmer
-                Input(1, Abris_to(li))
-                Input(1, Osnov_to(li))
-            Next li
-            FileClose(1)
+            Try
+                For li As Integer = 1 To Razmer
+                    Input(1, Abris_to(li))
+                    Input(1, Osnov_to(li))
+                Next li
+            Finally
+                FileClose(1)
+            End Try
         End If
         '
         ThisDrawing.Regen(ZWCAD.ZcRegenType.zcActiveViewport)

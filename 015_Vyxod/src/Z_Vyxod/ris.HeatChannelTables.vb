@@ -180,11 +180,14 @@ Partial Module ris
             Dim filenumber
             filenumber = FreeFile()
             FileOpen(filenumber, Nastr.DirR & Nastr.Names & ".abl", OpenMode.Input)
-            For j = 1 To Razmer
-                Input(1, Abris_to(j))
-                Input(1, Osnov_to(j))
-            Next j
-            FileClose(filenumber)
+            Try
+                For j = 1 To Razmer
+                    Input(filenumber, Abris_to(j))
+                    Input(filenumber, Osnov_to(j))
+                Next j
+            Finally
+                FileClose(filenumber)
+            End Try
         End If
 
 

@@ -11,11 +11,14 @@ Partial Module ris
         If Dir$(Nastr.DirR & Nastr.Names & ".abl") = "" Then GoTo пятчс
         Dim nF1 = FreeFile()
         FileOpen(nF1, Nastr.DirR & Nastr.Names & ".abl", OpenMode.Input)
-        For i = 1 To Massivy.Razmer
-            Input(1, Massivy.Abris_to(i))
-            Input(1, Massivy.Osnov_to(i))
-        Next i
-        FileClose(nF1)
+        Try
+            For i = 1 To Massivy.Razmer
+                Input(nF1, Massivy.Abris_to(i))
+                Input(nF1, Massivy.Osnov_to(i))
+            Next i
+        Finally
+            FileClose(nF1)
+        End Try
 пятчс:
         Razph = -260
         Massivy.tw1(0) = -5.0
@@ -252,7 +255,7 @@ breakkk:
             ZapOtmet(d - 0.1, -45.0, 20.0, 0.0, 2)      'Отметка колодца
             If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(d - h(njc), -75.0, 20.0, 0.0, 2)
             If Math.Abs(HAT(njc) - h(njc)) < 0.1 Then LinePazm(-75)
-            ZapNomToch(-90, 20)
+            ZapNomToch(-105, 20)
             ZapDlina(-90, 15)
             If njc = Konris Then GoTo breakkk
             LinePazm(-90)

@@ -221,9 +221,7 @@ Namespace Vyxod
                 End If
                 If Abs(HAT(njc) - h(njc)) < 0.1 Then LinePazm(-75)
 
-                ZapNomToch(-90, 20) 'Çàïèñü íîìåðà òî÷êè íà  ïåðåëîìàõ ãîðèçîíò.ïðîôèëÿ (+ãëóá.)
-                ' In this layout the number and the length share the -90 row, with different
-                ' height offsets.
+                ZapNomToch(-105, 20) 'Çàïèñü íîìåðà òî÷êè íà  ïåðåëîìàõ ãîðèçîíò.ïðîôèëÿ (+ãëóá.)
                 ZapDlina(-90, 15) 'Çàïèñü äëèíû ðàñ÷.ó÷àñòêà íà ïåðåëîìàõ ãîðèçîíò.ïðîôèëÿ (+ãëóá.) 
                 If njc = Konris Then GoTo 1
 

@@ -25,14 +25,17 @@ Partial Module ris
         FileOpen(FF, DirR & Names & ".abl", OpenMode.Input)
         ' Each point takes two fields in order, the Abris note and then the Osnov note. A file
         ' with fewer than 2 * Razmer fields makes Input fail at end of file.
-        For i As Integer = 1 To Razmer
+        Try
+            For i As Integer = 1 To Razmer
 
-            Input(1, Abris_to(i))
-            Input(1, Osnov_to(i))
+                Input(FF, Abris_to(i))
+                Input(FF, Osnov_to(i))
 
 
-        Next
-        FileClose(FF)
+            Next
+        Finally
+            FileClose(FF)
+        End Try
 
 1:      Razph = -260 ' (Konris - Naач) * 11
 
@@ -390,7 +393,7 @@ Partial Module ris
             If Math.Abs(HAT(njc) - h(njc)) < 0.1 Then Call LinePazm(-75)
 
 
-            ZapNomToch(-90, 20) ' Номер точки поворота
+            ZapNomToch(-105, 20) ' Номер точки поворота
             ZapDlina(-90, 15) ' Длина участка (по оси футляра)
 
             If njc = Konris Then GoTo 500

@@ -61,12 +61,12 @@ Partial Module ris
         tw1(1) = Верх_Табл + Y_kor + 10
         tw5(0) = tw1(0)
         tw5(1) = tw1(1) + 2
-        Stroka = "X=" + String.Format("{0:n2}", Vel_Ot)
+        Stroka = "X=" + String.Format("{0:f2}", Vel_Ot)
         Zap_Toc()
         qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5)
         qText.Rotate(tw5, 1.570796326794895)
         tw5(0) = tw5(0) + 2.7
-        Stroka = "Y=" + String.Format("{0:n2}", Vel_cka)
+        Stroka = "Y=" + String.Format("{0:f2}", Vel_cka)
         Zap_Toc()
         qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5)
         qText.Rotate(tw5, 1.570796326794895)
@@ -174,7 +174,7 @@ ek:     If Bv <> "7" Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1
         If Mid(Names, 1, 1) = "W" Then tw5(1) = tw1(1) + 15
         qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2)
         Exit Sub    'не выдел площадки и ном пл
-2:      If No(No_i) = 2001 Then GoTo 1
+2:      If No(njc) = 2001 Then GoTo 1
 
         Stroka = PodPlan(No_i)
         If Stroka = "Nol" Or Stroka = "" Then Exit Sub

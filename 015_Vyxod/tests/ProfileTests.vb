@@ -28,6 +28,17 @@ Public Class ProfileTests
     End Sub
 
     <Fact>
+    Public Sub ВычислитьErasesALoneEntityAndDeletesItsSelectionSet()
+        NewFolder("clear")
+        WriteRoute()
+        Dim d = CadHost.Drawing.Activate(New CadHost.Drawing())
+        d.ModelSpace.AddText("old", New Double() {0, 0, 0}, 2)
+        Answering(Sub() Profil.Вычислить(), DialogResult.Yes)
+        Assert.Equal(0, d.ModelSpace.Count)
+        Assert.Equal(0, d.SelectionSets.Count)
+    End Sub
+
+    <Fact>
     Public Sub НарисоватьDrawsTheSheetFromTheRoute()
         Dim dir = NewFolder("draw")
         WriteRoute()
@@ -82,5 +93,14 @@ Public Class ProfileTests
         File.WriteAllText(dir & "Podprf.pro", "1," & kv & ",1P,1,1,1, 1, 1" & vbCrLf & " 2.5, 8, 1" & vbCrLf)
         ChertProf()
         Assert.Contains("AcDbMInsertBlock name=" & template, Sheet(dir & "K1"))
+    End Sub
+
+    <Fact>
+    Public Sub ChertProfWritesThePointCoordinatesWithoutGroupSeparators()
+        Dim dir = NewFolder("coords")
+        WriteRoute()
+        File.WriteAllText(dir & "Podprf.pro", "1, 5,1P,1,1,1, 1, 1" & vbCrLf & " 2.5, 8, 1" & vbCrLf)
+        ChertProf()
+        Assert.Contains("AcDbText text=X=1040,00", Sheet(dir & "K1"))
     End Sub
 End Class

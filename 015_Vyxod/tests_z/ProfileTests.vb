@@ -31,6 +31,17 @@ Public Class ProfileTests
         Assert.Contains("AcDbMInsertBlock name=BK_1", Sheet(dir & "K1"))
     End Sub
 
+    <Fact>
+    Public Sub ВычислитьErasesALoneEntityAndDeletesItsSelectionSet()
+        NewFolder("clear")
+        WriteRoute()
+        Dim d = CadHost.Drawing.Activate(New CadHost.Drawing())
+        d.ModelSpace.AddText("old", New Double() {0, 0, 0}, 2)
+        Answering(Sub() Profil.Вычислить(), DialogResult.Yes)
+        Assert.Equal(0, d.ModelSpace.Count)
+        Assert.Equal(0, d.SelectionSets.Count)
+    End Sub
+
     ''' <summary>What CProf (and Нарисовать) run after the key check.</summary>
     <Fact>
     Public Sub CProfReadsTheRouteAndDrawsTheSheet()
@@ -48,6 +59,19 @@ Public Class ProfileTests
         Assert.Contains("AcDbText text=4", drawn)
         ' a well is a number from 1001: the first point (10) is none
         Assert.Equal(3, drawn.Count(Function(l) l = "AcDbMInsertBlock name=KolodS1"))
+    End Sub
+
+    <Fact>
+    Public Sub ChertProfWritesThePointCoordinatesWithoutGroupSeparators()
+        Dim dir = NewFolder("coords")
+        WriteRoute()
+        File.WriteAllText(dir & "Podprf.pro", "1, 5,1P,1,1,1, 1, 1" & vbCrLf & " 2.5, 8, 1" & vbCrLf)
+        read12()
+        CadHost.Drawing.OpenFile(dir & "Zaldatra.dwg")
+        Load_Surface()
+        Sloi_Active(Names & "_prof")
+        ChertProf()
+        Assert.Contains("AcDbText text=X=1040,00", Sheet(dir & "K1"))
     End Sub
 
     ''' <summary>The ground model (Black.pnt/.fac: two faces) gives the level inside its last face too.</summary>

@@ -203,13 +203,13 @@ l0:
         tw5(0) = tw1(0)
         tw5(1) = tw1(1) + 2
 
-        Stroka = "X=" & String.Format("{0:n2}", Vel_Ot)
+        Stroka = "X=" & String.Format("{0:f2}", Vel_Ot)
         Zap_Toc()
         qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5)
         qText.Rotate(tw5, 4.71238898038469 / 3)
         tw5(0) = tw5(0) + 2.7
 
-        Stroka = "Y=" & String.Format("{0:n2}", Vel_cka)
+        Stroka = "Y=" & String.Format("{0:f2}", Vel_cka)
         Zap_Toc()
         qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5)
         qText.Rotate(tw5, 4.71238898038469 / 3)

@@ -82,7 +82,7 @@ Partial Module ris
         GoTo 999
 
         ' Подпись между элементами
-9001:   If No(No_i) = 2001 Then GoTo 999
+9001:   If No(njc) = 2001 Then GoTo 999
         Stroka = PodPlan(No_i)
         If Stroka = "Nol" Or Stroka = "" Then GoTo 999
         tw1(1) = Верх_Табл + Y_kor

@@ -296,13 +296,13 @@ m1:
     Sub Koord_pl(ByVal Vel_Ot, ByVal Vel_cka, ByVal Y_kor)
         tw1(1) = Верх_Табл + Y_kor + 10
         tw5(0) = tw1(0) : tw5(1) = tw1(1) + 2
-        Stroka = "X=" & String.Format("{0:n2}", Vel_Ot)
+        Stroka = "X=" & String.Format("{0:f2}", Vel_Ot)
         Call Zap_Toc()
         qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5)
         qText.Rotate(tw5, 1.570796326794895)
         ' The Y label goes 2.7 to the right of X so the two rotated lines stand side by side.
         tw5(0) = tw5(0) + 2.7
-        Stroka = "Y=" & String.Format("{0:n2}", Vel_cka)
+        Stroka = "Y=" & String.Format("{0:f2}", Vel_cka)
         Call Zap_Toc()
         qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5)
         qText.Rotate(tw5, 1.570796326794895)

@@ -126,7 +126,7 @@ L1:
         GoTo 999
 
 
-9001:       If No(No_i) = 2001 Then
+9001:       If No(njc) = 2001 Then
         Else
             Stroka = PodPlan(No_i)
             If Stroka = "Nol" Or Stroka = "" Then GoTo 999

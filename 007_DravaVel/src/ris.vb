@@ -108,7 +108,6 @@ k1:
             ZapPlan(-155)
 
             ZapNomToch(-165, 20)
-            ZapOtmet(h(njc), -30, 20, Cka_H(njc), ox22)
         Next jj
         Подпись_Футляра(-5, -155)
         Подпись_трубы(-5, 117.3)
@@ -278,7 +277,7 @@ m3:
 
     End Sub
 
-    Sub RAC(ByVal D, ByVal YY, ByVal QP, ByVal v)
+    Sub RAC(ByVal D, ByVal YY, ByRef QP, ByRef v)
         Dim ha, lh, AK, PSI, VU, LU
         Dim ABSYY = Math.Abs(YY)
         ' Evaluates the flow and velocity at a fixed filling of 0.95. lh holds mu here.
@@ -314,7 +313,7 @@ m3:
         Massivy.tw1(2) = 0
         Pas_t = 0
         Dli_t = 0
-        Stroka = Nastr.Disk + "\san\BAS\rus\Wc1.dwg"
+        Stroka = Nastr.Disk + "\san\BAS\" + Nastr.ru + "\Wc1.dwg"
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1#, 1#, 1#, 0#, 1, 1, 1, 1)
         For jj = NaCris To Konris
             njc = jj
@@ -371,7 +370,7 @@ m3:
         Pas_t = 0
         Dli_t = 0
 
-        Stroka = Nastr.Disk + "\san\BAS\rus\BK_1.dwg"
+        Stroka = Nastr.Disk + "\san\BAS\" + Nastr.ru + "\BK_1.dwg"
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1#, 1#, 1#, 0#, 1, 1, 1, 1)
 
         For jj = NaCris To Konris

@@ -151,7 +151,6 @@ Nast:
             ZapPlan(-155)
 
             ZapNomToch(-165, 20)
-            ZapOtmet(h(njc), -30, 20, Cka_H(njc), ox22)
 
         Next i
 
@@ -340,7 +339,7 @@ Nast:
         DWY = Diam
 
     End Sub
-    Sub RAC(D, YY, QP, v)
+    Sub RAC(D, YY, ByRef QP, ByRef v)
         Dim F1
         F1 = Abs(YY)
         Dim AL

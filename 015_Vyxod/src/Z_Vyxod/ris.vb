@@ -131,8 +131,6 @@ Partial Module ris
 
             ZapNomToch(-165, 20)
 
-            ZapOtmet(h(njc), -30, 20, Cka_H(njc), ox22)
-
 
         Next
 
@@ -280,7 +278,7 @@ Partial Module ris
         Next i
         DWY = c1
     End Sub
-    Public Sub RAC(ByVal D, ByVal YY, ByVal QP, ByVal v)
+    Public Sub RAC(ByVal D, ByVal YY, ByRef QP, ByRef v)
         'Расчёт по текущей глубине и диаметру
         Dim Zz3, Zz1, Harak, aaa As Object
         Harak = Abs(YY)

@@ -52,8 +52,8 @@ Public Class MainCommands
     Public Sub RunProfileTool()
         Nastr.Disk = GetSetting("ZaldaTra", "Startup", "Disk", "")
         Nastr.Names = GetSetting("ZaldaTra", "Startup", "Names", "")
-        ' Shell starts each tool with this folder as its working directory.
-        ChDir(Nastr.Disk)
+        ' When set, Shell starts each tool with this folder as its working directory.
+        If Nastr.Disk <> "" Then ChDir(Nastr.Disk)
         ' Only the first character of Names selects the tool, and the match is case-sensitive. An
         ' empty Names or any other letter launches nothing.
         If Mid(Nastr.Names, 1, 1) = "B" Then

@@ -56,8 +56,8 @@ Public Class Class1
         Nastr.Disk = GetSetting("ZaldaTra", "Startup", "Disk", "")
         Nastr.Names = GetSetting("ZaldaTra", "Startup", "Names", "")
         ' The started program inherits this current directory, so the change must come before
-        ' Shell.
-        ChDir(Nastr.Disk)
+        ' Shell. An unset Disk leaves the directory as it is.
+        If Nastr.Disk <> "" Then ChDir(Nastr.Disk)
         ' Only the first letter of Names chooses the profile program: B, K, G and T each start one
         ' program, and any other letter or an empty setting starts nothing.
         If Mid(Nastr.Names, 1, 1) = "B" Then

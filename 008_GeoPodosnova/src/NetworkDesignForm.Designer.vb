@@ -146,7 +146,7 @@ Partial Class NetworkDesignForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(339, 212)
+        Me.ClientSize = New System.Drawing.Size(440, 230)
         Me.Controls.Add(Me.Button3)
         Me.Controls.Add(Me.DataGridView1)
         Me.Controls.Add(Me.Label2)
@@ -155,7 +155,7 @@ Partial Class NetworkDesignForm
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.ListBox2)
         Me.Controls.Add(Me.ListBox1)
-        Me.MaximumSize = New System.Drawing.Size(355, 250)
+        Me.MaximumSize = New System.Drawing.Size(456, 268)
         Me.Name = "NetworkDesignForm"
         Me.Text = "NetworkDesignForm"
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).EndInit()

@@ -35,6 +35,7 @@ Public Class NetworkDesignForm
         ' adjacent network is chosen.
         If Val(zap_ras_to) < 0.1 Then
             MsgBox("Укажите тип проектируемой сети,горизонтальный размер,смежную сеть", MsgBoxStyle.Critical, "ИНЖКАД")
+            Show()
         Else
             Srzd_lin = Val(zap_ras_to)
             If ListBox2.Text <> Nothing Then
@@ -43,12 +44,17 @@ Public Class NetworkDesignForm
                 Srzd_lin = ListBox2.Text * 0.0005
                 Srzd_lin = Val(Srzd_lin) + Val(zap_ras_to)
             End If
-            Prompt = vbCrLf & "Укажите точку  1  "
-            T1 = ThisDrawing.Utility.GetPoint(, Prompt)
+            Try
+                Prompt = vbCrLf & "Укажите точку  1  "
+                T1 = ThisDrawing.Utility.GetPoint(, Prompt)
 
-            Prompt = vbCrLf & "Укажите точку  2 "
+                Prompt = vbCrLf & "Укажите точку  2 "
 
-            T2 = ThisDrawing.Utility.GetPoint(T1, Prompt)
+                T2 = ThisDrawing.Utility.GetPoint(T1, Prompt)
+            Catch
+                Show()
+                Exit Sub
+            End Try
             Dim Points(0 To 5) As Double
             Points(0) = T1(0)
             Points(1) = T1(1)
@@ -84,6 +90,7 @@ L0:
 
     Private Sub ListBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox1.SelectedIndexChanged
         DataGridView1.Rows.Clear()
+        zap_ras_to = 0
         Dim C, D, E_name, I As String
         Dim J As Integer
         Dim L
@@ -96,6 +103,7 @@ L0:
 
         On Error Resume Next
         FileOpen(1, Disk + "\san\BAS\" + ru + "\NormativTxt\СНИП.txt", OpenMode.Input)
+        If Err.Number <> 0 Then MsgBox(Err.Description, MsgBoxStyle.Critical, "ИНЖКАД") : Exit Sub
         ' The first line holds a header count. The loop below skips count + 2 lines, so a count of
         ' 3 skips 5.
         L = LineInput(1) + 1
@@ -144,6 +152,7 @@ L0:
 
     Private Sub DataGridView1_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
         Dim N_pr = e.RowIndex
+        If N_pr < 0 Then Exit Sub
 
         ' A non-numeric distance cell gives 0, which the drawing step then rejects.
         zap_ras_to = Val(DataGridView1.Rows(N_pr).Cells(3).Value)

@@ -32,12 +32,13 @@ Public Class frmZapzon0
 
        Me.Hide()
 
-        ' Zero, blank or non-numeric clearances fall below 0.1 and stop here; the jump also skips
-        ' Me.Show() below.
+        ' Zero, blank or non-numeric clearances fall below 0.1 and stop here, with the form shown
+        ' again.
         If Val(zap_ras_to) < 0.1 Then
             
 
             MsgBox("Укажите тип проектируемой сети,горизонтальный размер,смежную сеть", vbCritical, "ИНЖКАД")
+            Me.Show()
             GoTo L1
         End If
 
@@ -53,10 +54,15 @@ Public Class frmZapzon0
             wid = Val(wid) + Val(zap_ras_to)
         End If
 
-        Prompt = vbCrLf & "Укажите точку  1  "
-        T1 = ThisDrawing.Utility.GetPoint(, Prompt)
-        Prompt = vbCrLf & "Укажите точку  2 "
-        T2 = ThisDrawing.Utility.GetPoint(T1, Prompt)
+        Try
+            Prompt = vbCrLf & "Укажите точку  1  "
+            T1 = ThisDrawing.Utility.GetPoint(, Prompt)
+            Prompt = vbCrLf & "Укажите точку  2 "
+            T2 = ThisDrawing.Utility.GetPoint(T1, Prompt)
+        Catch
+            Me.Show()
+            Exit Sub
+        End Try
 
         ' Two vertices of three coordinates each, with Z forced to 0.
         one(0) = T1(0)
@@ -93,8 +99,10 @@ L0:
         Dim text1 As String
         text1 = ListBox1.Text
         DataGridView1.Rows.Clear()
+        zap_ras_to = 0
         On Error Resume Next
         FileOpen(1, Disk & "\san\BAS\" & ru & "\NormativTxt\СНИП.txt", OpenMode.Input)
+        If Err.Number <> 0 Then MsgBox(Err.Description, vbCritical, "ИНЖКАД") : Exit Sub
         ' The first line holds a count N; N+2 following lines are skipped, e.g. 3 skips five.
         For i = 0 To LineInput(1) + 1
             Stroka = LineInput(1)
@@ -142,6 +150,7 @@ L0:
 
     Private Sub DataGridView1_CellContentClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
         Dim row As Integer = e.RowIndex
+        If row < 0 Then Exit Sub
         ' Val gives 0 for an empty or non-numeric cell, which Button1 rejects.
         zap_ras_to = Val(DataGridView1.Rows(row).Cells(3).Value)
     End Sub

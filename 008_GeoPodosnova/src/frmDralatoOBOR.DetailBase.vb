@@ -30,7 +30,7 @@ Partial Public Class frmDralatoOBOR
         Disk = GetSetting("ZaldaTra", "Startup", "Disk", "")
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         Names = GetSetting("ZaldaTra", "Startup", "Names", "")
-        Kolod = GetSetting("ZaldaTra", "Startup", "Disk", "")
+        Kolod = GetSetting("ZaldaTra", "Startup", "Kolod", "")
         _rus = GetSetting("ZaldaTra", "Startup", "Rus", "")
         Dim i As Object
         kn = FreeFile()

@@ -33,7 +33,7 @@ Partial Public Class frmDralatoOBOR
         Disk = GetSetting("ZaldaTra", "Startup", "Disk", "")
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         Names = GetSetting("ZaldaTra", "Startup", "Names", "")
-        Kolod = GetSetting("ZaldaTra", "Startup", "Disk", "")
+        Kolod = GetSetting("ZaldaTra", "Startup", "Kolod", "")
         ru = GetSetting("ZaldaTra", "Startup", "Rus", "")
 
 

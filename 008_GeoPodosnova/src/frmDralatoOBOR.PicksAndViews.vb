@@ -183,15 +183,15 @@ Partial Public Class frmDralatoOBOR
         End If
         If ViewMode = "_front " Then
 
-            TextBox16.Text = T1(0)
-            TextBox18.Text = T1(1)
-            TextBox17.Text = T1(2)
+            TextBox16.Text = T2(0)
+            TextBox18.Text = T2(1)
+            TextBox17.Text = T2(2)
         End If
         If ViewMode = "_left " Then
 
-            TextBox17.Text = T1(0)
-            TextBox18.Text = T1(1)
-            TextBox16.Text = T1(2)
+            TextBox17.Text = T2(0)
+            TextBox18.Text = T2(1)
+            TextBox16.Text = T2(2)
         End If
 
         ' Unit direction from the picked start to the second point: each component of T2 - T1 is
@@ -244,14 +244,14 @@ Partial Public Class frmDralatoOBOR
             TextBox25.Text = T1(2)
         End If
         If ViewMode = "_front " Then
-            TextBox23.Text = T1(0)
-            TextBox25.Text = T1(1)
-            TextBox24.Text = T1(2)
+            TextBox23.Text = T2(0)
+            TextBox25.Text = T2(1)
+            TextBox24.Text = T2(2)
         End If
         If ViewMode = "_left " Then
-            TextBox24.Text = T1(0)
-            TextBox25.Text = T1(1)
-            TextBox23.Text = T1(2)
+            TextBox24.Text = T2(0)
+            TextBox25.Text = T2(1)
+            TextBox23.Text = T2(2)
         End If
         Me.Show()
     End Sub

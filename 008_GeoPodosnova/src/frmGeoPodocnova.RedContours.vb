@@ -92,9 +92,11 @@ Vixod:
         Dim ID
         ID = ""
         Dim M1 As Double(), M2
+        On Error GoTo 15
         Me.Hide()
         El = ThisDrawing
         ThisDrawing.Utility.GetEntity(El, ID, " Укажите красную горизонталь")
+        On Error GoTo 0
         ' Only polylines are converted; any other entity just brings the form back.
         P = InStr(El.ObjectName, "polyline")
         If P = 0 Then

@@ -233,10 +233,12 @@ m:      Me.Show()
 
 
         pts = ""
+        On Error GoTo 15
         Me.Hide()
 
         El = Me.ThisDrawing
         ThisDrawing.Utility.GetEntity(El, pts, " Укажите красную горизонталь")
+        On Error GoTo 0
 
 
         ' Entity names containing either "polyline" or "Polyline" are accepted.
@@ -280,6 +282,7 @@ m:      Me.Show()
             End If
         End If
 
+15:
         Me.Show()
         StartPosition = FormStartPosition.WindowsDefaultBounds
     End Sub

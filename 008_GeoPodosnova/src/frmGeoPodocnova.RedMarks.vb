@@ -64,6 +64,7 @@ Partial Public Class frmGeoPodocnova
 NoPoint:
             Err.Clear()
         Next
+        On Error GoTo 0
 
         ' Сравнение точек, являющихся очень близкими и удаление дубликатов
         For i = 0 To m - 1
@@ -86,7 +87,7 @@ NoPoint:
         For i = 0 To m - 1
             ' This count must use the same test as the write loop, so that the kr header matches
             ' the number of rows written.
-            If (allpoints(i * 4) + allpoints(i * 4 + 1)) = 0 Then Continue For
+            If (Abs(allpoints(i * 4)) + Abs(allpoints(i * 4 + 1))) = 0 Then Continue For
             kr = kr + 1
 9999:
         Next
@@ -104,7 +105,7 @@ NoPoint:
         ' shown in the message.
         kr = 0
         For i = 0 To m - 1
-            If (allpoints(i * 4) + allpoints(i * 4 + 1)) = 0 Then Continue For
+            If (Abs(allpoints(i * 4)) + Abs(allpoints(i * 4 + 1))) = 0 Then Continue For
             Print(4, kr, allpoints(i * 4), allpoints(i * 4 + 1), allpoints(i * 4 + 2), vbNewLine)
             Print(5, kr, allpoints(i * 4), allpoints(i * 4 + 1), vbNewLine)
             tw1(0) = allpoints(i * 4)
@@ -212,7 +213,6 @@ NoPoint:
             End If
         Next
 
-        MyBase.Finalize()
         ' The device handle is closed before the form closes.
         Result = ACloseDevice3(_deviceHandle)
         Close()

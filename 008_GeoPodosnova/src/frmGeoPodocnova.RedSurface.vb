@@ -22,7 +22,7 @@ Partial Public Class frmGeoPodocnova
 
     Private Sub Button27_Click(sender As Object, e As EventArgs) Handles Button27.Click
         Me.Hide()
-        On Error Resume Next
+        On Error GoTo 1
         Sloi_Active("KrasnyeOtmetki")
         Prompt = vbCrLf & "Укажите точку на грание." & 1 & "|"
         T2 = ThisDrawing.Utility.GetPoint(, Prompt)
@@ -179,13 +179,16 @@ Partial Public Class frmGeoPodocnova
             Input(6, Mtz)
             allpoints(i * 4 + 2) = Val(Mtz)
         Loop
-99:     FaceCount = i
+99:     FaceCount = i + 1
         MsgBox(Str(i))
         FileClose(6)
+        For i = 0 To FaceCount - 1
+            If allpoints(i * 4) + allpoints(i * 4 + 1) <> 0 Then Nomer = Nomer + 1
+        Next
         FileOpen(5, Nastr.FolderWork & "\Final.node", OpenMode.Output)
         Print(5, Nomer, 2, 0, 0, vbCrLf)
         FileOpen(4, Nastr.DirR & "Red.pnt", OpenMode.Output)
-        Print(4, Nomer, vbCrLf)
+        Print(4, Nomer - 1, vbCrLf)
         Nomer = 0
         For i = 0 To FaceCount - 1
             ' Points whose x + y is 0 are skipped, and Nomer numbers only the points written.

@@ -6,9 +6,14 @@ Partial Public Class frmGeoPodocnova
 
     Private Sub Button38_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button38.Click
         ' The form is hidden so the user can pick in the drawing. GetPoint blocks until a point is
-        ' given, and Me.Show below brings the form back.
+        ' given, and Me.Show brings the form back, also when the prompt is cancelled.
         Me.Hide()
-        T1 = ThisDrawing.Utility.GetPoint(, "Укажите точку")
+        Try
+            T1 = ThisDrawing.Utility.GetPoint(, "Укажите точку")
+        Catch ex As System.Exception
+            Me.Show()
+            Exit Sub
+        End Try
         ' The code texts below are created on this layer. The headers switch to layer "0" later.
         Sloi_Active("ЛинХарУчастков")
         ' устанавливаем новый цвет
@@ -132,7 +137,7 @@ Partial Public Class frmGeoPodocnova
         vText = ThisDrawing.ModelSpace.AddText("Дор.Нагрузка", tw2, 2)
 
         tw2(0) = T1(0) + 45
-        tw2(0) = T1(0) + 40
+        tw2(0) = T1(0) + 45
         vText = ThisDrawing.ModelSpace.AddText("Условия", tw2, 2)
 
         ' The regen makes the new texts show before the form reappears.

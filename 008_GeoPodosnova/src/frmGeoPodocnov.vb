@@ -144,9 +144,9 @@ as3:
 
             Kol_v_n = 0
             For i = 0 To KolT - 1
-                ' Zeroed x and y are the removal mark. Every later pass tests x + y = 0 the same
+                ' Zeroed x and y are the removal mark. Every later pass tests |x| + |y| = 0 the same
                 ' way, so the count here matches the lines written below.
-                If allpoints(i * 4) + allpoints(i * 4 + 1) = 0 Then GoTo 9999
+                If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) = 0 Then GoTo 9999
                 Kol_v_n = Kol_v_n + 1
 9999:
             Next
@@ -157,7 +157,7 @@ as3:
             Print(5, Kol_v_n, 2, 0, 0, vbCrLf)
             Kol_v_n = 0
             For i = 0 To KolT - 1
-                If allpoints(i * 4) + allpoints(i * 4 + 1) <> 0 Then
+                If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) <> 0 Then
                     ' Nodes are numbered from 0 without gaps, in the same order and with the same
                     ' filter as Black.pnt, so index n in either file names the same point.
                     ' Black.pnt adds the elevation.
@@ -172,7 +172,7 @@ as3:
             Print(4, Kol_v_n, vbCrLf)
             Kol_v_n = 0
             For i = 0 To KolT - 1
-                If allpoints(i * 4) + allpoints(i * 4 + 1) <> 0 Then
+                If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) <> 0 Then
                     Print(4, Kol_v_n, allpoints(i * 4), allpoints(i * 4 + 1), allpoints(i * 4 + 2), vbCrLf)
                     Kol_v_n = Kol_v_n + 1
                 End If
@@ -351,7 +351,7 @@ as3:
 
             Else
 
-                For i = 0 To index_max - 3 Step 3
+                For i = 0 To index_max - 2 Step 3
 
                     tw1(0) = xx1(i)
                     tw1(1) = xx1(i + 1)
@@ -907,7 +907,7 @@ as3:
         J1 = 0
 
         For i = 0 To kk2 - 1
-            If allpoints(i * 4) + allpoints(i * 4 + 1) = 0 Then GoTo 9999
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) = 0 Then GoTo 9999
             J1 = J1 + 1
 9999:
         Next
@@ -927,7 +927,7 @@ as3:
         Print(4, J1, vbCrLf)
         J1 = 0
         For i = 0 To kk2 - 1
-            If allpoints(i * 4) + allpoints(i * 4 + 1) <> 0 Then
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) <> 0 Then
 
                 Print(4, J1, allpoints(i * 4), allpoints(i * 4 + 1), allpoints(i * 4 + 2), vbCrLf)
 
@@ -1322,9 +1322,13 @@ as3:
 
         Loop
 99:
-        KolT = kk
+        KolT = kk + 1
         MsgBox(Str(kk))
         FileClose(6)
+        Dim i As Integer
+        For i = 0 To KolT - 1
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) <> 0 Then Kol_v_n = Kol_v_n + 1
+        Next
 
         FileOpen(5, FolderWork & "\Final.node", OpenMode.Output)
         Print(5, Kol_v_n, 2, 0, 0, vbCrLf)
@@ -1332,9 +1336,8 @@ as3:
         FileOpen(4, DirR & "Red.pnt", OpenMode.Output)
         Print(4, Kol_v_n, vbCrLf)
         Kol_v_n = 0
-        Dim i As Integer
         For i = 0 To KolT - 1
-            If allpoints(i * 4) + allpoints(i * 4 + 1) <> 0 Then
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) <> 0 Then
                 Print(4, Kol_v_n, allpoints(i * 4), allpoints(i * 4 + 1), allpoints(i * 4 + 2), vbCrLf)
                 Print(5, Kol_v_n, allpoints(i * 4), allpoints(i * 4 + 1), vbCrLf)
                 ' отмечаем точки съема

@@ -168,7 +168,7 @@ Partial Public Class frmGeoPodocnova
         Do While Not EOF(6)
             i = i + 1
             On Error GoTo 99
-            ' The point number read here only fills FaceCount, which is replaced by i after the
+            ' The point number read here only fills FaceCount, which is replaced by the count i + 1 after the
             ' loop.
             Input(6, FaceCount)
             Input(6, Mtz)
@@ -183,16 +183,16 @@ Partial Public Class frmGeoPodocnova
         MsgBox(Str(i))
         FileClose(6)
         For i = 0 To FaceCount - 1
-            If allpoints(i * 4) + allpoints(i * 4 + 1) <> 0 Then Nomer = Nomer + 1
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) <> 0 Then Nomer = Nomer + 1
         Next
         FileOpen(5, Nastr.FolderWork & "\Final.node", OpenMode.Output)
         Print(5, Nomer, 2, 0, 0, vbCrLf)
         FileOpen(4, Nastr.DirR & "Red.pnt", OpenMode.Output)
-        Print(4, Nomer - 1, vbCrLf)
+        Print(4, Nomer, vbCrLf)
         Nomer = 0
         For i = 0 To FaceCount - 1
-            ' Points whose x + y is 0 are skipped, and Nomer numbers only the points written.
-            If allpoints(i * 4) + allpoints(i * 4 + 1) = 0 Then
+            ' Points whose x and y are both 0 are skipped, and Nomer numbers only the points written.
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) = 0 Then
                 Continue For
             End If
             Print(4, Nomer, allpoints(i * 4), allpoints(i * 4 + 1), allpoints(i * 4 + 2), vbCrLf)

@@ -163,6 +163,7 @@ Partial Public Class frmGeoPodocnova
                     ' With On Error Resume Next active, a failed Center read leaves Err set. The
                     ' jump to hall1 clears it so the next entity is checked cleanly.
                     If Err.Number <> 0 Then GoTo hall1
+                    On Error GoTo 0
 
                     ' Each mark takes four slots: X, Y, Z, and Z again.
                     allpoints(FaceCount * 4) = T0(0)
@@ -170,6 +171,7 @@ Partial Public Class frmGeoPodocnova
                     allpoints(FaceCount * 4 + 2) = T0(2)
                     allpoints(FaceCount * 4 + 3) = T0(2)
                     FaceCount = FaceCount + 1
+                    On Error Resume Next
                 End If
             End If
             GoTo hall2
@@ -179,6 +181,7 @@ hall1:
 hall2:
 1:
         Next
+        On Error GoTo 0
 
         If FaceCount = 0 Then GoTo 99
 
@@ -199,10 +202,10 @@ hall2:
         ' before any row is written.
         t = 0
         For k = 0 To FaceCount - 1
-            ' A point whose X plus Y equals 0 counts as removed, here and in both writing loops
+            ' A point whose X and Y are both 0 counts as removed, here and in both writing loops
             ' below. All three tests must stay identical, or the header count will disagree with
             ' the rows.
-            If allpoints(k * 4) + allpoints(k * 4 + 1) = 0 Then GoTo 9999
+            If Math.Abs(allpoints(k * 4)) + Math.Abs(allpoints(k * 4 + 1)) = 0 Then GoTo 9999
             t = t + 1
 9999:
         Next
@@ -214,7 +217,7 @@ hall2:
 
         t = 0
         For k = 0 To FaceCount - 1
-            If allpoints(k * 4) + allpoints(k * 4 + 1) = 0 Then Continue For
+            If Math.Abs(allpoints(k * 4)) + Math.Abs(allpoints(k * 4 + 1)) = 0 Then Continue For
 
             ' Rows are numbered consecutively from 0 over surviving points only, so t ends equal
             ' to the header count.
@@ -230,7 +233,7 @@ hall2:
         t = 0
 
         For k = 0 To FaceCount - 1
-            If allpoints(k * 4) + allpoints(k * 4 + 1) = 0 Then Continue For
+            If Math.Abs(allpoints(k * 4)) + Math.Abs(allpoints(k * 4 + 1)) = 0 Then Continue For
             Print(4, t, allpoints(k * 4), allpoints(k * 4 + 1), allpoints(k * 4 + 2), vbCrLf)
             t = t + 1
         Next
@@ -241,6 +244,7 @@ hall2:
         i = MsgBox("Cчитаны и сохранены oтметки поверхности в количестве " & t & "  штук", MsgBoxStyle.Information, "ИНЖКАД")
         Opacity = 1
         Button2.Text = "Запомнить черные.отметки в среде ИНЖКАД "
+        Button2.Enabled = True
 
         ' The triangulation button is enabled only after Final.node has been written.
         Button31.Enabled = True

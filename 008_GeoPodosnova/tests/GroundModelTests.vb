@@ -63,6 +63,7 @@ Public Class GroundModelTests
         Assert.Equal(6, Marks("Извлечённые_отметки").Length)
 
         Assert.Equal({"Cчитаны и сохранены oтметки поверхности в количестве 5  штук"}, Answering(Sub() Press(form.Button2)))
+        Assert.True(form.Button2.Enabled)
         Assert.Equal({"5 2 0 0", "0 100 200", "1 110 200", "2 100 210", "3 110 210", "4 110.011 210"}, Lines(dir & "fw/Final.node"))
         Assert.Equal({"5", "0 100 200 100", "1 110 200 100", "2 100 210 120", "3 110 210 120", "4 110.011 210 120"}, Lines(dir & "Black.pnt"))
 
@@ -102,6 +103,34 @@ Public Class GroundModelTests
         Press(form.Button29)
         Assert.Equal({"5", "0 110 200 101.25", "1 100 200 101.25", "2 110 210 102", "3 100 200 101.25", "4 100 210 102", "5 110 210 102"}, Lines(dir & "Red.pnt"))
         Assert.Equal({"1", "0 0 1 2", "1 3 4 5"}, Lines(dir & "Red.fac"))
+    End Sub
+
+    <Fact>
+    Public Sub ARedMarkWithXEqualToMinusYIsSaved()
+        Dim dir = "", disk = ""
+        Dim form = Podgot(dir, disk)
+        Drawing.Current.ModelSpace.AddCircle(New Double() {5, -5, 101}, 0.3).Layer = "KrasnyeOtmetki"
+        Assert.Equal({"Cохранены oтметки красной поверхности в количестве 1  штук"}, Answering(Sub() Press(form.Button17)))
+        Assert.Equal({"1", "0 5 -5 101"}, Lines(dir & "Red.pnt"))
+    End Sub
+
+    <Fact>
+    Public Sub CancellingTheRedBoundaryBringsTheFormBackAfterOneMark()
+        Dim dir = "", disk = ""
+        Dim form = Podgot(dir, disk)
+        BlackSurface(dir)
+        Picking(Sub() Press(form.Button27), "2,3")
+        Assert.True(form.Visible)
+        Assert.Single(Marks("KrasnyeOtmetki"))
+    End Sub
+
+    <Fact>
+    Public Sub CancellingTheRedContourPickBringsTheFormBack()
+        Dim dir = "", disk = ""
+        Dim form = Podgot(dir, disk)
+        form.TextBox4.Text = "101.25"
+        Picking(Sub() Press(form.Button13))
+        Assert.True(form.Visible)
     End Sub
 
     <Fact>
@@ -148,12 +177,33 @@ Public Class GroundModelTests
     End Sub
 
     <Fact>
+    Public Sub CancellingTheFacePickBringsTheMarkerFormBack()
+        Dim dir = "", disk = ""
+        Dim form = Podgot(dir, disk)
+        Press(form.Button1)
+        Dim pick = OpenForm(Of frmSurf_ACAD)()
+        Picking(Sub() Press(pick.Button12))
+        Assert.True(pick.Visible)
+        Assert.Empty(Drawn("AcDbCircle"))
+    End Sub
+
+    <Fact>
+    Public Sub CancellingTheLegendPointBringsTheFormBack()
+        Dim dir = "", disk = ""
+        Dim form = Podgot(dir, disk)
+        Picking(Sub() Press(form.Button38))
+        Assert.True(form.Visible)
+        Assert.Empty(Drawn("AcDbText"))
+    End Sub
+
+    <Fact>
     Public Sub TheLabelCatalogueFindsTheLabelsOfTheNetworkAndSavesTheirPlaces()
         Dim dir = "", disk = ""
         Dim form = Podgot(dir, disk)
         Drawing.Current.ModelSpace.AddText("К12-3", New Double() {50, 60, 0}, 1).Layer = "Колодцы"
         Picking(Sub() Press(form.Button38), "0,0")
         Assert.Equal(16, Drawn("AcDbText", "ЛинХарУчастков").Count)
+        Assert.Equal("45,5,0", Geometry(Drawn("AcDbText").Single(Function(t) t.TextString = "Условия").InsertionPoint))
         Assert.Equal(4, form.DataGridView6.RowCount - 1)
 
         Picking(Sub() Press(form.Button35), CType(Drawn("AcDbText", "Колодцы")(0), Entity).Handle)

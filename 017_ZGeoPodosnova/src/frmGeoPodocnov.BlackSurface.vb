@@ -48,7 +48,7 @@ ClearError:
                 'Расчет расстоояния между точками
                 If Math.Abs(allpoints(i * 4) - allpoints(k * 4)) + Math.Abs(allpoints(i * 4 + 1) - allpoints(k * 4 + 1)) <= 0.01 Then
                     ' A removed point is marked by zeroing x and y; every later pass skips any
-                    ' point whose x + y is 0.
+                    ' point whose x and y are both 0.
                     allpoints(k * 4) = 0
                     allpoints(k * 4 + 1) = 0
                 End If
@@ -59,16 +59,17 @@ ClearError:
         ' points.
         kp = 0
         For i = 0 To KolT - 1
-            If allpoints(i * 4) + allpoints(i * 4 + 1) = 0 Then Continue For
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) = 0 Then Continue For
             kp = kp + 1
 9999:
         Next
+        Err.Clear()
         FileOpen(5, FolderWork & "\Final.node", OpenMode.Output)
         ' The header gives the point count, then 2 coordinates per point and two zero fields.
         Print(5, kp, 2, 0, 0, vbNewLine)
         kp = 0
         For i = 0 To KolT - 1
-            If allpoints(i * 4) + allpoints(i * 4 + 1) = 0 Then Continue For
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) = 0 Then Continue For
             ' Only x and y go to the node file; points are numbered from 0.
             Print(5, kp, allpoints(i * 4), allpoints(i * 4 + 1), vbNewLine)
             kp = kp + 1
@@ -79,18 +80,25 @@ ClearError:
         Print(4, kp, vbNewLine)
         kp = 0
         For i = 0 To KolT - 1
-            If allpoints(i * 4) + allpoints(i * 4 + 1) = 0 Then Continue For
+            If Math.Abs(allpoints(i * 4)) + Math.Abs(allpoints(i * 4 + 1)) = 0 Then Continue For
             ' Same numbering as Final.node, so a vertex index from the triangulation finds its z
             ' in Black.pnt.
             Print(4, kp, allpoints(i * 4), allpoints(i * 4 + 1), allpoints(i * 4 + 2), vbNewLine)
             kp = kp + 1
         Next
         FileClose(4)
+        If Err.Number <> 0 Then
+            MsgBox("Ошибка записи файлов отметок: " & Err.Description, MsgBoxStyle.Critical, "ИНЖКАД")
+            Err.Clear()
+            GoTo Restore
+        End If
 ShowResult:
         Dim r
         r = MsgBox("Cчитаны и сохранены oтметки поверхности в количестве " & kp & "  штук", MsgBoxStyle.Information, "ИНЖКАД")
+Restore:
         Opacity = 1
         Button2.Text = "Запомнить черные.отметки в среде ИНЖКАД "
+        Button2.Enabled = True
         ' Triangulation becomes available only after the node file has been written.
         Button31.Enabled = True
     End Sub
@@ -235,13 +243,12 @@ ShowResult:
         Dim r
         Dim k
         r = Val(TextBox2.Text)
-        ' CDbl throws on non-numeric range bounds, and no error handler is active yet.
+        On Error GoTo 9913
         If r < CDbl(TextBox9.Text) Or r > CDbl(TextBox10.Text) Then
             r = MsgBox("Внимание!Заданная отметка не в диапазоне отметок", MsgBoxStyle.OkOnly, "ИНЖКАД")
             Exit Sub
         End If
         ' The point loop only ends when GetPoint raises an error, such as a cancelled pick.
-        On Error GoTo 9913
         k = 1.0
 10:
         Prompt = vbNewLine & "Укажите точку :"
@@ -272,6 +279,7 @@ ShowResult:
             r = MsgBox("Внимание!Задайте отметку черной горизонтали в окне", MsgBoxStyle.OkOnly, "ИНЖКАД")
             Exit Sub
         End If
+        On Error GoTo 9999
         If r < CDbl(TextBox9.Text) Or r > CDbl(TextBox10.Text) Then
             r = MsgBox("Внимание!Заданная отметка не в диапазоне отметок", MsgBoxStyle.OkOnly, "ИНЖКАД")
             Exit Sub
@@ -300,7 +308,7 @@ ShowResult:
                 Circus.color = ZCAD_COLOR.zcBlue
                 tw1(0) = tw1(0) + 0.5
                 QText = ThisDrawing.ModelSpace.AddText(TextBox2.Text, tw1, 0.2)
-                Kol_p_R = Kol_p_R + 1
+                Kol_p_B = Kol_p_B + 1
             Next
         Else
             For k = 0 To Izm Step 3
@@ -310,7 +318,7 @@ ShowResult:
                 Circus.color = ZCAD_COLOR.zcBlue
                 tw1(0) = tw1(0) + 0.5
                 QText = ThisDrawing.ModelSpace.AddText(TextBox2.Text, tw1, 0.2)
-                Kol_p_R = Kol_p_R + 1
+                Kol_p_B = Kol_p_B + 1
             Next
         End If
 1234:

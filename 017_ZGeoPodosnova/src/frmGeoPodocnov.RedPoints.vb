@@ -265,9 +265,12 @@ Partial Public Class frmGeoPodocnov
         Loop
 
 99:
-        KolT = Jj
+        KolT = Jj + 1
         MsgBox(Str(Jj))
         FileClose(6)
+        For Jj = 0 To KolT - 1
+            If (Math.Abs(allpoints(Jj * 4)) + Math.Abs(allpoints(Jj * 4 + 1))) <> 0 Then Kw1 = Kw1 + 1
+        Next
 
         '  Запись отметок красной поверхности в файл red
         '====================================================================
@@ -280,9 +283,9 @@ Partial Public Class frmGeoPodocnov
         Kw1 = 0
 
         For Jj = 0 To KolT - 1
-            ' Points whose X plus Y equals 0 are skipped and get no number. Kw1 stays consecutive
+            ' Points whose X and Y are both 0 are skipped and get no number. Kw1 stays consecutive
             ' in both output files.
-            If (allpoints(Jj * 4) + allpoints(Jj * 4 + 1)) = 0 Then Continue For
+            If (Math.Abs(allpoints(Jj * 4)) + Math.Abs(allpoints(Jj * 4 + 1))) = 0 Then Continue For
             Print(4, Kw1, allpoints(Jj * 4), allpoints(Jj * 4 + 1), allpoints(Jj * 4 + 2), vbCrLf)
             ' Final.node gets only X and Y. Elevations go only to Red.pnt.
             Print(5, Kw1, allpoints(Jj * 4), allpoints(Jj * 4 + 1), vbCrLf)

@@ -85,7 +85,7 @@ Partial Public Class frmGeoPodocnov
         ' point is written.
         nn = 0
         For Gh = 0 To Ks - 1
-            If Massivy.allpoints(Gh * 4 + 0) + Massivy.allpoints(Gh * 4 + 1) = 0 Then GoTo 89999
+            If Abs(Massivy.allpoints(Gh * 4 + 0)) + Abs(Massivy.allpoints(Gh * 4 + 1)) = 0 Then GoTo 89999
             nn = nn + 1
 89999:  Next
 
@@ -108,7 +108,7 @@ Partial Public Class frmGeoPodocnov
         ' Numbering restarts at 0 so the written indexes run without gaps up to the header count.
         nn = 0
         For Jk = 0 To Ks - 1
-            If Massivy.allpoints(Jk * 4 + 0) + Massivy.allpoints(Jk * 4 + 1) = 0 Then GoTo 9999
+            If Abs(Massivy.allpoints(Jk * 4 + 0)) + Abs(Massivy.allpoints(Jk * 4 + 1)) = 0 Then GoTo 9999
 
             Print(4, nn, Massivy.allpoints(Jk * 4), Massivy.allpoints(Jk * 4 + 1), Massivy.allpoints(Jk * 4 + 2), vbNewLine)
             Print(5, nn, Massivy.allpoints(Jk * 4), Massivy.allpoints(Jk * 4 + 1), vbNewLine)

@@ -49,6 +49,9 @@ Public Class frmRaster
                     s.Close()
                 End If
             End Try
+        Else
+            N_plan = N_plan - 1
+            Exit Sub
         End If
         '
         tw5(0) = 0
@@ -107,7 +110,8 @@ Public Class frmRaster
         '
         Line = ThisDrawing.ModelSpace.AddLine(T1, T2)
         dx0 = Line.Length
-        ' The angle is in radians and becomes the raster rotation when the sheets are combined.
+        ' The angle is in radians; the real-coordinate angle minus it becomes the raster rotation
+        ' when the sheets are combined.
         fi_plan(N_plan) = Line.Angle
         '
         dx1 = Val(TextBox1.Text)
@@ -119,9 +123,10 @@ Public Class frmRaster
         ' Real distance over picked distance. The raster sits at scale 1, so for example points
         ' 0.5 apart in the drawing and 500 apart in real coordinates give a scale of 1000.
         sk_plan(N_plan) = dd / dx0
+        fi_plan(N_plan) = Math.Atan2(dy2 - dy1, dx2 - dx1) - fi_plan(N_plan)
         ' Вычисление смещения начала координат
-        X_plan(N_plan) = dx1 - tw1(1) * sk_plan(N_plan)
-        Y_plan(N_plan) = dy1 - tw1(0) * sk_plan(N_plan)
+        X_plan(N_plan) = dx1 - (tw1(0) * Math.Cos(fi_plan(N_plan)) - tw1(1) * Math.Sin(fi_plan(N_plan))) * sk_plan(N_plan)
+        Y_plan(N_plan) = dy1 - (tw1(0) * Math.Sin(fi_plan(N_plan)) + tw1(1) * Math.Cos(fi_plan(N_plan))) * sk_plan(N_plan)
         '
         Line.Delete()
         '

@@ -67,6 +67,13 @@ Public Class MainCommandsTests
     End Sub
 
     <Fact>
+    Public Sub RProfBeforeTheInstallFolderIsSetStartsNothingAndEndsQuietly()
+        ObjectFolder("geo_nodisk")
+        Setting("Disk", "") : Setting("Names", "")
+        Assert.Equal("", RunCommand(Plugin, "R_Prof"))
+    End Sub
+
+    <Fact>
     Public Sub PodocnOpensTheBaseDrawingOfTheObjectFolderOrSaysItIsMissing()
         Dim dir = ObjectFolder("geo_podocn")
         Assert.Equal({"В рабочем каталоге нет файла Подоснова.dwg"}, Answering(Sub() RunCommand(Plugin, "Podocn")))
@@ -98,6 +105,26 @@ Public Class MainCommandsTests
     End Sub
 
     <Fact>
+    Public Sub ZapZonAsksForTheAdjacentNetworkOfTheChosenTypeAndComesBackAfterACancelledPick()
+        ObjectFolder("geo_zapzon_ask")
+        RunCommand(Plugin, "Zap_zon")
+        Dim form = OpenForm(Of NetworkDesignForm)()
+        Dim ask = {"Укажите тип проектируемой сети,горизонтальный размер,смежную сеть"}
+        form.ListBox1.SelectedItem = "K1"
+        Assert.Equal(ask, Answering(Sub() form.Button1.PerformClick()))
+        Assert.True(form.Visible)
+        Dim click = GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        click.Invoke(form.DataGridView1, {New DataGridViewCellEventArgs(3, 1)})
+        form.ListBox1.SelectedItem = "G1"
+        Assert.Equal(ask, Answering(Sub() form.Button1.PerformClick()))
+        form.ListBox1.SelectedItem = "K1"
+        click.Invoke(form.DataGridView1, {New DataGridViewCellEventArgs(3, 1)})
+        Picking(Sub() form.Button1.PerformClick())
+        Assert.True(form.Visible)
+        Assert.Empty(Drawn("AcDb2dPolyline"))
+    End Sub
+
+    <Fact>
     Public Sub RastrpodPlacesTheSheetByTwoPointsAndSavesTheBaseDrawing()
         Dim dir = ObjectFolder("geo_raster")
         ' not in DirR, which the dialog lists: Mono makes thumbnails of listed images on a thread that can deadlock its closing
@@ -120,7 +147,7 @@ Public Class MainCommandsTests
         Dim sheet = Drawn("AcDbRasterImage").Single()
         Assert.Equal(dir & "fw/sheet.jpg", sheet.ImageFile)
         Assert.Equal(50, sheet.ScaleFactor, 6)
-        Assert.Equal(Math.PI / 2, sheet.Rotation, 6)
+        Assert.Equal(0, sheet.Rotation, 6)
         Assert.Equal({1000.0, 2000, 0}, CType(sheet.InsertionPoint, Double()))
     End Sub
 

@@ -42,6 +42,9 @@ Public Class frmRaster
                     myStream.Close()
                 End If
             End Try
+        Else
+            N_plan = N_plan - 1
+            Exit Sub
         End If
         tw5(0) = 0.0#
         tw5(1) = 0.0#
@@ -96,7 +99,7 @@ Public Class frmRaster
         Dim L As ZcadLine
         L = ThisDrawing.ModelSpace.AddLine(T1, T2)
         Dim d_plan As Double = L.Length
-        ' This angle is later used as the raster's rotation.
+        ' The real-coordinate angle minus this one is later used as the raster's rotation.
         fi_plan(N_plan) = L.Angle
         x1_plan = Val(TextBox1.Text)
         y1_plan = Val(TextBox2.Text)
@@ -106,11 +109,10 @@ Public Class frmRaster
         ' between the picked points. For example, entered points 500 apart and picked points 2
         ' apart give a scale of 250.
         sk_plan(N_plan) = ((x1_plan - x2_plan) ^ 2 + (y1_plan - y2_plan) ^ 2) ^ 0.5 / d_plan
-        ' The insertion point is the entered point 1 minus the scaled picked point 1. Entered X
-        ' pairs with tw1(1) and entered Y with tw1(0). For example, X 1000, tw1(1) 0.4 and scale
-        ' 250 give 900.
-        X_plan(N_plan) = x1_plan - tw1(1) * sk_plan(N_plan)
-        Y_plan(N_plan) = y1_plan - tw1(0) * sk_plan(N_plan)
+        fi_plan(N_plan) = Math.Atan2(y2_plan - y1_plan, x2_plan - x1_plan) - fi_plan(N_plan)
+        ' The insertion point is the entered point 1 minus the scaled and rotated picked point 1.
+        X_plan(N_plan) = x1_plan - (tw1(0) * Math.Cos(fi_plan(N_plan)) - tw1(1) * Math.Sin(fi_plan(N_plan))) * sk_plan(N_plan)
+        Y_plan(N_plan) = y1_plan - (tw1(0) * Math.Sin(fi_plan(N_plan)) + tw1(1) * Math.Cos(fi_plan(N_plan))) * sk_plan(N_plan)
         L.Delete()
         ' The preview raster is removed here; Button5 re-inserts every sheet at its computed
         ' position.

@@ -118,7 +118,7 @@ Public Class Class1Tests
         Dim sheet = Drawn("AcDbRasterImage").Single()
         Assert.Equal(dir & "fw/sheet.jpg", sheet.ImageFile)
         Assert.Equal(50, sheet.ScaleFactor, 6)
-        Assert.Equal(Math.PI / 2, sheet.Rotation, 6)
+        Assert.Equal(0, sheet.Rotation, 6)
         Assert.Equal({1000.0, 2000, 0}, CType(sheet.InsertionPoint, Double()))
     End Sub
 

@@ -19,6 +19,7 @@ Partial Module Common5
         ' execution goes on.
         On Error Resume Next
         For Each node In nodeList
+            iKod = 0
             iKod = node.CreateNavigator().SelectSingleNode("Код").Value
             ' Codes outside 1..211 are ignored because the profile arrays are indexed 1 to 211.
             If iKod < 1 Or iKod > 211 Then

@@ -194,9 +194,9 @@ Partial Module Common5
         If (Ris_Te = 1) Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(dt4, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygolq, 1, 1, 1, 1)
         If Not (Mid(Nastr.Names, 1, 1) = "T") Then
             TextObj = ThisDrawing.ModelSpace.AddText(text1f, dt4, dljt * Koef_mas)
+            TextObj.Rotate(dt4, Ygolq)
+            TextObj.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt060
         End If
-        TextObj.Rotate(dt4, Ygolq)
-        TextObj.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt060
         dt4(0) = dt3(0) - 3.5 * dljt * Koef_mas * Math.Sin(Ygolq)
         dt4(1) = dt3(1) + 3.5 * dljt * Koef_mas * Math.Cos(Ygolq)
         ' %%C is the AutoCAD code for the diameter sign. The value is multiplied by 1000 and
@@ -242,6 +242,7 @@ n3:
         'Добавление клапанов
         Dim varea As Double = 1
         For n = 1 To Nz
+            varea = 1
             ' The node-type range that gets a valve depends on the first letter of the settings
             ' name. For any other letter, no valves are drawn.
             If (Mid(Nastr.Names, 1, 1) = "K") Then
@@ -299,7 +300,7 @@ np:
                 If (Massivy.No(n) = 10) Then Stroka = "УГ-" + NOMKOL(n)
                 ' Str adds a leading space for positive numbers, so 5 gives "ПГ- 5".
                 If (Massivy.NOMPG(n) <> 0) Then Stroka += "ПГ-" + Str(Massivy.NOMPG(n))
-            Else
+            ElseIf Mid(Nastr.Names, 1, 1) <> "K" Then
                 Stroka = NOMKOL(n)
                 If (Massivy.No(n) = 12) Then Stroka = NOMKOL(n)
             End If

@@ -69,6 +69,8 @@ Partial Module Common5
                 Else
                     Massivy.TempWork1(0) = Massivy.KoordX(i)
                     Massivy.TempWork1(1) = Massivy.KoordY(i)
+                    Massivy.TempWork1(2) = 0
+                    Massivy.TempWork2(2) = 0
                     For j = i + 1 To Massivy.Nz
                         Massivy.TempWork2(0) = Massivy.KoordX(j)
                         Massivy.TempWork2(1) = Massivy.KoordY(j)
@@ -76,7 +78,7 @@ Partial Module Common5
                         If Massivy.No(j) <= 25 Then
                             ' The temporary line goes from the smaller X to the larger, so its
                             ' angle keeps the rotated text reading left to right.
-                            If Massivy.TempWork1(0) < Massivy.TempWork2(0) Then
+                            If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then
                                 lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork1, Massivy.TempWork2)
                                 Len = lineObj.Length
                                 Massivy.Ygol = lineObj.Angle
@@ -162,25 +164,28 @@ Partial Module Common5
 
             End If
 501:
+            On Error GoTo 0
         Next i
         For i = 1 To Massivy.Nz - 1
             Massivy.TempWork1(0) = Massivy.KoordX(i)
             Massivy.TempWork1(1) = Massivy.KoordY(i)
+            Massivy.TempWork1(2) = 0
+            Massivy.TempWork2(2) = 0
             For j = i + 1 To Massivy.Nz
                 Massivy.TempWork2(0) = Massivy.KoordX(j)
                 Massivy.TempWork2(1) = Massivy.KoordY(j)
                 'пользуемся тем что перепад бпг всегда в первой точке
                 If Massivy.No(j) <= 25 Then
 
-                    If Massivy.TempWork1(0) < Massivy.TempWork2(0) Then
+                    If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then
                         Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork1, Massivy.TempWork2)
 
                         Massivy.Ygol = Massivy.lineObj.Angle
                     End If
                     ' The label anchor is the chord midpoint moved 1.75 to the left of the
                     ' left-to-right direction.
-                    If Massivy.TempWork1(0) < Massivy.TempWork2(0) Then Massivy.TempWork3(0) = (Massivy.TempWork1(0) + Massivy.TempWork2(0)) * 0.5 - 1.75 * Sin(Massivy.Ygol)
-                    If Massivy.TempWork1(0) < Massivy.TempWork2(0) Then Massivy.TempWork3(1) = (Massivy.TempWork1(1) + Massivy.TempWork2(1)) * 0.5 + 1.75 * Cos(Massivy.Ygol)
+                    If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then Massivy.TempWork3(0) = (Massivy.TempWork1(0) + Massivy.TempWork2(0)) * 0.5 - 1.75 * Sin(Massivy.Ygol)
+                    If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then Massivy.TempWork3(1) = (Massivy.TempWork1(1) + Massivy.TempWork2(1)) * 0.5 + 1.75 * Cos(Massivy.Ygol)
 
                     If Massivy.TempWork1(0) > Massivy.TempWork2(0) Then
                         Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork2, Massivy.TempWork1)
@@ -278,16 +283,17 @@ Partial Module Common5
                 Dim ug As Double
                 ' Half of the DLOK column 2 value is offset to each side of the centre polyline. A
                 ' value of 0.8 gives offsets of -0.4 and +0.4.
-                If i <> Massivy.Nz - 1 Then ug = Massivy.DLOK(Massivy.Nse(i - 1), 2) * 0.5
+                If i <> Massivy.Nz - 1 Then ug = Massivy.DLOK(Massivy.Nse(i), 2) * 0.5
                 If i = Massivy.Nz - 1 Then ug = Massivy.DLOK(Massivy.Nse(i), 2) * 0.5
 
-                LineP.Offset(-ug)
-                LineP.Lineweight = ACAD_LWEIGHT.acLnWt040
-                LineP.TrueColor = Massivy.Color
+                Dim OffLine As AcadEntity
+                OffLine = CType(CType(LineP.Offset(-ug), Object())(0), AcadEntity)
+                OffLine.Lineweight = ACAD_LWEIGHT.acLnWt040
+                OffLine.TrueColor = Massivy.Color
 
-                LineP.Offset(ug)
-                LineP.Lineweight = ACAD_LWEIGHT.acLnWt013
-                LineP.TrueColor = Massivy.Color
+                OffLine = CType(CType(LineP.Offset(ug), Object())(0), AcadEntity)
+                OffLine.Lineweight = ACAD_LWEIGHT.acLnWt013
+                OffLine.TrueColor = Massivy.Color
 
                 pTp = 1
                 lTp = 2
@@ -362,21 +368,21 @@ Partial Module Common5
                 'пользуемся тем что перепад бпг всегда в первой точке
                 If Massivy.No(j) <= 25 Then
 
-                    If Massivy.TempWork1(0) < Massivy.TempWork2(0) Then
+                    If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then
                         Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork1, Massivy.TempWork2)
 
                         Massivy.Ygol = Massivy.lineObj.Angle
                         Dlina = Massivy.lineObj.length
-                        If Mid(Names, 1, 1) = "T" Then Massivy.lineObj.POLYLINE.TrueColor = Massivy.Color
+                        If Mid(Names, 1, 1) = "T" Then Massivy.lineObj.TrueColor = Massivy.Color
 
                     End If
 
                     ' Same midpoint rule as the casing labels, with a 14.25 offset.
-                    If Massivy.TempWork1(0) < Massivy.TempWork2(0) Then Massivy.TempWork3(0) = (Massivy.TempWork1(0) + Massivy.TempWork2(0)) * 0.5 - 14.25 * Sin(Massivy.Ygol)
-                    If Massivy.TempWork1(0) < Massivy.TempWork2(0) Then Massivy.TempWork3(1) = (Massivy.TempWork1(1) + Massivy.TempWork2(1)) * 0.5 + 14.25 * Cos(Massivy.Ygol)
+                    If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then Massivy.TempWork3(0) = (Massivy.TempWork1(0) + Massivy.TempWork2(0)) * 0.5 - 14.25 * Sin(Massivy.Ygol)
+                    If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then Massivy.TempWork3(1) = (Massivy.TempWork1(1) + Massivy.TempWork2(1)) * 0.5 + 14.25 * Cos(Massivy.Ygol)
                     If Massivy.TempWork1(0) > Massivy.TempWork2(0) Then
                         Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork2, Massivy.TempWork1)
-                        If Mid(Names, 1, 1) = "T" Then Massivy.lineObj.POLYLINE.TrueColor = Massivy.Color
+                        If Mid(Names, 1, 1) = "T" Then Massivy.lineObj.TrueColor = Massivy.Color
                         Massivy.Ygol = Massivy.lineObj.Angle
                         Dlina = Massivy.lineObj.length
 

@@ -15,6 +15,7 @@ Partial Module Common5
         Dim K44 As Integer
         Dim DimA As ZcadDimAligned
         Dim Visot_ras As Double
+        Dim OffLine As ZcadEntity
         Dim K3 As Object
         Dim K5 As Object
         Dim Bl As Object
@@ -95,17 +96,17 @@ Partial Module Common5
                     Visot_ras = Stroi_Priv(K3) * 0.001
                     If Abs(Visot_ras) < 0.001 Then
                     Else
-                        POLYLINe.Offset(Visot_ras)
-                        POLYLINe.TrueColor = Massivy.Color
-                        POLYLINe.Lineweight = ZCAD_LWEIGHT.zcLnWt070
+                        OffLine = CType(POLYLINe.Offset(Visot_ras), Object())(0)
+                        OffLine.TrueColor = Massivy.Color
+                        OffLine.Lineweight = ZCAD_LWEIGHT.zcLnWt070
                     End If
                     ' These are the two trench edges, at Priv and at Priv + Shir. For example, 500
                     ' and 800 give offsets of 0.5 and 1.3.
                     Visot_ras = (Val(Stroi_Priv(K3)) + Val(Stroi_Shir(K3))) * 0.001
                     If Abs(Visot_ras) < 0.001 Then Continue For
-                    POLYLINe.Offset(Visot_ras)
-                    POLYLINe.TrueColor = Massivy.Color
-                    POLYLINe.Lineweight = ZCAD_LWEIGHT.zcLnWt070
+                    OffLine = CType(POLYLINe.Offset(Visot_ras), Object())(0)
+                    OffLine.TrueColor = Massivy.Color
+                    OffLine.Lineweight = ZCAD_LWEIGHT.zcLnWt070
                 Next
 
                 Massivy.Color.SetRGB(255, 0, 255)
@@ -116,9 +117,9 @@ Partial Module Common5
                     Visot_ras = Val(tryb_Priv(K5)) * 0.001
                     If Abs(Visot_ras) < 0.001 Then
                     Else
-                        POLYLINe.Offset(Visot_ras)
-                        POLYLINe.TrueColor = Massivy.Color
-                        POLYLINe.Lineweight = ZCAD_LWEIGHT.zcLnWt030
+                        OffLine = CType(POLYLINe.Offset(Visot_ras), Object())(0)
+                        OffLine.TrueColor = Massivy.Color
+                        OffLine.Lineweight = ZCAD_LWEIGHT.zcLnWt030
                     End If
                     Massivy.Color_GEN.SetRGB(0, 255, 255)
                     ' These are the pipe walls on both sides of the axis at Priv. For example,
@@ -126,15 +127,15 @@ Partial Module Common5
                     Visot_ras = (Val(tryb_Priv(K5)) + Val(tryb_Dia(K5))) * 0.001
                     If Abs(Visot_ras) < 0.001 Then
                     Else
-                        POLYLINe.Offset(Visot_ras)
-                        POLYLINe.TrueColor = Massivy.Color_GEN
-                        POLYLINe.Lineweight = ZCAD_LWEIGHT.zcLnWt005
+                        OffLine = CType(POLYLINe.Offset(Visot_ras), Object())(0)
+                        OffLine.TrueColor = Massivy.Color_GEN
+                        OffLine.Lineweight = ZCAD_LWEIGHT.zcLnWt005
                     End If
                     Visot_ras = (Val(tryb_Priv(K5)) - Val(tryb_Dia(K5))) * 0.001
                     If Abs(Visot_ras) < 0.001 Then Continue For
-                    POLYLINe.Offset(Visot_ras)
-                    POLYLINe.TrueColor = Massivy.Color_GEN
-                    POLYLINe.Lineweight = ZCAD_LWEIGHT.zcLnWt005
+                    OffLine = CType(POLYLINe.Offset(Visot_ras), Object())(0)
+                    OffLine.TrueColor = Massivy.Color_GEN
+                    OffLine.Lineweight = ZCAD_LWEIGHT.zcLnWt005
                 Next
 
                 Massivy.Color.SetRGB(255, 0, 0)
@@ -214,7 +215,7 @@ Partial Module Common5
         ' Nam keeps the bare network code. Name_Plan_cet is replaced below by the full layer name.
         Name_Plan_cet = Mid(Names, 1, 2)
 
-        If Mid(Names, 1, 4) = "_" Then Name_Plan_cet = Mid(Names, 1, 3)
+        If Mid(Names, 4, 1) = "_" Then Name_Plan_cet = Mid(Names, 1, 3)
 
         Dim Nam As String = Name_Plan_cet
         Чтение_OGraw()

@@ -154,6 +154,7 @@ Partial Module Common5
                 If SegmentLength(nt - 1) < 0.001 Then nom1 = 0
                 PrintLine(klo, TempWork1(0), TempWork1(1), TempWork2(0), TempWork2(1), kod, nom1)
                 FileClose(klo)
+                FileClose(nom)
                 nom = FreeFile()
                 ' The file is opened again so read11 reads from its start.
                 FileOpen(nom, DirR & Names & ".fl1", OpenMode.Input)
@@ -292,6 +293,7 @@ Partial Module Common5
 
         GoTo 999
 ошибка:
+        FileClose(nom)
         MsgBox("Выполните открыTие каTалога ")
 999:
         Exit Sub

@@ -14,8 +14,8 @@ Partial Module Common5
         Dim b As String
         For i = 1 To 211
             b = LineInput(nom)
-            ' Drops the first character of each line and keeps at most 20.
-            haim(i) = Mid(b, 2, 20)
+            ' Keeps at most the first 20 characters of each line.
+            haim(i) = Mid(b, 1, 20)
         Next i
         ' На Input возникает ошибка если в строке символ " например в фэ-028,13"
         For i = 1 To 211
@@ -231,10 +231,11 @@ Final:
             Dim l1 As Acet.Common.AcadLine
             l1 = ThisDrawing.ModelSpace.AddLine(T1, T2)
             Ygol = l1.Angle
+            l1.Delete()
             ' A label ending in a comma and two digits other than ",00" (e.g. "12,50") gets only
             ' text, placed 5 units left of the point; ",00" or any other ending gets block and
             ' leader.
-            If Mid(s, Len(s) - 2, 1) = "," Then
+            If Len(s) >= 3 AndAlso Mid(s, Len(s) - 2, 1) = "," Then
                 If Mid(s, Len(s) - 2, 3) <> ",00" Then
                     GoTo 897  'Не рисовать стрелку
                 End If
@@ -272,9 +273,11 @@ Final:
         FileClose(nom)
         Call Sloi_Active(Names)
         Exit Sub
-' On any error only the file is closed; the layer chosen by Sloi_Active is not restored.
+' On any error the file is closed, the layer chosen by Sloi_Active is restored and the error is shown.
 Ohibka:
         FileClose(nom)
+        Call Sloi_Active(Names)
+        MsgBox(Err.Description)
 
     End Sub
 

@@ -118,7 +118,7 @@ ppp:
         ' Entities at index SelObj and above are the ones added after the saved count, and all of
         ' them are erased. With 25 entities and SelObj = 20, indices 20..24 go into a five-element
         ' array.
-        If (ThisDrawing.ModelSpace.Count - 1) - SelObj > 0 Then
+        If (ThisDrawing.ModelSpace.Count - 1) - SelObj >= 0 Then
             ReDim selectionObj((ThisDrawing.ModelSpace.Count - 1) - SelObj)
             ' AutoCAD selection set names must be unique in a drawing, so the time of day is used
             ' as the name.
@@ -130,6 +130,7 @@ ppp:
             Next ij
             ssetObj.AddItems(selectionObj)
             ssetObj.Erase()
+            ssetObj.Delete()
         End If
 
         For ij11 = 1 To Nz
@@ -144,7 +145,7 @@ ppp:
             T2(2) = T24(2)
             ' Without a centre point, T1 equals T2, so the line drawn in RisPlan has zero length.
             If KoordXc(ij11) = 0 Or KoordYc(ij11) = 0 Then
-                T1 = T2
+                T1 = T24
             Else
                 ReDim T23(2)
                 T23(0) = KoordXc(ij11)
@@ -158,15 +159,13 @@ ppp:
             RisPlan(ij11)
 
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 0.2)
-            Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 0.2)
 
             Ccir.Lineweight = ACAD_LWEIGHT.acLnWt030
             Ccir.color = ACAD_COLOR.acRed
             DrawPerpendicular(ij11, 0.6, 1)
 
-            ' TempWork4 is set in RisPlan only when a next node exists; for the last node it keeps
-            ' its earlier value.
-            qText = ThisDrawing.ModelSpace.AddText(ij11, TempWork4, 0.5)
+            ' The node number is placed at the node itself.
+            qText = ThisDrawing.ModelSpace.AddText(ij11, T2, 0.5)
             qText.color = ACAD_COLOR.acRed
             qText.Lineweight = ACAD_LWEIGHT.acLnWt030
         Next ij11
@@ -191,7 +190,6 @@ ppp:
             layerObj.Lock = False
         Next i
 
-        lineLi = ThisDrawing.ModelSpace.AddLine(T1, T2)
 
         If nac1 < Nz Then
             TempWork3(0) = KoordX(nac1 + 1)
@@ -230,9 +228,6 @@ ppp:
             dlsi = Len(b4) / 8
             If Ris_Te = 1 Then
                 NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
-            End If
-            If Ris_Te = 1 Then
-                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
             End If
 
             qText = ThisDrawing.ModelSpace.AddText(b4, TempWork3, 1)

@@ -371,9 +371,9 @@ Public Podpic_Внимание As Integer
         Rec = 211
         For i = 1 To 211
             stroka = LineInput(nom)
-            ' Drops the first character of each line and keeps at most 20 characters, the same cap
-            ' Чтение_OGraw applies to haim.
-            haim(i) = Mid(stroka, 2, 20)
+            ' Keeps at most the first 20 characters of each line, the same cap Чтение_OGraw applies
+            ' to haim.
+            haim(i) = Mid(stroka, 1, 20)
         Next i
         For i = 1 To 211
             Input(nom, Xb(i))
@@ -522,6 +522,7 @@ Public Podpic_Внимание As Integer
         nom = FreeFile()
 9012:   Exit Sub
 19:     Res = MsgBox("Ошибка при чтении исходных данных по сети  " + Nastr.Names, vbOKOnly, "Инжкад")
+        FileClose(nom)
     End Sub
 
     ''' <summary>
@@ -537,6 +538,7 @@ Public Podpic_Внимание As Integer
         Strf02 = "</" + "OGRAW" + Mid(Nastr.Names, 1, 1) + ">"
         nom = FreeFile()
         FileOpen(nom, Nastr.Disk + "\san\BAS\" + ru + "\NormativXML\OGRAW" + Mid(Nastr.Names, 1, 1) + ".xml", OpenMode.Input)
+        Try
 
         ' The file is parsed line by line, not as XML: each element must sit on one line as
         ' opening tag, value, closing tag, and the <Код> line must directly follow the record's
@@ -636,7 +638,9 @@ Public Podpic_Внимание As Integer
 1:              Next
             End If ' "<Код>"
         Loop
+        Finally
         FileClose(nom)
+        End Try
 
     End Sub
 

@@ -47,6 +47,9 @@ Module Nastr
         ' GetSetting returns the given default "" when the key is missing.
         FolderWork = GetSetting("ZaldaTra", "Startup", "FolderWork", "")
         Disk = GetSetting("ZaldaTra", "Startup", "Disk", "")
+        If Disk = "" Then
+            Disk = CurDir()
+        End If
         ChDir(Disk & "\")
 
         VidAcad = GetSetting("ZaldaTra", "Startup", "VidAcad", "")
@@ -54,9 +57,6 @@ Module Nastr
         Names = GetSetting("ZaldaTra", "Startup", "Names", "")
         Massivy.ru = GetSetting("ZaldaTra", "Startup", "Rus", "")
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
-        If Disk = "" Then
-            Disk = CurDir()
-        End If
         ' Dir returns "" for a missing path. DirR must end with a backslash, because file names
         ' are appended to it directly.
         If Dir(DirR) = "" Then
@@ -66,15 +66,21 @@ Module Nastr
         Ms_mas = 1
         i = 1
 
-        ' Lines are stored from index 1, so index 0 stays unused, and at most 99 lines fit.
+        ' Lines are stored from index 1, so index 0 stays unused; the list grows past 99 lines.
         ' ObjectCount is the last filled index and keeps its earlier value when the file is empty.
         FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
+        On Error GoTo 998
         Do While Not EOF(1)
+            If i > UBound(ObjectList) Then ReDim Preserve ObjectList(i)
             ObjectList(i) = LineInput(1)
             ObjectCount = i
             i = i + 1
         Loop
         FileClose(1)
+        GoTo 999
+998:    Dim readError As Exception = Err.GetException()
+        FileClose(1)
+        Throw readError
 
 999:
     End Sub
@@ -112,8 +118,9 @@ Module Nastr
         SecondaryRecordset = New ADODB.Recordset()
     End Sub
     Sub OpenHCI_ID_CO()
-        ' DirR is read again from settings here, so the C:\ fallback in Nastroyka does not apply.
+        ' DirR is read again from settings here, with the same C:\ fallback as in Nastroyka.
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
+        If Dir(DirR) = "" Then DirR = "C:\"
         CoConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL_CO.mdb"
         'Creates a connection with the database
         CoConnection = New ADODB.Connection()
@@ -131,6 +138,7 @@ Module Nastr
 
     Sub OpenHCI_ID()
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
+        If Dir(DirR) = "" Then DirR = "C:\"
         SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL.mdb"
         'Creates a connection with the database
         SecondaryConnection = New ADODB.Connection()
@@ -147,6 +155,7 @@ Module Nastr
     End Sub
     Sub OpenHCI_Z()
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
+        If Dir(DirR) = "" Then DirR = "C:\"
         CoConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL.mdb"
         'Creates a connection with the database
         CoConnection = New ADODB.Connection()

@@ -32,13 +32,12 @@ Module Nastr
             ang = ""
             FolderWork = GetSetting("ZaldaTra", "Startup", "FolderWork", "")
             Disk = GetSetting("ZaldaTra", "Startup", "Disk", "")
+            If Disk = "" Then Disk = CurDir()
             ChDir(Disk + "\")
             Vidacad = GetSetting("ZaldaTra", "Startup", "Vidacad", "")
             Names = GetSetting("ZaldaTra", "Startup", "Names", "")
             ru = GetSetting("ZaldaTra", "Startup", "Rus", "")
             DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
-
-            If Disk = "" Then Disk = CurDir()
 
             ' DirR is joined directly to the file name below, so it must end with a backslash.
             If Dir(DirR) = "" Then DirR = "C:\"

@@ -88,7 +88,7 @@ Module Panel
                 Dim I_v As Long
                 Dim dl2
                 Dim Koordx1() As Double
-                Dim Pline_u As AcadPolyline
+                Dim Pline_u As Acad3DPolyline
 
                 KoordZ1 = Massivy.El.Coordinates
                 N_vert_iskh = UBound(KoordZ1)
@@ -127,7 +127,7 @@ Module Panel
 
                 ' The coordinates were copied before the delete above, so the rebuilt line does
                 ' not depend on the deleted entity.
-                Pline_u = ThisDrawing.ModelSpace.AddPolyline(Koordx1)
+                Pline_u = ThisDrawing.ModelSpace.Add3DPoly(Koordx1)
                 Common5.запись()
             End If
         End If
@@ -342,12 +342,13 @@ Module Panel
                 End If
             End If
         Next
+        If JJ = 0 Then Exit Sub
         DL1 = 0
         DL1_min = 9999999.0
         Nu_iskh_izm = 0
         ' Nu_iskh_izm is the 1-based number of the vertex nearest the picked point. A tie goes to
         ' the later vertex.
-        For i = 0 To N_max_Iskh1 Step 3
+        For i = 0 To N_max_Iskh1 Step 2
             DL1 = DL1 + 1
             If DL1_min < Sqrt((KoordXop(i) - Massivy.TempWork1(0)) ^ 2 + (KoordXop(i + 1) - Massivy.TempWork1(1)) ^ 2) Then
             Else
@@ -356,10 +357,10 @@ Module Panel
             End If
         Next
         Ns = Nu_iskh_izm
-        ' Nz is the vertex count. For example, an upper bound of 8 gives (8 + 1) / 3 = 3 points.
-        Massivy.Nz = Int((N_max_Iskh1 + 1) / 3)
+        ' Nz is the vertex count. For example, an upper bound of 7 gives (7 + 1) / 2 = 4 points.
+        Massivy.Nz = Int((N_max_Iskh1 + 1) / 2)
         dl2 = 1
-        For i = 0 To N_max_Iskh1 Step 3
+        For i = 0 To N_max_Iskh1 Step 2
             Massivy.KoordX(dl2) = KoordXop(i)
             Massivy.KoordY(dl2) = KoordXop(i + 1)
             Massivy.KoordXc(dl2) = Massivy.KoordX(dl2)
@@ -376,8 +377,8 @@ Module Panel
     '________________________________________________________
     Sub Скелет(ByVal N_l As Integer)
         Dim Koordb() As Double
-        ' x1 holds at most 701 values, that is 233 vertices.
-        Dim x1(700) As Double
+        ' x1 is sized to hold every value of the picked line.
+        Dim x1() As Double
         Dim def
         Dim I_l
         Dim Koordx1() As Double
@@ -395,14 +396,12 @@ Module Panel
         If I_l.ObjectName = "AcDb3dPolyline" Then
             Koordb = I_l.Coordinates
             N_max_Iskh = UBound(Koordb)
+            ReDim x1(N_max_Iskh)
 
             N_max_Iskh1 = 2
             x1(0) = Koordb(0)
             x1(1) = Koordb(1)
             x1(2) = Koordb(2)
-            ' The picked line is deleted here, before the confirmation below. It is redrawn only
-            ' on the Yes path.
-            I_l.delete()
 
             For i = 3 To N_max_Iskh Step 3
                 ' A vertex is dropped when it lies within 0.1 in XY of the preceding vertex of the
@@ -458,6 +457,8 @@ Module Panel
                 Koordx1(I_k) = x1(I_k)
             Next
             Pline_u = ThisDrawing.ModelSpace.Add3DPoly(Koordx1)
+            ' The picked line is deleted only once its replacement is drawn.
+            I_l.delete()
 
             Pline_u.Lineweight = ACAD_LWEIGHT.acLnWt060
 
@@ -491,6 +492,7 @@ Module Panel
         N_count_kon = ThisDrawing.ModelSpace.Count
         ' When N_count is below 10, only the last 100 entities are scanned.
         If N_count < 10 Then N_count = N_count_kon - 100
+        If N_count < 0 Then N_count = 0
 
         For i = N_count To N_count_kon - 1
             If ThisDrawing.ModelSpace.Item(i).Layer = Nastr.Names Then
@@ -506,6 +508,8 @@ Module Panel
                     Dim I_1 As Integer
                     Dim I_k As Long
                     Dim PP As Double
+                    Dim N_step As Integer = 3
+                    If ThisDrawing.ModelSpace.Item(i).ObjectName = "AcDbPolyline" Then N_step = 2
 
                     KoordXop = CObj(ThisDrawing.ModelSpace.Item(i)).Coordinates
                     N_max_Iskh = UBound(KoordXop)
@@ -517,7 +521,7 @@ Module Panel
                     nac = Nz
                     dl2 = Nz
                     PP = 0
-                    For I_k = 0 To N_max_Iskh Step 3
+                    For I_k = 0 To N_max_Iskh Step N_step
                         dl2 = dl2 + 1
                         KoordX(dl2) = KoordXop(I_k)
                         KoordY(dl2) = KoordXop(I_k + 1)
@@ -544,7 +548,7 @@ Module Panel
                     Next
                     nac = Nz
 
-                    For I_k = 0 To N_max_Iskh Step 3
+                    For I_k = 0 To N_max_Iskh Step N_step
                         nac = nac + 1
                         Klient_Land_Serv(5558, KoordXop(I_k), KoordXop(I_k + 1), HAT(nac), PipeHeight(nac))
                         Massivy.SegmentLength(Massivy.nac) = Sqrt((Massivy.KoordX(Massivy.nac) - Massivy.KoordXc(Massivy.nac)) ^ 2 + (Massivy.KoordY(Massivy.nac) - Massivy.KoordYc(Massivy.nac)) ^ 2)

@@ -89,14 +89,14 @@ L0:
             ' Marks are matched by prefix, 9 characters for the start mark and 8 for the end mark.
             ' A start mark is paired with the next end mark.
             If Mid(haim(No(j)), 1, 9) <> "Начало от" Then GoTo L0
-            For ik = j + NaCris To Konris
+            For ik = j + 1 To Konris
                 If Mid(haim(No(ik)), 1, 8) = "Конец от" Then GoTo L1
             Next
 L0:
             ' An end mark is paired with a following start mark, unless another end mark comes
             ' first.
             If Mid(haim(No(j)), 1, 8) <> "Конец от" Then GoTo L2
-            For ik = j + NaCris To Konris
+            For ik = j + 1 To Konris
                 If Mid(haim(No(ik)), 1, 8) = "Конец от" Then GoTo L2
                 If Mid(haim(No(ik)), 1, 9) = "Начало от" Then GoTo L1
 
@@ -117,7 +117,7 @@ L2:
         For j = NaCris To Konris - 1
             J1 = 0
             ' One caption is drawn per run of segments that share the same Nse.
-            If j = 1 OrElse Nse(j) <> Nse(j - 1) Then
+            If j = NaCris OrElse Nse(j) <> Nse(j - 1) Then
 2:              For j2 = j To Nz
                     J1 = J1 + SegmentLength(j2)
                     If Nse(j) <> Nse(j2 + 1) Then Exit For
@@ -125,7 +125,7 @@ L2:
 201:            I4 = 1 : TempWork1(1) = Верх_Табл - Y_so : TempWork1(0) = PAB(j) * 10 + 2
                 j3 = 0 : ig = 2 : i3 = 1
                 On Error GoTo L0
-                TempWork2(0) = TempWork1(0) - 2 : TempWork2(1) = TempWork1(0) + 5 : TempWork4(0) = TempWork2(0) : TempWork4(1) = TempWork2(0) - 15
+                TempWork2(0) = TempWork1(0) - 2 : TempWork2(1) = TempWork1(1) + 5 : TempWork4(0) = TempWork2(0) : TempWork4(1) = TempWork2(1) - 15
                 lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork4)
                 For k4 = 3 To 5
                     ' Empty caption lines are skipped, but they still take up their 2.5-unit step.

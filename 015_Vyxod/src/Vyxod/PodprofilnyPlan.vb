@@ -114,13 +114,13 @@ Module PodprofilnyPlan
         For I1 = NaCris To Konris - 1
             No_k(No(I1))
             If Mid(haim(No_i), 1, 9) = "Начало от" Then
-                For I2 = I1 + NaCris To Konris
+                For I2 = I1 + 1 To Konris
                     No_k(No(I2))
                     If Mid(haim(No_i), 1, 8) = "Конец от" Then GoTo 19
                 Next I2
             End If
             If Mid(haim(No_i), 1, 8) <> "Конец от" Then GoTo 29
-            For I2 = I1 + NaCris To Konris
+            For I2 = I1 + 1 To Konris
                 No_k(No(I2))
                 If Mid(haim(No_i), 1, 8) = "Конец от" Then GoTo 29
                 If Mid(haim(No_i), 1, 9) = "Начало от" Then GoTo 19

@@ -111,13 +111,13 @@ M999:
         For k = NaCris To Konris - 1
             No_k(No(k))
             If Mid(haim(No_i), 1, 9) = "Начало от" Then
-                For k1 = k + NaCris To Konris
+                For k1 = k + 1 To Konris
                     No_k(No(k1))
                     If Mid(haim(No_i), 1, 8) = "Конец от" Then GoTo M101
                 Next k1
             End If
             If Mid(haim(No_i), 1, 8) = "Конец от" Then
-                For k1 = k + NaCris To Konris
+                For k1 = k + 1 To Konris
                     No_k(No(k1))
                     If Mid(haim(No_i), 1, 8) = "Конец от" Then Exit For
                     If Mid(haim(No_i), 1, 9) = "Начало от" Then GoTo M101

@@ -15,6 +15,7 @@ Module Profi_v
     Public AxialLengths(211), PathAccum(211), HeightOffsets(211), Gradients(211), MinHeights(211) As Double
     Public LengthTable(10, 16) As Double, Cka_Trybr(211), KoordXr(211), KoordYr(211) As Double
     Public KoordXcr(211), KoordYcr(211) As Double, haimr(211) As String
+    Private Cka_TrybZ(211) As Double
 
     Public NodeIds(211) As Integer, Nser(211) As Integer, NodeOrders(211) As Integer, ObjectIds(211) As Integer
     Public ContourIds(211) As Integer, ColumnNumbers(211) As Integer, PageNumbers(211) As Integer, GroupIds(211) As Integer
@@ -87,7 +88,7 @@ Module Profi_v
                 NYZA(ntk) = NodeFlags(gh)
                 DDAZ(ntk) = DDA(gh)
                 LO(ntk) = No(gh)
-                Cka_Tryb(ntk) = Cka_Tryb(gh)
+                Cka_TrybZ(ntk) = Cka_Tryb(gh)
                 HOZ(ntk) = Ho(gh)
                 ' Priority for HOZ: a nonzero Ho, then PipeHeight + Cka_Tryb, then Ho as is.
                 If Abs(Cka_Tryb(gh)) > 0.01 Then HOZ(ntk) = (PipeHeight(gh) + Cka_Tryb(gh))
@@ -267,7 +268,7 @@ NextZ2:
             nompr = n0(t)
             ' Backtracking stops at the segment ending at the Nom_Rac node, so that segment and
             ' every earlier one keep their current elevations.
-            If nompr = NOM_RAC Then Exit For
+            If NOM_RAC <> "" AndAlso nompr = NOM_RAC Then Exit For
             'ОТМЕТКИ В ОПОРНЫХ ТОЧКАХ
             OKTZ(nompr) = hp(nompr) - 0.05 * rsh1
             OKTZ(nom1) = hp(nom1) - 0.05 * kol(t, rsh1)
@@ -282,18 +283,18 @@ NextZ2:
 
             ' A set Cka_Tryb replaces the start elevation after the slope is taken, so the slope
             ' is not recomputed.
-            If Cka_Tryb(nom1) > 0.01 Then
-                OKTZ(nom1) = Cka_Tryb(nom1) + PipeHeight(nom1)
+            If Cka_TrybZ(nom1) > 0.01 Then
+                OKTZ(nom1) = Cka_TrybZ(nom1) + PipeHeight(nom1)
             End If
-            If Cka_Tryb(nom1) > 0.01 Then
-                OKTZ(nom1) = Cka_Tryb(nom1) + PipeHeight(nom1)
+            If Cka_TrybZ(nom1) > 0.01 Then
+                OKTZ(nom1) = Cka_TrybZ(nom1) + PipeHeight(nom1)
             End If
             For i = nom1 + 1 To nompr - 1
                 YKKL(i) = uklp
                 OKTZ(i) = OKTZ(i - 1) + DLZ(i - 1) * uklp
                 If LO(i) <= 40 Then
-                    If Cka_Tryb(i) > 0.01 Then
-                        OKTZ(i) = Cka_Tryb(i) + PipeHeight(i)
+                    If Cka_TrybZ(i) > 0.01 Then
+                        OKTZ(i) = Cka_TrybZ(i) + PipeHeight(i)
                     End If
                 End If
             Next i

@@ -95,9 +95,11 @@ Module Profil
         ' Вставка на новой линии, намеченной для повторного нивелирования
         ' перелома профиля земли
         Dim HT As Double, HP As Double, HR As Double, HS As Double, HN As Double
-        Dim z As Double
+        Dim z As Double, Ntek As Integer
 
-        For Ntek = NaCris + 1 To Konris
+        Ntek = NaCris
+        Do While Ntek < Konris
+            Ntek = Ntek + 1
             nac = Ntek
             Dim Length As Double = Math.Pow((KoordX(nac) - KoordXc(nac)) ^ 2 + _
                            (KoordY(nac) - KoordYc(nac)) ^ 2, 0.5)
@@ -105,7 +107,7 @@ Module Profil
             ' A 7.6 m segment gives N = 7 and a step of about 1.27 m. Segments under 0.1 m are
             ' skipped.
             Dim N As Integer = Int(Length)
-            If Length < 0.1 Then Continue For
+            If Length < 0.1 Then Continue Do
             If N < 2 Then N = 2
 
             For k = 0 To N - 1
@@ -135,8 +137,7 @@ Module Profil
                         Вставка_точки(0)
                         No(nac) = 2001
                         ' The jump to label 1 leaves the sample loop, so the rest of this segment
-                        ' is not searched. The For bound was read once when the loop began, so
-                        ' raising Konris here adds no passes.
+                        ' is not searched. Raising Konris lets the loop reach the last point too.
                         Konris = Konris + 1
                         GoTo 1
                     End If
@@ -156,10 +157,10 @@ Module Profil
                     HS = HN
                 End If
             Next k
-            Continue For
+            Continue Do
 
 1:          ОпредПривязок()
-        Next Ntek
+        Loop
 
         ' Stations are rebuilt from the start as PAB(i) = PAB(i-1) + dl(i-1)*AX. A segment under
         ' 0.01 m adds 5 so that coincident points do not overlap. With AX = 0.2, a 40 m segment
@@ -304,7 +305,7 @@ Module Profil
                 BL_zem(i + 1) = (BL)
                 Red_zem(i + 1) = (RED)
                 i = i + 1
-                tw4(0) = tw3(0) + (tw2(0) - tw1(0)) / N3
+                tw4(0) = tw1(0) + i1 * (tw2(0) - tw1(0)) / (N3 - 1)
                 tw3(1) = (R + dkah) * 10
                 tw4(1) = (BL + dkah) * 10
                 R = BL
@@ -595,6 +596,7 @@ Module Profil
             lineLi.Lineweight = 40
             lineLi.TrueColor = Color_GEN
 
+            tw1(0) = (PAB(nto1) - 0.5 * AX) * 10
             tw1(1) = (h(nto1) + dkah - 0.8) * 10
             tw2(1) = (h(nto1) - 0.8 + dkah) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
@@ -1151,7 +1153,7 @@ Module Profil
 
     ''' <summary>
     ''' At the ends, the height above OKT is D1 - D5 - D4 of the adjoining segment. Interior points
-    ''' start from DLOK(.., 6).
+    ''' start from their own D1 - D5 - D4.
     ''' </summary>
     Function ВерхТрубыT(ByVal ii) As Double
         If ii = 0 Then ii = 1
@@ -1159,7 +1161,7 @@ Module Profil
         If ii = Nz Then Diam = DLOK(Nse(ii - 1), 1) - DLOK(Nse(ii), 5) - DLOK(Nse(ii - 1), 4)
 
         If ii <> 1 And ii <> Nz Then
-            Diam = DLOK(Nse(ii), 6)
+            Diam = DLOK(Nse(ii), 1) - DLOK(Nse(ii), 5) - DLOK(Nse(ii), 4)
             If dl(ii - 1) < 0.1 Then GoTo 3245
 
             If (DLOK(Nse(ii), 1) - DLOK(Nse(ii), 5) - DLOK(Nse(ii), 4)) < (DLOK(Nse(ii - 1), 1) - DLOK(Nse(ii - 1), 5) - DLOK(Nse(ii - 1), 4)) Then Diam = DLOK(Nse(ii - 1), 1) - DLOK(Nse(ii - 1), 5) - DLOK(Nse(ii - 1), 4)
@@ -1257,7 +1259,7 @@ Module Profil
         nom = FreeFile()
         FileOpen(nom, Disk & "\san\BAS\rus\Normativtxt\ОбщПроф.txt", OpenMode.Input)
         If Mid(Names, 1, 1) = "W" Then
-            mNz = 22
+            mNz = 7
         End If
 
         If Mid(Names, 1, 1) = "B" Then
@@ -1308,10 +1310,9 @@ Module Profil
         B_minProf = 0
         SelObj = ThisDrawing.ModelSpace.Count - 1
 
-        ' Model space is cleared before redrawing. When the entity count minus one is 0 or less,
-        ' nothing is erased, so a single remaining entity stays. The selection set takes the time
-        ' of day as its name.
-        If SelObj <= 0 Then GoTo 991
+        ' Model space is cleared before redrawing whenever it holds an entity. The selection set
+        ' takes the time of day as its name and is deleted after the erase.
+        If SelObj < 0 Then GoTo 991
         ReDim Objects(SelObj)
         Stroka = TimeOfDay
         ssetObj = ThisDrawing.SelectionSets.Add(Stroka)
@@ -1322,6 +1323,7 @@ Module Profil
             .AddItems(Objects)
         End With
         ssetObj.Erase()
+        ssetObj.Delete()
 991:
 
 
@@ -1450,6 +1452,7 @@ Module Profil
         Load_Surface()
         FileOpen(nom, Disk & "\san\BAS\rus\NormativTxt\ОбщПроф.txt", OpenMode.Input)
         LineInput(nom) : LineInput(nom)
+        FileClose(nom)
 
         ' A point with |HAT| < 0.1 counts as unset, and its h and HAT are interpolated by plan
         ' distance. SI = 30, S2 = 10 and neighbours of 100 and 104 give 103.
@@ -1613,6 +1616,7 @@ Module Profil
             tw4(0) = tw1(0)
             No_k(No(k))
             If No(k) < 3000 Then
+                Stroka = ""
                 Dim Nhg As Object = Len(haim(No_i))
                 If Nhg > 2 Then
                     Stroka = haim(No_i)
@@ -1670,7 +1674,7 @@ Module Profil
                     End If
 
                     tw1(1) = tw1(1) + 10
-                    tw1(2) = tw1(1) + 8
+                    tw2(1) = tw1(1) + 8
                     lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
                     lineLi.TrueColor = Color
                     lineLi.Lineweight = 100

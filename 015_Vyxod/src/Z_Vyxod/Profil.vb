@@ -83,16 +83,18 @@ Module Profil
         Dim dlSeg As Double, X_oz As Double, Y_oz As Double
         Dim bl_z As Double, red_z As Double, t1 As Double, t2 As Double, t3 As Double
         Dim dJoLom As Double
-        ' The For bound is fixed on entry, so points added by raising Konris inside the loop are
-        ' not visited in this pass. After each insertion the loop moves on to the next ii.
-        For ii = (NaCris + 1) To Konris
+        ' Konris is read on every pass, so points added by raising it inside the loop are visited
+        ' too. After each insertion the loop moves on to the next ii.
+        ii = NaCris
+        Do While ii < Konris
+            ii = ii + 1
             nac = ii
             dlSeg = ((KoordX(nac) - KoordXc(nac)) ^ 2 + (KoordY(nac) - KoordYc(nac)) ^ 2) ^ 0.5
             ' The segment is sampled roughly every metre: n2 is the floor of the length, with at
             ' least 2 samples so that n2 - 1 is never zero. For example, a 7.4 m segment gives 7
             ' samples 1.23 m apart.
             n2 = Int(dlSeg)
-            If dlSeg < 0.1 Then Continue For
+            If dlSeg < 0.1 Then Continue Do
             If n2 < 2 Then n2 = 2
             For i = 0 To n2 - 1
                 X_oz = KoordXc(nac) + i * (KoordX(nac) - KoordXc(nac)) / (n2 - 1)
@@ -138,9 +140,9 @@ m3:                 t1 = t2
                     t2 = t3
                 End If
             Next i
-            Continue For
+            Continue Do
 m2:         Profi_v.ОпредПривязок()
-        Next ii
+        Loop
         ' Drawn chainage accumulates the real segment lengths times the scale factor AX, plus a
         ' 5-unit gap after every zero-length segment so that two points on one spot do not
         ' overlap. For example, with dl(1) = 20 m and AX = 0.2, PAB(2) = 4; if dl(2) = 0, then
@@ -249,7 +251,7 @@ m3:
                 T5 = T5 + 1
                 ' tw1(0) holds the previous point's drawn X, so tw2(0) - tw1(0) is the width of
                 ' this segment on the drawing.
-                tw4(0) = tw3(0) + (tw2(0) - tw1(0)) / nk
+                tw4(0) = tw1(0) + II * (tw2(0) - tw1(0)) / (nk - 1)
                 tw3(1) = (DL1 + dkah) * 10
                 tw4(1) = (BL_zem(T5 - 1) + dkah) * 10
                 DL1 = BL_zem(T5 - 1)
@@ -501,6 +503,7 @@ m3:
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt040
             lineLi.TrueColor = Color_GEN
+            tw1(0) = (PAB(nt_co_i) - 0.5 * AX) * 10
             tw1(1) = (h(nt_co_i) + dkah - 0.8) * 10
             tw2(1) = (h(nt_co_i) - 0.8 + dkah) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
@@ -947,15 +950,15 @@ m3:
     End Function
     ''' <summary>
     ''' At the end points the height above OKT is column 1 minus columns 5 and 4. An interior point
-    ''' starts from column 6 and switches to the previous segment's 1-5-4 value only when that value
-    ''' is larger.
+    ''' starts from its own 1-5-4 value and switches to the previous segment's 1-5-4 value only when
+    ''' that value is larger.
     ''' </summary>
     Function ВерхТрубыT(ii) As Double
         If ii = 0 Then ii = 1
         If ii = 1 Then Diam = DLOK(Nse(ii), 1) - DLOK(Nse(ii), 5) - DLOK(Nse(ii), 4)
         If ii = Nz Then Diam = DLOK(Nse(ii - 1), 1) - DLOK(Nse(ii), 5) - DLOK(Nse(ii - 1), 4)
         If ii <> 1 And ii <> Nz Then
-            Diam = DLOK(Nse(ii), 6)
+            Diam = DLOK(Nse(ii), 1) - DLOK(Nse(ii), 5) - DLOK(Nse(ii), 4)
             If dL(ii - 1) < 0.1 Then
                 GoTo 104
             End If
@@ -1057,7 +1060,7 @@ m3:
         Dim Npp As Integer
         ' Npp is the number of lines to skip in ОбщПроф.txt before this network's block of three
         ' values: min pipe cover, min manhole cover and scale.
-        If Mid(Names, 1, 1) = "W" Then Npp = 22
+        If Mid(Names, 1, 1) = "W" Then Npp = 7
         If Mid(Names, 1, 1) = "B" Then Npp = 7
         If Mid(Names, 1, 1) = "K" Then Npp = 12
         If Mid(Names, 1, 1) = "T" Then Npp = 17
@@ -1088,9 +1091,9 @@ m3:
         Dim kke As Long
         Dim ARR_SS() As ZWCAD.ZcadEntity
         SelObj = ThisDrawing.ModelSpace.Count - 1
-        ' Model space is cleared only when it holds at least two entities. The selection set is
-        ' named after the time of day.
-        If SelObj <= 0 Then GoTo 9990
+        ' Model space is cleared whenever it holds an entity. The selection set is named after
+        ' the time of day and is deleted after the erase.
+        If SelObj < 0 Then GoTo 9990
         ReDim ARR_SS(SelObj)
         Stroka = CStr(TimeOfDay)
         ssetObj = ThisDrawing.SelectionSets.Add(Stroka)
@@ -1099,6 +1102,7 @@ m3:
         Next kke
         ssetObj.AddItems(ARR_SS)
         ssetObj.Erase()
+        ssetObj.Delete()
 9990:
         jkonc = 100
         cloi("0")
@@ -1208,6 +1212,7 @@ m3:
         FileOpen(nom, Disk & "\san\BAS\rus\NormativTxt\ОбщПроф.txt", OpenMode.Input)
         LineInput(nom)
         LineInput(nom)
+        FileClose(nom)
         Dim DL1 As Double, DL2 As Double
         For I = 1 To Nz
             ' A point whose HAT is near zero is taken as missing. Its h and HAT are interpolated
@@ -1333,6 +1338,7 @@ m3:
             tw4(0) = tw1(0)
             No_k(No(i))
             If No(i) < 3000 Then
+                Stroka = ""
                 If Len(haim(No_i)) > 2 Then
                     Stroka = haim(No_i)
                     If Dog(i) > 0.0001 Then Stroka = Stroka & " %%C" & Str(Int((Dog(i) + 0.0001) * 1000))
@@ -1386,7 +1392,7 @@ m3:
                     qText.Rotate(tw2, 1.570796326794895)
                 End If
                 tw1(1) = tw1(1) + 10
-                tw1(2) = tw1(1) + 8
+                tw2(1) = tw1(1) + 8
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
                 lineLi.TrueColor = Color
                 lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt100

@@ -28,20 +28,20 @@ Module ProfileDrawingModule
             LinePazm(0)
             LinePazm(-5) : Color_GEN.SetRGB(255, 0, 0)
             If Math.Abs(PipeHeight(njc) - HAT(njc)) > 0.01 Then
-                ZapOtmet(PipeHeight(njc), -20, 20, Cka_H(njc), FlagSlot22) : qText.TrueColor = Color_GEN
+                ZapOtmet(PipeHeight(njc), -20, 20, Cka_H(njc), FlagSlot22) : Text.TrueColor = Color_GEN
             End If
             LinePazm(-20) : Color_GEN.SetRGB(0, 0, 255)
-            ZapOtmet(HAT(njc), -35, 20, Cka_H(njc), FlagSlot22) : qText.TrueColor = Color_GEN
+            ZapOtmet(HAT(njc), -35, 20, Cka_H(njc), FlagSlot22) : Text.TrueColor = Color_GEN
             LinePazm(-35)
             ZapOtmet(SegmentLength(njc), -45, 20, Cka_H(njc), FlagSlot22)
             LinePazm(-45)
             LinePazm(-50)
             If Math.Abs(PipeHeight(njc) - HAT(njc)) > 0.01 Then
                 TempWork1(2) = 1
-                ZapOtmet(НизТрубыK(njc), -65, 20, Cka_H(njc), FlagSlot22) : Color_GEN.SetRGB(255, 0, 0) : qText.TrueColor = Color_GEN
+                ZapOtmet(НизТрубыK(njc), -65, 20, Cka_H(njc), FlagSlot22) : Color_GEN.SetRGB(255, 0, 0) : Text.TrueColor = Color_GEN
             End If
             TempWork1(2) = 0 : LinePazm(-65)
-            ZapOtmet(HAT(njc) - НизТрубыK(njc), -75, 20, Cka_H(njc), FlagSlot22) : Color_GEN.SetRGB(0, 0, 255) : qText.TrueColor = Color_GEN
+            ZapOtmet(HAT(njc) - НизТрубыK(njc), -75, 20, Cka_H(njc), FlagSlot22) : Color_GEN.SetRGB(0, 0, 255) : Text.TrueColor = Color_GEN
             LinePazm(-75)
             ZapOtmet(НизТрубыK(njc), -90, 20, Cka_H(njc), FlagSlot22)
             LinePazm(-90)
@@ -595,7 +595,7 @@ L2:     Next njc
                 If Nse(njc) <> Nse(njc - 1) Then
                     ZapOtmet(НизТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -45, 20, 0, FlagSlot54)
                     ZapOtmet(ВерхТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -60, 20, 0, FlagSlot53)
-                    ZapOtmet(HAT(njc) - НизТрубыG(njc - 1) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -75, 20, 0, FlagSlot55)
+                    ZapOtmet(HAT(njc) - НизТрубыG(njc) - (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -75, 20, 0, FlagSlot55)
 
 
                 End If
@@ -691,7 +691,7 @@ L2:     Next njc
                 ZapOtmet1(HAT(njc) - НизТрубыG(njc) + NaimTo * 0.001, -75, 20, 0, FlagSlot55)
                 If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then
 
-                    TempWork2(0) = TempWork1(0) : TempWork2(1) = -74 : TempWork2(0) = TempWork1(0) : TempWork3(1) = -65
+                    TempWork2(0) = TempWork1(0) : TempWork2(1) = -74 : TempWork3(0) = TempWork1(0) : TempWork3(1) = -65
                     lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork3)
 
                     ' Shifts the second depth label 3 units right of the first. TempWork1(0) is
@@ -991,7 +991,7 @@ L0:
         FileOpen(iVid, DirR + Names + ".abl", OpenMode.Input)
 
         For iY = 1 To 211
-            Input(1, Abris_to(iY)) : Input(1, Osnov_to(iY))
+            Input(iVid, Abris_to(iY)) : Input(iVid, Osnov_to(iY))
         Next iY : FileClose(iVid)
 L1:
         Razph = 210
@@ -1066,7 +1066,7 @@ L1:
         FileOpen(iVid, DirR + Names + ".abl", OpenMode.Input)
 
         For iY = 1 To 211
-            Input(1, Abris_to(iY)) : Input(1, Osnov_to(iY))
+            Input(iVid, Abris_to(iY)) : Input(iVid, Osnov_to(iY))
         Next iY : FileClose(iVid)
 L1:
         Razph = -260
@@ -1513,7 +1513,7 @@ L1:     If No(njc) <= 20 Then
         If SegmentLength(njc - 1) < 1.5 Then TempWork5(0) = TempWork5(0) + 2.5
         Dim oldColor
         oldColor = ThisDrawing.GetVariable("cecolor")
-        Stroka = String.Format("{0:n2}", Vel_Ot) : If Vel_Ot < 1 Then Stroka = " 0" + Stroka
+        Stroka = String.Format("{0:n2}", Vel_Ot) : If Mid(Stroka, 1, 1) = "." Then Stroka = " 0" + Stroka
         ReplaceDecimalPoint()
         ' Rotated by pi/2 so the value reads vertically in its column.
         Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork5, 2.5) : Text.Rotate(TempWork5, 1.570796326794895)
@@ -1678,7 +1678,7 @@ L5:
             LinePazm(Y_kor + 10 - shag) 'ПодПланом1
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             LinePazm(Y_kor + 10) 'ПодПланом1
-            lineLi.LinetypeScale = 0.3
+            If njc <> Konris And SegmentLength(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             ' Further lines are drawn only when column 1 of the section does not exceed column 9.
             If DLOK(Nse(njc), 1) > DLOK(Nse(njc), 9) Then Exit Sub
@@ -1697,7 +1697,7 @@ L5:
             If DLOK(Nse(njc), 1) > DLOK(Nse(njc), 9) Then Exit Sub
 
             LinePazm(Y_kor + 10) 'ПодПланом1
-            lineLi.LinetypeScale = 0.3
+            If njc <> Konris And SegmentLength(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             ' Only section type 2 gets the extra pair of lines at plus and minus 3.5.
             If DLOK(Nse(njc), 16) <> 2 Then Exit Sub
@@ -1752,7 +1752,7 @@ L0:         TempWork1(0) = BBB : TempWork2(0) = BBB
             TempWork1(0) = PAB(jc) * 10 : TempWork2(0) = PAB(jc) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-            TempWork4(0) = (BBB + (PAB(jc - 1) - BBB) * 0.5) * 0.5 * 10
+            TempWork4(0) = (BBB + (PAB(jc - 1) - BBB) * 0.5) * 10
             Stroka = Str(Nse(jc - 1)) + "-" + Str(Nse(jc - 1))
             TempWork4(1) = Верх_Табл + Y_kor + 9
             qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork4, 3)

@@ -215,7 +215,7 @@ Partial Module ris
         LinePazm(Y_kor + 10 - row)
         lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
         LinePazm(Y_kor + 10)
-        lineLi.LinetypeScale = 0.3
+        If njc <> Konris And dl(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
         lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
 
         ' When DLOK column 1 exceeds column 9, only the three lines above are drawn.
@@ -233,7 +233,7 @@ Partial Module ris
         lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
         If Not (DLOK(Nse(njc), 1) > DLOK(Nse(njc), 9)) Then
             LinePazm(Y_kor + 10)
-            lineLi.LinetypeScale = 0.3
+            If njc <> Konris And dl(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
             lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
             If DLOK(Nse(njc), 16) = 2 Then
                 row = 3

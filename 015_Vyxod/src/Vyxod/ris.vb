@@ -52,14 +52,14 @@ Partial Module ris
             ' 0.01.
             If Math.Abs(h(njc) - HAT(njc)) > 0.01 Then
                 ZapOtmet(h(njc), -20, 20, Cka_H(njc), ox22)
-                qText.TrueColor = Color_GEN
+                Text.TrueColor = Color_GEN
             End If
             LinePazm(-20)
 
 
             Color_GEN.SetRGB(0, 0, 255)
             ZapOtmet(HAT(njc), -35, 20, Cka_H(njc), ox22)
-            qText.TrueColor = Color_GEN
+            Text.TrueColor = Color_GEN
 
             LinePazm(-35)
             ZapOtmet(dl(njc), -45, 20, Cka_H(njc), ox22)
@@ -72,7 +72,7 @@ Partial Module ris
                 ZapOtmet(НизТрубыK(njc), -65, 20, Cka_H(njc), ox22)
 
                 Color_GEN.SetRGB(255, 0, 0)
-                qText.TrueColor = Color_GEN
+                Text.TrueColor = Color_GEN
             End If
             tw1(2) = 0
 
@@ -81,7 +81,7 @@ Partial Module ris
             ZapOtmet(HAT(njc) - НизТрубыK(njc), -75, 20, Cka_H(njc), ox22)
 
             Color_GEN.SetRGB(0, 0, 255)
-            qText.TrueColor = Color_GEN
+            Text.TrueColor = Color_GEN
 
             LinePazm(-75)
 

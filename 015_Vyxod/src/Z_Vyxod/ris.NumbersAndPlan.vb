@@ -244,7 +244,7 @@ vir:        vi = 0.6
         LinePazm(Y_kor + 10 - vi)
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
         LinePazm(Y_kor + 10)
-12:         lineLi.LinetypeScale = 0.3
+12:         If njc <> Konris And dl(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
         ' Extra lines at 0.9 are drawn only when DLOK column 1 does not exceed column 9.
         If (DLOK(Nse(njc), 1) > DLOK(Nse(njc), 9)) Then GoTo 13
@@ -262,7 +262,7 @@ vir:        vi = 0.6
         ' greater than column 9. The outer pair at 3.5 also needs column 16 to equal 2.
         If (DLOK(Nse(njc), 1) > DLOK(Nse(njc), 9)) Then GoTo 14
         LinePazm(Y_kor + 10)
-        lineLi.LinetypeScale = 0.3
+        If njc <> Konris And dl(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
         If (DLOK(Nse(njc), 16) <> 2) Then GoTo 14
         vi = 3

@@ -44,13 +44,12 @@ Partial Module ris
             ' more than 0.01.
             If Abs(h(njc) - HAT(njc)) > 0.01 Then
                 ZapOtmet(h(njc), -20, 20, Cka_H(njc), ox22)
-                ' The colour is set after ZapOtmet, on whatever qText then holds.
-                qText.TrueColor = Color_GEN
+                Text.TrueColor = Color_GEN
             End If
             LinePazm(-20)
             Color_GEN.SetRGB(0, 0, 255)
             ZapOtmet(HAT(njc), -35, 20, Cka_H(njc), ox22)
-            qText.TrueColor = Color_GEN
+            Text.TrueColor = Color_GEN
             LinePazm(-35)
             ZapOtmet(dl(njc), -45, 20, Cka_H(njc), ox22)
             LinePazm(-45)
@@ -61,14 +60,14 @@ Partial Module ris
                 tw1(2) = 1
                 ZapOtmet(НизТрубыK(njc), -65, 20, Cka_H(njc), ox22)
                 Color_GEN.SetRGB(255, 0, 0)
-                qText.TrueColor = Color_GEN
+                Text.TrueColor = Color_GEN
             End If
             tw1(2) = 0
             LinePazm(-65)
 
             ZapOtmet(HAT(njc) - НизТрубыK(njc), -75, 20, Cka_H(njc), ox22)
             Color_GEN.SetRGB(0, 0, 255)
-            qText.TrueColor = Color_GEN
+            Text.TrueColor = Color_GEN
             LinePazm(-75)
 
             ZapOtmet(НизТрубыK(njc), -90, 20, Cka_H(njc), ox22)

@@ -45,7 +45,7 @@ Partial Module ris
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
 
-            tw4(0) = (pod_razryv + (PAB(i - 1) - pod_razryv) * 0.5) * 0.5 * 10
+            tw4(0) = (pod_razryv + (PAB(i - 1) - pod_razryv) * 0.5) * 10
             Stroka = Str(Nse(i - 1)) + "-" + Str(Nse(i - 1))
             tw4(1) = Верх_Табл + Y_kor + 9
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw4, 3)

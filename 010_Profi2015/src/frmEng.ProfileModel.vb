@@ -102,7 +102,12 @@ Partial Public Class frmEng
         DataGridView6.Rows.Item(a1).Cells(2).Value = x2
         DataGridView6.Rows.Item(a1).Cells(3).Value = y2
         Klient_Land_Serv(5558, x2, y2, xx1, yy1)
-        DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 1.8
+        If TextBox14.Text = "B1" Then DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 1.8
+        If TextBox14.Text = "G1" Then DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 1.2
+        If TextBox14.Text = "K1" Then DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 2.1
+        If TextBox14.Text = "K2" Then DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 2.1
+        If TextBox14.Text = "W1" Then DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 0.7
+        If TextBox14.Text = "T1" Then DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 1.2
 
         DataGridView6.Rows.Item(a1).Cells(4).Value = xx1
         DataGridView6.Rows.Item(a1).Cells(5).Value = yy1
@@ -185,11 +190,11 @@ Partial Public Class frmEng
             ' The product is positive only when xp lies strictly between the ends, so touching an
             ' end is rejected.
             If (x2 - xp) * (xp - x1) <= 0 Then Exit Sub
-            If x1p = x2p Then
-                If (y2p - yp) * (yp - y1p) <= 0 Then Exit Sub
-            Else
-                If (x2p - xp) * (xp - x1p) <= 0 Then Exit Sub
-            End If
+        End If
+        If x1p = x2p Then
+            If (y2p - yp) * (yp - y1p) <= 0 Then Exit Sub
+        Else
+            If (x2p - xp) * (xp - x1p) <= 0 Then Exit Sub
         End If
 
         pr = 0

@@ -159,13 +159,30 @@ Public Class frmEngTests
         Assert.Equal({"G1", "50", "20", "50", "50"}, Row(f.DataGridView6, 1, 1, 2, 3, 7, 8))
         Assert.Equal(100.2, Num(f.DataGridView6, 1, 10))
         Assert.Equal({"Конец", "100", "20"}, Row(f.DataGridView6, 2, 0, 2, 3))
-        Assert.Equal(100.6, Num(f.DataGridView6, 2, 11))
+        Assert.Equal(100.3, Num(f.DataGridView6, 2, 11))
 
         f.Button16.PerformClick()
-        Assert.Equal(-0.023, Num(f.DataGridView6, 0, 12))
+        Assert.Equal(-0.02, Num(f.DataGridView6, 0, 12))
         f.DataGridView6.Rows(0).Cells(12).Value = 0.01
         f.Button15.PerformClick()
         Assert.Equal(97.3, Num(f.DataGridView6, 2, 11))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AVerticalSegmentIsCrossedOnlyWithinTheUtilitysOwnEnds()
+        Dim f = Start("profi_vertical")
+        f.ComboBox1.Text = "G1" : f.TextBox1.Text = "Газ" : f.Button2.PerformClick()
+        CType(Drawing.Current.ModelSpace.AddLightWeightPolyline(New Double() {40, 50, 80, 50}), Entity).Layer = "Газ"
+        f.TextBox4.Text = "200"
+        f.TabControl1.SelectedTab = f.TabPage3 : f.Button4.PerformClick()
+        f.TabControl1.SelectedTab = f.TabPage4
+        Picking(Sub() f.Button21.PerformClick(), "20,0", "20,100")
+        f.Button8.PerformClick()
+        f.TabControl1.SelectedTab = f.TabPage6 : f.Button9.PerformClick()
+        Assert.Equal(2, f.DataGridView2.Rows.Count)
+        ' The gas line's extension meets the network at (20,50), the line itself does not.
+        Assert.Equal("Конец", Row(f.DataGridView6, 1, 0)(0))
         f.Close()
     End Sub
 
@@ -180,7 +197,7 @@ Public Class frmEngTests
         Drawing.Activate(saved)
         ' Levels less the lowest ground level (100.4) plus 10, times 10; chainage at scale 1:500.
         Dim lines = Drawn("AcDbLine").Select(Function(l) String.Join(" ", CType(l.StartPoint, Double()).Take(2).Concat(CType(l.EndPoint, Double()).Take(2)).Select(Function(v) Math.Round(v, 3)))).ToList()
-        Assert.Contains("0 79 50 102", lines)
+        Assert.Contains("0 79 50 99", lines)
         Assert.Contains("0 0 50 0", lines)
         Dim texts = Drawn("AcDbText")
         Assert.Contains(texts, Function(t) t.TextString = "98.30" AndAlso Math.Abs(t.Rotation - Math.PI / 2) < 0.000001)

@@ -84,7 +84,7 @@ Partial Public Class frmEng
                 ' zt is then used as the ground level at point (b, c).
                 Call Klient_Land_Serv(5558, b, c, zt, zt)
                 Call BLINE(k, z0, k + Massh, (zt - zmin) * 10)
-                k = x0t + a * Massh / j * l
+                k = x0t + Massh * l
                 z0 = (zt - zmin) * 10
             Next
             ' x0t holds the running chainage in drawing units and is the left edge of the next
@@ -111,7 +111,7 @@ Partial Public Class frmEng
     End Sub
 
     Private Sub РисПере()
-        Dim d As Integer = 0
+        Dim d As Double = 0
         Dim i As Object
         ' Row 0 is taken as the first segment header, so the loop starts at row 1.
         Dim Dt = DataGridView6.Rows.Item(0).Cells(6).Value

@@ -20,10 +20,6 @@ Partial Public Class Form1
         TextBox1.Text = 1
         X_0 = 600
         N_Rez = 0
-        Dim MyPen As New Pen(Color.Gray, 2)
-        Dim MyGraphics As Graphics
-        MyGraphics = GroupBox1.CreateGraphics()
-        MyGraphics.DrawLine(MyPen, X_0, Y, X_0 + 400, Y)
         '-------------------------------------------------------------------------
         Nas = Mid(Nastr1.Names, 1, 1)
 
@@ -225,6 +221,12 @@ Partial Public Class Form1
 999:
     End Sub
 
+    Private Sub GroupBox1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles GroupBox1.Paint
+        Using MyPen As New Pen(Color.Gray, 2)
+            e.Graphics.DrawLine(MyPen, X_0, Y, X_0 + 400, Y)
+        End Using
+    End Sub
+
     Private Sub Button1_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs)
         HCI_tr()
 
@@ -330,10 +332,10 @@ Partial Public Class Form1
             Stroka = DataGridView2.Rows(i1).Cells(3).Value
             ' For communications the network code check is skipped; otherwise column 3 must
             ' contain the selected network letter.
-            If Mid(Nastr1.Names, 1, 1) = "W" Then
+            If Mid(Nastr1.Names, 1, 1) = "W" Or KodSeti() = "W" Then
 
             Else
-                If InStr(Stroka, Mid(ComboBox1.Text, 1, 1)) = 0 Then
+                If InStr(Stroka, KodSeti()) = 0 Then
                     Continue For
                 End If
             End If
@@ -357,6 +359,12 @@ Partial Public Class Form1
 
         '__________________________________________________________________________________________________
     End Sub
+
+    Private Function KodSeti() As String
+        If ComboBox1.Text = "Связь" Then Return "W"
+        If ComboBox1.Text = "Tехнологические сети" Then Return "Z"
+        Return Mid(ComboBox1.Text, 1, 1)
+    End Function
 
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
 

@@ -36,6 +36,8 @@ Partial Public Class Form1
         Dim oBrush As SolidBrush
 
         N_trub = e.RowIndex
+        If N_trub < 0 Then Exit Sub
+        If Not (IsNumeric(Me.ComboBox10.Text) And IsNumeric(Me.ComboBox4.Text) And IsNumeric(Me.ComboBox8.Text) And IsNumeric(Me.ComboBox7.Text)) Then Exit Sub
 
         Rez_KodCoz = DataGridView1.Rows(N_trub).Cells(0).Value
 
@@ -130,8 +132,8 @@ Partial Public Class Form1
         Rez_KodCo(N_Rez) = Rez_kodcoT
         Rez_dia_tr(N_Rez) = dia_tr
         Rez_tol_st(N_Rez) = tol_st
-        ' Int on non-numeric text in ComboBox10 throws, which ends the handler after the row was
-        ' already added.
+        ' ComboBox10 was checked to be numeric at the start of the handler, so Int does not throw
+        ' here after the row was added.
         Rez_yar(N_Rez) = Int(Me.ComboBox10.Text)
 
         Rez_KodCo(N_Rez) = Rez_KodCoz
@@ -210,6 +212,7 @@ Partial Public Class Form1
             oBrush = New SolidBrush(Color.Aqua)
             oGraphics.FillEllipse(oBrush, X_0, Y_0, D_nar, D_nar)
             oGraphics.DrawEllipse(ooPen1, X_0, Y_0, D_nar, D_nar)
+            oBrush.Dispose()
 
             X_0 = Rez_Priv_X(ii) - R_vn
             Y_0 = Rez_Priv_Y(ii) - R_vn
@@ -220,6 +223,7 @@ Partial Public Class Form1
             oBrush = New SolidBrush(Color.Red)
             oGraphics.FillEllipse(oBrush, X_0, Y_0, D_vn, D_vn)
             oGraphics.DrawEllipse(ooPen2, X_0, Y_0, D_vn, D_vn)
+            oBrush.Dispose()
 
             oGraphics.DrawLine(ooPen1, 0, Y, 400, Y)
             H_ver = Int(Val(ComboBox7.Text)) * mas
@@ -244,6 +248,12 @@ Partial Public Class Form1
         ' as is.
         Label14.Text = "Ширина " & Str(Val_vys / mas)
         Label13.Text = "Высота " & Str(Val_Shir)
+
+        oGraphics.Dispose()
+        ooPen1.Dispose()
+        ooPen2.Dispose()
+        sFont.Dispose()
+        sBrush.Dispose()
     End Sub
 
 End Class

@@ -142,6 +142,7 @@ Partial Public Class Form1
             Y_0 = Rez_Priv_Y(i) - l
             Brush1 = New SolidBrush(Color.Aqua)
             gr.FillEllipse(Brush1, X_0, Y_0, X1, X1)
+            Brush1.Dispose()
             gr.DrawEllipse(PenF, X_0, Y_0, X1, X1)
             X_0 = Rez_Priv_X(i) - d
             Y_0 = Rez_Priv_Y(i) - d
@@ -152,6 +153,7 @@ Partial Public Class Form1
             X2 = d * 2
             Brush1 = New SolidBrush(Color.Red)
             gr.FillEllipse(Brush1, X_0, Y_0, X2, X2)
+            Brush1.Dispose()
             gr.DrawEllipse(Penb, X_0, Y_0, X2, X2)
             gr.DrawLine(PenF, 0, Y, 400, Y)
             ' Two posts at ±d/2 from the centre drop from the tier line by the channel distance.
@@ -174,6 +176,11 @@ Partial Public Class Form1
         Next
         Label14.Text = "Ширина " + Str(gab_L / mas)
         Label13.Text = "Высота " + Str(gab_H)
+        Brush2.Dispose()
+        f_jm.Dispose()
+        PenF.Dispose()
+        Penb.Dispose()
+        gr.Dispose()
 
     End Sub
     Private Sub Button5_Click(sender As Object, e As EventArgs)

@@ -6,6 +6,7 @@ Partial Public Class Form1
     ''' 0.1 gives 0.1 px per unit, so a 1000 diameter is drawn 100 px wide.
     ''' </summary>
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
+        If Not (IsNumeric(ComboBox10.Text) And IsNumeric(ComboBox4.Text) And IsNumeric(ComboBox8.Text) And IsNumeric(ComboBox7.Text)) Then Exit Sub
         Dim PenF As New Pen(Color.Red, 2)
         Dim Penb As New Pen(Color.Blue, 2)
         Dim Brush1 As System.Drawing.SolidBrush, Brush2 As System.Drawing.SolidBrush

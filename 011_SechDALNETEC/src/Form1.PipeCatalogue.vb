@@ -20,6 +20,11 @@ Partial Public Class Form1
         TextBox1.Text = 1
         X_0 = 600
         N_Rez = 0
+        Dim MyPen As New Pen(Color.Gray, 2)
+        Dim MyGraphics As Graphics
+        MyGraphics = GroupBox1.CreateGraphics()
+        MyGraphics.DrawLine(MyPen, X_0, Y, X_0 + 400, Y)
+        MyGraphics.Dispose() : MyPen.Dispose()
         '-------------------------------------------------------------------------
         Nas = Mid(Nastr1.Names, 1, 1)
 
@@ -30,7 +35,7 @@ Partial Public Class Form1
         ComboBox1.Items.Add("Gазоснабжение")        ' "G"
         ComboBox1.Items.Add("Tеплоснабжение")       ' "T"
         ComboBox1.Items.Add("Связь")                ' "W"
-        ComboBox1.Items.Add("Tехнологические сети") ' "Z"
+        ComboBox1.Items.Add("Tехнологические сети") ' "C"
 
         ComboBox4.Text = "0"
         ComboBox4.Items.Add("0")
@@ -112,6 +117,7 @@ Partial Public Class Form1
         Loop
 21:
         FileClose(1) '  закрытие TRYB.txt
+        On Error GoTo 0
 
         '-----------------------------------------------------------------------
 
@@ -219,12 +225,6 @@ Partial Public Class Form1
         Else
         End If
 999:
-    End Sub
-
-    Private Sub GroupBox1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles GroupBox1.Paint
-        Using MyPen As New Pen(Color.Gray, 2)
-            e.Graphics.DrawLine(MyPen, X_0, Y, X_0 + 400, Y)
-        End Using
     End Sub
 
     Private Sub Button1_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -362,7 +362,7 @@ Partial Public Class Form1
 
     Private Function KodSeti() As String
         If ComboBox1.Text = "Связь" Then Return "W"
-        If ComboBox1.Text = "Tехнологические сети" Then Return "Z"
+        If ComboBox1.Text = "Tехнологические сети" Then Return "C"
         Return Mid(ComboBox1.Text, 1, 1)
     End Function
 

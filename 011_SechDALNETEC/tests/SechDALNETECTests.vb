@@ -114,6 +114,41 @@ Public Class SechDALNETECTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub AClickOnTheCatalogueHeaderAddsNoSectionRow()
+        Dim f = Start("B1_6")
+        f.ComboBox2.SelectedItem = "сталь"
+        ' The event as Windows raises it for the header's text (Mono's grid would index row -1 first).
+        GetType(SechDALNETEC.Form1).GetMethod("DataGridView1_CellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).
+            Invoke(f, {f.DataGridView1, New DataGridViewCellEventArgs(0, -1)})
+        Assert.Equal(1, f.DataGridView3.Rows.Count)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub APipeIsNotAddedWhileTheTierIsNotANumber()
+        Dim f = Start("B1_7")
+        f.ComboBox2.SelectedItem = "сталь"
+        f.ComboBox10.Text = ""
+        PickPipe(f, 1)
+        Assert.Equal(1, f.DataGridView3.Rows.Count)
+        f.ComboBox10.Text = "0"
+        PickPipe(f, 1)
+        Assert.Equal(" 108", f.DataGridView3.Rows(0).Cells(3).Value)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TechnologicalNetworksListNoHeatPipesAndCommunicationsListAll()
+        Dim f = Start("B1_5")
+        f.ComboBox2.SelectedItem = "сталь" : f.ComboBox3.Text = ""
+        f.ComboBox1.Text = "Tехнологические сети" : f.Button2.PerformClick()
+        Assert.Empty(Diameters(f))
+        f.ComboBox1.Text = "Связь" : f.Button2.PerformClick()
+        Assert.Equal(13, Diameters(f).Length)
+        f.Close()
+    End Sub
+
     ''' <summary>A global of the AutoCAD parts' modules (App.dll), as their code sees it.</summary>
     Shared Function Vyxod(typeName As String, member As String) As Object
         Dim t = Type.GetType("Vyxod." & typeName & ", App", True)

@@ -138,6 +138,7 @@ Partial Public Class Form1
         Loop
 21:
         FileClose(1)
+        On Error GoTo 0
 
         Nf = 1
         FileOpen(Nf, Disk & "\san\BAS\" & ru & "\NormativTXT\Materialy.txt", OpenMode.Input)
@@ -231,6 +232,7 @@ Partial Public Class Form1
         Loop
 765:
         FileClose(1)
+        On Error GoTo 0
 
 
 999:
@@ -375,11 +377,10 @@ Partial Public Class Form1
             If dia_tr > D2 Then Continue For
 
             Stroka = DataGridView2.Rows(i).Cells(3).Value
-            ' For "W" the network filter is not applied; otherwise column 3 must contain the first
-            ' letter of the chosen network. Tеплоснабжение and Tехнологические сети share the
-            ' letter T, so they match the same rows.
-            If Mid(names, 1, 1) = "W" Then
-            ElseIf InStr(Stroka, Mid(ComboBox1.Text, 1, 1)) = 0 Then
+            ' For "W" and Связь the network filter is not applied; otherwise column 3 must contain
+            ' the first letter of the chosen network, C for Tехнологические сети.
+            If Mid(names, 1, 1) = "W" Or ComboBox1.Text = "Связь" Then
+            ElseIf InStr(Stroka, If(ComboBox1.Text = "Tехнологические сети", "C", Mid(ComboBox1.Text, 1, 1))) = 0 Then
                 Continue For
             End If
             ' The material must equal the ComboBox2 text exactly.

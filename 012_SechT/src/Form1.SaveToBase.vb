@@ -264,7 +264,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub DataGridView1_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
-        ' e.RowIndex is -1 for a header click, and Труб uses it as a row index.
+        ' e.RowIndex is -1 for a header click; Труб then leaves everything as it was.
         m_RowIndex = e.RowIndex
         Труб()
 
@@ -303,6 +303,7 @@ Partial Public Class Form1
         DataGridView3.Columns(16).HeaderText = " "
 
         k = m_RowIndex
+        If k < 0 Then Exit Sub
         If CheckBox1.Checked Then
             Rez_KodCoz = DataGridView1.Rows(k).Cells(0).Value
             dia_trTr = DataGridView1.Rows(k).Cells(2).Value

@@ -41,7 +41,7 @@ Partial Public Class Form1
             DataGridView3.Rows(qq).Cells(11).Value = Val(TextBox10.Text)
             DataGridView3.Rows(qq).Cells(12).Value = Val(TextBox7.Text)
             DataGridView3.Rows(qq).Cells(17).Value = TextBox2.Text
-            DataGridView3.Rows(qq).Cells(18).Value = TextBox2.Text
+            DataGridView3.Rows(qq).Cells(18).Value = ("Б/К" & TextBox2.Text)
             DataGridView3.Rows(qq).Cells(19).Value = TextBox4.Text
             DataGridView3.Rows(qq).Cells(20).Value = TextBox5.Text
             DataGridView3.Rows(qq).Cells(21).Value = TextBox6.Text

@@ -121,6 +121,17 @@ Public Class SechTTests
     End Sub
 
     <Fact>
+    Public Sub AHeatNetworkTrenchRowIsLabelledChannelLessAsTheCommunicationsOne()
+        Dim f = Start("T1_3")
+        f.CheckBox1.Checked = True
+        ClickCell(f.DataGridView1, 3)
+        f.Button12.PerformClick()
+        Dim row = f.DataGridView3.Rows(f.DataGridView3.Rows.Count - 2)
+        Assert.Equal({"%%C 108x 4", "Б/К%%C 108x 4"}, {row.Cells(17).Value, row.Cells(18).Value})
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub TheTechnicalBasementPanelOpensWithinTheFormAndAddsItsRow()
         Dim f = Start("T1_2")
         f.CheckBox5.Checked = True

@@ -30,7 +30,7 @@ Public Class Bassen
         layerObj.TrueColor = Color
         layerObj.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt020
 
-        ' The array holds x, y, z triples in one row, so 1000 entries fit at most 333 points.
+        ' The array holds x, y, z triples in one row and is enlarged when it fills.
         Dim tzz(0 To 999) As Double ' массив координат для таблицы
         Dim ys As Autodesk.AutoCAD.Interop.Common.AcadLine
         Dim Plosh$
@@ -41,7 +41,9 @@ Public Class Bassen
         Me.Hide()
         ' ввод первой точки
         Prompt = vbCrLf & "Укажите точку   " & Mu + 1 & ":"
+        On Error GoTo L0
         T1 = ThisDrawing.Utility.GetPoint(, Prompt)
+        On Error GoTo 0
         tzz(0) = T1(0)
         tzz(1) = T1(1)
         tw1(0) = T1(0)
@@ -101,6 +103,7 @@ Public Class Bassen
 
         T1(0) = T2(0)
         T1(1) = T2(1)
+        If tcz + 6 > UBound(tzz) Then ReDim Preserve tzz(2 * UBound(tzz) + 1)
         tzz(tcz + 1) = T2(0)
         tzz(tcz + 2) = T2(1)
         tzz(tcz + 3) = Val(TextBox1.Text)
@@ -144,6 +147,7 @@ Public Class Bassen
         End If
         GoTo 5
 L3:
+        Me.Show()
         ' The first point is repeated so the polyline is closed.
         tzz(tcz + 1) = tzz(0)
         tzz(tcz + 2) = tzz(1)
@@ -153,9 +157,8 @@ L3:
         ' проверка на существование точки
 
         For k = 1 To N_xyz
-            ' A matched point takes the elevation of the last stored point, not the text box
-            ' value.
-            tw1(2) = P_Z(N_xyz)
+            ' A matched point keeps its own stored elevation, not the text box value.
+            tw1(2) = P_Z(k)
             ds = (P_X(k) - tw1(0)) ^ 2 + (P_Y(k) - tw1(1)) ^ 2
 
             If ds < 25 Then
@@ -168,16 +171,17 @@ L3:
         P_Y(N_xyz) = tw1(1)
         tw1(2) = Val(TextBox1.Text)
         P_Z(N_xyz) = tw1(2)
-111:
         Circus = ThisDrawing.ModelSpace.AddCircle(tw1, 0.3)
         Circus.color = 5
         Circus.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt020
         Circus.Update()
         Stron = ThisDrawing.ModelSpace.AddText(TextBox1.Text, tw1, 0.5)
         Stron.color = 5
+111:
 
         tcz = tcz + 3
 5:
+        On Error GoTo 0
         Dim dona() As Double ' массив координат
         ' AddPolyline needs a flat list whose length is a multiple of 3. tcz is the index of the
         ' last z, e.g. 4 points give tcz = 11 and 12 values.
@@ -227,7 +231,9 @@ L3:
 
         ' DirR is joined directly to the file name, so it must end with a path separator.
         ThisDrawing.SaveAs(DirR & "Бассейн")
-
+        Exit Sub
+L0:
+        Me.Show()
 
     End Sub
 
@@ -236,7 +242,7 @@ L3:
         Dim curPatternScale As Double
         Dim curPatternAngle As Double
         Dim outerLoopObjects(0) As Autodesk.AutoCAD.Interop.Common.AcadEntity
-        Dim varLoopType As Long = 0
+        Dim varLoopType As Long = 1 ' acHatchPatternTypePreDefined: ANSI31 is a predefined pattern
         Dim varStyle As Boolean = True
         Dim pattern_Name As String = "ANSI31"
 

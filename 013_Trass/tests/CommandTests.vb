@@ -29,6 +29,24 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub Rain_Ris_Bas_CancellingThePicksShowsTheFormAgainAndClosesTheOutlineOnItsPoints()
+        NewFolder("basin_esc")
+        RunCommand(Plugin, "Rain_Ris_Bas")
+        Dim form = OpenForm(Of Bassen)()
+        form.TextBox1.Text = "101"
+        Picking(Sub() form.Button1.PerformClick(), New StringWriter())
+        Assert.True(form.Visible)
+        Picking(Sub() form.Button1.PerformClick(), New StringWriter(), "1000,1000")
+        Assert.True(form.Visible)
+        CadHost.Drawing.Activate(New CadHost.Drawing())
+        Picking(Sub() form.Button1.PerformClick(), New StringWriter(), "2000,2000", "2100,2000", "2100,2100")
+        Assert.Equal(5000.0, Drawn("AcDb2dPolyline").Single().Area, 6)
+        Assert.Equal(3, Drawn("AcDbText").Where(Function(t) t.TextString = "101").Count())
+        form.Button2.PerformClick()
+        Assert.Contains(vbTab & "patterntype=1" & vbTab, DrawingText())
+    End Sub
+
+    <Fact>
     Public Sub RaZ_Bas_OpensTheCollectorSectionsAndSavesTheDrawingAsStvory()
         Dim dir = NewFolder("razbas")
         WriteRoute(dir)

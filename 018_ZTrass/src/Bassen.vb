@@ -37,13 +37,15 @@ Public Class Bassen
         layerObj.TrueColor = Color
         layerObj.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt020
         ' Each vertex takes a triple: x, y, elevation. n is the index of the last elevation
-        ' filled, so it is 2 after the first point and 5 after the second. The 1000 slots hold at
-        ' most 333 points.
+        ' filled, so it is 2 after the first point and 5 after the second. The array is enlarged
+        ' when it fills.
         Dim plinea(999) As Double
         REM Вызов основной формы приложения в устойчивом (modeless) режиме
         EvnoTec.ZaldeLix.ApplicationServices.Application.ShowModelessDialog(Me)
         Prompt = vbCrLf & "Укажите точку   " & k + 1 & ":"
+        On Error GoTo L0
         T1 = ThisDrawing.Utility.GetPoint(, Prompt)
+        On Error GoTo 0
         plinea(0) = T1(0)
         plinea(1) = T1(1)
         tw1(0) = T1(0)
@@ -86,6 +88,7 @@ Public Class Bassen
         vekt1.TrueColor = Color  ' цвет вектора
         T1(0) = T2(0)
         T1(1) = T2(1)
+        If n + 6 > UBound(plinea) Then ReDim Preserve plinea(2 * UBound(plinea) + 1)
         plinea(n + 1) = T2(0)
         plinea(n + 2) = T2(1)
         plinea(n + 3) = TextBox1.Text
@@ -119,7 +122,7 @@ Public Class Bassen
         tw1(0) = T1(0)
         tw1(1) = T1(1)
         For ii = 1 To N_xyz
-            tw1(2) = P_Z(N_xyz)
+            tw1(2) = P_Z(ii)
             If ((P_X(ii) - tw1(0)) ^ 2 + (P_Y(ii) - tw1(1)) ^ 2) < 25 Then GoTo 212
         Next ii
         N_xyz = N_xyz + 1
@@ -127,14 +130,15 @@ Public Class Bassen
         P_Y(N_xyz) = tw1(1)
         tw1(2) = Val(TextBox1.Text)
         P_Z(N_xyz) = tw1(2)
-212:    Circus = ThisDrawing.ModelSpace.AddCircle(tw1, 0.3)
+        Circus = ThisDrawing.ModelSpace.AddCircle(tw1, 0.3)
         Circus.color = ZWCAD.ZCAD_COLOR.zcBlue
         Circus.Lineweight = ZCAD_LWEIGHT.zcLnWt020
         Circus.Update()
         Stron = ThisDrawing.ModelSpace.AddText(TextBox1.Text, tw1, 0.5)
         Stron.color = ZWCAD.ZCAD_COLOR.zcBlue
-        n = n + 3
-3:      Dim tw(n) As Double
+212:    n = n + 3
+3:      On Error GoTo 0
+        Dim tw(n) As Double
         For ii = 0 To n
             tw(ii) = plinea(ii)
         Next ii
@@ -167,11 +171,12 @@ Public Class Bassen
         qText.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt030
         ' DirR is joined with the name directly, so it needs a trailing separator.
         ThisDrawing.SaveAs(DirR & "Бассейн")
+L0:
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim ents(0) As ZWCAD.ZcadEntity
-        Dim HVerst As Long = 0
+        Dim HVerst As Long = 1 ' zcHatchPatternTypePreDefined: ANSI31 is a predefined pattern
         Dim HatchObj As ZWCAD.ZcadHatch
         Dim AssocValue As Boolean = True
         Dim HatchStyleValue As String = "ANSI31"

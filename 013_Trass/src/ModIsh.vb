@@ -150,7 +150,7 @@ Module ModIsh
                 ' The network file name up to its first underscore must equal one of the names
                 ' collected from EckHaim; otherwise the network is skipped. Its pipe code goes
                 ' into kodcm.
-                If Mid(cec, 1, s - 1) = OgrawS(i) Then
+                If s > 0 AndAlso Mid(cec, 1, s - 1) = OgrawS(i) Then
                     kodcm = OgrawKod(i)
                     GoTo 121
                 End If
@@ -199,6 +199,7 @@ Module ModIsh
                 ' crossings beyond it are found when i advances to i+1.
                 Call bctab(i)
                 ncp = ncp + 1
+                LNK = Math.Sqrt((KoordXcr(k) - KoordXr(k)) ^ 2.0 + (KoordYcr(k) - KoordYr(k)) ^ 2.0)
                 ' The other network's segment k is cut at the same point. It now runs from point
                 ' k-1 to the crossing, and segment k+1 starts there.
                 KoordXcr(k) = KoordXr(k - 1)
@@ -226,8 +227,12 @@ Module ModIsh
                 ' Network elevation is interpolated linearly by straight distance from point k-1.
                 ' With ONTr 100 and 102, LNK 40 and p 10, Ho is 100.5.
                 p = Math.Sqrt((KoordXcr(k) - KoordXr(k)) ^ 2.0 + (KoordYcr(k) - KoordYr(k)) ^ 2.0)
-                LNK = Math.Sqrt((KoordXcr(k) - KoordXr(k + 1)) ^ 2.0 + (KoordYcr(k) - KoordYr(k + 1)) ^ 2.0)
-                Ho(i) = ONTr(k - 1) + (ONTr(k + 1) - ONTr(k - 1)) / LNK * p
+                If k < Nzr Then
+                    LNK = Math.Sqrt((KoordXcr(k) - KoordXr(k + 1)) ^ 2.0 + (KoordYcr(k) - KoordYr(k + 1)) ^ 2.0)
+                    Ho(i) = ONTr(k - 1) + (ONTr(k + 1) - ONTr(k - 1)) / LNK * p
+                Else
+                    Ho(i) = ONTr(k - 1) + (ONTr(k) - ONTr(k - 1)) / LNK * p
+                End If
                 DLYS(i) = 0
                 ' p is the length of the new segment i, and LNK is the distance from point i-1 to
                 ' point i+1. Ground, design and OKT values at the crossing are taken in that ratio
@@ -269,6 +274,8 @@ Module ModIsh
 5:
         If Nz > Razmer - 5 Then
             MsgBox("Количество точек сети после вставки точек взаимных пересечений больше допустимого (" & Razmer - 6 & ")" & vbCrLf & "Вставка точек прекращена. Рекомендуем удалить группу последних точек. Сохранить и запустить программу заново. Удаленные точки построить в отдельном профиле.")
+        Else
+            MsgBox(Err.Description)
         End If
     End Sub
     Public Sub IshFlS()
@@ -474,6 +481,13 @@ Module ModIsh
             Ho(k) = Ho(k - 1)
             DLYS(k) = DLYS(k - 1)
             ADL(k) = ADL(k - 1)
+            dl(k) = dl(k - 1)
+            zagl(k) = zagl(k - 1)
+            HHT(k) = HHT(k - 1)
+            DDA(k) = DDA(k - 1)
+            G(k) = G(k - 1)
+            ILOT(k) = ILOT(k - 1)
+            hgmin(k) = hgmin(k - 1)
             HAT(k) = HAT(k - 1)
             h(k) = h(k - 1)
             OKT(k) = OKT(k - 1)
@@ -777,6 +791,7 @@ Module ModIsh
         If Math.Abs(KoordX(i) - KoordXc(i)) + Math.Abs(KoordY(i) - KoordYc(i)) < 0.01 Then GoTo 11217
         nom = 1
         FileOpen(nom, DirR + "SetiSu.xmlk", OpenMode.Input)
+        s = 0
 
         kob = 0
         kob = 0
@@ -788,7 +803,7 @@ Module ModIsh
             s = s + 1
             For k = 1 To 25
                 Input(nom, Stroka)
-                If InStr(1, Stroka, "</SetiSu>") <> 0 Then GoTo 20
+                If InStr(1, Stroka, "</SetiSu>") <> 0 Then Exit For
                 Dim m1 As Integer, m2 As Integer
                 ' The value is the text between the first ">" and the first "</". An empty tag
                 ' leaves the field as it was.
@@ -814,9 +829,9 @@ Module ModIsh
                 End If
 10:
             Next
-            Call perec(i, 1, xcr, ycr, pr)
+            Call perec(i, s, xcr, ycr, pr)
             If pr <> 0 Then GoTo 1128
-            If Nz > Razmer - 5 Then GoTo 2
+            If Nz > Razmer - 5 Then FileClose(nom) : GoTo 2
             Nz = Nz + 1
             Call bctab(i)
             KoordXc(i) = KoordX(i - 1)
@@ -830,12 +845,12 @@ Module ModIsh
             NOMPG(i) = 0
             ncs = ncs - 1
             NOMCB(i) = ncs
-            No(i) = kodcm
-            Dog(i) = DLOKr(Nser(j), 1)
-            If Dog(i) < 0.001 Then Dog(i) = 0.0
-            p = Math.Sqrt((KoordXcr(1) - xcr) ^ 2.0 + (KoordYcr(1) - ycr) ^ 2.0)
-            LNK = Math.Sqrt((KoordXcr(1) - KoordXr(1)) ^ 2.0 + (KoordYcr(1) - KoordYr(1)) ^ 2.0)
-            Ho(i) = ONTr(1) + (OKTr(1) - ONTr(1)) / LNK * p
+            No(i) = Nor(s)
+            GD = Dogr(s)
+            If GD < 0.001 Then GD = 0.0
+            p = Math.Sqrt((KoordXcr(s) - xcr) ^ 2.0 + (KoordYcr(s) - ycr) ^ 2.0)
+            LNK = Math.Sqrt((KoordXcr(s) - KoordXr(s)) ^ 2.0 + (KoordYcr(s) - KoordYr(s)) ^ 2.0)
+            Ho(i) = ONTr(s) + (OKTr(s) - ONTr(s)) / LNK * p
             DLYS(i) = 0
             sf = Math.Sqrt((KoordXc(i) - KoordX(i)) ^ 2.0 + (KoordYc(i) - KoordY(i)) ^ 2.0)
             sfk = Math.Sqrt((KoordXc(i) - KoordX(i + 1)) ^ 2.0 + (KoordYc(i) - KoordY(i + 1)) ^ 2.0)
@@ -870,6 +885,7 @@ Module ModIsh
 1128:
 20:
         Loop
+        FileClose(nom)
         GoTo 11217
 1190:
         Call Profi_v.ОпредПривязок()
@@ -902,6 +918,9 @@ Module ModIsh
             nt(k) = k
             Ykl(k) = Ykl(k + 1)
             DDA(k) = DDA(k + 1)
+            dl(k) = dl(k + 1)
+            ADL(k) = ADL(k + 1)
+            DLYS(k) = DLYS(k + 1)
             Dog(k) = Dog(k + 1)
             Nse(k) = Nse(k + 1)
             Ho(k) = Ho(k + 1)

@@ -58,8 +58,8 @@ Module ModIsh
         Dim i, n, r, ch, i1, i2 As Integer
         Dim ce As String
         Dim AA, BB As Double
-        ' Any runtime error jumps to label 5, which shows a message only for the point limit. In
-        ' every other case the routine just ends, without ОпредПривязок and IshFlS.
+        ' Any runtime error jumps to label 5, which reports the point limit or the error. The
+        ' routine then ends, without ОпредПривязок and IshFlS.
         On Error GoTo 5
         If Dir$(DirR + "obekt.pro", vbNormal) = "" Then Exit Sub
         nom = FreeFile()
@@ -97,7 +97,7 @@ Module ModIsh
                 ' Only files whose name before the first underscore equals an EckHaim restriction
                 ' name are read. r then holds that entry, and its code goes into kodcm.
                 ch = InStr(1, cec, "_")
-                If Mid$(cec, 1, ch - 1) = OgrawS(r) Then GoTo 121
+                If ch > 0 AndAlso Mid$(cec, 1, ch - 1) = OgrawS(r) Then GoTo 121
             Next r
             GoTo 1190
 121:        kodcm = OgrawKod(r)
@@ -140,6 +140,7 @@ Module ModIsh
                 Nz += 1
                 bctab(n)
                 ncp = ncp + 1
+                BB = Math.Sqrt((KoordXcr(r) - KoordXr(r)) ^ 2 + (KoordYcr(r) - KoordYr(r)) ^ 2)
                 ' Segment r of the other route is cut in place: it now ends at the crossing, and
                 ' segment r+1 starts there.
                 KoordXcr(r) = KoordXr(r - 1) : KoordYcr(r) = KoordYr(r - 1)
@@ -156,10 +157,15 @@ Module ModIsh
                 Dog(n) = DLOKr(Nser(r), 1)
                 If Dog(n) < 0.001 Then Dog(n) = 0
                 AA = Math.Sqrt((KoordXcr(r) - KoordXr(r)) ^ 2 + (KoordYcr(r) - KoordYr(r)) ^ 2)
-                BB = Math.Sqrt((KoordXcr(r) - KoordXr(r + 1)) ^ 2 + (KoordYcr(r) - KoordYr(r + 1)) ^ 2)
                 ' Pipe level is interpolated by distance along the other route. Example: ONTr(r-1)
-                ' = 100, ONTr(r+1) = 98, AA = 10 and BB = 40 give 99.5.
-                Ho(n) = ONTr(r - 1) + ((ONTr(r + 1) - ONTr(r - 1)) / BB * AA)
+                ' = 100, ONTr(r+1) = 98, AA = 10 and BB = 40 give 99.5. On its last segment r+1 is
+                ' empty, so the level runs from r-1 to r over the segment's length.
+                If r < Nzr Then
+                    BB = Math.Sqrt((KoordXcr(r) - KoordXr(r + 1)) ^ 2 + (KoordYcr(r) - KoordYr(r + 1)) ^ 2)
+                    Ho(n) = ONTr(r - 1) + ((ONTr(r + 1) - ONTr(r - 1)) / BB * AA)
+                Else
+                    Ho(n) = ONTr(r - 1) + ((ONTr(r) - ONTr(r - 1)) / BB * AA)
+                End If
                 DLYS(n) = 0
                 AA = Math.Sqrt((KoordXc(n) - KoordX(n)) ^ 2 + (KoordYc(n) - KoordY(n)) ^ 2)
                 BB = Math.Sqrt((KoordXc(n) - KoordX(n + 1)) ^ 2 + (KoordYc(n) - KoordY(n + 1)) ^ 2)
@@ -183,6 +189,7 @@ Module ModIsh
 5:      If Nz > (Razmer - 5) Then _
         MsgBox("Количество точек сети после вставки точек взаимных пересечений больше допустимого (" & Razmer - 6 & ")" & Chr(13) & Chr(10) & _
         "Вставка точек прекращена. Рекомендуем удалить группу последних точек. Сохранить и запустить программу заново. Удаленные точки построить в отдельном профиле.")
+        If Nz <= (Razmer - 5) Then MsgBox(Err.Description)
         Exit Sub
     End Sub
     Sub IshFlS()
@@ -316,6 +323,7 @@ Module ModIsh
             Nse(ijj) = Nse(ijj - 1) : IDOR(ijj) = IDOR(ijj - 1) : ICTEC(ijj) = ICTEC(ijj - 1) : IG(ijj) = IG(ijj - 1) : KoordX(ijj) = KoordX(ijj - 1) : KoordY(ijj) = KoordY(ijj - 1) : KoordXc(ijj) = KoordXc(ijj - 1)
             KoordYc(ijj) = KoordYc(ijj - 1) : oci(ijj) = oci(ijj - 1) : Cka_Tryb(ijj) = Cka_Tryb(ijj - 1) : Cka_H(ijj) = Cka_H(ijj - 1) : Cka_Hat(ijj) = Cka_Hat(ijj - 1) : Pere_Ot(ijj) = Pere_Ot(ijj - 1)
             Otm_O(ijj) = Otm_O(ijj - 1) : Ot_Zemli(ijj) = Ot_Zemli(ijj - 1) : Opora_O(ijj) = Opora_O(ijj - 1) : Ykl_Cka(ijj) = Ykl_Cka(ijj - 1)
+            dl(ijj) = dl(ijj - 1) : zagl(ijj) = zagl(ijj - 1) : HHT(ijj) = HHT(ijj - 1) : DDA(ijj) = DDA(ijj - 1) : G(ijj) = G(ijj - 1) : ILOT(ijj) = ILOT(ijj - 1) : hgmin(ijj) = hgmin(ijj - 1)
         Next
     End Sub
     ''' <summary>
@@ -508,7 +516,7 @@ Module ModIsh
         If Abs(KoordX(ncp) - KoordXc(ncp)) + Abs(KoordY(ncp) - KoordYc(ncp)) < 0.01 Then GoTo 11217
         nom = 1
         FileOpen(nom, DirR + "SetiSu.xmlk", OpenMode.Input) : kob = 0
-        kob = 0
+        kob = 0 : kol = 0
         While EOF(nom) = False
             Input(nom, Stroka)
             If InStr(1, Stroka, "</Proekt>") Then GoTo 20
@@ -516,7 +524,7 @@ Module ModIsh
             kol = kol + 1
             For ch = 1 To 25
                 Input(nom, Stroka)
-                If InStr(1, Stroka, "</SetiSu>") Then GoTo 20
+                If InStr(1, Stroka, "</SetiSu>") Then Exit For
                 ' The value is the text between the first ">" and "</". An empty element leaves
                 ' the array entry unchanged.
                 ich1 = InStr(1, Stroka, ">") + 1 : ich2 = InStr(1, Stroka, "</")
@@ -530,18 +538,18 @@ Module ModIsh
                 If InStr(1, Stroka, "<OtmN_kom2>") Then OKTr(kol) = Val(Mid$(Stroka, ich1, ich2 - ich1)) : GoTo 10
                 If InStr(1, Stroka, "<KodOgrab>") Then Nor(kol) = Int(Mid$(Stroka, ich1, ich2 - ich1))
 10:         Next
-            Call perec(ncp, 1, e, z, pr)
+            Call perec(ncp, kol, e, z, pr)
             If pr Then GoTo 1128
-            If Nz > (Razmer - 5) Then GoTo 2
+            If Nz > (Razmer - 5) Then FileClose(nom) : GoTo 2
             Nz += 1 : bctab(ncp)
             KoordXc(ncp) = KoordX(ncp - 1) : KoordYc(ncp) = KoordY(ncp - 1)
             KoordX(ncp) = e : KoordY(ncp) = z : KoordXc(ncp + 1) = e : KoordYc(ncp + 1) = z
             IZAK(ncp) = 1 : NOMKOL(ncp) = 0 : NOMPG(ncp) = 0
-            n = n - 1 : NOMCB(ncp) = n : No(ncp) = kodcm : Dog(ncp) = DLOKr(Nser(r), 1)
-            If Dog(ncp) < 0.001 Then Dog(ncp) = 0
-            AA = Math.Sqrt((KoordXcr(1) - e) ^ 2 + (KoordYcr(1) - z) ^ 2)
-            BB = Math.Sqrt((KoordXcr(1) - KoordXr(1)) ^ 2 + (KoordYcr(1) - KoordYr(1)) ^ 2)
-            Ho(ncp) = ONTr(1) + ((ONTr(2) - ONTr(1)) / BB * AA)
+            n = n - 1 : NOMCB(ncp) = n : No(ncp) = Nor(kol) : uu = Dogr(kol)
+            If uu < 0.001 Then uu = 0
+            AA = Math.Sqrt((KoordXcr(kol) - e) ^ 2 + (KoordYcr(kol) - z) ^ 2)
+            BB = Math.Sqrt((KoordXcr(kol) - KoordXr(kol)) ^ 2 + (KoordYcr(kol) - KoordYr(kol)) ^ 2)
+            Ho(ncp) = ONTr(kol) + ((OKTr(kol) - ONTr(kol)) / BB * AA)
             DLYS(ncp) = 0
             AA = Math.Sqrt((KoordXc(ncp) - KoordX(ncp)) ^ 2 + (KoordYc(ncp) - KoordY(ncp)) ^ 2)
             BB = Math.Sqrt((KoordXc(ncp) - KoordX(ncp + 1)) ^ 2 + (KoordYc(ncp) - KoordY(ncp + 1)) ^ 2)
@@ -565,7 +573,7 @@ Module ModIsh
             Pere_Ot(ncp) = Pere_Ot(ncp - 1) : Otm_O(ncp) = Otm_O(ncp - 1) : Ot_Zemli(ncp) = Ot_Zemli(ncp - 1) : Opora_O(ncp) = Opora_O(ncp - 1) : Ykl_Cka(ncp) = Ykl_Cka(ncp - 1)
 1128:
 20:     End While
-        GoTo 11217
+        FileClose(nom) : GoTo 11217
 1190:   Call ОпредПривязок() : Exit Sub
 2:      If Nz > (Razmer - 5) Then _
         MsgBox("Количество точек сети после вставки точек взаимных пересечений больше допустимого (" & Razmer - 6 & ")" & Chr(13) & Chr(10) & _
@@ -586,6 +594,7 @@ Module ModIsh
             hgmin(j) = hgmin(j + 1) : KoordX(j) = KoordX(j + 1) : KoordXc(j) = KoordXc(j + 1) : KoordY(j) = KoordY(j + 1)
             KoordYc(j) = KoordYc(j + 1) : Cka_Tryb(j) = Cka_Tryb(j + 1) : Cka_H(j) = Cka_H(j + 1) : Cka_Hat(j) = Cka_Hat(j + 1) : Pere_Ot(j) = Pere_Ot(j + 1)
             Otm_O(j) = Otm_O(j + 1) : Ot_Zemli(j) = Ot_Zemli(j + 1) : Opora_O(j) = Opora_O(j + 1) : Ykl_Cka(j) = Ykl_Cka(j + 1)
+            dl(j) = dl(j + 1) : ADL(j) = ADL(j + 1) : DLYS(j) = DLYS(j + 1)
             ' oci is recomputed from ont through OсьТрубы, replacing the value copied above.
             oci(j) = OсьТрубы(j, ont(j))
         Next

@@ -395,7 +395,7 @@ Partial Public Class frmKanal
 
             Privvaz = "Правый"
             If Priv_C > Val(TextBox1.Text) Then
-                TextBox1.Text = Priv_P
+                TextBox1.Text = Priv_C
                 MsgBox(" Ошибка привязки левого угла сечения в расчет принимается правая точка левого сечения + 100 мм")
             End If
 

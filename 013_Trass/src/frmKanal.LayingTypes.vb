@@ -92,7 +92,7 @@ Partial Public Class frmKanal
         If RadioButton6.Checked = True Then
             txt = "Правый"
             If Priv_C > Val(TextBox1.Text) Then
-                TextBox1.Text = Priv_P
+                TextBox1.Text = Priv_C
                 MsgBox(" Ошибка привязки левого угла сечения в расчет принимается правая точка левого сечения + 100 мм")
             End If
         End If
@@ -192,7 +192,7 @@ Partial Public Class frmKanal
         For i = 0 To n_tryb
             n_tryb = DataGridView5.Rows.Count - 2
             For k = 0 To n_tryb
-                If Val(TextBox9.Text) = Val(DataGridView5.Rows(k).Cells(0).Value) Then
+                If Val(TextBox6.Text) = Val(DataGridView5.Rows(k).Cells(0).Value) Then
                     DataGridView5.Rows.RemoveAt(k)
                     Exit For
                 End If

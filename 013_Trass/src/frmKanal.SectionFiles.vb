@@ -207,7 +207,7 @@ Partial Public Class frmKanal
         If RadioButton5.Checked = True Then
             Privyazka = "Правый"
             If Priv_C > Val(TextBox1.Text) Then
-                TextBox1.Text = Priv_P
+                TextBox1.Text = Priv_C
                 MsgBox(" Ошибка привязки левого угла сечения в расчет принимается правая точка левого сечения + 100 мм")
             End If
         End If

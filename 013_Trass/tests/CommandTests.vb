@@ -79,6 +79,34 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub Sech_t_ARightSectionPlacedLeftOfTheLastLeftOneStartsWhereThatOneEnds()
+        Dim dir = NewFolder("secht_right")
+        WriteSections(dir)
+        RunCommand(Plugin, "sech_t")
+        Dim form = OpenForm(Of frmKanal)()
+        form.TextBox1.Text = "0" : form.ComboBox8.Text = "500" : form.ComboBox7.Text = "100"
+        form.RadioButton8.Checked = True
+        form.TabControl1.SelectedTab = form.TabPage2
+        form.Button7.PerformClick()
+        form.RadioButton6.Checked = True : form.TextBox1.Text = "300"
+        Answering(Sub() form.Button7.PerformClick())
+        Assert.Equal("800", form.TextBox1.Text)
+    End Sub
+
+    <Fact>
+    Public Sub Sech_t_ReopeningATrenchTakesItsRowsOutOfTheSummary()
+        Dim dir = NewFolder("secht_trench")
+        WriteSections(dir)
+        RunCommand(Plugin, "sech_t")
+        Dim form = OpenForm(Of frmKanal)()
+        form.TextBox6.Text = "1" : form.TextBox9.Text = "2"
+        form.TabControl1.SelectedTab = form.TabPage6
+        form.Button6.PerformClick()
+        Assert.Equal("Труба", CStr(form.DataGridView1.Rows(0).Cells(0).Value).Trim())
+        Assert.DoesNotContain(form.DataGridView5.Rows.Cast(Of DataGridViewRow)(), Function(r) Not r.IsNewRow AndAlso Val(r.Cells(0).Value) = 1)
+    End Sub
+
+    <Fact>
     Public Sub Rain_Ris_Kol_MakesTheCollectorLayerStartsThe3DPolylineAndSaves()
         Dim dir = NewFolder("riskol")
         Dim out = RunOn(dir & "kol.dwg", "Rain_Ris_Kol")

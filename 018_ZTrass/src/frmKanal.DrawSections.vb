@@ -476,7 +476,7 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
         If RadioButton5.Checked = True Then
             Stroka = "Правый"
             If Priv_C > Val(TextBox1.Text) Then
-                TextBox1.Text = Priv_P
+                TextBox1.Text = Priv_C
                 MsgBox(" Ошибка привязки левого угла сечения в расчет принимается правая точка левого сечения + 100 мм")
             End If
         End If

@@ -140,7 +140,7 @@ Partial Public Class frmKanal
         If RadioButton6.Checked = True Then
             Rp = "Правый"
             If Priv_C > Val(TextBox1.Text) Then
-                TextBox1.Text = Priv_P
+                TextBox1.Text = Priv_C
                 MsgBox(" Ошибка привязки левого угла сечения в расчет принимается правая точка левого сечения + 100 мм")
             End If
         End If
@@ -247,7 +247,7 @@ Partial Public Class frmKanal
 
             For j = 0 To n_tryb
 
-                If Val(TextBox9.Text) <> Val(DataGridView5.Rows(j).Cells(0).Value) Then Continue For
+                If Val(TextBox6.Text) <> Val(DataGridView5.Rows(j).Cells(0).Value) Then Continue For
 
                 DataGridView5.Rows.RemoveAt(j)
                 Exit For

@@ -221,9 +221,9 @@ Partial Public Class frmKanal
         ' anchor 0, thickness 300 and delta 50 give 0 + 300 + 100 + 100 = 500.
         If RadioButton3.Checked = True Then Priv = "Левый" : Priv_C = Val(TextBox1.Text) + Val(ComboBox8.Text) + 2 * Val(ComboBox7.Text) + 100
         ' Only the Центр and Правый choices compare the anchor with Priv_C. An anchor below it
-        ' is replaced, by Priv_C for Центр and by Priv_P for Правый.
+        ' is replaced by Priv_C.
         If RadioButton4.Checked = True Then Priv = "Центр" : If Priv_C > Val(TextBox1.Text) Then TextBox1.Text = Priv_C : MsgBox(" Ошибка привязки левого угла сечения в расчет принимается правая точка левого сечения + 100 мм")
-        If RadioButton5.Checked = True Then Priv = "Правый" : If Priv_C > Val(TextBox1.Text) Then TextBox1.Text = Priv_P : MsgBox(" Ошибка привязки левого угла сечения в расчет принимается правая точка левого сечения + 100 мм")
+        If RadioButton5.Checked = True Then Priv = "Правый" : If Priv_C > Val(TextBox1.Text) Then TextBox1.Text = Priv_C : MsgBox(" Ошибка привязки левого угла сечения в расчет принимается правая точка левого сечения + 100 мм")
 
         ' The section number from TextBox8 is the array index, so it must lie inside
         ' Tip_prok's bounds.

@@ -290,9 +290,8 @@ Public Class frmLinex0
             Tt(2) = Trim(Str(DLOK(Перв, 9) * 1000)) & "  :"
             Tt(3) = Trim(Str(DLOK(Перв, 10) * 1000)) & "  :"
             ListBox1.Items.Add(String.Format("{0:n0}", Перв) + "  :" + Tt(0) + Tt(1) + Tt(2) + Tt(3))
-            ' Only the first assignment changes the index, and that happens before N_ych and K_ych
-            ' are read below.
-            ListBox1.SelectedIndex = 0
+            ' No row is preselected, so picking any row, the first included, changes the index.
+            ListBox1.SelectedIndex = -1
             Перв = Перв + 1
             If Перв > 10 Then Exit Do
         Loop

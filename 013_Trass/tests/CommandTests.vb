@@ -197,6 +197,25 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub Trass_BehindTheKeyCheck_TheFirstSectionOfTheListIsGivenToThePickedStretch()
+        Dim dir = NewFolder("linex")
+        Dim disk = TempDir("trass_linex_disk")
+        Directory.CreateDirectory(disk & "/san/prof")
+        File.WriteAllText(disk & "/san/prof/SechDALNETEC.exe", "#!/bin/sh" & vbLf)
+        Process.Start("chmod", "+x " & disk & "/san/prof/SechDALNETEC.exe").WaitForExit()
+        Setting("Disk", disk) : Setting("N_ych", "1") : Setting("K_ych", "3")
+        WriteRoute(dir)
+        CadHost.Drawing.Activate(New CadHost.Drawing())
+        DLOK(1, 1) = 0.2 : DLOK(2, 1) = 0.3 : DLOK(3, 1) = 0
+        N_ych = 0 : Nse(1) = 2 : Nse(2) = 2
+        ' What the key check protects: the route form opens this one for a picked stretch.
+        Dim form As New frmLinex0
+        form.Show()
+        form.ListBox1.SelectedIndex = 0
+        Assert.Equal({1, 1}, Nse.Skip(1).Take(2))
+    End Sub
+
+    <Fact>
     Public Sub SechOb_StartsTheSectionsProgramAndReadsTheSectionSummary()
         Dim dir = NewFolder("sechob")
         Dim disk = TempDir("trass_sechob_disk")

@@ -23,16 +23,17 @@ Public Class frmpicet0
         Dim XX1 As Object
         Dim niz As Object
         Dim ii As Object
-        sss = frmPicet.CheckBox1
+        sss = frmPicet.CheckBox1.Checked
+        Try
         If sss <> False Then
-            sss = frmPicet.CheckBox2
+            sss = frmPicet.CheckBox2.Checked
             nom = FreeFile()
             ' Output mode overwrites any existing .pik file. Each Write adds one quoted,
             ' comma-separated field, so every record is the triple x, y, label.
             FileOpen(nom, DirR & Names & ".pik", OpenMode.Output)
             If sss = False Then ' ОБРАТНОЕ пикетирование
-                NP = Int(frmPicet.TextBox1)
-                PP1 = -Val(frmPicet.TextBox2)
+                NP = Int(frmPicet.TextBox1.Text)
+                PP1 = -Val(frmPicet.TextBox2.Text)
                 PP2 = NP * 100 - PP1
                 For i = 1 To Nz
                     PPx = KoordX(i) : PPy = KoordY(i)
@@ -55,8 +56,8 @@ Public Class frmpicet0
                     End If
                 Next
                 XX1 = PP2
-                NP = Int(frmPicet.TextBox1)
-                PP1 = Val(frmPicet.TextBox2)
+                NP = Int(frmPicet.TextBox1.Text)
+                PP1 = Val(frmPicet.TextBox2.Text)
                 PP2 = NP * 100 + PP1
                 niz = NP
                 njc = 0
@@ -91,8 +92,8 @@ Public Class frmpicet0
                 Next
             Else
                 PPx = 0 : PPy = 0
-                NP = Int(frmPicet.TextBox1)
-                PP1 = Val(frmPicet.TextBox2)
+                NP = Int(frmPicet.TextBox1.Text)
+                PP1 = Val(frmPicet.TextBox2.Text)
                 PP2 = NP * 100 + PP1
                 XX1 = PP2
                 For i = 1 To Nz
@@ -103,7 +104,7 @@ Public Class frmpicet0
                     Stroka = " +" & String.Format("{0:n2}", sss)
                     PP2 = PP2 + dl(i)
                     XX1 = PP2
-                    If Stroka = "+0.00" Then Stroka = " "
+                    If Stroka = " +0.00" Then Stroka = " "
                     Pik_et(i) = Stroka
                     If No(i) < 20 Then
                         Write(nom, String.Format("{0:n2}", PPx))
@@ -112,8 +113,8 @@ Public Class frmpicet0
                     End If
                 Next
                 'По оси
-                NP = Int(frmPicet.TextBox1)
-                PP1 = Val(frmPicet.TextBox2)
+                NP = Int(frmPicet.TextBox1.Text)
+                PP1 = Val(frmPicet.TextBox2.Text)
                 PP2 = NP * 100 + PP1
                 niz = NP
                 njc = 0
@@ -138,7 +139,9 @@ Public Class frmpicet0
                 Next
             End If
         End If
+        Finally
         FileClose(nom)                          'закрытие файла
+        End Try
         Me.Close()
     End Sub
 

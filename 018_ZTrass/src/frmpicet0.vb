@@ -18,18 +18,19 @@ Public Class frmpicet0
         hyp2 = 0 : ns10 = 0
         nn = 4 : ca = "Пикетирование" : Naprav = 1000
 
-        ns = frmPicet.CheckBox1
+        ns = frmPicet.CheckBox1.Checked
         ' If CheckBox1 is unchecked, no stationing is done. CheckBox2 picks forward numbering;
         ' otherwise numbering runs backward from label 102.
         If ns = False Then GoTo 103
-        ns = frmPicet.CheckBox2
+        ns = frmPicet.CheckBox2.Checked
         nom = FreeFile()
         FileOpen(nom, Nastr.DirR & Nastr.Names & ".pik", OpenMode.Output)
+        Try
         If ns = False Then GoTo 102
 
         nn5 = 0 : nn6 = 0
-        hyp01 = Int(frmPicet.TextBox1)
-        vNach = Val(frmPicet.TextBox2)
+        hyp01 = Int(frmPicet.TextBox1.Text)
+        vNach = Val(frmPicet.TextBox2.Text)
         ' Chainage is the station number times 100 plus the offset in metres: station 12 with
         ' offset 35 gives 1235.
         hyp3 = hyp01 * 100 + vNach
@@ -43,7 +44,7 @@ Public Class frmpicet0
             Stroka = " +" & String.Format("{0:n2}", nn4)
             hyp3 = hyp3 + dl(ii)
             hyp4 = hyp3
-            If Stroka = "+0.00" Then Stroka = " "
+            If Stroka = " +0.00" Then Stroka = " "
             Pik_et(ii) = Stroka
 
             ' Every point gets a label in Pik_et, but only points with No below 20 are written.
@@ -52,8 +53,8 @@ Public Class frmpicet0
             If No(ii) < 20 Then Write(nom, Stroka)
         Next ii
 
-        hyp01 = Int(frmPicet.TextBox1)
-        vNach = Val(frmPicet.TextBox2)
+        hyp01 = Int(frmPicet.TextBox1.Text)
+        vNach = Val(frmPicet.TextBox2.Text)
         hyp3 = hyp01 * 100 + vNach
         hyp1 = hyp01
         njc = 0 : Pik_et_Nom(0) = "ПK" & hyp01
@@ -83,8 +84,8 @@ Public Class frmpicet0
         GoTo 103
 102:
 
-        hyp01 = Int(frmPicet.TextBox1)
-        vNach = -Val(frmPicet.TextBox2)
+        hyp01 = Int(frmPicet.TextBox1.Text)
+        vNach = -Val(frmPicet.TextBox2.Text)
         hyp3 = hyp01 * 100 - vNach
         For ii = 1 To Nz
             nn5 = KoordX(ii) : nn6 = KoordY(ii)
@@ -105,8 +106,8 @@ Public Class frmpicet0
         Next ii
 
         hyp4 = hyp3
-        hyp01 = Int(frmPicet.TextBox1)
-        vNach = Val(frmPicet.TextBox2)
+        hyp01 = Int(frmPicet.TextBox1.Text)
+        vNach = Val(frmPicet.TextBox2.Text)
         hyp3 = hyp01 * 100 + vNach
         hyp1 = hyp01
         njc = 0 : Pik_et_Nom(0) = "ПK" & hyp01
@@ -134,6 +135,9 @@ Public Class frmpicet0
             Write(nom, String.Format("{0:n2}", nn6))
             Write(nom, Pik_et_Nom(ii))
         Next ii
+        Finally
+        FileClose(nom)
+        End Try
 
 103:
         Dim ggi(0) As Integer

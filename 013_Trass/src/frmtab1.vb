@@ -13,9 +13,8 @@ Public Class frmtab1
         ' The form is hidden so the user can click in the drawing; it is shown again once the
         ' point is taken.
         Me.Hide()
-        ' Any error jumps to the label just below, so the point is asked for again.
+        ' Any error, such as a cancelled prompt, jumps to the label at the end, which shows the form again.
         On Error GoTo Err_IP
-Err_IP:
 981:
         Prompt = vbCrLf + "Укажите точку 1   :"
         T1 = ThisDrawing.Utility.GetPoint(, Prompt)
@@ -34,6 +33,9 @@ Err_IP:
         RadioButton4.Enabled = True
         RadioButton5.Enabled = True
 
+        Me.Show()
+        Exit Sub
+Err_IP:
         Me.Show()
 
     End Sub
@@ -153,6 +155,7 @@ Err_IP:
 1001:
 1002:
 
+        Me.ComboBox1.Items.Clear()
         Me.ComboBox1.Text = " "
 
         For i As Integer = 1 To 999
@@ -214,6 +217,7 @@ Err_IP:
         ' вывод однострочного текста
         i = ComboBox1.SelectedIndex
 
+        If ComboBox1.Items.Count = 0 Then Exit Sub
         ' SelectedIndex is -1 when nothing is picked, so the first entry is used.
         If i < 0 Then i = 0
         stroka1 = CStr(ComboBox1.Items(i))
@@ -224,7 +228,8 @@ Err_IP:
         th = 2.5
 
         rb = ThisDrawing.ModelSpace.AddText(stroka1, tt3, 2.5)
-        stroka1 = ComboBox1.Text
+        stroka1 = ""
+        If i + 1 < ComboBox1.Items.Count Then stroka1 = CStr(ComboBox1.Items(i + 1))
 
         ' A leading "#" marks a continuation line, printed 3 units lower without the marker.
         If Mid(stroka1, 1, 1) = "#" Then
@@ -234,7 +239,7 @@ Err_IP:
 
         End If
         stroka1 = ""
-        If i + 2 < ComboBox1.Items.Count Then stroka1 = CStr(ComboBox1.Items(i + 2))
+        If i + 2 < ComboBox1.Items.Count AndAlso Mid(CStr(ComboBox1.Items(i + 1)), 1, 1) = "#" Then stroka1 = CStr(ComboBox1.Items(i + 2))
 
         If Mid(stroka1, 1, 1) = "#" Then
             stroka1 = Mid(stroka1, 2)

@@ -15,9 +15,8 @@ Public Class frmtab1
     End Property
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         EvnoTec.ZaldeLix.ApplicationServices.Application.ShowModelessDialog(Me)
+        ' Any error in picking, such as a cancelled prompt, jumps to L0 at the end.
         On Error GoTo L0
-' Any error in picking jumps back here, so the prompt repeats.
-L0:  '  Точка входа в процедуру.
 981:
 
         Prompt = vbCrLf & "Укажите точку 1   :"
@@ -33,6 +32,7 @@ L0:  '  Точка входа в процедуру.
         RadioButton2.Enabled = True
 
         EvnoTec.ZaldeLix.ApplicationServices.Application.ShowModalDialog(Me)
+L0:
     End Sub
 
     '---текст подписи = содержимое файла
@@ -171,6 +171,7 @@ L0:
         T3(0) = PAB(Nomm2) * 10 + 40
         '----
 lapo_0:
+        ComboBox1.Items.Clear()
         ComboBox1.Text = " "
         ' At most 999 lines are read, each cut to 80 characters. The first line becomes the shown
         ' text.
@@ -237,6 +238,7 @@ lapo_0:
 
         ' Notes write every line of the notes file instead of the selected item.
         If Iw = 5 Then GoTo lpo_1
+        If ComboBox1.Items.Count = 0 Then Exit Sub
         n1 = ComboBox1.SelectedIndex
         ' With nothing selected, the first item is used.
         If n1 < 0 Then n1 = 0
@@ -248,8 +250,9 @@ lapo_0:
         tz = 2.5 '--размер букв в мм.--'
         azn1 = ThisDrawing.ModelSpace.AddText(as1, pointpode, tz)
 
-        ' Text starting with "#" is written once more, 3 units lower and without the "#".
-        as1 = ComboBox1.Text
+        ' A next item starting with "#" continues the text, 3 units lower and without the "#".
+        as1 = ""
+        If n1 + 1 < ComboBox1.Items.Count Then as1 = ComboBox1.Items.Item(n1 + 1)
         If Mid(as1, 1, 1) = "#" Then
             as1 = Mid(as1, 2)
 
@@ -258,9 +261,9 @@ lapo_0:
         End If
 
 
-        ' This reads the item two places after the selection, so the list needs at least n1+3
-        ' entries.
-        as1 = ComboBox1.Items.Item(n1 + 2)
+        ' The item two places after the selection is read only after a continuation line.
+        as1 = ""
+        If n1 + 2 < ComboBox1.Items.Count AndAlso Mid(ComboBox1.Items.Item(n1 + 1), 1, 1) = "#" Then as1 = ComboBox1.Items.Item(n1 + 2)
 
         If Mid(as1, 1, 1) = "#" Then
             as1 = Mid(as1, 2)

@@ -116,7 +116,7 @@ Module CO_A
         For l = 1 To sh
             Xc = -60 + 50 * (l - 1)
             Massivy.tw2(0) = 40.5
-            Massivy.tw2(1) = 2.4 + (50 * (l - 1))
+            Massivy.tw2(1) = 2.4
             grafor.symbol(Xc + Massivy.tw2(0), Massivy.tw2(1), Hb, Str(session), 6, 0.0#)
             Massivy.tw2(0) = 38.5
             Massivy.tw2(1) = 2.4

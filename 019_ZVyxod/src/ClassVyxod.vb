@@ -123,7 +123,7 @@ Public Sub Вычислить_r()
         SaveSetting("ZaldaTra", "Startup", "eng", "1")
         FileClose(1)
         If Dir(DirR + Names + ".fl1") = "" Then
-            Exit Sub
+            GoTo 111
         End If
         FileOpen(nom, DirR + Names + ".fl1", OpenMode.Input)
         Call read11()
@@ -153,7 +153,7 @@ Next
 
             ' This applies from the second point on. Nse is raised from 0 to 1 before DLOK(Nse(i),
             ' 1) reads it below.
-            If No(i) < 1001 Then No(i) = 2001
+            If No(i) < 1000 Then No(i) = 2001
             If Nse(i) = 0 Then Nse(i) = 1
 
             ze = 0
@@ -305,13 +305,14 @@ Call read12()
 
         ' If the .fl1 file is missing, the command ends without a message.
         If Dir(DirR + Names + ".fl1") = "" Then
-            Exit Sub
+            GoTo 111
         End If
         FileOpen(nom, DirR + Names + ".fl1", OpenMode.Input)
         Call read11()
         FileClose(nom)
         Верт_уз = 0
         Posl_To = 0
+        frmYzel.Show()
 111:     Internet = GetSetting("ZaldaTra", "Startup", "internet", "")
 If Internet = "1" Then
 DKLK5.Almaz.Close
@@ -336,6 +337,7 @@ nom = FreeFile()
         End If
         FileOpen(nom, DirR + Names + ".fl1", OpenMode.Input)
         Call read11()
+        FileClose(nom)
 FrmGeo.Show()
 
 End Sub
@@ -357,6 +359,7 @@ nom = FreeFile()
         End If
         FileOpen(nom, DirR + Names + ".fl1", OpenMode.Input)
         Call read11()
+        FileClose(nom)
 frmzem.Show()
 End Sub
 	<CommandMethod("coexe")> _

@@ -117,8 +117,10 @@ Public Class ClassVyxod
                 ' This closes file number 1 if it is still open. The number from FreeFile may be a
                 ' different one.
                 FileClose(1)
-                ' Leaving here skips the key close at the end of this command.
+                ' Leaving here closes the key first, as at the end of this command.
                 If Dir(DirR & Names & ".fl1") = "" Then
+                    Internet = GetSetting("ZaldaTra", "Startup", "internet", "")
+                    If Internet = "1" Then Almaz.Close()
                     Exit Sub
                 End If
                 FileOpen(nom, DirR + Names + ".fl1", OpenMode.Input)
@@ -146,7 +148,7 @@ Public Class ClassVyxod
                 ' PAB is the running distance along the tunnel. With AX = 2 and dl(1) = 10, PAB(2)
                 ' = 20. A segment shorter than 0.01 adds a fixed 5 on top.
                 For i = 2 To Nz ' Расчет Пути от начала тоннеля
-                    If No(i) < 1001 Then No(i) = 2001
+                    If No(i) < 1000 Then No(i) = 2001
                     If Nse(i) = 0 Then Nse(i) = 1
                     ИТ = 0
                     If dl(i - 1) < 0.01 Then ИТ = 5
@@ -294,6 +296,8 @@ dd:
                 read12()
                 nom = 1
                 If Dir(DirR & Names & ".fl1") = "" Then
+                    Internet = GetSetting("ZaldaTra", "Startup", "internet", "")
+                    If Internet = "1" Then Almaz.Close()
                     Exit Sub
                 End If
                 FileOpen(nom, DirR + Names + ".fl1", OpenMode.Input)
@@ -301,6 +305,7 @@ dd:
                 FileClose(nom)
                 Верт_уз = 0
                 Posl_To = 0
+                frmYzel.Show()
             End If
         End If
         Internet = GetSetting("ZaldaTra", "Startup", "internet", "")
@@ -331,6 +336,7 @@ dd:
         End If
         FileOpen(nom, DirR + Names + ".fl1", OpenMode.Input)
         read11()
+        FileClose(nom)
         FrmGeo.Show()
     End Sub
     <CommandMethod("GeoCloi")>
@@ -352,6 +358,7 @@ dd:
         End If
         FileOpen(nom, DirR + Names + ".fl1", OpenMode.Input)
         read11()
+        FileClose(nom)
         frmzem.Show()
     End Sub
     <CommandMethod("Pol_SO")>

@@ -91,8 +91,7 @@ L1:
         nom = FreeFile()
         SaveSetting("ZaldaTra", "Startup", "eng", "1")
         FileClose(1)
-        ' Without a .fl1 route file this returns before L1, so the key release there does not run.
-        If Dir(DirR & Names & ".fl1") = "" Then Exit Sub
+        If Dir(DirR & Names & ".fl1") = "" Then GoTo L1
         FileOpen(nom, DirR & Names & ".fl1", OpenMode.Input)
 
         Call read11()
@@ -112,10 +111,10 @@ L1:
 
         Call запись()
 
-        ' From point 2 onward, a number below 1001 becomes 2001, and an Nse of 0 becomes 1.
+        ' From point 2 onward, a number below 1000 becomes 2001, and an Nse of 0 becomes 1.
         PAB(1) = 0 : PAB(1) = 0
         For i = 2 To Nz
-            If No(i) < 1001 Then No(i) = 2001
+            If No(i) < 1000 Then No(i) = 2001
             If Nse(i) = 0 Then Nse(i) = 1
             Dim AR
             AR = 0
@@ -249,12 +248,13 @@ L1:
         read12()
         ' This uses fixed file number 1, not FreeFile, so it fails if number 1 is already open.
         nom = 1
-        If Dir(DirR & Names & ".fl1") = "" Then Exit Sub
+        If Dir(DirR & Names & ".fl1") = "" Then GoTo L1
         FileOpen(nom, DirR & Names & ".fl1", OpenMode.Input)
         Call read11()
         FileClose(nom)
         Верт_уз = 0
         Posl_To = 0
+        frmYzel.Show()
 
 L1:
         Internet = GetSetting("ZaldaTra", "Startup", "internet", "")
@@ -279,6 +279,7 @@ L1:
         End If
         FileOpen(nom, DirR & Names & ".fl1", OpenMode.Input)
         Call read11()
+        FileClose(nom)
         FrmGeo.Show()
     End Sub
     <CommandMethod("GeoCloi")>
@@ -296,6 +297,7 @@ L1:
         End If
         FileOpen(nom, DirR & Names & ".fl1", OpenMode.Input)
         Call read11()
+        FileClose(nom)
         frmzem.Show()
     End Sub
     <CommandMethod("coexe")>

@@ -51,15 +51,15 @@ Module CoANDkol
         FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
 
         Do While Not EOF(1)
-            obekt_pro(SS) = LineInput(1)
-            obekt_pro_kol = SS
+            obekt_pro(i) = LineInput(1)
+            obekt_pro_kol = i
             i = i + 1
         Loop
         FileClose(1)
 
         ' The count restarts, so rows from an earlier call are ignored, though they stay in Tsbor.
         n_nomkol = 0
-        For k As Integer = 1 To i
+        For k As Integer = 1 To i - 1
             Pki = obekt_pro(k)
             If Dir$(DirR & Pki & ".kol") = "" Then Continue For
             ' If the third character is not "-", only the three-character prefix is compared.
@@ -97,6 +97,7 @@ Module CoANDkol
         GoTo 991
 
 m3:
+        FileClose(1, 2)
         If Nmk = 0 Then GoTo 10
         nom = 1
 10: n_nomkol = 0
@@ -129,6 +130,7 @@ m3:
 1103:
         Loop
 99:
+        FileClose(nom)
         If Nmk = 0 Then GoTo 991
         nom = 1
 991:
@@ -197,6 +199,7 @@ m3:
         Loop
 765:
         FileClose(1)
+        On Error GoTo 0
         kol_Ohon = nom1
 
 
@@ -649,7 +652,7 @@ m3:
         FileClose(3)
         ' The rain-inlet table is drawn only when dog.KOL exists.
         If Dir$(DirR & "dog.KOL") = "" Then Exit Sub
-        tw1(0) = -100
+        tw1(0) = -100.0 * tw0
         yy = yy - 5.0
         tw1(1) = yy
         Sk2 = 3

@@ -56,8 +56,8 @@ Module CoANDkol
 
         FileOpen(1, Nastr.DirR & "obekt.pro", OpenMode.Input)
         Do While Not EOF(1)
-            obekt_pro(i) = LineInput(1)
-            obekt_pro_kol = i
+            obekt_pro(k) = LineInput(1)
+            obekt_pro_kol = k
             k = k + 1
         Loop
         FileClose(1)
@@ -66,7 +66,7 @@ Module CoANDkol
         ' merge has to run first.
         n_nomkol = 0
 
-        For m = 1 To k
+        For m = 1 To k - 1
 
             pr = obekt_pro(m)
 
@@ -114,6 +114,7 @@ Module CoANDkol
         GoTo 991
 
 L2:
+        FileClose(1, 2)
         If minik <> 0 Then
             nom = 1
 
@@ -153,6 +154,7 @@ L2:
 1103:
         End While
 99:
+        FileClose(nom)
         If minik <> 0 Then
             nom = 1
 
@@ -217,6 +219,7 @@ L2:
 L0:
 765:
         FileClose(1)
+        On Error GoTo 0
 
         '---------------------------------------
 
@@ -771,7 +774,7 @@ L0:
         FileClose(3)
 
         If Dir(Nastr.DirR & "dog.KOL") <> "" Then
-            tw1(0) = -100
+            tw1(0) = -100 * massw
 
             hh = hh - 5
 

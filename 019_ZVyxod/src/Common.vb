@@ -23,7 +23,7 @@ Module Common
         Dim bazaD As Double = 0
 
 
-        On Error Resume Next
+        On Error GoTo метка12
 
         ' Clearing the layer first and making it active means each run replaces the previous lines
         ' instead of adding to them.
@@ -44,8 +44,7 @@ Module Common
         Next
         Stroka = LineInput(7)
         ' Each record is 21 lines: name, type (first three characters kept), diameter, two XYZ
-        ' endpoints and ignored lines. With On Error Resume Next, a short final record does not
-        ' stop the routine.
+        ' endpoints and ignored lines. A short final record ends the routine.
         While Not EOF(7)
 
             Stroka = LineInput(7)
@@ -71,7 +70,8 @@ Module Common
             Stroka = LineInput(7)
             Stroka = LineInput(7)
             Stroka = LineInput(7)
-            Stroka = LineInput(7)
+            ' The last record has no next record's first line to skip.
+            If Not EOF(7) Then Stroka = LineInput(7)
 Метка23:
             Call ЦВЕТ(straza)
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
@@ -151,8 +151,8 @@ Module Common
     End Sub
     Public Sub cloi(ByVal n As Object)
         Sloi_Active(n)
-        If Mid(Names, 1, 1) = "C" Then Color.SetRGB(255, 0, 190)
         ЦВЕТ(Nastr.Names)
+        If Mid(Names, 1, 1) = "C" Then Color.SetRGB(255, 0, 190)
 SS:
     End Sub
 
@@ -175,7 +175,7 @@ SS:
         Dim i As Integer
         Dim WDM As Long
         WDM = ThisDrawing.ModelSpace.Count - 1
-        If WDM - SelObj <= 0 Then Exit Sub
+        If WDM - SelObj < 0 Then Exit Sub
         Dim entarr(WDM - SelObj) As ZcadEntity
         Dim ssetObj As ZcadSelectionSet
         Stroka = TimeOfDay
@@ -185,6 +185,7 @@ SS:
         Next
         ssetObj.AddItems(entarr)
         ssetObj.Erase()
+        ssetObj.Delete()
     End Sub
 
     Public Sub УкажитеТочку(ByRef NomER As Integer)

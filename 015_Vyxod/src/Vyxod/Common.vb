@@ -22,7 +22,7 @@ Module Common
         n3 = " "
         n1 = " "
         di = 0
-        On Error Resume Next
+        On Error GoTo 12
         ' This clears lines from a previous run so they are not drawn twice. It also makes
         ' Сущ_сети the active layer, so AddLine puts the new lines there.
         Del_Seti_Su("Сущ_сети")
@@ -63,7 +63,8 @@ Module Common
                 Stroka = LineInput(nom)
                 Stroka = LineInput(nom)
                 Stroka = LineInput(nom)
-                Stroka = LineInput(nom)
+                ' The last record has no next record's first line to skip.
+                If Not EOF(nom) Then Stroka = LineInput(nom)
 23:
                 ЦВЕТ(n1)
                 lineLi = Common.ThisDrawing.ModelSpace.AddLine(tw1, tw2)
@@ -83,6 +84,7 @@ Module Common
             FileClose(nom)
         End If
 12:
+        FileClose(nom)
         Exit Sub
         FileClose(nom)
     End Sub
@@ -139,8 +141,8 @@ Module Common
 
     Public Sub cloi(ByVal n)
         Sloi_Active(n)
-        If Mid(Nastr.Names, 1, 1) = "C" Then Color.SetRGB(255, 0, 190)
         ЦВЕТ(Nastr.Names)
+        If Mid(Nastr.Names, 1, 1) = "C" Then Color.SetRGB(255, 0, 190)
     End Sub
 
 
@@ -161,7 +163,7 @@ Module Common
         ' Erases model space items SelObj to Count-1. For example, SelObj=10 and Count=14 give
         ' il=3 and erase items 10 to 13.
         il = object1 - SelObj
-        If il > 0 Then
+        If il >= 0 Then
 
         Else
             Exit Sub
@@ -178,6 +180,7 @@ Module Common
         Next i
         SsetBor1.AddItems(Vyb1)
         SsetBor1.Erase()
+        SsetBor1.Delete()
 
     End Sub
 

@@ -17,9 +17,8 @@ Module Common
         Dim i As Object, j As Integer
         Dim copname As String = " "
         Dim Linewei As Double = 0
-        ' A failing statement is skipped and the next one runs, so a bad value does not stop the
-        ' loop.
-        On Error Resume Next
+        ' A failing statement ends the drawing and closes the file.
+        On Error GoTo L12
         Del_Seti_Su("Сущ_сети")
         ' The layer is cleared before this check, so a missing SetiSu.txt still leaves Сущ_сети
         ' empty.
@@ -58,7 +57,8 @@ Module Common
                 Stroka = LineInput(nom)
                 Stroka = LineInput(nom)
                 Stroka = LineInput(nom)
-                Stroka = LineInput(nom)
+                ' The last record has no next record's first line to skip.
+                If Not EOF(nom) Then Stroka = LineInput(nom)
                 ' 23:
                 ЦВЕТ(copname)
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
@@ -75,7 +75,8 @@ Module Common
             Loop
             FileClose(nom)
         End If
-        ' 12:
+L12:
+        FileClose(nom)
         Exit Sub
     End Sub
     Public Sub ЦВЕТ(im_n As String)
@@ -134,8 +135,8 @@ Module Common
     End Sub
     Public Sub cloi(n)
         Sloi_Active(n)
-        If Mid(Names, 1, 1) = "C" Then Color.SetRGB(255, 0, 190)  ' С   СИСТЕМА
         ЦВЕТ(Names)
+        If Mid(Names, 1, 1) = "C" Then Color.SetRGB(255, 0, 190)  ' С   СИСТЕМА
     End Sub
     Public Sub Sloi_Color(Krasnyy As Long, Zelenyy As Long, Goluboy As Long)
         GetSetting("ZaldaTra", "Startup", "VidAcad")
@@ -146,9 +147,9 @@ Module Common
     Public Sub CleanZert(n)
         Dim countr As Long, j As Integer
         countr = ThisDrawing.ModelSpace.Count - 1
-        ' Runs only when the last ModelSpace index exceeds SelObj. Items from index SelObj through
-        ' the last are erased.
-        If countr - SelObj <= 0 Then Exit Sub
+        ' Runs only when the last ModelSpace index is at least SelObj. Items from index SelObj
+        ' through the last are erased.
+        If countr - SelObj < 0 Then Exit Sub
         Dim ent(countr - SelObj) As ZcadEntity
         Stroka = TimeOfDay
         Dim SelectionSs As ZcadSelectionSet
@@ -159,6 +160,7 @@ Module Common
         Next j
         SelectionSs.AddItems(ent)
         SelectionSs.Erase()
+        SelectionSs.Delete()
 
     End Sub
     Public Sub УкажитеТочку(ByRef NomER As Integer)

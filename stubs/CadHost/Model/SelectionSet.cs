@@ -29,5 +29,14 @@ namespace CadHost
         }
 
         public void Clear() { Members.Clear(); }
+
+        internal SelectionSetCollection Owner;
+
+        /// <summary>Removes the set itself from the drawing's sets, so its name can be used again.</summary>
+        public void Delete()
+        {
+            Members.Clear();
+            if (Owner != null) Owner.Remove(this);
+        }
     }
 }

@@ -15,10 +15,12 @@ namespace CadHost
         public AcadSelectionSet Add(string Name)
         {
             if (sets.Any(s => s.Name == Name)) throw new System.ArgumentException("Duplicate selection set " + Name);
-            var set = new SelectionSet { Name = Name };
+            var set = new SelectionSet { Name = Name, Owner = this };
             sets.Add(set);
             return set;
         }
+
+        internal void Remove(SelectionSet set) { sets.Remove(set); }
 
         public int Count { get { return sets.Count; } }
         public AcadSelectionSet Item(object Index)

@@ -11,5 +11,6 @@ namespace Autodesk.AutoCAD.Interop
         void AddItems(object Items);
         void Erase();
         void Clear();
+        void Delete();
     }
 }

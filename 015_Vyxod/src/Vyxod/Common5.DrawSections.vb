@@ -26,41 +26,42 @@ Partial Module Common5
             param(100) As Object
 
         If Dir(DirR & "Kanal.sec") = "" Then GoTo 1
+        FileClose(nom)
+        ' A read error ends reading, and kz keeps the records already read.
+        On Error GoTo 1
         FileOpen(nom, DirR & "Kanal.sec", OpenMode.Input)
         n_Ctol = LineInput(nom)
         ' The header is one count line, then n_Ctol + 1 lines, then one more line, all skipped.
         For i = 0 To n_Ctol : Stroka = LineInput(nom) : Next i
         Stroka = LineInput(nom)
-        ' A read error ends reading, and kz keeps the records already read.
-        On Error GoTo 1
         kz = 0
         Do While Not EOF(nom)
             For i = 0 To n_Ctol
-                Cto_iz(i, kz) = LineInput(nom)
+                Cto_iz(kz, i) = LineInput(nom)
             Next i
             ' At angel_s = 0 the values stay as read; where Cos(angel_s) = 0.5 they double. Only
             ' columns 1, 4 and 5 are scaled.
-            Cto_iz(1, kz) = Cto_iz(1, kz) / Cos(angel_s)
-            Cto_iz(4, kz) = Cto_iz(4, kz) / Cos(angel_s)
-            Cto_iz(5, kz) = Cto_iz(5, kz) / Cos(angel_s)
+            Cto_iz(kz, 1) = Cto_iz(kz, 1) / Cos(angel_s)
+            Cto_iz(kz, 4) = Cto_iz(kz, 4) / Cos(angel_s)
+            Cto_iz(kz, 5) = Cto_iz(kz, 5) / Cos(angel_s)
             kz = kz + 1
 199:    Loop
 1:      FileClose(nom)
         kol = kz
         On Error GoTo 999
+        kz = 0
         If Dir(DirR & "Kanal.tryb") = "" Then GoTo 999
         FileOpen(nom, DirR & "Kanal.tryb", OpenMode.Input)
         k2 = LineInput(nom)
-        For i = 0 To n_Ctol : Stroka = LineInput(nom) : Next i
+        For i = 0 To k2 : Stroka = LineInput(nom) : Next i
         Stroka = LineInput(nom)
-        kz = 0
         Do While Not EOF(nom)
             ' Each record is k2 + 1 lines, then a line that replaces field 3, then one separator
             ' line.
             For i = 0 To k2
-                TRyb(i, kz) = LineInput(nom)
+                TRyb(kz, i) = LineInput(nom)
             Next i
-            TRyb(3, kz) = LineInput(nom)
+            TRyb(kz, 3) = LineInput(nom)
             kz = kz + 1
             Stroka = LineInput(nom)
 299:    Loop
@@ -97,9 +98,9 @@ Partial Module Common5
                     n = n + 1 : xa(n) = Val(TRyb(k1, 3)) : param(n) = TRyb(k1, 5)
                 End If
 2:          Next k1
-            ' Exactly one collected point ends the whole section loop, not just this section. With
+            ' Exactly one collected point skips just this section. With
             ' none, n stays -1 and the loop goes on.
-            If n = 0 Then Exit For
+            If n = 0 Then GoTo 3
 
             ' This is an exchange sort, ascending. param is swapped with xa so each station keeps
             ' its label.
@@ -118,7 +119,7 @@ Partial Module Common5
                     If Val(Cto_iz(k1, 3)) < 1 Then GoTo 8299
                     If Val(Cto_iz(k1, 4)) < 1 Then GoTo 8299
                     If Val(Cto_iz(k1, 4)) * Val(Cto_iz(k1, 3)) < 1 Then GoTo 299
-                    hatch = ThisDrawing.ModelSpace.AddHatch(handle, sloy, osh)
+                    hatch = ThisDrawing.ModelSpace.AddHatch(1, sloy, osh)
                     hatch.PatternScale = 25
                     tw2(0) = tw1(0) + Val(Cto_iz(k1, 1))
                     tw2(1) = tw1(1)

@@ -39,6 +39,10 @@ Partial Module Common5
         Dim rad As Double
 
         If Dir(DirR & "Kanal.sec", FileAttribute.Normal) <> "" Then
+            FileClose(nom)
+            ' A read error, such as a short last record, closes the file and keeps the records
+            ' already counted in i_Kol.
+            On Error GoTo 1
             FileOpen(nom, DirR & "Kanal.sec", OpenMode.Input)
             ' The first line is the last column index. Each record stores one value per line,
             ' n_Ctol + 1 lines, after n_Ctol + 1 header lines and one more header.
@@ -47,19 +51,16 @@ Partial Module Common5
                 Stroka = LineInput(nom)
             Next jj
             Stroka = LineInput(nom)                                 'заголовок массива данных о перьях в увязке
-            ' A read error, such as a short last record, closes the file and keeps the records
-            ' already counted in i_Kol.
-            On Error GoTo 1
             i_Kol = 0
             Do While Not EOF(nom)
                 For jj As Integer = 0 To n_Ctol
-                    Cto_iz(jj, i_Kol) = LineInput(nom)
+                    Cto_iz(i_Kol, jj) = LineInput(nom)
                 Next jj
                 ' Only columns 1, 4 and 5 are stretched by 1/cos of the angle; at 60° a value of
                 ' 1000 becomes 2000.
-                Cto_iz(1, i_Kol) = Cto_iz(1, i_Kol) / Cos(angel_s)          'координаты приведены к локальной СК
-                Cto_iz(4, i_Kol) = Cto_iz(4, i_Kol) / Cos(angel_s)          'длина ЛУ локальная, а не по оси сечения
-                Cto_iz(5, i_Kol) = Cto_iz(5, i_Kol) / Cos(angel_s)
+                Cto_iz(i_Kol, 1) = Cto_iz(i_Kol, 1) / Cos(angel_s)          'координаты приведены к локальной СК
+                Cto_iz(i_Kol, 4) = Cto_iz(i_Kol, 4) / Cos(angel_s)          'длина ЛУ локальная, а не по оси сечения
+                Cto_iz(i_Kol, 5) = Cto_iz(i_Kol, 5) / Cos(angel_s)
                 i_Kol = i_Kol + 1
 199:
             Loop
@@ -68,21 +69,21 @@ Partial Module Common5
         FileClose(nom)                                                   'закрыть файл
         tw_kol = CInt(i_Kol)
         On Error GoTo 999
+        i_Kol = 0
         If Dir(DirR & "Kanal.tryb", FileAttribute.Normal) = "" Then GoTo 999
         FileOpen(nom, DirR & "Kanal.tryb", OpenMode.Input)   'по увязке
         kCto = CInt(LineInput(nom))
-        For jj As Integer = 0 To n_Ctol
+        For jj As Integer = 0 To kCto
             Stroka = LineInput(nom)
         Next jj
         Stroka = LineInput(nom)
-        i_Kol = 0
         Do While Not EOF(nom)
             ' Each pipe record takes kCto + 3 lines: the columns, a second value that replaces
             ' column 3, and one trailing line.
             For jj As Integer = 0 To kCto
-                TRyb(jj, i_Kol) = LineInput(nom)
+                TRyb(i_Kol, jj) = LineInput(nom)
             Next jj
-            TRyb(3, i_Kol) = LineInput(nom)
+            TRyb(i_Kol, 3) = LineInput(nom)
             i_Kol = i_Kol + 1
             Stroka = LineInput(nom)
 299:
@@ -132,10 +133,9 @@ Partial Module Common5
                 End If
 2:
             Next jj
-            ' A single point cannot form a chain. Exit For then ends the loop over all remaining
-            ' sections, not only this one. With no points at all (n_Razm = -1) the section is
-            ' drawn without a chain.
-            If n_Razm = 0 Then Exit For
+            ' A single point cannot form a chain, so that section is skipped. With no points at all
+            ' (n_Razm = -1) the section is drawn without a chain.
+            If n_Razm = 0 Then GoTo 3
             ' Ascending exchange sort. Tip is swapped together with Razm so each type stays with
             ' its position.
             For ii As Integer = 0 To n_Razm - 1
@@ -158,7 +158,7 @@ Partial Module Common5
                         ' Rectangle from x = col1, width col4, height col3. Every edge is added
                         ' twice: the weighted line is the visible one, the unweighted copy becomes
                         ' the hatch boundary.
-                        Dim hatchObj As ZcadHatch = ThisDrawing.ModelSpace.AddHatch(PatternType, PatternName, Associativity)
+                        Dim hatchObj As ZcadHatch = ThisDrawing.ModelSpace.AddHatch(1, PatternName, Associativity)
                         hatchObj.PatternScale = 25
                         tw2(0) = tw1(0) + Val(Cto_iz(jj, 1))
                         tw2(1) = tw1(1)

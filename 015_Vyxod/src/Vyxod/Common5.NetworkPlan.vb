@@ -117,6 +117,7 @@ Partial Module Common5
             Ats = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2)
             Ats.Rotate(tw3, Ygol)
             Ats.Lineweight = ACAD_LWEIGHT.acLnWt040
+            Ats.TrueColor = Color
 3911:
         Next
         Dim nnt(111), doa(111) As Integer
@@ -179,8 +180,8 @@ Partial Module Common5
             ReZ = ThisDrawing.ModelSpace.AddPolyline(Po_li)
             ReZ.Lineweight = ACAD_LWEIGHT.acLnWt020
             ReZ.TrueColor = Color
-            ' At this point j is one past nnt(jj), the value the loop above leaves behind.
-            DiN = DLOK(Nse(j), 1) * 0.5
+            ' The half-width is taken from this run's end well, as its diameter caption is.
+            DiN = DLOK(Nse(nnt(jj)), 1) * 0.5
             ' A half-width of 0.3 stays 0.3, while 0.15 becomes 0.1.
             If DiN < 0.2 Then DiN = 0.1
             ReZ = ThisDrawing.ModelSpace.AddPolyline(Po_li)
@@ -222,7 +223,7 @@ Partial Module Common5
                 Ats.TrueColor = Color
                 tw3(0) = (tw1(0) + tw2(0)) * 0.5 + (4 * Math.Sin(Ygol))
                 tw3(1) = (tw1(1) + tw2(1)) * 0.5 - (4 * Math.Cos(Ygol))
-                Stroka = "%%c" + String.Format("{0:n0}", doa(ick))
+                Stroka = "%%c" + String.Format("{0:n0}", doa(jj))
                 Ats = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2)
                 Ats.Rotate(tw3, Ygol)
                 Ats.Lineweight = ACAD_LWEIGHT.acLnWt040

@@ -113,6 +113,7 @@ Partial Module Common5
             text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2)
             text.Rotate(tw3, Ygol)
             text.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt040
+            text.TrueColor = Color
 3911:
         Next j
         ' Index 0 is the start, so at most 111 sections fit.
@@ -170,7 +171,7 @@ Partial Module Common5
             pline = ThisDrawing.ModelSpace.AddPolyline(Po_li)      'а это уже работает вместо линии
             pline.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt020
             pline.TrueColor = Color
-            Dliniy = DLOK(Nse(j), 1) * 0.5     'Диаметр трубы из доски данных заполняется
+            Dliniy = DLOK(Nse(mkp(h)), 1) * 0.5     'Диаметр трубы из доски данных заполняется
             ' Any half-width below 0.2 is drawn as 0.1.
             If Dliniy < 0.2 Then Dliniy = 0.1
             pline = ThisDrawing.ModelSpace.AddPolyline(Po_li)
@@ -212,7 +213,7 @@ Partial Module Common5
                 text2.TrueColor = Color
                 tw3(0) = (tw1(0) + tw2(0)) / 2 + 4 * Sin(Ygol)
                 tw3(1) = (tw1(1) + tw2(1)) / 2 - 4 * Cos(Ygol)
-                Stroka = "%%c" & String.Format("{0:n0}", mks(ns))     'Диаметр трубы из доски данных заполняется
+                Stroka = "%%c" & String.Format("{0:n0}", mks(h))     'Диаметр трубы из доски данных заполняется
                 text2 = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2)
                 text2.Rotate(tw3, Ygol)
                 text2.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt040

@@ -130,17 +130,17 @@ Partial Module Common5
 
         Dim i As Integer
         SelObj = GetSetting("ZaldaTra", "Startup", "SelObj")
-        ' Erasing runs only when model space holds at least two entities past the first SelObj
-        ' ones, which are always kept. For example, with SelObj = 5 and Count = 8, items 5 to 7 go
+        ' Erasing runs when model space holds at least one entity past the first SelObj ones,
+        ' which are always kept. For example, with SelObj = 5 and Count = 8, items 5 to 7 go
         ' into a three-element array and are erased.
-        If ThisDrawing.ModelSpace.Count - 1 - SelObj > 0 Then
+        If ThisDrawing.ModelSpace.Count - 1 - SelObj >= 0 Then
 
             Dim asePickres(ThisDrawing.ModelSpace.Count - 1 - SelObj) As AcadEntity
 
 
             Stroka = CStr(TimeOfDay)
-            ' The set name is the current time as text, so two redraws within the same second
-            ' produce the same name.
+            ' The set name is the current time as text; the set is deleted after use, so the name
+            ' is free again.
             ssetObj = ThisDrawing.SelectionSets.Add(Stroka)
 
             For i = 0 To ThisDrawing.ModelSpace.Count - 1 - SelObj
@@ -151,6 +151,7 @@ Partial Module Common5
             Call ssetObj.AddItems(asePickres)
 
             ssetObj.Erase()
+            ssetObj.Delete()
         End If
 
         For i = 1 To Nz
@@ -167,7 +168,7 @@ Partial Module Common5
             T2(1) = Poi1(1)
             T2(2) = Poi1(2)
             If KoordXc(i) = 0 Or KoordYc(i) = 0 Then
-                T1 = T2
+                T1 = T2.Clone()
             Else
                 Dim Poi2(2) As Double
                 Poi2(0) = KoordXc(i)
@@ -180,7 +181,6 @@ Partial Module Common5
             j1 = i
             RisPlan(i)
 
-            Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 0.2)
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 0.2)
 
             Ccir.Lineweight = ACAD_LWEIGHT.acLnWt030
@@ -219,7 +219,6 @@ Partial Module Common5
             layerObj.Lock = False
 
         Next
-        lineLi = ThisDrawing.ModelSpace.AddLine(T1, T2)
 
         ' For every point except the last, the next point's segment is drawn as well. nac1 must
         ' stay below Nz to keep nac1 + 1 in range.
@@ -266,7 +265,6 @@ Partial Module Common5
 
 
                 If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
-                If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
                 qText = ThisDrawing.ModelSpace.AddText(TextRis, tw3, 1)
                 GoTo l12
 l0:
@@ -334,7 +332,7 @@ l14:
 
     End Sub
 
-    Sub KeyAs(ByVal KeyAscii As Integer)
+    Sub KeyAs(ByRef KeyAscii As Integer)
 
         '             8-Backspace.      45 (Minus).
         ' 48...57 (Numbers 0...9)        47 забираем.
@@ -356,7 +354,7 @@ l14:
         ' the same separator.
         If KeyAscii = 46 Or KeyAscii = 44 Then KeyAscii = Nastr.Rzdlt
     End Sub
-    Sub KeyAs1(ByVal KeyAscii As Integer)
+    Sub KeyAs1(ByRef KeyAscii As Integer)
 
         '             8-Backspace.      45 (Minus).
         ' 48...57 (Numbers 0...9)        47 забираем.

@@ -99,7 +99,7 @@ L0:
         Dim i As Integer
         ' Entities from index SelObj onward are treated as the previous redraw and erased before
         ' drawing again.
-        If (ThisDrawing.ModelSpace.Count - 1 - SelObj) > 0 Then
+        If (ThisDrawing.ModelSpace.Count - 1 - SelObj) >= 0 Then
             Dim selobjjj(ThisDrawing.ModelSpace.Count - 1 - SelObj) As ZWCAD.ZcadEntity
             Stroka = TimeOfDay
             ssetObj = ThisDrawing.SelectionSets.Add(Stroka)
@@ -109,6 +109,7 @@ L0:
 
             ssetObj.AddItems(selobjjj)
             ssetObj.Erase()
+            ssetObj.Delete()
         End If
 
         For i = 1 To Nz
@@ -126,7 +127,7 @@ L0:
             T2(2) = points(2)
             ' A point with no centre coordinates gets a zero-length segment from T2 to itself.
             If KoordXc(i) = 0 Or KoordYc(i) = 0 Then
-                T1 = T2
+                T1 = T2.Clone()
             Else
                 points(0) = KoordXc(i)
                 points(1) = KoordYc(i)
@@ -140,7 +141,6 @@ L0:
             Call RisPlan(i)
 
 
-            Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 0.2)
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 0.2)
             Ccir.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt030
             Ccir.color = ZWCAD.ZCAD_COLOR.zcRed
@@ -170,7 +170,6 @@ L0:
             layerObj = ThisDrawing.Layers.Item(i666 - 1)
             layerObj.Lock = False
         Next i666
-        lineLi = ThisDrawing.ModelSpace.AddLine(T1, T2)
         ' The segment to the next point is drawn only when a next point exists.
         If nac1 < Nz Then
 
@@ -209,7 +208,6 @@ L0:
                 dlsi = Len(t) / 8
                 If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
 
-                If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
                 qText = ThisDrawing.ModelSpace.AddText(t, tw3, 1)
             ElseIf No(nac1) >= 11 AndAlso No(nac1) <= 20 AndAlso NOMKOL(nac1) <> 0 Then
                 If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
@@ -247,7 +245,7 @@ L0:
         End If
 
     End Sub
-    Sub KeyAs(KeyAscii As Integer)
+    Sub KeyAs(ByRef KeyAscii As Integer)
 
         Select Case KeyAscii
             Case 13
@@ -276,7 +274,7 @@ L0:
 
         End Select
     End Sub
-    Sub KeyAs1(KeyAscii As Integer)
+    Sub KeyAs1(ByRef KeyAscii As Integer)
 
         Select Case KeyAscii
             Case 13

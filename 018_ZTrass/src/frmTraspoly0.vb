@@ -158,7 +158,7 @@ Mee:
         RisSuchSet()
         N_Ych = 0
         Name_Plan_cet = Mid(Names, 1, 2)
-        If Mid(Names, 1, 4) = "_" Then Name_Plan_cet = Mid(Names, 1, 3)
+        If Mid(Names, 4, 1) = "_" Then Name_Plan_cet = Mid(Names, 1, 3)
         Чистка_PlanCeti()
 
         Dim Name_Plan_cet1 As String
@@ -169,8 +169,8 @@ Mee:
         '------------------------- Задание фоновой сети
         If Mid(Names, 1, 2) = "K1" Then Name_Plan_cet = "_ПР_Канализация_бытовая" & Name_Plan_cet
         ' K12 and K13 are tested after K1 and replace its result, so their order matters.
-        If Mid(Names, 1, 3) = "K12" Then Name_Plan_cet = "_ПР_Канализация_ОС" & Name_Plan_cet
-        If Mid(Names, 1, 3) = "K13" Then Name_Plan_cet = "_ПР_ Канализация_дренаж" & Name_Plan_cet
+        If Mid(Names, 1, 3) = "K12" Then Name_Plan_cet = "_ПР_Канализация_ОС" & Name_Plan_cet1
+        If Mid(Names, 1, 3) = "K13" Then Name_Plan_cet = "_ПР_ Канализация_дренаж" & Name_Plan_cet1
         If Mid(Names, 1, 2) = "K2" Then Name_Plan_cet = "_ПР_ Канализация_ливневая" & Name_Plan_cet
         '----------------------------- 'Name_Plan_cet_vun - рабочий лист
         If Mid(Names, 1, 2) = "B1" Then Name_Plan_cet = "_ПР_ Водопровод" & Name_Plan_cet

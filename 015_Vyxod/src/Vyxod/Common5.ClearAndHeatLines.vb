@@ -237,6 +237,7 @@ Common.cloi(Name_Plan_cet)
 Dim i, ncc, In1, In2 As Integer
 Dim j, kk As Object
 Dim polyObj2 As Autodesk.AutoCAD.Interop.Common.AcadPolyline
+Dim OffLine As Autodesk.AutoCAD.Interop.Common.AcadEntity
 Dim dist As Double
 Dim sd As Double
 Dim segLen As Double
@@ -296,16 +297,16 @@ If Nse(i) <> Stroi_nse(ij) Then GoTo 67
 
 sd = (Stroi_Priv(ij) * 0.001)
 If Abs(sd) < 0.001 Then GoTo 266
-polyObj2.Offset(sd)
-polyObj2.TrueColor = Color
-polyObj2.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt070
+OffLine = CType(polyObj2.Offset(sd), Object())(0)
+OffLine.TrueColor = Color
+OffLine.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt070
 266:
 sd = Val(Stroi_Priv(ij)) + Val(Stroi_Shir(ij))
 sd = sd * 0.001
 If Abs(sd) < 0.001 Then GoTo 67
-polyObj2.Offset(sd)
-polyObj2.TrueColor = Color
-polyObj2.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt070
+OffLine = CType(polyObj2.Offset(sd), Object())(0)
+OffLine.TrueColor = Color
+OffLine.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt070
 67:
 Next ij
 Color.SetRGB(255, 0, 255)
@@ -318,25 +319,25 @@ If Nse(i) <> tryb_nse(io) Then GoTo 68
 '2.1 Наружный
 sd = Val(tryb_Priv(io)) * 0.001
 If Abs(sd) < 0.001 Then GoTo 269
-polyObj2.Offset(sd)
-polyObj2.TrueColor = Color
-polyObj2.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
+OffLine = CType(polyObj2.Offset(sd), Object())(0)
+OffLine.TrueColor = Color
+OffLine.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
 269:
 Color_GEN.SetRGB(0, 255, 255)
 sd = (Val(tryb_Priv(io)) + Val(tryb_Dia(io))) * 0.001
 If Abs(sd) < 0.001 Then GoTo 270
-polyObj2.Offset(sd)
-polyObj2.TrueColor = Color_GEN
-polyObj2.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt005
+OffLine = CType(polyObj2.Offset(sd), Object())(0)
+OffLine.TrueColor = Color_GEN
+OffLine.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt005
 
 270:
 sd = (Val(tryb_Priv(io)) - Val(tryb_Dia(io))) * 0.001
 If Abs(sd) < 0.001 Then GoTo 68
 
 
-polyObj2.Offset(sd)
-polyObj2.TrueColor = Color_GEN
-polyObj2.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt005
+OffLine = CType(polyObj2.Offset(sd), Object())(0)
+OffLine.TrueColor = Color_GEN
+OffLine.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt005
 
 
 68:

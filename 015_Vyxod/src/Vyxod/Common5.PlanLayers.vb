@@ -12,10 +12,10 @@ Partial Module Common5
 
         Call Sloi_Active("0")
 
-        ' Only the first two characters are kept as the bare layer code. Names "K12..." gives
-        ' "K1", so its _V layer is "_ПР_Канализация_ОС_V K1".
+        ' The bare layer code is the first two characters, or three when the fourth is "_". Names
+        ' "K12_..." gives "K12", so its _V layer is "_ПР_Канализация_ОС_V K12".
         Name_Plan_cet = Mid(Names, 1, 2)
-        If Mid(Names, 1, 4) = "_" Then Name_Plan_cet = Mid(Names, 1, 3)
+        If Mid(Names, 4, 1) = "_" Then Name_Plan_cet = Mid(Names, 1, 3)
         Dim Name_Plan_cet_Ob As String
 
         ' This keeps the bare code because Name_Plan_cet gets a prefix below.
@@ -24,8 +24,8 @@ Partial Module Common5
 
 
         If Mid(Names, 1, 2) = "K1" Then Name_Plan_cet = "_ПР_Канализация_бытовая " & Name_Plan_cet
-        If Mid(Names, 1, 3) = "K12" Then Name_Plan_cet = "_ПР_Канализация_ОС " & Name_Plan_cet
-        If Mid(Names, 1, 3) = "K13" Then Name_Plan_cet = "_ПР_ Канализация_дренаж " & Name_Plan_cet
+        If Mid(Names, 1, 3) = "K12" Then Name_Plan_cet = "_ПР_Канализация_ОС " & Name_Plan_cet_Ob
+        If Mid(Names, 1, 3) = "K13" Then Name_Plan_cet = "_ПР_ Канализация_дренаж " & Name_Plan_cet_Ob
         If Mid(Names, 1, 2) = "K2" Then Name_Plan_cet = "_ПР_ Канализация_ливневая " & Name_Plan_cet
         If Mid(Names, 1, 2) = "B1" Then Name_Plan_cet = "_ПР_ Водопровод " & Name_Plan_cet
         If Mid(Names, 1, 2) = "B2" Then Name_Plan_cet = "_ПР_ Водопровод_Н " & Name_Plan_cet
@@ -86,7 +86,7 @@ Partial Module Common5
                 If No(j) > 2500 Then Continue For
                 ' The temporary line always runs from the smaller X to the larger, so its Angle
                 ' keeps the rotated label reading left to right, never upside down.
-                If tw1(0) < tw2(0) Then
+                If tw1(0) <= tw2(0) Then
                     LineObj = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
                     Ygol = LineObj.Angle
                     Dlin = LineObj.length
@@ -94,13 +94,14 @@ Partial Module Common5
                 End If
                 ' The label sits 14.25 units to the left of the line direction, off the midpoint.
                 ' For example, a line from (0,0) to (100,0) has angle 0, so tw3 is (50, 14.25).
-                If tw1(0) < tw2(0) Then tw3(0) = ((tw1(0) + tw2(0)) * 0.5 - 14.25 * Math.Sin(Ygol))
-                If tw1(0) < tw2(0) Then tw3(1) = ((tw1(1) + tw2(1)) * 0.5 + 14.25 * Math.Cos(Ygol))
+                If tw1(0) <= tw2(0) Then tw3(0) = ((tw1(0) + tw2(0)) * 0.5 - 14.25 * Math.Sin(Ygol))
+                If tw1(0) <= tw2(0) Then tw3(1) = ((tw1(1) + tw2(1)) * 0.5 + 14.25 * Math.Cos(Ygol))
 
                 If tw1(0) > tw2(0) Then
                     LineObj = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                     If Mid(Names, 1, 1) = "T" Then LineObj.TrueColor = Color
                     Ygol = LineObj.Angle
+                    Dlin = LineObj.length
                 End If
                 If tw1(0) > tw2(0) Then tw3(0) = ((tw1(0) + tw2(0)) * 0.5 - 14.25 * Math.Sin(Ygol))
                 If tw1(0) > tw2(0) Then tw3(1) = ((tw1(1) + tw2(1)) * 0.5 + 14.25 * Math.Cos(Ygol))

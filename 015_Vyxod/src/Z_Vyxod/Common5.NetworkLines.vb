@@ -66,6 +66,7 @@ Partial Module Common5
             Color.SetRGB(255, 0, 0)
 
             Dim ofset As Double = 0.4
+            Dim OffLine As ZcadEntity
             For nStroi = 0 To Stroi_Nctr Step 1
                 If Nse(pr) <> Stroi_nse(nStroi) Then Continue For
 
@@ -73,17 +74,17 @@ Partial Module Common5
                 ' including zero, draw nothing.
                 ofset = (Stroi_Priv(nStroi) * 0.001)
                 If Abs(ofset) >= 0.001 Then
-                    polObj.Offset(ofset)
-                    polObj.TrueColor = Color
-                    polObj.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt070
+                    OffLine = CType(polObj.Offset(ofset), Object())(0)
+                    OffLine.TrueColor = Color
+                    OffLine.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt070
                 End If
 
                 ' The outer edge of the structure is Priv + Shir: Priv 500 and Shir 1000 give 1.5.
                 ofset = (Val(Stroi_Priv(nStroi)) + Val(Stroi_Shir(nStroi))) * 0.001
                 If Abs(ofset) >= 0.001 Then
-                    polObj.Offset(ofset)
-                    polObj.TrueColor = Color
-                    polObj.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt070
+                    OffLine = CType(polObj.Offset(ofset), Object())(0)
+                    OffLine.TrueColor = Color
+                    OffLine.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt070
                 End If
             Next
 
@@ -93,24 +94,24 @@ Partial Module Common5
                 If Nse(pr) <> tryb_nse(nTryb) Then Continue For
                 ofset = Val(tryb_Priv(nTryb)) * 0.001
                 If Abs(ofset) >= 0.001 Then
-                    polObj.Offset(ofset)
-                    polObj.TrueColor = Color
-                    polObj.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt030
+                    OffLine = CType(polObj.Offset(ofset), Object())(0)
+                    OffLine.TrueColor = Color
+                    OffLine.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt030
                 End If
 
                 Color_GEN.SetRGB(0, 255, 255)
                 ' The pipe walls sit at Priv ± Dia: Priv 2000 and Dia 100 give 2.1 and 1.9.
                 ofset = (Val(tryb_Priv(nTryb)) + Val(tryb_Dia(nTryb))) * 0.001
                 If Abs(ofset) >= 0.001 Then
-                    polObj.Offset(ofset)
-                    polObj.TrueColor = Color_GEN
-                    polObj.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt005
+                    OffLine = CType(polObj.Offset(ofset), Object())(0)
+                    OffLine.TrueColor = Color_GEN
+                    OffLine.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt005
                 End If
                 ofset = (Val(tryb_Priv(nTryb)) - Val(tryb_Dia(nTryb))) * 0.001
                 If Abs(ofset) >= 0.001 Then
-                    polObj.Offset(ofset)
-                    polObj.TrueColor = Color_GEN
-                    polObj.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt005
+                    OffLine = CType(polObj.Offset(ofset), Object())(0)
+                    OffLine.TrueColor = Color_GEN
+                    OffLine.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt005
                 End If
             Next
             Color.SetRGB(255, 0, 0)
@@ -179,7 +180,7 @@ Partial Module Common5
         Sloi_Active("0")
 
         Name_Plan_cet = Mid(Names, 1, 2)
-        If Mid(Names, 1, 4) = "_" Then
+        If Mid(Names, 4, 1) = "_" Then
             Name_Plan_cet = Mid(Names, 1, 3)
         End If
         Dim Name_File_k As String
@@ -191,10 +192,10 @@ Partial Module Common5
             Name_Plan_cet = "_ПР_Канализация_бытовая " + Name_Plan_cet
         End If
         If Mid(Names, 1, 3) = "K12" Then
-            Name_Plan_cet = "_ПР_Канализация_ОС " + Name_Plan_cet
+            Name_Plan_cet = "_ПР_Канализация_ОС " + Name_File_k
         End If
         If Mid(Names, 1, 3) = "K13" Then
-            Name_Plan_cet = "_ПР_ Канализация_дренаж " + Name_Plan_cet
+            Name_Plan_cet = "_ПР_ Канализация_дренаж " + Name_File_k
         End If
 
         If Mid(Names, 1, 2) = "K2" Then

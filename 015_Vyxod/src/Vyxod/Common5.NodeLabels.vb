@@ -259,7 +259,7 @@ L3:
     ''' Dob_y is set to 1 for the node kinds that YzlPlan_Abt circles, and 0 otherwise. This sub
     ''' also overwrites the shared offset point tw3.
     ''' </summary>
-    Sub GranYzl(nac1, Dob_y)
+    Sub GranYzl(nac1, ByRef Dob_y)
 
         Dim T3
         Dim T33(2)

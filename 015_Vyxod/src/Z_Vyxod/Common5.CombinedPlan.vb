@@ -29,7 +29,7 @@ Partial Module Common5
         TextObj.Rotation = Ygol
     End Sub
 
-    Sub GranYzl(nac1, Dob_y)
+    Sub GranYzl(nac1, ByRef Dob_y)
         ' Reset to 0 so a line prefix or node type not listed below always gives 0. B with 11..20,
         ' and K1 or K2 with 1..20, give 1.
         Dob_y = 0

@@ -135,6 +135,8 @@ Partial Module Common5
                     T2 = T1
                     YzlPlan_Abt(k)
                 Next k
+            Else
+                Continue Do
             End If
             If Names_sav = Names Then
 
@@ -201,7 +203,7 @@ Partial Module Common5
             End If
         Loop
         Nastr.Names = Names_sav
-        SaveSetting("ZaldaTra", "Startup", "Names", Names)
+        SaveSetting("ZaldaTra", "Startup", "Names", Names_sav)
         FileClose(nom_pro)
     End Sub
     Sub risPlanT(n_t As Integer, ttt As Integer)

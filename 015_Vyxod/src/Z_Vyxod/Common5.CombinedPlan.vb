@@ -207,6 +207,8 @@ Partial Module Common5
                         Call YzlPlan_Abt(k)
                     Next
 
+                Else
+                    Continue Do
                 End If
                 If NameOK = Names Then
                     If Mid(Names, 1, 1) <> "T" Then

@@ -166,6 +166,7 @@ Partial Module Common5
     FileClose(nom)
     Exit Sub
 net:
+    FileClose(nom)
 
   End Sub
   Sub Piket()
@@ -219,9 +220,10 @@ net:
 pmm:
       dlPik = ThisDrawing.ModelSpace.AddLine(T1, T2)
       Ygol = dlPik.Angle
+      dlPik.Delete()
       ' Only labels ending in ",00", or with no comma third from the end, get a marker block and
       ' leader. Others get text only.
-      If Mid(PicketText, Len(PicketText) - 2, 1) <> "," Then GoTo blk
+      If Len(PicketText) < 3 OrElse Mid(PicketText, Len(PicketText) - 2, 1) <> "," Then GoTo blk
       If Mid(PicketText, Len(PicketText) - 2, 3) <> ",00" Then GoTo ghj
 blk:
       NewMBlock = CType(ThisDrawing.ModelSpace, AutoCAD.IAcadModelSpace).AddMInsertBlock(tw1, "1piket", 0.125 * Koef_mas, 0.125 * Koef_mas, 0.5, Ygol, 1, 1, 1, 1)
@@ -236,7 +238,7 @@ gg1:
       tw4(0) = T1(0)
       tw4(1) = T1(1)
 
-      tw1(0) = ii1 + dd * Math.Sin(Ygol)
+      tw1(0) = ii1 - dd * Math.Sin(Ygol)
       tw1(1) = jjj1 + dd * Math.Cos(Ygol)
       T2(0) = tw1(0)
       T2(1) = tw1(1)
@@ -253,6 +255,7 @@ ghj:
     Exit Sub
 net:
     FileClose(nom)
+    Sloi_Active(Names)
 
   End Sub
 

@@ -278,6 +278,7 @@ Partial Module Common5
 
         FileClose(nom)
 Err_Open_F1:
+        FileClose(nom)
     End Sub
     Public Sub Piket()
         On Error GoTo ERR_Open_Piket
@@ -340,11 +341,12 @@ GoTo 565
             T1(1) = KoordY(Q11)
             T2(0) = KoordXc(Q11)
             T2(1) = KoordYc(Q11)
-565:                    Ygol = ThisDrawing.ModelSpace.AddLine(T1, T2).Angle
+565:                    lineLi = ThisDrawing.ModelSpace.AddLine(T1, T2)
+            Ygol = lineLi.Angle : lineLi.Delete()
 
             ' Блок - пикет не вставляется, если для крупномасштабных измерений отсутствует(равен нулю) привязочный уголок разбивки трассы (X3B)
 
-            If Not Mid(TEXT_m1, Len(TEXT_m1) - 2, 1) = "," OrElse Mid(TEXT_m1, Len(TEXT_m1) - 2, 3) = ",00" Then
+            If Len(TEXT_m1) < 3 OrElse Not Mid(TEXT_m1, Len(TEXT_m1) - 2, 1) = "," OrElse Mid(TEXT_m1, Len(TEXT_m1) - 2, 3) = ",00" Then
 
 898:
                 NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "1piket", Koef_mas * 0.125, Koef_mas * 0.125, 0.5, Ygol, 1, 1, 1, 1, Reflection.Missing.Value)
@@ -363,9 +365,9 @@ GoTo 565
                 tw4(1) = T1(1)
 
 
-                ' The offset follows (Sin, Cos) of the segment angle: with Ygol = 0 the leader end
-                ' is (x, y + 5).
-                tw1(0) = tw1_0 + (Razmer * Sin(Ygol))
+                ' The offset follows the normal (-Sin, Cos) of the segment angle: with Ygol = 0 the
+                ' leader end is (x, y + 5).
+                tw1(0) = tw1_0 - (Razmer * Sin(Ygol))
                 tw1(1) = tw1_1 + (Razmer * Cos(Ygol))
 
                 T2(0) = tw1(0)
@@ -396,6 +398,7 @@ GoTo 565
 
 ERR_Open_Piket:
         FileClose(nom)
+        Sloi_Active(Names)
     End Sub
     Public Sub OpenProgec()
 

@@ -122,7 +122,7 @@ Partial Module Common5
 			If dl(j - 1) < 0.01 Then dl(j - 1) = Sqrt((KoordX(j) - KoordXc(j)) ^ 2 + (KoordY(j) - KoordYc(j)) ^ 2)
 		Next
 		For j = 2 To Nz
-			If dl(j - 1) < 0.01 Then Ykl(j - 1) = (oci(j) - oci(j - 1)) / dl(j - 1)
+			If dl(j - 1) >= 0.01 Then Ykl(j - 1) = (oci(j) - oci(j - 1)) / dl(j - 1)
 		Next
 		ОпредПривязок()
 	End Sub

@@ -127,7 +127,7 @@ Partial Module Common5
 
 
         For ss = 2 To Nz
-            If dl(ss - 1) < 0.01 Then Ykl(ss - 1) = (oci(ss) - oci(ss - 1)) / dl(ss - 1)
+            If dl(ss - 1) >= 0.01 Then Ykl(ss - 1) = (oci(ss) - oci(ss - 1)) / dl(ss - 1)
         Next
 
         ОпредПривязок()

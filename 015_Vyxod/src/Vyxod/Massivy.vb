@@ -506,7 +506,6 @@ L202:
         ThisDrawing.Application.Documents.Open(Nastr.DirR & "Подоснова.dwg")
 
         For Each docum In ThisDrawing.Application.Documents
-            If docum.WindowTitle <> "Подоснова.dwg" Then ThisDrawing.Close()
             If InStr(docum.WindowTitle, "основа.dwg") <> 0 Then docum.Activate()
         Next
 L202:
@@ -674,6 +673,7 @@ L1:
 ' point.
 L9012:
         Dim MsgTemp = MsgBox("Ошибка при чтении исходных данных по сети  " & Nastr.Names, vbOKOnly, "Инжкад")
+        FileClose(nom)
     End Sub
     Public Sub Чтение_OGraw()
         Dim kol As Integer
@@ -712,10 +712,10 @@ L9012:
         kg = Ns_ogr
         ' This reuses the module-level nom, so any file number a caller left there is replaced.
         nom = FreeFile()
-        ' No error handler is active above the loop's On Error, so a missing table file raises to
-        ' the caller. The file name is built from the first character of Nastr.Names plus the
-        ' group name.
+        ' The handler is set after the open, so a missing table file raises to the caller. The
+        ' file name is built from the first character of Nastr.Names plus the group name.
         FileOpen(nom, Nastr.Disk & "\san\BAS\Rus\NormativTxt\OGRAW" & Mid(Nastr.Names, 1, 1) & nam_GrpE & ".txt", OpenMode.Input)
+        On Error GoTo L33    '           ОБРАБОТЧИК
         ' The header line gives a count. The loop runs 0 To kol1, so that count plus one further
         ' lines are skipped, then one more, before the first record. With kol1 = 2, four lines
         ' after the header are skipped.
@@ -730,7 +730,6 @@ L14:
         ' are read and dropped. A field holding "ZZZ" stores 0 or a single space. A code line
         ' holding "ZZZ" ends the list.
         For j0 = 1 To 9999
-            On Error GoTo L33    '           ОБРАБОТЧИК
             kg = kg + 1
             i = 0
             Str_ogr = LineInput(nom)
@@ -771,7 +770,7 @@ L14:
             Str_ogr = LineInput(nom)
             Str_ogr = LineInput(nom)
         Next
-' Two paths reach this label: Exit For on "ZZZ", and any read error inside the loop, such as
+' Two paths reach this label: Exit For on "ZZZ", and any read error after the open, such as
 ' running past the end of the file or an index past the array bounds. Either way the file is
 ' closed and the count so far is kept.
 L33:

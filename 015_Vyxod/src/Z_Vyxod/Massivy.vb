@@ -533,9 +533,6 @@ L0:
         Next
         ThisDrawing.Application.Documents.Open(DirR & "Подоснова.dwg")
         For Each NnnDoc As ZcadDocument In ThisDrawing.Application.Documents
-            If NnnDoc.WindowTitle <> "Подоснова.dwg" Then
-                ThisDrawing.Close()
-            End If
             If InStr(NnnDoc.WindowTitle, "основа.dwg") Then CObj(NnnDoc).Activate()
         Next
 L0:
@@ -706,6 +703,7 @@ L0:
 ' Names is shown, not the error itself.
 L0:
         MsgBox("Ошибка при чтении исходных данных по сети  " & Names, vbOKOnly, "Инжкад")
+        FileClose(nom)
     End Sub
 
     ''' <summary>
@@ -730,8 +728,8 @@ L0:
 
     ''' <summary>
     ''' Appends one group's records after index Ns_ogr. The file name is built from the first
-    ''' character of Names and nam_GrpE. Errors before the loop, such as a missing file, are not
-    ''' handled here and reach the caller.
+    ''' character of Names and nam_GrpE. A missing file is not handled here and reaches the
+    ''' caller.
     ''' </summary>
     Public Sub Форм_OGraw()
         Dim s As String
@@ -740,6 +738,9 @@ L0:
         nn = Ns_ogr
         nom = FreeFile()
         FileOpen(nom, Disk & "\san\BAS\Rus\NormativTxt\OGRAW" & Mid(Names, 1, 1) & nam_GrpE & ".txt", OpenMode.Input)
+        ' Any later error, such as a short header or end of file before "ZZZ", ends the group.
+        ' Records already read are kept.
+        On Error GoTo L0
         ' The first line holds a count N. The loop bound is evaluated once, and N + 1 further
         ' lines are skipped (i = 0 To N). One more line is skipped after that.
         For i = 0 To CInt(LineInput(nom))
@@ -747,9 +748,6 @@ L0:
         Next i
         s = LineInput(nom)
 14:     For i = 1 To 9999
-            ' Any error inside the loop, such as end of file before "ZZZ", ends the group. Records
-            ' already read are kept.
-            On Error GoTo L0
             ' nn is incremented before the end marker is checked, so the marker uses up one index.
             ' For example, 3 records after Ns_ogr = 0 fill 1 to 3 and leave Ns_ogr = 4, so the
             ' next group starts at 5.

@@ -43,7 +43,8 @@ Module ModIsh
         While Not EOF(nom)
             Input(nom, Stroka) : If Dir(Nastr.DirR & Stroka & ".fl1") = "" Then Continue While
             If Stroka = Nastr.Names Then Continue While
-            kob = kob + 1 : cet(kob) = Stroka
+            kob = kob + 1 : If kob > UBound(cet) Then ReDim Preserve cet(kob)
+            cet(kob) = Stroka : OgrawKod(kob) = 0
             For ik = 1 To Razmer
                 ' Only Kod_ogr entries of 4000 or more are matched, and the search stops at the
                 ' first entry with an empty EckHaim. A name matches when its first 2 or 3
@@ -149,10 +150,10 @@ Module ModIsh
                     If Math.Abs(h(i) - Ho(i)) > 10 Then Ho(i) = 0
 
                     DLYS(i) = 0
-                    dlu = Math.Sqrt((KoordXc(i) - KoordX(i)) ^ 2 + (KoordYc(i) - KoordY(i)) ^ 2)
+                    dlu = Math.Sqrt((KoordXc(i) - KoordX(i + 1)) ^ 2 + (KoordYc(i) - KoordY(i + 1)) ^ 2)
                     dl2 = Math.Sqrt((KoordXc(i) - Xp) ^ 2 + (KoordYc(i) - Yp) ^ 2)
                     ' Length of the new segment from point i-1 to the crossing.
-                    ADL(i) = dlu
+                    ADL(i) = dl2
                     HAT(i) = HAT(i - 1) + (HAT(i + 1) - HAT(i - 1)) / dlu * dl2
                     h(i) = h(i - 1) + (h(i + 1) - h(i - 1)) / dlu * dl2
                     ' Ykl(i-1) times distance: OKT(i-1) 100, Ykl 0.005 and dl2 20 give 100.1.
@@ -193,8 +194,8 @@ Module ModIsh
     Function RНизТрубыG(ByVal ii) As Double
         If ii = 0 Then ii = 1
         If ii = 1 Then Diam = DLOKr(Nser(ii), 1)
-        If ii = Nz Then Diam = DLOKr(Nser(ii - 1), 1)
-        If (ii <> 1 And ii <> Nz) Then
+        If ii = Nzr Then Diam = DLOKr(Nser(ii - 1), 1)
+        If (ii <> 1 And ii <> Nzr) Then
             Diam = DLOKr(Nser(ii), 1)
             If DLr(ii - 1) < 0.1 Then GoTo 60
             If DLOKr(Nser(ii), 1) < DLOKr(Nser(ii - 1), 1) Then Diam = DLOKr(Nser(ii - 1), 1)
@@ -209,8 +210,8 @@ Module ModIsh
     Function RНизТрубыK(Itr As Int32) As Double
         If Itr = 0 Then Itr = 1
         If Itr = 1 Then Diam = DLOKr(Nser(Itr), 1)
-        If Itr = Nz Then Diam = DLOKr(Nser(Itr - 1), 1)
-        If (Itr <> 1 And Itr <> Nz) Then
+        If Itr = Nzr Then Diam = DLOKr(Nser(Itr - 1), 1)
+        If (Itr <> 1 And Itr <> Nzr) Then
             Diam = DLOKr(Nser(Itr), 1)
             If DLr(Itr - 1) < 0.1 Then GoTo 60
             If DLOKr(Nser(Itr), 1) < DLOKr(Nser(Itr - 1), 1) Then Diam = DLOKr(Nser(Itr - 1), 1)
@@ -223,8 +224,8 @@ Module ModIsh
     Function RНизТрубыB(ByVal ii) As Double
         If ii = 0 Then ii = 1
         If ii = 1 Then Diam = DLOKr(Nser(ii), 1)
-        If ii = Nz Then Diam = DLOKr(Nser(ii - 1), 1)
-        If (ii <> 1 And ii <> Nz) Then
+        If ii = Nzr Then Diam = DLOKr(Nser(ii - 1), 1)
+        If (ii <> 1 And ii <> Nzr) Then
             Diam = DLOKr(Nser(ii), 1)
             If DLr(ii - 1) < 0.1 Then GoTo 60
             If DLOKr(Nser(ii), 1) < DLOKr(Nser(ii - 1), 1) Then Diam = DLOKr(Nser(ii - 1), 1)
@@ -241,8 +242,8 @@ Module ModIsh
     Function RНизТрубыT(ByVal ii) As Double
         If ii = 0 Then ii = 1
         If ii = 1 Then Diam = DLOKr(Nser(ii), 5)
-        If ii = Nz Then Diam = DLOKr(Nser(ii - 1), 5)
-        If (ii <> 1 And ii <> Nz) Then
+        If ii = Nzr Then Diam = DLOKr(Nser(ii - 1), 5)
+        If (ii <> 1 And ii <> Nzr) Then
             Diam = DLOKr(Nser(ii), 5)
             If DLr(ii - 1) < 0.1 Then GoTo 60
             If DLOKr(Nser(ii), 5) < DLOKr(Nser(ii - 1), 5) Then Diam = DLOKr(Nser(ii - 1), 5)
@@ -459,8 +460,8 @@ Module ModIsh
     ''' <summary>
     ''' Opens slot i25 by moving entries i25 to Nz-1 up one place. It works from the top down, so
     ''' nothing is overwritten before it is copied. Nz must already be incremented. Slot i25 keeps a
-    ''' copy of i25-1, which callers overwrite. Arrays not listed here, such as dl, zagl, Nt and G,
-    ''' are not shifted.
+    ''' copy of i25-1, which callers overwrite. Arrays not listed here, such as Nt, are not
+    ''' shifted.
     ''' </summary>
     Sub bctab(ByVal i25 As Object)
         For i As Int32 = Nz To i25 Step -1
@@ -470,6 +471,8 @@ Module ModIsh
             OKT(i) = OKT(i - 1) : ont(i) = ont(i - 1) : Nse(i) = Nse(i - 1) : IDOR(i) = IDOR(i - 1)
             ICTEC(i) = ICTEC(i - 1) : IG(i) = IG(i - 1) : KoordX(i) = KoordX(i - 1) : KoordY(i) = KoordY(i - 1) : KoordXc(i) = KoordXc(i - 1) : KoordYc(i) = KoordYc(i - 1)
             oci(i) = oci(i - 1)
+            dl(i) = dl(i - 1) : zagl(i) = zagl(i - 1) : HHT(i) = HHT(i - 1) : DDA(i) = DDA(i - 1) : G(i) = G(i - 1) : ILOT(i) = ILOT(i - 1) : hgmin(i) = hgmin(i - 1)
+            Ygol_Peres(i) = Ygol_Peres(i - 1)
             Cka_Tryb(i) = Cka_Tryb(i - 1) : Cka_H(i) = Cka_H(i - 1) : Cka_Hat(i) = Cka_Hat(i - 1) : Pere_Ot(i) = Pere_Ot(i - 1)
             Profil.Otm_O(i) = Profil.Otm_O(i - 1)
             Profil.Ot_Zemli(i) = Profil.Ot_Zemli(i - 1)
@@ -580,7 +583,7 @@ Module ModIsh
             Nt(i) = i : Ykl(i) = Ykl(i + 1) : DDA(i) = DDA(i + 1) : Dog(i) = Dog(i + 1) : Nse(i) = Nse(i + 1) : Ho(i) = Ho(i + 1) : No(i) = No(i + 1)
             IDOR(i) = IDOR(i + 1) : ICTEC(i) = ICTEC(i + 1) : NOMKOL(i) = NOMKOL(i + 1) : NOMPG(i) = NOMPG(i + 1) : G(i) = G(i + 1) : Cka_Tryb(i) = Cka_Tryb(i + 1)
             IG(i) = IG(i + 1) : IZAK(i) = IZAK(i + 1) : ILOT(i) = ILOT(i + 1) : NOMCB(i) = NOMCB(i + 1) : hgmin(i) = hgmin(i + 1) : KoordX(i) = KoordX(i + 1) : KoordXc(i) = KoordXc(i + 1)
-            KoordY(i) = KoordY(i + 1) : KoordYc(i) = KoordYc(i + 1)
+            KoordY(i) = KoordY(i + 1) : KoordYc(i) = KoordYc(i + 1) : dl(i) = dl(i + 1)
             Cka_Tryb(i) = Cka_Tryb(i + 1) : Cka_H(i) = Cka_H(i + 1) : Cka_Hat(i) = Cka_Hat(i + 1) : Pere_Ot(i) = Pere_Ot(i + 1)
             Profil.Otm_O(i) = Profil.Otm_O(i + 1)
             Profil.Ot_Zemli(i) = Profil.Ot_Zemli(i + 1)

@@ -88,8 +88,10 @@ Module ModIsh
             If Dir(Nastr.DirR + Massivy.Stroka + ".fl1") <> "" AndAlso Massivy.Stroka <> Nastr.Names Then
 
                 kob += 1
-                ' cet holds at most 50 names.
+                ' cet is enlarged when more names are listed than it holds.
+                If kob > UBound(cet) Then ReDim Preserve cet(kob)
                 cet(kob) = Massivy.Stroka
+                OgrawKod(kob) = 0
                 For j = 1 To Massivy.Razmer
                     If Massivy.Kod_ogr(j) >= 4000 Then
                         ' The code table is scanned only up to its first empty name. Codes under
@@ -217,12 +219,12 @@ Module ModIsh
                                 If Math.Abs(Massivy.h(j) - Massivy.Ho(j)) > 10 Then Massivy.Ho(j) = 0
 
                                 Massivy.DLYS(j) = 0
-                                l = Math.Sqrt(Math.Pow(Massivy.KoordXc(j) - Massivy.KoordX(j), 2) +
-                                                            Math.Pow(Massivy.KoordYc(j) - Massivy.KoordY(j), 2))
+                                l = Math.Sqrt(Math.Pow(Massivy.KoordXc(j) - Massivy.KoordX(j + 1), 2) +
+                                                            Math.Pow(Massivy.KoordYc(j) - Massivy.KoordY(j + 1), 2))
 
                                 m = Math.Sqrt(Math.Pow(Massivy.KoordXc(j) - Xp, 2) +
                                      Math.Pow(Massivy.KoordYc(j) - Yp, 2))
-                                Massivy.ADL(j) = l
+                                Massivy.ADL(j) = m
                                 Massivy.HAT(j) = Massivy.HAT(j - 1) + (Massivy.HAT(j + 1) - Massivy.HAT(j - 1)) / l * m
                                 Massivy.h(j) = Massivy.h(j - 1) + (Massivy.h(j + 1) - Massivy.h(j - 1)) / l * m
                                 ' Continues the previous point's gradient over distance m.
@@ -273,8 +275,8 @@ metka1:
     Function RНизТрубыG(ByVal ii) As Double
         If ii = 0 Then ii = 1
         If ii = 1 Then Diam = DLOKr(Nser(ii), 1)
-        If ii = Massivy.Nz Then Diam = DLOKr(Nser(ii - 1), 1)
-        If ii <> 1 And ii <> Massivy.Nz Then
+        If ii = Nzr Then Diam = DLOKr(Nser(ii - 1), 1)
+        If ii <> 1 And ii <> Nzr Then
             Diam = DLOKr(Nser(ii), 1)
             If DLr(ii - 1) < 0.1 Then GoTo metka
             If DLOKr(Nser(ii), 1) >= DLOKr(Nser(ii - 1), 1) Then GoTo metka
@@ -287,8 +289,8 @@ metka:
 
         If Itr = 0 Then Itr = 1
         If Itr = 1 Then Diam = DLOKr(Nser(Itr), 1)
-        If Itr = Massivy.Nz Then Diam = DLOKr(Nser(Itr - 1), 1)
-        If Itr <> 1 And Itr <> Massivy.Nz Then
+        If Itr = Nzr Then Diam = DLOKr(Nser(Itr - 1), 1)
+        If Itr <> 1 And Itr <> Nzr Then
             Diam = DLOKr(Nser(Itr), 1)
             If DLr(Itr - 1) < 0.1 Then GoTo metka
             If DLOKr(Nser(Itr), 1) >= DLOKr(Nser(Itr - 1), 1) Then GoTo metka
@@ -303,8 +305,8 @@ metka:
     Function RНизТрубыB(ByVal ii) As Double
         If ii = 0 Then ii = 1
         If ii = 1 Then Diam = DLOKr(Nser(ii), 1)
-        If ii = Massivy.Nz Then Diam = DLOKr(Nser(ii - 1), 1)
-        If ii <> 1 And ii <> Massivy.Nz Then
+        If ii = Nzr Then Diam = DLOKr(Nser(ii - 1), 1)
+        If ii <> 1 And ii <> Nzr Then
             Diam = DLOKr(Nser(ii), 1)
             If DLr(ii - 1) < 0.1 Then GoTo metka
             If DLOKr(Nser(ii), 1) >= DLOKr(Nser(ii - 1), 1) Then GoTo metka
@@ -317,8 +319,8 @@ metka:
     Function RНизТрубыT(ByVal ii) As Double
         If ii = 0 Then ii = 1
         If ii = 1 Then Diam = DLOKr(Nser(ii), 5)
-        If ii = Massivy.Nz Then Diam = DLOKr(Nser(ii - 1), 5)
-        If ii <> 1 And ii <> Massivy.Nz Then
+        If ii = Nzr Then Diam = DLOKr(Nser(ii - 1), 5)
+        If ii <> 1 And ii <> Nzr Then
             Diam = DLOKr(Nser(ii), 5)
             If DLr(ii - 1) < 0.1 Then GoTo metka
             If DLOKr(Nser(ii), 5) >= DLOKr(Nser(ii - 1), 5) Then GoTo metka
@@ -670,11 +672,19 @@ metka1:
             Massivy.KoordYc(i9) = Massivy.KoordYc(i9 - 1)
 
             Massivy.oci(i9) = Massivy.oci(i9 - 1)
+            Massivy.dl(i9) = Massivy.dl(i9 - 1)
+            Massivy.zagl(i9) = Massivy.zagl(i9 - 1)
+            Massivy.HHT(i9) = Massivy.HHT(i9 - 1)
+            Massivy.DDA(i9) = Massivy.DDA(i9 - 1)
+            Massivy.G(i9) = Massivy.G(i9 - 1)
+            Massivy.ILOT(i9) = Massivy.ILOT(i9 - 1)
+            Massivy.hgmin(i9) = Massivy.hgmin(i9 - 1)
 
             Massivy.Cka_Tryb(i9) = Massivy.Cka_Tryb(i9 - 1)
             Massivy.Cka_H(i9) = Massivy.Cka_H(i9 - 1)
             Massivy.Cka_Hat(i9) = Massivy.Cka_Hat(i9 - 1)
             Massivy.Pere_Ot(i9) = Massivy.Pere_Ot(i9 - 1)
+            Massivy.Ygol_Peres(i9) = Massivy.Ygol_Peres(i9 - 1)
             Profil.Otm_O(i9) = Profil.Otm_O(i9 - 1)
             Profil.Ot_Zemli(i9) = Profil.Ot_Zemli(i9 - 1)
             Profil.Opora_O(i9) = Profil.Opora_O(i9 - 1)
@@ -952,6 +962,7 @@ metka1:
             Massivy.KoordXc(i6) = Massivy.KoordXc(i6 + 1)
             Massivy.KoordY(i6) = Massivy.KoordY(i6 + 1)
             Massivy.KoordYc(i6) = Massivy.KoordYc(i6 + 1)
+            Massivy.dl(i6) = Massivy.dl(i6 + 1)
             Massivy.Cka_Tryb(i6) = Massivy.Cka_Tryb(i6 + 1)
             Massivy.Cka_H(i6) = Massivy.Cka_H(i6 + 1)
             Massivy.Cka_Hat(i6) = Massivy.Cka_Hat(i6 + 1)

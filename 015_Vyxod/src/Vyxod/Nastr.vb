@@ -39,13 +39,13 @@ Module Nastr
             '
             FolderWork = GetSetting("ZaldaTra", "Startup", "FolderWork", "")
             Disk = GetSetting("ZaldaTra", "Startup", "Disk", "")
+            If Disk = "" Then Disk = CurDir()
             ChDir(Disk & "\")
             Vidacad = GetSetting("ZaldaTra", "Startup", "Vidacad", "")
             Names = GetSetting("ZaldaTra", "Startup", "Names", "")
             ru = GetSetting("ZaldaTra", "Startup", "Rus", "")
             DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
             '
-            If Disk = "" Then Disk = CurDir()
             If Dir(DirR) = "" Then DirR = "C:\"
             '
             Ms_mas = 1
@@ -56,6 +56,7 @@ Module Nastr
             FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
 
             Do While Not EOF(1)
+                If i > UBound(obekt_pro) Then ReDim Preserve obekt_pro(i)
                 obekt_pro(i) = LineInput(1)
                 obekt_pro_kol = i
                 i += 1

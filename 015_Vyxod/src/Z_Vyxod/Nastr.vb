@@ -37,22 +37,23 @@ m999:
         i = 50
         FolderWork = GetSetting("ZaldaTra", "Startup", "FolderWork", "")
         Disk = GetSetting("ZaldaTra", "Startup", "Disk", "")
+        If Disk = "" Then Disk = CurDir()
         ChDir(Disk & "\")
         Vidacad = GetSetting("ZaldaTra", "Startup", "Vidacad", "")
         Names = GetSetting("ZaldaTra", "Startup", "Names", "")
         ru = GetSetting("ZaldaTra", "Startup", "Rus", "")
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
-        If Disk = "" Then Disk = CurDir()
         ' Falls back to C:\ when DirR is not found. DirR must end with a backslash because the
         ' file name is appended directly.
         If Dir(DirR) = "" Then DirR = "C:\"
         Ms_mas = 1
         Dim obs As Integer
         obs = 1
-        ' Lines are stored from index 1, so the file may hold at most 99 lines. An empty file
-        ' leaves obekt_pro_kol unchanged.
+        ' Lines are stored from index 1; the array grows past 99 lines. An empty file leaves
+        ' obekt_pro_kol unchanged.
         FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
         Do Until EOF(1)
+            If obs > UBound(obekt_pro) Then ReDim Preserve obekt_pro(obs)
             obekt_pro(obs) = LineInput(1)
             obekt_pro_kol = obs
             obs = obs + 1

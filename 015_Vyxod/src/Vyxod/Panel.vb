@@ -123,10 +123,10 @@ Namespace Vyxod
                     ni = ni + 3
                 Next
 
-                ' The original is deleted before its replacement is added; the new polyline has
+                ' The replacement is added before the original is deleted; the new polyline has
                 ' every Z set to 0.
+                Dim Res As Acad3DPolyline = ThisDrawing.ModelSpace.Add3DPoly(B2)
                 El.Delete()
-                Dim Res As AcadPolyline = ThisDrawing.ModelSpace.AddPolyline(B2)
                 запись()
 
             End If
@@ -351,8 +351,9 @@ m88:            Dim B2(ni + 3) As Double
             ii1 = 0
             rr = 9999999.0
             kk = 0
+            If ArrayOfPts Is Nothing Then Exit Sub
 
-            For ii = 0 To nPt Step 3
+            For ii = 0 To nPt Step 2
                 ii1 = ii1 + 1
 
                 If rr >= Math.Sqrt((ArrayOfPts(ii) - tw1(0)) ^ 2 + (ArrayOfPts(ii + 1) - tw1(1)) ^ 2) Then
@@ -363,9 +364,9 @@ m88:            Dim B2(ni + 3) As Double
             s1 = kk
 
             Dim q
-            Nz = Int((nPt + 1) / 3)
+            Nz = Int((nPt + 1) / 2)
             q = 1
-            For i = 0 To nPt Step 3
+            For i = 0 To nPt Step 2
                 KoordX(q) = ArrayOfPts(i)
                 KoordY(q) = ArrayOfPts(i + 1)
                 KoordXc(q) = KoordX(q)
@@ -390,7 +391,7 @@ m88:            Dim B2(ni + 3) As Double
 
             Dim B1
 
-            Dim Baz(700) As Double
+            Dim Baz() As Double
 
             ' Any runtime error jumps to 999 and the routine ends without a message.
             On Error GoTo 999
@@ -408,6 +409,7 @@ m88:            Dim B2(ni + 3) As Double
 1:
             Dim B2 As Double() = th.Coordinates
             ni = UBound(B2)
+            ReDim Baz(ni)
             Dim i As Integer, j As Integer = 0, ValueX, ValueY, rrr As Double
             nn = 2
             Baz(0) = B2(0)
@@ -419,8 +421,7 @@ m88:            Dim B2(ni + 3) As Double
                 rrr = Math.Sqrt((B2(i) - B2(i - 3)) ^ 2 + (B2(i + 1) - B2(i - 2)) ^ 2)
                 ' A vertex within 0.1 in XY of the vertex before it in the picked line is dropped.
                 ' nn always indexes the last filled value, so the kept vertex count is (nn + 1) \
-                ' 3. Baz holds 701 values, at most 233 vertices; a longer line raises an index
-                ' error that ends the routine through On Error.
+                ' 3. Baz is sized to the picked line, so every vertex fits.
                 If rrr > 0.1 Then Baz(nn + 1) = B2(i) : Baz(nn + 2) = B2(i + 1) : Baz(nn + 3) = B2(i + 2) : nn = nn + 3
             Next i
 
@@ -469,7 +470,7 @@ m88:            Dim B2(ni + 3) As Double
                     Dim qLoopVertex() As AcadEntity
                     Dim hatchObjectType As String = "solid"
                     Dim hatchAssociativity As Boolean = True
-                    qHatch = ThisDrawing.ModelSpace.AddHatch(kk, hatchObjectType, hatchAssociativity)
+                    qHatch = ThisDrawing.ModelSpace.AddHatch(1, hatchObjectType, hatchAssociativity)
                     ReDim qLoopVertex(0)
                     qLoopVertex(0) = ThisDrawing.ModelSpace.AddCircle(tw2, 0.4)
                     qHatch.AppendOuterLoop(qLoopVertex)
@@ -582,7 +583,7 @@ m88:            Dim B2(ni + 3) As Double
                 Dim qLoopVertex(0) As AcadEntity
                 Dim hatchObjectType As String = "solid"
                 Dim hatchAssociativity As Boolean = True
-                qHatch = ThisDrawing.ModelSpace.AddHatch(kk, hatchObjectType, hatchAssociativity)
+                qHatch = ThisDrawing.ModelSpace.AddHatch(1, hatchObjectType, hatchAssociativity)
                 qLoopVertex(0) = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
                 qHatch.AppendOuterLoop(qLoopVertex)
                 Color_GEN.SetRGB(255, 0, 0)

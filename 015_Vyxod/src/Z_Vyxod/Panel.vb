@@ -105,9 +105,9 @@ Namespace Z_Vyxod
                         End If
                     Next
 
-                    El.Delete()
+                    ThisDrawing.ModelSpace.Add3DPoly(Coord2)
 
-                    ThisDrawing.ModelSpace.AddPolyline(Coord2)
+                    El.Delete()
 
                     Call Common5.запись()
 
@@ -347,7 +347,8 @@ Namespace Z_Vyxod
             Dim I As Object = 0
             Dim Iu = 9999999
             Dim Iuu = 0
-            For KJJ As Long = 0 To NJJ Step 3
+            If Coordam Is Nothing Then Exit Sub
+            For KJJ As Long = 0 To NJJ Step 2
                 I = I + 1
                 If Not Iu < Math.Sqrt((Coordam(KJJ) - tw1(0)) ^ 2 + (Coordam(KJJ + 1) - tw1(1)) ^ 2) Then
                     Iuu = I
@@ -357,10 +358,10 @@ Namespace Z_Vyxod
 
 
             Dim IZ As Object = Iuu
-            Dim limitmas As Double = Int((NJJ + 1) / 3)
+            Dim limitmas As Double = Int((NJJ + 1) / 2)
             Nz = limitmas
             I = 1
-            For KJJ As Long = 0 To NJJ Step 3
+            For KJJ As Long = 0 To NJJ Step 2
                 'точки полигона
                 KoordX(I) = Coordam(KJJ)
                 KoordY(I) = Coordam(KJJ + 1)
@@ -383,9 +384,8 @@ Namespace Z_Vyxod
         Sub Скелет(N_l As Integer)
 
 
-            ' from(700) holds at most 233 vertices. A longer route raises an error, which On Error
-            ' sends to 999, so nothing is stored.
-            Dim from(700) As Double, I
+            ' from is sized to the picked line, so every vertex fits.
+            Dim from() As Double, I
             Dim O_MAX As Long
             Dim Z As Long
 
@@ -405,6 +405,7 @@ Namespace Z_Vyxod
 1:
             Dim Coord() As Double = Otr.Coordinates
             Dim JJ As Long = UBound(Coord)
+            ReDim from(JJ)
             ' Z is the index of the last slot filled in from. The first vertex always sits in
             ' slots 0..2, and a later vertex is kept only if it lies more than 0.1 in XY from the
             ' vertex before it in the picked line.
@@ -480,7 +481,7 @@ Namespace Z_Vyxod
 
 
                     Dim Hatch1 As ZWCAD.ZcadHatch
-                    Hatch1 = ThisDrawing.ModelSpace.AddHatch(O_MAX, PattType, Associat)
+                    Hatch1 = ThisDrawing.ModelSpace.AddHatch(1, PattType, Associat)
 
                     Dim outer(0) As ZWCAD.ZcadEntity
 
@@ -584,7 +585,7 @@ Namespace Z_Vyxod
                 Dim Associat As Boolean = True
 
                 Dim Hatch1 As ZWCAD.ZcadHatch
-                Hatch1 = ThisDrawing.ModelSpace.AddHatch(O_MAX, PattType, Associat)
+                Hatch1 = ThisDrawing.ModelSpace.AddHatch(1, PattType, Associat)
 
                 Dim outer(0) As ZWCAD.ZcadEntity
 

@@ -120,7 +120,7 @@ Module Profi_v
                 ' Levels are kept between 1 and 7 below ground before the slopes are rebuilt.
                 If oci(i) < h(i) - 7 Then oci(i) = h(i) - 7
                 If OKT(i) < h(i) - 7 Then OKT(i) = h(i) - 7
-                If dl(i) > 0.01 Then Ykl(i) = (oci(i) - oci(i - 1)) / dl(i)
+                If i > nac AndAlso dl(i - 1) > 0.01 Then Ykl(i - 1) = (oci(i) - oci(i - 1)) / dl(i - 1)
             Next i
         Next koll
         For j = 1 To Nz - 1
@@ -137,8 +137,8 @@ Module Profi_v
                 For l = j + 1 To k - 1
                     Ykl(l) = Ykl(j)
                 Next l
-                ' Moving j to k keeps the points just covered from being revisited.
-                j = k
+                ' Setting j to k - 1 lets Next j land on k, so the points just covered are not revisited.
+                j = k - 1
                 Exit For
             Next k
         Next j
@@ -284,15 +284,16 @@ Module Profi_v
             For i = 1 To Razmer
                 hb = HH2(j) - 0.05 * i
                 ' A start level is tried only if it lies within 0.06 of HOZ + DOGZ, unless LO(j)
-                ' is above 3000 or below 1.
+                ' is above 3000 or below 1, or no HOZ is given.
                 If LO(j) > 3000 Then
                 ElseIf LO(j) < 1 Then
+                ElseIf HOZ(j) < 0.1 Then
                 ElseIf Math.Abs(HOZ(j) + DOGZ(j) - hb) > 0.06 Then
                     Continue For
                 End If
                 For i1 = 1 To Razmer
                     hk = HH2(ks) - 0.05 * i1
-                    sjs = (hk - hb) / sys1
+                    If sys1 < 0.01 Then sjs = 0 Else sjs = (hk - hb) / sys1
                     If sjs * k1 < 0 Then
                         Continue For
                     End If
@@ -546,10 +547,10 @@ Module Profi_v
             If h(i) = 0 Then Continue For
             ' Drawing starts 10 below the lowest ground, terrain or Ho level, and then 3 lower,
             ' rounded down. Zero h and Ho below 0.1 are ignored.
-            If h(i) < B_minProf Then B_minProf = h(i) - 10
-            If HAT(i) < B_minProf Then B_minProf = HAT(i) - 10
+            If h(i) - 10 < B_minProf Then B_minProf = h(i) - 10
+            If HAT(i) - 10 < B_minProf Then B_minProf = HAT(i) - 10
             If Ho(i) < 0.1 Then Continue For
-            If Ho(i) < B_minProf Then B_minProf = Ho(i) - 10
+            If Ho(i) - 10 < B_minProf Then B_minProf = Ho(i) - 10
         Next i
         B_minProf = Int(B_minProf - 3)
         ' Подрезки трубопровода
@@ -566,8 +567,12 @@ Module Profi_v
             tw2(1) = (h(i) - hgmin(i) + dkah) * 10
             If dl(i - 1) < 0.01 Then
             Else
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
+                lineLi.TrueColor = Color_GEN
                 tw4(0) = tw2(0)
                 tw4(1) = (h(i) - hgmin(i) - DLOK(Nse(i - 1), 1) + dkah) * 10
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
+                lineLi.TrueColor = Color_GEN
             End If
             tw1(0) = tw2(0)
             tw1(1) = tw2(1)

@@ -128,8 +128,8 @@ Module Profi_v
                     End If
                     ' Guards against dividing by a zero-length segment. Example: levels 100.0 and
                     ' 98.5 over 50 give -0.03.
-                    If dl(k) > 0.01 Then
-                        Ykl(k) = (oci(k) - oci(k - 1)) / dl(k)
+                    If k > Nac AndAlso dl(k - 1) > 0.01 Then
+                        Ykl(k - 1) = (oci(k) - oci(k - 1)) / dl(k - 1)
                     End If
                 Next
             End If
@@ -146,8 +146,8 @@ Module Profi_v
                         For k1 = j + 1 To k - 1
                             Ykl(k1) = Ykl(j)
                         Next k1
-                        ' The GoTo leaves the search at the first matching point.
-                        j = k
+                        ' The GoTo leaves the search at the first matching point; Next j then lands on k.
+                        j = k - 1
                         GoTo met11
                     End If
                     ykks = dl(k) + ykks
@@ -407,9 +407,9 @@ met11:  Next j
         B_minProf = 111111
         For n = NaCris To Konris
             If h(n) <> 0 Then
-                If h(n) < B_minProf Then B_minProf = h(n) - 10
-                If HAT(n) < B_minProf Then B_minProf = HAT(n) - 10
-                If Ho(n) >= 0.1 Then If Ho(n) < B_minProf Then B_minProf = Ho(n) - 10
+                If h(n) - 10 < B_minProf Then B_minProf = h(n) - 10
+                If HAT(n) - 10 < B_minProf Then B_minProf = HAT(n) - 10
+                If Ho(n) >= 0.1 Then If Ho(n) - 10 < B_minProf Then B_minProf = Ho(n) - 10
             End If
         Next
         B_minProf = Int(B_minProf - 3)
@@ -424,8 +424,12 @@ met11:  Next j
         For n = NaCris + 1 To Konris
             tw2(0) = PAB(n - 0) * 10 : tw2(1) = (h(n) - hgmin(n) + dkah) * 10
             If dl(n - 1) >= 0.01 Then
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
+                lineLi.TrueColor = Color_GEN
                 tw4(0) = tw2(0)
                 tw4(1) = (h(n) - hgmin(n) - DLOK(Nse(n - 1), 1) + dkah) * 10
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
+                lineLi.TrueColor = Color_GEN
             End If
             tw1(0) = tw2(0) : tw1(1) = tw2(1)
             tw3(0) = tw2(0) : tw3(1) = (h(n) - hgmin(n) - DLOK(Nse(n), 1) + dkah) * 10

@@ -17,6 +17,17 @@ Partial Public Class frmEng
     Dim y2p As Double            ' взаимное пресечение газопроводов
     Dim Nom_16st As Integer
 
+    ' Cell 11 of the row is the ground level less the laying depth of the utility whose code is in
+    ' TextBox14. Codes other than these six leave cell 11 empty.
+    Private Sub SetDepth(ByVal row As Integer, ByVal xx1 As Object)
+        If TextBox14.Text = "B1" Then DataGridView6.Rows.Item(row).Cells(11).Value = xx1 - 1.8
+        If TextBox14.Text = "G1" Then DataGridView6.Rows.Item(row).Cells(11).Value = xx1 - 1.2
+        If TextBox14.Text = "K1" Then DataGridView6.Rows.Item(row).Cells(11).Value = xx1 - 2.1
+        If TextBox14.Text = "K2" Then DataGridView6.Rows.Item(row).Cells(11).Value = xx1 - 2.1
+        If TextBox14.Text = "W1" Then DataGridView6.Rows.Item(row).Cells(11).Value = xx1 - 0.7
+        If TextBox14.Text = "T1" Then DataGridView6.Rows.Item(row).Cells(11).Value = xx1 - 1.2
+    End Sub
+
     Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
         Dim i, j, k, xx1, yy1
         ' Count - 2 is the last data index, because the grid's blank new row is excluded. With 3
@@ -38,13 +49,7 @@ Partial Public Class frmEng
             x2 = DataGridView3.Rows.Item(i).Cells(8).Value              ' считывание значения точ 2
             y2 = DataGridView3.Rows.Item(i).Cells(9).Value
             Klient_Land_Serv(5558, x1, y1, xx1, yy1)
-            ' Codes other than these six leave cell 11 empty.
-            If TextBox14.Text = "B1" Then DataGridView6.Rows.Item(a).Cells(11).Value = xx1 - 1.8
-            If TextBox14.Text = "G1" Then DataGridView6.Rows.Item(a).Cells(11).Value = xx1 - 1.2
-            If TextBox14.Text = "K1" Then DataGridView6.Rows.Item(a).Cells(11).Value = xx1 - 2.1
-            If TextBox14.Text = "K2" Then DataGridView6.Rows.Item(a).Cells(11).Value = xx1 - 2.1
-            If TextBox14.Text = "W1" Then DataGridView6.Rows.Item(a).Cells(11).Value = xx1 - 0.7
-            If TextBox14.Text = "T1" Then DataGridView6.Rows.Item(a).Cells(11).Value = xx1 - 1.2
+            SetDepth(a, xx1)
 
             ' Segment length, for example (0,0)-(3,4) gives 5.
             DataGridView6.Rows.Item(a).Cells(6).Value = ((x1 - x2) ^ 2 + (y1 - y2) ^ 2) ^ 0.5
@@ -102,12 +107,7 @@ Partial Public Class frmEng
         DataGridView6.Rows.Item(a1).Cells(2).Value = x2
         DataGridView6.Rows.Item(a1).Cells(3).Value = y2
         Klient_Land_Serv(5558, x2, y2, xx1, yy1)
-        If TextBox14.Text = "B1" Then DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 1.8
-        If TextBox14.Text = "G1" Then DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 1.2
-        If TextBox14.Text = "K1" Then DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 2.1
-        If TextBox14.Text = "K2" Then DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 2.1
-        If TextBox14.Text = "W1" Then DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 0.7
-        If TextBox14.Text = "T1" Then DataGridView6.Rows.Item(a1).Cells(11).Value = xx1 - 1.2
+        SetDepth(a1, xx1)
 
         DataGridView6.Rows.Item(a1).Cells(4).Value = xx1
         DataGridView6.Rows.Item(a1).Cells(5).Value = yy1

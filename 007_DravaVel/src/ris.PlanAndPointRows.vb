@@ -120,7 +120,6 @@ ee5:
 
         tw3(1) = Верх_Табл + Y_kor + 15
         tw3(0) = tw1(0)
-        ' lineLi holds the last line drawn, and later code sets its line weight.
         lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw3)
 
     End Sub
@@ -142,10 +141,12 @@ ee5:
         tw1(1) = Верх_Табл + Y_kor + 12
         tw3(1) = tw1(1) + 4
         tw4(1) = tw3(1) - 1
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
         lineLi.Lineweight = 25
         tw1(1) = Верх_Табл + Y_kor + 8
         tw3(1) = tw1(1) - 4
         tw4(1) = tw3(1) - 2.5
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
         lineLi.Lineweight = 25
         Blocc = NOMKOL(njc)
         If No(njc) < 3000 Then Stroka = Stroka + Blocc

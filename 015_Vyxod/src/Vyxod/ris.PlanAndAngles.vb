@@ -19,6 +19,7 @@ Partial Module ris
         Dim ll As Long
         Dim kk As Boolean
         Dim jjj As Object
+        Dim X_toch As Double = tw1(0)
         No_k(No(njc))
         Stroka = PodPlan(No_i)
 
@@ -34,12 +35,14 @@ Partial Module ris
 
         tw3(1) = tw1(1) + 4
         tw4(1) = tw3(1) - 1
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
         lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
 
         tw1(1) = Верх_Табл + Y_kor + 8
 
         tw3(1) = tw1(1) - 4
         tw4(1) = tw3(1) - 2.5
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
         lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
 
         Dim kol_r As String
@@ -191,6 +194,7 @@ Partial Module ris
             hatchObj.TrueColor = Color
 888:    Next
 19329:
+        tw1(0) = X_toch
     End Sub
 
     Sub ZapPlanOTR(ByVal Y_kor)

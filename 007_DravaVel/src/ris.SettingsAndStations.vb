@@ -22,7 +22,7 @@ Partial Module ris
             tw1(0) = PAB(j) * 10 : tw2(0) = PAB(j) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = 25
-            tw4(0) = (Eе_Ram + (PAB(j - 1) - Eе_Ram) * 0.5) * 0.5 * 10
+            tw4(0) = (Eе_Ram + (PAB(j) - Eе_Ram) * 0.5) * 10
             Stroka = Str(Nse(j - 1)) & "-" & Str(Nse(j - 1))
             tw4(1) = Верх_Табл + Y_kor + 9
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw4, 3)
@@ -203,6 +203,7 @@ myErr:
                 Text.Rotate(tw2, Pi / 2)
             Else
                 ' A segment of 0.01 or less resets the chainage to zero.
+                tw2(0) = PAB(j) * 10
                 chainage = 0
                 s1 = "0"
                 V_pic = "0"
@@ -211,7 +212,7 @@ myErr:
                 Text.Rotate(tw2, Pi / 2)
             End If
         Next j
-        chainage = 0
+        chainage = prevChainage
         For j = 1 To Nz
             tw2(0) = PAB(j) * 10
             If dl(j - 1) > 0.01 Then
@@ -229,8 +230,8 @@ myErr:
             ' Straight-line interpolation of where the round station falls between the previous
             ' and current point. For example, chainage 1280 at x=100 and 1320 at x=140 puts
             ' station 1300 at x=120.
-            tw3(0) = prevX + ((tw2(0) - prevX) / (chainage - prevChainage)) * ((Int(chainage / 100) * 100) - prevChainage)
-            Stroka = "ПК" & s1
+            tw3(0) = prevX + ((tw2(0) - prevX) / (chainage - prevChainage)) * ((If(direction < 0 And dl(j - 1) > 0.01, Int(prevChainage / 100), Int(chainage / 100)) * 100) - prevChainage)
+            Stroka = "ПК" & If(direction < 0 And dl(j - 1) > 0.01, Str(Int(prevChainage / 100)), s1)
             tw3(1) = Верх_Табл + Y_kor + 6
             tw1(0) = tw3(0) : tw1(1) = tw3(1) - 3
             tw3(0) = tw3(0) - 1

@@ -32,7 +32,7 @@ Partial Module ris
             tw2(0) = PAB(Ak) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt025
-            tw4(0) = (ProwS + (PAB(Ak - 1) - ProwS) * 0.5 - 0.5) * 10
+            tw4(0) = (ProwS + (PAB(Ak) - ProwS) * 0.5 - 0.5) * 10
             Stroka = Str(Nse(Ak - 1)) & "-" & Str(Nse(Ak - 1))
             tw4(1) = Верх_Табл + Y_kor + 9
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw4, 3)
@@ -190,13 +190,14 @@ QQQ:
                 Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 1.8)
                 Text.Rotate(tw2, 1.570796326794895)
             Else
+                tw2(0) = PAB(I) * 10
                 NomAktPic = 0 : Stro2 = "0" : Stro3 = "0"
                 Stroka = "ПК" & Stro2 & "+" & Stro3
                 Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 1.8)
                 Text.Rotate(tw2, 1.570796326794895)
             End If
         Next I
-        NomAktPic = 0
+        NomAktPic = NomAktPicData
         For I1 As Integer = 1 To Nz
             tw2(0) = PAB(I1) * 10
             If dl(I1 - 1) > 0.01 Then
@@ -214,8 +215,8 @@ QQQ:
                     ' previous and current point. For example, 1290 at x=100 and 1310 at x=300
                     ' give 1300 at x=200.
                     tw3(0) = PikStr1 + (tw2(0) - PikStr1) / (NomAktPic - NomAktPicData) *
-    (Int(NomAktPic / 100) * 100 - NomAktPicData)
-                    Stroka = "ПК" & Stro2
+    (If(TipPic < 0 And dl(I1 - 1) > 0.01, Int(NomAktPicData / 100), Int(NomAktPic / 100)) * 100 - NomAktPicData)
+                    Stroka = "ПК" & If(TipPic < 0 And dl(I1 - 1) > 0.01, Str(Int(NomAktPicData / 100)), Stro2)
                     tw3(1) = Верх_Табл + Y_kor + 6
                     tw1(0) = tw3(0) : tw1(1) = tw3(1) - 3 : tw3(0) = tw3(0) - 1 : tw4(0) = tw2(0)
                     Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 1.8)

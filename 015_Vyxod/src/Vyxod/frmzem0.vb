@@ -75,6 +75,7 @@ Public Class frmzem0
         NOM = FreeFile()
 
         FileOpen(NOM, Nastr.DirR + Nastr.Names + ".fl1", OpenMode.Input)
+        Try
 
         read11()
         SelObj = 0
@@ -145,15 +146,15 @@ Public Class frmzem0
                 Shir_t = DDA(i) + 1.4
 m:
                 If Shir_t < 0.7 Then Shir_t = 0.7
-                ' End area = (width + 2 * depth * slope) * depth / 2. With width 1.0, depth 2.0
-                ' and slope 0.67 this is (1 + 2.68) * 1 = 3.68.
-                Trap1 = (Shir_t + 2 * gn1 * otn1) * gn1 * 0.5
-                Trap2 = (Shir_t + 2 * gn2 * otn2) * gn2 * 0.5
+                ' End area = (2 * width + 2 * depth * slope) * depth / 2. With width 1.0, depth 2.0
+                ' and slope 0.67 this is (2 + 2.68) * 1 = 4.68.
+                Trap1 = (2 * Shir_t + 2 * gn1 * otn1) * gn1 * 0.5
+                Trap2 = (2 * Shir_t + 2 * gn2 * otn2) * gn2 * 0.5
                 ' Volume is section length times the mean of the two end areas. vn is the left
                 ' trench and vp the right one.
                 vn = Dl(i) * (Trap1 + Trap2) * 0.5
-                Trap1 = (Shir_t + 2 * gp1 * otp1) * gp1 * 0.5
-                Trap2 = (Shir_t + 2 * gp2 * otp2) * gp2 * 0.5
+                Trap1 = (2 * Shir_t + 2 * gp1 * otp1) * gp1 * 0.5
+                Trap2 = (2 * Shir_t + 2 * gp2 * otp2) * gp2 * 0.5
                 vp = Dl(i) * (Trap1 + Trap2) * 0.5
                 ' Pipe volume is pi * r^2 * length with pi taken as 3.14. DDA 0.5 over length 10
                 ' gives 1.9625.
@@ -250,6 +251,7 @@ m:
                 Stroka = String.Format("{0:n1}", v19) : tw1(0) = 353
                 qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.8)
 
+                tw2(1) = tw1(1) + 4 : tw3(1) = tw1(1) + 4
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
                 ' One table row is 5 units tall.
                 tw1(1) = tw1(1) - 5
@@ -311,8 +313,10 @@ m:
         lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
         tw1(1) = tw2(1) - 5
 
-        tt(0) = NOM
-        FileClose(tt)
+        Finally
+            tt(0) = NOM
+            FileClose(tt)
+        End Try
 
         ' Column dividers run from y = -300 down to the rule under the totals.
         tw2(1) = -300 : tw2(0) = 0 : tw3(0) = tw2(0)

@@ -28,6 +28,7 @@ Public Class frmzem0
         ListBox1.Items.Add("Глинистый: лесс")
         ListBox1.Items.Add("Моренный: супесчаный")
         ListBox1.Items.Add("Моренный: суглинистый")
+        ListBox1.SelectedIndex = 0
         tip_gryn = 1
     End Sub
     Private Sub Текст()
@@ -76,6 +77,7 @@ Public Class frmzem0
     Sub Tran()
         nom = FreeFile()
         FileOpen(nom, Nastr.DirR + Nastr.Names + ".fl1", OpenMode.Input)
+        Try
         ' read11 runs while the file is open on nom. The file is closed only after the table has
         ' been drawn.
         read11()
@@ -180,15 +182,15 @@ Public Class frmzem0
                 If Dkah < 0.7 Then Dkah = 0.7
                 Dim Shir_N As Single
                 Dim Shir_K As Single
-                ' For Dkah 1.0, depth 2 and slope 0.5 this gives (1 + 2·2·0.5)·2·0.5 = 3.0.
-                Shir_N = (Dkah + 2 * gn1 * otn1) * gn1 * 0.5
-                Shir_K = (Dkah + 2 * gn2 * otn2) * gn2 * 0.5
+                ' For Dkah 1.0, depth 2 and slope 0.5 this gives (2·1 + 2·2·0.5)·2·0.5 = 4.0.
+                Shir_N = (2 * Dkah + 2 * gn1 * otn1) * gn1 * 0.5
+                Shir_K = (2 * Dkah + 2 * gn2 * otn2) * gn2 * 0.5
                 ' Volume is the length times the mean of the two end sections. For example, dl 10
                 ' with end sections 3.0 and 5.0 gives 40.
                 vn = dl(i) * (Shir_N + Shir_K) * 0.5
 
-                Shir_N = (Dkah + 2 * gp1 * otp1) * gp1 * 0.5
-                Shir_K = (Dkah + 2 * gp2 * otp2) * gp2 * 0.5
+                Shir_N = (2 * Dkah + 2 * gp1 * otp1) * gp1 * 0.5
+                Shir_K = (2 * Dkah + 2 * gp2 * otp2) * gp2 * 0.5
                 vp = dl(i) * (Shir_N + Shir_K) * 0.5
                 ' Pipe volume uses 3.14 for pi. For example, DDA 0.5 over dl 10 gives
                 ' 3.14·0.0625·10 = 1.9625.
@@ -322,6 +324,8 @@ Public Class frmzem0
                 Stroka = String.Format("{0:n1}", v19)
                 tw1(0) = 353
                 qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.8)
+                tw2(1) = tw1(1) + 4
+                tw3(1) = tw1(1) + 4
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
                 ' Rows step down 5 units from y -304, and the totals row follows the last row.
                 tw1(1) = tw1(1) - 5
@@ -396,7 +400,9 @@ Public Class frmzem0
         tw3(1) = tw1(1) - 2
         lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
         tw1(1) = tw2(1) - 5
-        FileClose(nom)
+        Finally
+            FileClose(nom)
+        End Try
 
         tw2(1) = -300
         tw2(0) = 0

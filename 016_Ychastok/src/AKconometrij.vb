@@ -189,7 +189,8 @@ Module AKconometrij
     dbd = (tw5(1) - tw6(1)) / (tw5(0) - tw6(0))
     Dim tj(2), tj1(2), tj2(2), tj3(2), B_s As Double, C_s As Double
     ' For a plan slope of 1 both B_s and C_s are about 0.707.
-    B_s = Math.Sqrt(dbd ^ 2 / (dbd ^ 2 + 1)) : C_s = Math.Sqrt(1 - B_s ^ 2) : tj(1) = tw5(1) - fgh * C_s * 0.5
+    B_s = 1 : If tw5(0) <> tw6(0) Then B_s = Math.Sqrt(dbd ^ 2 / (dbd ^ 2 + 1))
+    C_s = Math.Sqrt(1 - B_s ^ 2) : tj(1) = tw5(1) - fgh * C_s * 0.5
   End Sub
 End Module
 End Namespace

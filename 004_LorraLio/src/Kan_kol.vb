@@ -114,6 +114,7 @@ Partial Public Class Kan_kol
         nom = FreeFile()
         ' Nastr.Names is reused for each network name read from obekt.pro and set back at the end.
         Dim Name_Old As Object = Nastr.Names
+        If Dir(Nastr.DirR & "obekt.pro") <> "" Then
         FileOpen(4, Nastr.DirR & "obekt.pro", OpenMode.Input)
         Do While Not EOF(4)
             Dim str As String = LineInput(4)
@@ -123,8 +124,8 @@ Partial Public Class Kan_kol
             If Mid(Nastr.Names, 1, 1) = "B" Then GoTo 2
             If Mid(str, 1, 2) <> pk Then GoTo 3
 2:
-            ' A listed network with no .fl1 file ends the load here.
-            If Dir(Nastr.DirR & Nastr.Names & ".fl1") = "" Then GoTo 4765
+            ' A listed network with no .fl1 file is skipped; later networks are still listed.
+            If Dir(Nastr.DirR & Nastr.Names & ".fl1") = "" Then GoTo 3
             FileOpen(1, Nastr.DirR & Nastr.Names & ".fl1", OpenMode.Input)
             read11()
             FileClose(1)
@@ -198,6 +199,7 @@ Partial Public Class Kan_kol
             FileClose(1)
 3:
         Loop
+        End If
 4765:
         n_Kan_ctorok = n
         FileClose(4)

@@ -108,12 +108,14 @@ Partial Public Class Kan_kol
         ' Starting at -1 leaves qq on the last filled index, so an empty object list makes the
         ' section loop run zero times; ms holds at most 100 names.
         Dim qq As Integer = -1
+        If Dir(DirR + "obekt.pro") <> "" Then
         FileOpen(fff, DirR + "obekt.pro", OpenMode.Input)
         While Not EOF(fff)
             qq += 1
             ms(qq) = LineInput(fff) ' массив с именами четверок анализируемых объекта
 
         End While
+        End If
         ' ------------------------------------------------
         FileClose(fff)
         nom = FreeFile()
@@ -133,9 +135,8 @@ Partial Public Class Kan_kol
             If Mid(pv, 1, 2) <> pk Then GoTo 3
             Names = pv
 31:
-            ' One missing file ends the whole load, so later objects are not listed and the
-            ' closing step that hides the grids never runs.
-            If Dir(DirR + Names + ".fl1") = "" Then Exit Sub ' проверка файла на присутствие на ДИСКЕ
+            ' A missing file skips only this object; later objects are still listed.
+            If Dir(DirR + Names + ".fl1") = "" Then GoTo 3 ' проверка файла на присутствие на ДИСКЕ
             nom = FreeFile()
             FileOpen(nom, DirR + Names + ".fl1", OpenMode.Input)
             read11() ' чтение 11 файла
@@ -152,8 +153,8 @@ Partial Public Class Kan_kol
 
                 ' Only the first element carrying a given manhole number gets a row, so each
                 ' manhole is listed once per section.
-                For k = 0 To I - 1 ' - проверка наличия в таблице
-                    If NOMKOL(I) = NOMKOL(k) Then GoTo 2011
+                For kc As Integer = 0 To I - 1 ' - проверка наличия в таблице
+                    If NOMKOL(I) = NOMKOL(kc) Then GoTo 2011
                 Next
                 k = DataGridView4.Rows.Add()
                 DataGridView4.Rows(k).Cells(0).Value = NOMKOL(I)

@@ -16,6 +16,7 @@ Public Class Kan_kolTests
 
     Dim DirR As String
     Dim Pipe2 As Double = 0.3
+    Dim Listed() As String = {"B1_1", "K1_1"}
 
     Shared Function Here(<CallerFilePath> Optional p As String = "") As String
         Return Path.GetDirectoryName(p)
@@ -31,7 +32,7 @@ Public Class Kan_kolTests
         DirR = TempDir("kan_kol") & "/"
         Setting("Disk", Path.GetFullPath(Path.Combine(Here(), "..", "..", "disk"))) : Setting("DirR", DirR)
         Setting("Names", "K1_1") : Setting("Rus", "Rus")
-        File.WriteAllLines(DirR & "obekt.pro", {"B1_1", "K1_1"})
+        File.WriteAllLines(DirR & "obekt.pro", Listed)
         Nastr.DirR = DirR : Nastr.Names = "K1_1"
         Dim kol() = {"", "1", "2", "3", "4", "5", "6", "7", "3"}, typ() = {0, 1, 1, 2, 5, 3, 1, 1, 1}
         Dim wet() = {0, 1, 1, 2, 1, 1, 1, 1, 1}, road() = {0, 0, 0, 1, 0, 0, 0, 0, 0}, pipe() = {0, 1, 1, 2, 1, 2, 2, 1, 1}
@@ -64,6 +65,15 @@ Public Class Kan_kolTests
         Assert.Equal({"1", "2", "5", "3", "1", "1"}, Cells(f.DataGridView4, 7))
         Assert.Equal("Тип колодца", f.DataGridView1.Columns(1).HeaderText)
         Assert.Equal(75, f.DataGridView1.Rows.Count - 1)
+        f.Close()
+    End Sub
+
+    ''' <summary>K2_1 is listed before K1_1 but has no .fl1: it is passed over and K1_1's wells are still listed.</summary>
+    <Fact>
+    Public Sub AListedNetworkWithoutItsFileIsSkipped()
+        Listed = {"K2_1", "K1_1"}
+        Dim f = Open(0, 2.5, 1.9, 1, 4.8, 0.8, 1.5, 2.5)
+        Assert.Equal({"2", "3", "4", "5", "6", "7"}, Cells(f.DataGridView4, 0))
         f.Close()
     End Sub
 
@@ -201,6 +211,8 @@ Public Class Kan_kolTests
         f.Button9.PerformClick()
         Answering(Sub() f.Button1.PerformClick())
         Assert.Equal({"2750", "2150", "1250", "5050"}, Cells(f.DataGridView4, 3).Take(4))
+        ' The wells listed after the check loop met the repeated well 3 (element 8) are deepened too.
+        Assert.Equal({"1050", "850"}, Cells(f.DataGridView4, 3).Skip(4))
         Assert.Equal({"1800", "1800", "1800", "1800"}, Cells(f.DataGridView3, 7).Take(4))
         Assert.Equal({"0", "0"}, Row(f.DataGridView3, 0, 5, 10))
         f.Close()

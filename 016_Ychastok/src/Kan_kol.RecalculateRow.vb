@@ -274,13 +274,13 @@ Partial Public Class Kan_kol
 
         Next i_l
 
-        ' Comparing the text with 0 converts it to a number, so the combo must hold numeric text.
+        ' The text is read with Val, so text it cannot read counts as 0.
         ' A zero keeps the stored value.
-        If ComboBox1.Text <> 0 Then DataGridView3.Rows(m_me).Cells(4).Value = ComboBox1.Text
+        If Val(ComboBox1.Text) <> 0 Then DataGridView3.Rows(m_me).Cells(4).Value = Val(ComboBox1.Text)
 
-        If ComboBox2.Text <> 0 Then DataGridView3.Rows(m_me).Cells(7).Value = ComboBox2.Text
+        If Val(ComboBox2.Text) <> 0 Then DataGridView3.Rows(m_me).Cells(7).Value = Val(ComboBox2.Text)
 
-        If ComboBox3.Text <> 0 Then DataGridView3.Rows(m_me).Cells(8).Value = ComboBox3.Text
+        If Val(ComboBox3.Text) <> 0 Then DataGridView3.Rows(m_me).Cells(8).Value = Val(ComboBox3.Text)
         If DataGridView3.Rows(m_me).Cells(4).Value = 1000 Then
             DataGridView3.Rows(m_me).Cells(11).Value = 1
 
@@ -351,8 +351,9 @@ Partial Public Class Kan_kol
         plita = 325
         ' The slab allowance is 325 when DataGridView2 cell 2 is 1, otherwise 365.
         If DataGridView2.Rows(m_me).Cells(2).Value <> 1 Then plita = 365
-        ' This uses the combo text, not cell 8.
-        H_gol = ComboBox3.Text - plita
+        ' This uses cell 8, which keeps the stored height when the combo holds 0.
+        H_gol = DataGridView3.Rows(m_me).Cells(8).Value - plita
+        If H_gol < 0 Then H_gol = 0
         kol_gorl = Int(H_gol / 300)
         kol_por = Int(kol_gorl / 3)
         DataGridView3.Rows(m_me).Cells(33).Value = kol_por
@@ -380,17 +381,17 @@ Partial Public Class Kan_kol
 
 
         ' n_Kan_ctorok is not recomputed here and keeps the value from the last Button8_Click.
-        ' Only columns 9 to 35 are summed.
+        ' Columns 9 to 39 are summed.
         n2 = DataGridView3.Rows.Count - 2
-        For _code = 9 To 35
+        For _code = 9 To 39
             DataGridView3.Rows(n2).Cells(_code).Value = 0
             For i_k = 0 To n_Kan_ctorok
                 DataGridView3.Rows(n2).Cells(_code).Value += DataGridView3.Rows(i_k).Cells(_code).Value
             Next
         Next
         DataGridView3.Rows(n2).Cells(0).Value = "ИТОГО"
-        ' Afterwards m_me and the combos hold row n_Kan_ctorok-1; with n_Kan_ctorok at 0 nothing
-        ' changes.
+        ' Afterwards m_me and the combos are set back to the recalculated row.
+        Dim m_sel As Integer = m_me
         For m As Integer = 1 To n_Kan_ctorok
             m_me = m - 1
             ComboBox1.Text = DataGridView3.Rows(m_me).Cells(4).Value
@@ -398,6 +399,10 @@ Partial Public Class Kan_kol
             ComboBox3.Text = DataGridView3.Rows(m_me).Cells(8).Value
 
         Next
+        m_me = m_sel
+        ComboBox1.Text = DataGridView3.Rows(m_me).Cells(4).Value
+        ComboBox2.Text = DataGridView3.Rows(m_me).Cells(7).Value
+        ComboBox3.Text = DataGridView3.Rows(m_me).Cells(8).Value
     End Sub
 End Class
 End Namespace

@@ -199,7 +199,6 @@ l0:
         Next
         ThisDrawing.Application.Documents.Open(Nastr.DirR & "Подоснова.dwg")
         For Each Xa In ThisDrawing.Application.Documents
-            If Xa.WindowTitle <> "Подоснова.dwg" Then ThisDrawing.Close()
             If InStr(Xa.WindowTitle, "основа.dwg") Then Xa.Activate()
         Next
 ' Clears Err so that a failure skipped under Resume Next is not seen by the caller.
@@ -361,6 +360,7 @@ l0:
         nom = FreeFile()
 9012:   Exit Sub
 L0:
+        FileClose(1)
         ' On a read error the message names the network from Nastr.Names. The arrays keep whatever
         ' was read before the failure.
         Otv = MsgBox("Ошибка при чтении исходных данных по сети  " & Nastr.Names, MsgBoxStyle.OkOnly, "Инжкад")

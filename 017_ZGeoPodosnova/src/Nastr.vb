@@ -17,6 +17,7 @@ Module Nastr
         On Error GoTo 28
         ff = CSng(ccc)
         Rzdlt = 46
+        On Error GoTo 0
 28:
         Dim oResponse As Object = 272
         If Rzdlt = 44 Then
@@ -53,8 +54,9 @@ Module Nastr
             FileOpen(1, DirR + "obekt.pro", OpenMode.Input)
 
             ' Lines are stored from index 1, and obekt_pro_kol ends as the count of lines read.
-            ' The array holds at most 99 lines.
+            ' The array grows past 99 lines.
             While Not EOF(1)
+                If iii1 > UBound(obekt_pro) Then ReDim Preserve obekt_pro(iii1)
                 obekt_pro(iii1) = LineInput(1)
                 obekt_pro_kol = iii1
                 iii1 = iii1 + 1

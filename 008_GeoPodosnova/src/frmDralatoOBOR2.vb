@@ -77,11 +77,11 @@ Partial Public Class frmDralatoOBOR
             DataGridView13.Rows(I_ctr).Cells(10).Value = Val(TextBox15.Text)
 
             ' Unit vector from T1 to T2. For T1 = (0,0,0) and T2 = (3,4,0) the length is 5 and the
-            ' direction is (0.6, 0.8, 0). If the points coincide, the Double division gives NaN
-            ' rather than an error, so On Error Resume Next does not step in and NaN reaches the
-            ' cells below.
+            ' direction is (0.6, 0.8, 0). If the points coincide, the length is taken as 1 and the
+            ' direction is 0.
             _pickDistance = ((Massivy.T2(0) - Massivy.T1(0)) ^ 2 + (Massivy.T2(1) - Massivy.T1(1)) ^ 2 + _
               (Massivy.T2(2) - Massivy.T1(2)) ^ 2) ^ 0.5
+            If _pickDistance = 0 Then _pickDistance = 1
             DirectionX = (Massivy.T2(0) - Massivy.T1(0)) / _pickDistance
             DirectionY = (Massivy.T2(1) - Massivy.T1(1)) / _pickDistance
             DirectionZ = (Massivy.T2(2) - Massivy.T1(2)) / _pickDistance
@@ -119,6 +119,9 @@ Partial Public Class frmDralatoOBOR
         Else
             ' A new row continues from the reference row: its start (cells 1-3) is the reference
             ' end (cells 11-13), and its cells 5-7 are the reference cells 15-17.
+            If ComboBox10.Text = "Отвод" Then GoTo 1
+            If ComboBox10.Text = "Тройник" Then GoTo 1101
+            If ComboBox10.Text = "Крест" Then GoTo 1201
             I_ctr = DataGridView13.Rows.Add
             DataGridView13.Rows(I_ctr).Cells(0).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(8).Value
             DataGridView13.Rows(I_ctr).Cells(1).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(11).Value
@@ -146,7 +149,7 @@ Partial Public Class frmDralatoOBOR
         ' Degrees to radians, for example 30 becomes 0.5236.
         _angleVertical = Val(TextBox15.Text) * Pi / 180
 
-        DataGridView13.Rows(I_ctr).Cells(0).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(8).Value
+        If I_ctr <> n_CtR_Tryb Then DataGridView13.Rows(I_ctr).Cells(0).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(8).Value
         DataGridView13.Rows(I_ctr).Cells(8).Value = ComboBox10.Text + "_ " + ComboBox11.Text + "_ " + ComboBox12.Text
         Dlina2 = Sqrt((DataGridView13.Rows(I_ctr).Cells(1).Value - DataGridView13.Rows(I_ctr).Cells(5).Value) ^ 2 + (DataGridView13.Rows(I_ctr).Cells(2).Value - _
                   DataGridView13.Rows(I_ctr).Cells(6).Value) ^ 2 + (DataGridView13.Rows(I_ctr).Cells(3).Value - _
@@ -392,9 +395,9 @@ Partial Public Class frmDralatoOBOR
         DimlineL.ArrowheadSize = _scale * 20
         DimlineL.TextColor = ACAD_COLOR.acRed
 
-        ' Second tee dimension: along the -90 branch, with length _scale * Oy.
-        tw5(0) = tw3(0) + _scale * Oy * Cos(LineAngle - Pi * 0.5) * Cos(_angleVertical)
-        tw5(1) = tw3(1) + _scale * Oy * Sin(LineAngle - Pi * 0.5) * Cos(_angleVertical)
+        ' Second tee dimension: along the +90 branch, with length _scale * Oy.
+        tw5(0) = tw3(0) + _scale * Oy * Cos(LineAngle + Pi * 0.5) * Cos(_angleVertical)
+        tw5(1) = tw3(1) + _scale * Oy * Sin(LineAngle + Pi * 0.5) * Cos(_angleVertical)
         tw5(2) = tw3(2) + _scale * Oy * Sin(_angleVertical)
         tw0(0) = (tw3(0) + tw5(0)) / 2 + _scale * 500 * Sin(LineAngle)
         tw0(1) = (tw3(1) + tw5(1)) / 2 + _scale * 500 * Cos(LineAngle)
@@ -490,7 +493,7 @@ Partial Public Class frmDralatoOBOR
         ' a message box.
         If Val(ComboBox12.Text) < 0 Then
             Dim angleText As String
-            angleText = Str(System.Math.Abs(Val(ComboBox12.Text)))
+            angleText = Trim(Str(System.Math.Abs(Val(ComboBox12.Text))))
             Stroka = Disk + "\san\BAS\РисункиОборудования\Отвод_100_ " + angleText + ".dwg"
             MsgBox(Stroka)
         End If
@@ -499,11 +502,12 @@ Partial Public Class frmDralatoOBOR
         ' The bend is inserted turned 90 degrees less than the line angle.
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, _scale, _scale, _scale, LineAngle - Pi * 0.5, 1, 1, 1, 1)
 
-        ' A nonzero TextBox26 mirrors the bend across tw1-tw4, and the inserted block is then
-        ' deleted.
+        ' A nonzero TextBox26 mirrors the bend across tw1-tw4; the mirrored copy replaces the
+        ' inserted block.
         If Val(TextBox26.Text) <> 0 Then
-            NewMBlock.Mirror(tw1, tw4)
+            Dim MirBlock As Object = NewMBlock.Mirror(tw1, tw4)
             NewMBlock.Delete()
+            NewMBlock = MirBlock
             tw2(0) = DataGridView13.Rows(n_CtR_Tryb).Cells(11).Value
             tw2(1) = DataGridView13.Rows(n_CtR_Tryb).Cells(12).Value
             tw2(2) = DataGridView13.Rows(n_CtR_Tryb).Cells(13).Value
@@ -512,14 +516,15 @@ Partial Public Class frmDralatoOBOR
             tw3(2) = DataGridView13.Rows(n_CtR_Tryb).Cells(17).Value
 
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
-            lineLi.Mirror(tw1, tw4)
+            Dim MirLine As Object = lineLi.Mirror(tw1, tw4)
             lineLi.Delete()
 
-            tw2 = lineLi.StartPoint
+            tw2 = MirLine.StartPoint
             DataGridView13.Rows(I_ctr).Cells(11).Value = tw2(0)
             DataGridView13.Rows(I_ctr).Cells(12).Value = tw2(1)
             DataGridView13.Rows(I_ctr).Cells(13).Value = tw2(2)
-            tw3 = lineLi.EndPoint
+            tw3 = MirLine.EndPoint
+            MirLine.Delete()
             DataGridView13.Rows(I_ctr).Cells(15).Value = tw3(0)
             DataGridView13.Rows(I_ctr).Cells(16).Value = tw3(1)
             DataGridView13.Rows(I_ctr).Cells(17).Value = tw3(2)
@@ -580,7 +585,7 @@ Partial Public Class frmDralatoOBOR
 21:
         ' With no tilt from TextBox15, the 3D rotation is skipped.
         If _angleVertical = 0 Then GoTo 99
-        NewMBlock.Rotate3D(tw1, tw2, _angleVertical)
+        NewMBlock.Rotate3D(tw1, tw4, _angleVertical)
         GoTo 99
 99:
         ThisDrawing.Regen(AcRegenType.acActiveViewport)

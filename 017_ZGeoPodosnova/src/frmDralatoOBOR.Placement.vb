@@ -52,6 +52,8 @@ Partial Public Class frmDralatoOBOR
             MsgBox("Внимание установка оборудования осуществляется на боковую проекцию")
         End If
 201:
+        Ygol_Gor = (Val(TextBox14.Text) + Val(TextBox26.Text)) * Math.PI / 180
+        Ygol_Ver = Val(TextBox15.Text) * Math.PI / 180
         If n_CtR_Tryb = -1 Then
             ThisDrawing.SendCommand("_shademode ")
             ThisDrawing.SendCommand("_g ")
@@ -63,9 +65,10 @@ Partial Public Class frmDralatoOBOR
             DataGridView13.Rows(r).Cells(3).Value = TextBox12.Text
             DataGridView13.Rows(r).Cells(4).Value = ComboBox11.Text
             ' Rver is the distance from the start to the target point and turns the offsets below
-            ' into unit-direction steps. If the two points are equal, Rver is 0.
+            ' into unit-direction steps. If the two points are equal, Rver is taken as 1.
             Rver = (Val(TextBox10.Text) - Val(TextBox16.Text)) ^ 2 + (Val(TextBox11.Text) - Val(TextBox17.Text)) ^ 2 + (Val(TextBox12.Text) - Val(TextBox18.Text)) ^ 2
             Rver = Rver ^ 0.5
+            If Rver = 0 Then Rver = 1
             ' Cells 5-7 lie half of PrXY behind the start, opposite the target point in
             ' TextBox16-18. The next element measures its direction from this point to its start,
             ' so it points toward the target. For start (0,0,0), target (1000,0,0) and PrXY 200
@@ -105,6 +108,9 @@ Partial Public Class frmDralatoOBOR
 2014:
             Button31.Text = "Нажмите кнопку и закрепите элемент"
         Else
+            If ComboBox10.Text = "Отвод" Then GoTo 1
+            If ComboBox10.Text = "Тройник" Then GoTo 1101
+            If ComboBox10.Text = "Крест" Then GoTo 1201
             r = DataGridView13.Rows.Add
             ' Column 0 of a new row holds the previous element's type (its column 8). The start
             ' point is the previous end (11-13), and the back point is the previous midpoint
@@ -143,10 +149,11 @@ Partial Public Class frmDralatoOBOR
         Ygol_Gor = (Val(DataGridView13.Rows(r).Cells(9).Value) + Val(TextBox26.Text)) * Math.PI / 180
         Ygol_Ver = Val(TextBox15.Text) * Math.PI / 180
 
-        DataGridView13.Rows(r).Cells(0).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(8).Value
+        If r <> n_CtR_Tryb Then DataGridView13.Rows(r).Cells(0).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(8).Value
         DataGridView13.Rows(r).Cells(8).Value = ComboBox10.Text + "_ " + ComboBox11.Text + "_ " + ComboBox12.Text
 
         Rver = Math.Sqrt((DataGridView13.Rows(r).Cells(1).Value - DataGridView13.Rows(r).Cells(5).Value) ^ 2 + (DataGridView13.Rows(r).Cells(2).Value - DataGridView13.Rows(r).Cells(6).Value) ^ 2 + (DataGridView13.Rows(r).Cells(3).Value - DataGridView13.Rows(r).Cells(7).Value) ^ 2)
+        If Rver = 0 Then Rver = 1
         ' The direction runs from the back point (cells 5-7) through the start (cells 1-3) and is
         ' normalised by Rver. For start (200,0,0), back point (100,0,0) and PrXY 200, tw1 is
         ' (300,0,0) and the end in cells 11-13 is (400,0,0).
@@ -435,8 +442,8 @@ Partial Public Class frmDralatoOBOR
             NewDim.TextColor = ZWCAD.ZCAD_COLOR.zcRed
 
 
-            tw5(0) = tw3(0) + (PrZ) * (Math.Cos(Ygol_Gor - Math.PI / 2)) * (Math.Cos(Ygol_Ver))
-            tw5(1) = tw3(1) + (PrZ) * (Math.Sin(Ygol_Gor - Math.PI / 2)) * (Math.Cos(Ygol_Ver))
+            tw5(0) = tw3(0) + (PrZ) * (Math.Cos(Ygol_Gor + Math.PI / 2)) * (Math.Cos(Ygol_Ver))
+            tw5(1) = tw3(1) + (PrZ) * (Math.Sin(Ygol_Gor + Math.PI / 2)) * (Math.Cos(Ygol_Ver))
             tw5(2) = tw3(2) + (PrZ) * (Math.Sin(Ygol_Ver))
 
             tw0(0) = (tw3(0) + tw5(0)) / 2 + 500 * (Math.Sin(Ygol_Gor))
@@ -552,14 +559,14 @@ Partial Public Class frmDralatoOBOR
         ' A negative angle selects the drawing for its absolute value.
         If Val(ComboBox12.Text) < 0 Then
 
-            Dim St As String = Str((Math.Abs(Val(ComboBox12.Text))))
+            Dim St As String = Trim(Str((Math.Abs(Val(ComboBox12.Text)))))
             Stroka = Disk & "\san\BAS\РисункиОборудования\" + "Отвод_100_ " + St + ".dwg"
             MsgBox(Stroka)
 
         End If
 
         Ygol_Ver = Val(TextBox15.Text) * Math.PI / 180
-        Ygol_Gor = (Val(DataGridView13.Rows(r).Cells(9).Value) + Val(TextBox26.Text)) * Math.PI / 180
+        Ygol_Gor = (Val(DataGridView13.Rows(n_CtR_Tryb).Cells(9).Value) + Val(TextBox26.Text)) * Math.PI / 180
 
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, Prov, Prov, Prov, Ygol_Gor - Math.PI / 2)
 
@@ -568,9 +575,10 @@ Partial Public Class frmDralatoOBOR
 
             ' A non-zero TextBox26 flips the elbow to the other side of the previous element's
             ' axis.
-            NewMBlock.Mirror(tw1, tw4)
+            Dim MirBlock As Object = NewMBlock.Mirror(tw1, tw4)
 
             NewMBlock.Delete()
+            NewMBlock = MirBlock
 
             tw2(0) = DataGridView13.Rows(n_CtR_Tryb).Cells(11).Value
             tw2(1) = DataGridView13.Rows(n_CtR_Tryb).Cells(12).Value
@@ -582,17 +590,18 @@ Partial Public Class frmDralatoOBOR
 
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
 
-            lineLi.Mirror(tw1, tw4)
+            Dim MirLine As Object = lineLi.Mirror(tw1, tw4)
 
             lineLi.Delete()
 
-            tw2 = lineLi.StartPoint
+            tw2 = MirLine.StartPoint
 
             DataGridView13.Rows(r).Cells(11).Value = tw2(0)
             DataGridView13.Rows(r).Cells(12).Value = tw2(1)
             DataGridView13.Rows(r).Cells(13).Value = tw2(2)
 
-            tw3 = lineLi.EndPoint
+            tw3 = MirLine.EndPoint
+            MirLine.Delete()
 
             DataGridView13.Rows(r).Cells(15).Value = tw3(0)
             DataGridView13.Rows(r).Cells(16).Value = tw3(1)
@@ -657,7 +666,7 @@ Partial Public Class frmDralatoOBOR
 21:
         'ДЛЯ стыка
         If Ygol_Ver <> 0 Then
-            NewMBlock.Rotate3D(tw1, tw2, Ygol_Ver)
+            NewMBlock.Rotate3D(tw1, tw4, Ygol_Ver)
         End If
 99:
         ' All viewports are regenerated so the new block and dimensions show, then the view zooms

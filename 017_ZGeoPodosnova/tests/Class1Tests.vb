@@ -146,6 +146,25 @@ Public Class Class1Tests
     End Sub
 
     <Fact>
+    Public Sub DralatoOBORAddsOneRowForTheNextElbowAndComesBackAfterACancelledPick()
+        ObjectFolder("zgeo_dralato2")
+        RunCommand(Plugin, "DralatoOBOR")
+        Dim form = OpenForm(Of frmDralatoOBOR)()
+        form.ComboBox10.SelectedItem = "Отвод"
+        form.Button5.PerformClick()
+        Picking(Sub() form.Button1.PerformClick(), "0,0")
+        Picking(Sub() form.Button2.PerformClick(), "10,0")
+        form.Button31.PerformClick()
+        Dim click = GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        click.Invoke(form.DataGridView13, {New DataGridViewCellEventArgs(0, 1)})
+        form.Button31.PerformClick()
+        Assert.Equal(3, form.DataGridView13.Rows.Cast(Of DataGridViewRow)().Count(Function(r) Not r.IsNewRow))
+
+        Picking(Sub() form.Button1.PerformClick())
+        Assert.True(form.Visible)
+    End Sub
+
+    <Fact>
     Public Sub RunPodgotOutsideCivilStopsBeforeTheGroundModel()
         ObjectFolder("zgeo_podgot")
         ' Under Mono the key's class is not found by its CLSID: the command stops there, before the form.

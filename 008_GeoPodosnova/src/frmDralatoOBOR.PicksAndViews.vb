@@ -66,6 +66,7 @@ Partial Public Class frmDralatoOBOR
         Dim n2 As Integer = 0
 
 
+        If ComboBox10.Text = "Отвод" Then Exit Sub
         ComboBox12.Items.Clear()
         ComboBox12.Items.Add("0")
         For i = 0 To DataGridView12.Rows.Count - 2
@@ -135,6 +136,7 @@ Partial Public Class frmDralatoOBOR
         ' The form is hidden while GetPoint waits, so the user can pick in the drawing; it is
         ' shown again afterwards.
         Me.Hide()
+        On Error GoTo 1
         n_CtR_Tryb = -1
         Prompt = Chr(13) + Chr(10) + "Укажите точку начала линии"
         T1 = ThisDrawing.Utility.GetPoint(, Prompt)
@@ -163,11 +165,12 @@ Partial Public Class frmDralatoOBOR
             TextBox10.Text = T1(2)
         End If
 
-        Me.Show()
+1:      Me.Show()
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Me.Hide()
+        On Error GoTo 1
         Prompt = Chr(13) + Chr(10) + "Укажите точку направления  линии"
         T2 = ThisDrawing.Utility.GetPoint(tw1, Prompt)
         If ViewMode = "_top " Then
@@ -201,11 +204,12 @@ Partial Public Class frmDralatoOBOR
         DirectionX = (T2(0) - T1(0)) / ((((T2(0) - T1(0)) ^ 2 + (T2(1) - T1(1)) ^ 2 + (T2(2) - T1(2)) ^ 2)) ^ 0.5)
         DirectionY = (T2(1) - T1(1)) / ((((T2(0) - T1(0)) ^ 2 + (T2(1) - T1(1)) ^ 2 + (T2(2) - T1(2)) ^ 2)) ^ 0.5)
         DirectionZ = (T2(2) - T1(2)) / ((((T2(0) - T1(0)) ^ 2 + (T2(1) - T1(1)) ^ 2 + (T2(2) - T1(2)) ^ 2)) ^ 0.5)
-        Me.Show()
+1:      Me.Show()
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Me.Hide()
+        On Error GoTo 1
         n_CtR_Tryb = -1
         Prompt = Chr(13) + Chr(10) + "Укажите точку конца линии"
         ' This overwrites the shared T1 and tw1, so a later direction pick measures from this end
@@ -229,13 +233,14 @@ Partial Public Class frmDralatoOBOR
             TextBox22.Text = T1(1)
             TextBox20.Text = T1(2)
         End If
-        Me.Show()
+1:      Me.Show()
 
 
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Me.Hide()
+        On Error GoTo 1
         Prompt = Chr(13) + Chr(10) + "Укажите точку направления  линии"
         T2 = ThisDrawing.Utility.GetPoint(tw1, Prompt)
         If ViewMode = "_top " Then
@@ -253,7 +258,7 @@ Partial Public Class frmDralatoOBOR
             TextBox25.Text = T2(1)
             TextBox23.Text = T2(2)
         End If
-        Me.Show()
+1:      Me.Show()
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click

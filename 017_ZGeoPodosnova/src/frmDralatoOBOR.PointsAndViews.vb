@@ -59,6 +59,7 @@ PohodDN:
         Dim Uganes(50)
         Dim lColum1, lColum, ii As Integer
         lColum = DataGridView12.Rows.Count - 2
+        If (ComboBox10.Text = "Отвод") Then Exit Sub
         ComboBox12.Items.Clear()
         ComboBox12.Items.Add("0")
         lColum1 = 0
@@ -122,9 +123,10 @@ PohodDN:
         DataGridView13.Rows(n_CtR_Tryb).Selected = 0
     End Sub
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
-        ' The form is hidden so the user can click in the drawing. It is shown again only after
-        ' GetPoint returns.
+        ' The form is hidden so the user can click in the drawing. It is shown again once
+        ' GetPoint returns or is cancelled.
         Me.Hide()
+        Try
         n_CtR_Tryb = -1
         Prompt = vbCrLf + "Укажите точку начала линии"
         T1 = ThisDrawing.Utility.GetPoint(, Prompt)
@@ -155,11 +157,15 @@ PohodDN:
             TextBox12.Text = T1(1)
             TextBox10.Text = TextBox1.Text
         End If
+        Catch
+        Finally
         Me.Show()
+        End Try
     End Sub
 
     Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
         Me.Hide()
+        Try
         Prompt = vbCrLf + "Укажите точку направления  линии"
         T2 = ThisDrawing.Utility.GetPoint(tw1, Prompt)
 
@@ -181,10 +187,14 @@ PohodDN:
             TextBox16.Text = TextBox1.Text
         End If
 
+        Catch
+        Finally
         Me.Show()
+        End Try
     End Sub
     Private Sub Button4_Click(sender As System.Object, e As System.EventArgs) Handles Button4.Click
         Me.Hide()
+        Try
         n_CtR_Tryb = -1
         Prompt = vbCrLf + "Укажите точку конца линии"
         T1 = ThisDrawing.Utility.GetPoint(, Prompt)
@@ -213,11 +223,15 @@ PohodDN:
             TextBox22.Text = T1(1)
             TextBox20.Text = TextBox1.Text
         End If
+        Catch
+        Finally
         Me.Show()
+        End Try
     End Sub
 
     Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
         Me.Hide()
+        Try
         Prompt = vbCrLf + "Укажите точку направления  линии"
         T2 = ThisDrawing.Utility.GetPoint(tw1, Prompt)
 
@@ -240,7 +254,10 @@ PohodDN:
             TextBox23.Text = TextBox1.Text
         End If
 
+        Catch
+        Finally
         Me.Show()
+        End Try
     End Sub
     Private Sub Button5_Click(sender As System.Object, e As System.EventArgs) Handles Button5.Click
         ' Two separate commands are sent. The trailing space ends each input the way Enter would.

@@ -195,7 +195,7 @@ m2:
     'Button6 - поиск черных отметок указанного слоя
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
 
-        Dim entityO As AcadPolyline, k As Object
+        Dim entityO As Object, k As Object
         Dim I3 As Object
         Dim myObject As Common.AcadEntity
         Dim xx() As Double, Nn As Object, ElevationOb As Object
@@ -389,7 +389,7 @@ M1:
     End Sub
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
         'Button12 -ЗАДАТЬ ПОЛИЛИНИЕЙ КРАС. КОНТУР(ы) на чертеже 
-        Dim entityOb As AcadPolyline, k As Object
+        Dim entityOb As Object, k As Object
         Dim I3 As Object, myObject As Object, Line1 As AcadLine
         Kol_p_R = 0
         Me.Hide()

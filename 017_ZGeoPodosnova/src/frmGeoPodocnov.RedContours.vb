@@ -24,7 +24,7 @@ Partial Public Class frmGeoPodocnov
         layerObj.Color = ZcColor.zcMagenta
         layerObj.Lineweight = ZCAD_LWEIGHT.zcLnWt040
         Dim x, y
-        Dim pts As ZcadPolyline
+        Dim pts As Object
         Dim Coordin() As Double
         Dim line As ZcadLine
 
@@ -149,10 +149,9 @@ Partial Public Class frmGeoPodocnov
             Exit Sub
         End If
 
-        ' A text that cannot be converted also ends at m.
         On Error GoTo m
-        tw1(2) = (TextBox4.Text)
-        tw2(2) = (TextBox4.Text)
+        tw1(2) = Val(TextBox4.Text)
+        tw2(2) = Val(TextBox4.Text)
 
         Me.Hide()
         Prompt = vbCrLf & "Задайте отрезками красную горизонталь "

@@ -76,7 +76,7 @@ Partial Public Class frmGeoPodocnov
         Dim Xt As Double, Yt As Double, Zt As Double, Kod As Double
 
         Me.Hide()
-        On Error Resume Next
+        On Error GoTo 1
 
         Call Sloi_Active("KrasnyeOtmetki")
         ' Only the first point is taken here. It stays in T2 as the base of the rubber band and as

@@ -30,15 +30,19 @@ Partial Public Class frmSurf_ACAD
     End Sub
 
     Private Sub CommandButton8_Click(sender As Object, e As EventArgs) Handles CommandButton8.Click
-        Dim objj, xxx, rez, attributesBlock
+        Dim objj, xxx, rez, attributesBlock, objb, xb
         Dim i As Long
         Dim tipblock, nl, k3 As Integer
         Dim atribut As String
         Dim objText As ZcadText
         objj = ThisDrawing
         xxx = " "
-        ThisDrawing.Utility.GetEntity(objj, xxx, "Укажите объект, принадлежащий искомому слою")
-        objj.Update()
+        Try
+            ThisDrawing.Utility.GetEntity(objj, xxx, "Укажите объект, принадлежащий искомому слою")
+            objj.Update()
+        Catch
+            objj = Nothing
+        End Try
         If objj Is Nothing Then
         Else
             objj.Update()
@@ -57,7 +61,6 @@ I:
             TextBox8.Text = objj.Name
             objj.Update()
             xx = objj.insertionPoint
-            If xx(2) <> 0 Then rez = MsgBox("1.Число             " & Str(xx(2)) & vbCrLf & " соответствует указанной Вами на чертеже отметке?", MsgBoxStyle.YesNo, "ИНЖКАД") : If rez = MsgBoxResult.Yes Then GoTo 5
             rez = MsgBox("1.Число             " & Str(xx(2)) & vbCrLf & " соответствует указанной Вами на чертеже отметке?", MsgBoxStyle.YesNo, "ИНЖКАД")
             If rez = MsgBoxResult.Yes Then GoTo 5
             ' Reached only when the user answered No about the insertion point Z, so the height is
@@ -69,11 +72,11 @@ I:
             Dim ThisControlSpace As ZcadModelSpace = ThisDrawing.ModelSpace
             ' Goes through every block in model space with the same name as the sample and reads
             ' its first attribute.
-            For Each objj In ThisControlSpace
-                If objj.ObjectName <> "AcDbBlockReference" Then GoTo lll
-                If TextBox8.Text <> objj.Name Then GoTo lll
-                xx = objj.insertionPoint
-                attributesBlock = objj.GetAttributes
+            For Each objb In ThisControlSpace
+                If objb.ObjectName <> "AcDbBlockReference" Then GoTo lll
+                If TextBox8.Text <> objb.Name Then GoTo lll
+                xb = objb.insertionPoint
+                attributesBlock = objb.GetAttributes
                 Massivy.Stroka = attributesBlock(0).TextString 'Преобразуем строку 
                 nl = Len(Massivy.Stroka)
                 ' Only the first comma is handled, and a value with no comma gives no mark. The
@@ -82,17 +85,18 @@ I:
                 For k3 = 1 To nl
                     If Mid$(Massivy.Stroka, k3, 1) = "," Then
                         Massivy.Stroka = Mid$(Massivy.Stroka, 1, k3 - 1) & "." & Mid$(Massivy.Stroka, k3 + 1, 2)
-                        Massivy.tw1(0) = xx(0) : Massivy.tw1(1) = xx(1) : Massivy.tw1(2) = Val(Massivy.Stroka)
+                        Massivy.tw1(0) = xb(0) : Massivy.tw1(1) = xb(1) : Massivy.tw1(2) = Val(Massivy.Stroka)
                         Circus = ThisDrawing.ModelSpace.AddCircle(Massivy.tw1, 0.3) : Circus.color = ZCAD_COLOR.zcBlue
                         If Massivy.met_surf = "red" Then Circus.color = ZCAD_COLOR.zcRed
                         Circus.Lineweight = ZCAD_LWEIGHT.zcLnWt020 : Circus.Update()
                         objText = ThisDrawing.ModelSpace.AddText(Massivy.Stroka, Massivy.tw1, 0.2) : objText.color = ZCAD_COLOR.zcBlue
                         If Massivy.met_surf = "red" Then objText.color = ZCAD_COLOR.zcRed
-                        objj.Update() : GoTo lll
+                        objb.Update() : GoTo lll
                     End If
                 Next
 lll:
             Next
+            GoTo 5
 M6:
             Err.Number = 0
             If objj.ObjectName = "AcDbCircle" Then

@@ -189,9 +189,9 @@ P1:
 
         ' The started program inherits this directory as its working directory.
         ChDir(Nastr.Disk)
-        ' Shell returns without waiting for SechT.exe, so ReadShechBKTG runs while it may still be
-        ' working.
-        Shell(Nastr.Disk & "\san\prof\SechT.exe")
+        ' Shell waits for SechT.exe to finish, so ReadShechBKTG reads only after that program has
+        ' exited.
+        Shell(Nastr.Disk & "\san\prof\SechT.exe", , True)
         ReadShechBKTG()
 
     End Sub
@@ -476,9 +476,9 @@ P1:
             tryb_Priv(i) = 300
             tryb_Dia(i) = 250
         Next i
+        Stroi_Nctr = k - 1
         If Dir(Nastr.DirR & "Kanal" & Mid(Nastr.Names, 1, 1) & ".tryb") = ("") Then
         Else
-            Stroi_Nctr = k - 1
             nom = FreeFile()
             FileOpen(nom, Nastr.DirR & "Kanal" & Mid(Nastr.Names, 1, 1) & ".tryb", OpenMode.Input)
             n_Ctol = LineInput(nom)

@@ -179,9 +179,9 @@ Public Class ClassTrass
         Nastr.Disk = GetSetting("ZaldaTra", "Startup", "Disk", "")
         ' ChDir makes Nastr.Disk the current directory, which the started program inherits.
         ChDir(Nastr.Disk)
-        ' Shell does not wait for SechT.exe to finish, so ReadShechBKTG may read while that
-        ' program is still running.
-        Shell(Nastr.Disk & "\san\prof\SechT.exe", 2)
+        ' Shell waits for SechT.exe to finish, so ReadShechBKTG reads only after that
+        ' program has exited.
+        Shell(Nastr.Disk & "\san\prof\SechT.exe", 2, True)
         ReadShechBKTG()
     End Sub
 
@@ -365,9 +365,9 @@ metki1:
         For n = 1 To 10
             tryb_nse(n) = n : tryb_Priv(n) = 300 : tryb_Dia(n) = 250
         Next n
+        Stroi_Nctr = nfile - 1
         If Dir(Nastr.DirR & "Kanal" & Mid(Nastr.Names, 1, 1) & ".tryb") = "" Then GoTo 17
         '
-        Stroi_Nctr = nfile - 1
         FileOpen(1, Nastr.DirR & "Kanal" & Mid(Nastr.Names, 1, 1) & ".tryb", OpenMode.Input)
         n_Ctol = LineInput(1)
         For n = 0 To n_Ctol

@@ -60,7 +60,7 @@ Module Common
                 Stroka = LineInput(Nom)
                 ' A segment is six coordinate lines (start X Y Z, end X Y Z) plus two more lines;
                 ' the record ends when the second of them is "---".
-                Do While Stroka <> "---"
+                Do While Stroka <> "---" AndAlso Not EOF(Nom)
                     tw1(0) = LineInput(Nom)
                     tw1(1) = LineInput(Nom)
                     tw1(2) = LineInput(Nom)
@@ -145,8 +145,8 @@ Module Common
 
     Sub cloi(ByVal n) 'Создает слой если его нет и включает его
         Sloi_Active(n)
-        If Mid$(Names, 1, 1) = "C" Then Color.SetRGB(255, 0, 190)
         ЦВЕТ(Names)
+        If Mid$(Names, 1, 1) = "C" Then Color.SetRGB(255, 0, 190)
     End Sub
 
     ' Устанавливает заданный цвет выбранного слоя
@@ -162,9 +162,9 @@ Module Common
         Dim Ii As Integer, Kol As Long, N1 As Long
         N1 = ThisDrawing.ModelSpace.Count - 1
         ' Erases entities from index SelObj to the last; with Count = 10 and SelObj = 7, indices 7
-        ' to 9 go. Nothing is erased unless at least two such entities exist.
+        ' to 9 go.
         Kol = N1 - SelObj
-        If Kol <= 0 Then Exit Sub
+        If Kol < 0 Then Exit Sub
         Dim Vertex(Kol) As ZWCAD.ZcadEntity 'Вершина нашей Area сет из точек
         Stroka = TimeOfDay
         Dim selSet = ThisDrawing.SelectionSets.Add(Stroka)
@@ -173,6 +173,7 @@ Module Common
         Next
         selSet.AddItems(Vertex)
         selSet.Erase()
+        selSet.Delete()
     End Sub
 
     Public Sub УкажитеТочку(ByRef NomER As Integer)

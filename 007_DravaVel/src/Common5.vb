@@ -152,6 +152,7 @@ met:
 			Next
 			ssetObj.AddItems(psel)
 			ssetObj.Erase()
+			ssetObj.Delete()
 		End If
 
 		' The first point with a zero X or Y ends the list.

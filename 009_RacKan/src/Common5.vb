@@ -273,7 +273,7 @@ L22:    If Mid(Names, 1, 1) <> "G" Then GoTo L3
         qText = ThisDrawing.ModelSpace.AddText(b4, TempWork3, 1)
 L3:
     End Sub
-    Sub KeyAs(ByVal KeyAscii As Integer)
+    Sub KeyAs(ByRef KeyAscii As Integer)
         Select Case KeyAscii
             Case 13 'Enter
             Case 45 '-
@@ -294,7 +294,7 @@ L3:
                 End If
         End Select
     End Sub
-    Sub KeyAs1(ByVal KeyAscii As Integer)
+    Sub KeyAs1(ByRef KeyAscii As Integer)
         Select Case KeyAscii
             Case 13 'Enter
             Case 45 '-

@@ -24,8 +24,8 @@ Partial Module Common5
         Dim pKL(), pSam(), pSamEnd() As Double
 
         SelObj = GetSetting("ZaldaTra", "Startup", "SelObj", "")
-        ' Erasing is skipped unless ModelSpace.Count is greater than SelObj + 1.
-        If ThisDrawing.ModelSpace.Count - 1 - SelObj <= 0 Then
+        ' Erasing is skipped unless ModelSpace.Count is greater than SelObj.
+        If ThisDrawing.ModelSpace.Count - 1 - SelObj < 0 Then
             GoTo 100
         End If
 
@@ -42,6 +42,7 @@ Partial Module Common5
         Next i
         ssetObj.AddItems(pent)
         ssetObj.Erase()
+        ssetObj.Delete()
 
 100:
         For j0 = 1 To Nz
@@ -58,7 +59,7 @@ Partial Module Common5
             T2(2) = pKL(2)
             ' With no gravity-start coordinates, the section starts at the node itself.
             If KoordXc(j0) = 0 Or KoordYc(j0) = 0 Then
-                T1 = T2
+                T1 = T2.Clone()
             Else
                 ReDim pSam(2) 'Координаты начальной точки самотека
                 pSam(0) = KoordXc(j0)
@@ -70,7 +71,6 @@ Partial Module Common5
             End If
             j = j0
             Call RisPlan(j0)
-            Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 0.2)
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 0.2)
             Ccir.Lineweight = ZCAD_LWEIGHT.zcLnWt030
             Ccir.color = ZCAD_COLOR.zcRed
@@ -99,7 +99,6 @@ Partial Module Common5
             layerObj = ThisDrawing.Layers.Item(il - 1)
             layerObj.Lock = False
         Next il
-        lineLi = ThisDrawing.ModelSpace.AddLine(T1, T2)
 
         ' The last node (nac1 = Nz) has no next node, so no gravity line is drawn for it.
         If nac1 < Nz Then
@@ -142,8 +141,6 @@ Partial Module Common5
 
             If Ris_Te = 1 Then _
             NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
-            If Ris_Te = 1 Then _
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
 
             qText = ThisDrawing.ModelSpace.AddText(mtext, tw3, 1)
             GoTo ll1
@@ -191,7 +188,7 @@ ll3:    If Mid(Names, 1, 1) <> "G" Then Exit Sub
 
     End Sub
 
-    Public Sub KeyAs(ByVal KeyAscii As Integer)
+    Public Sub KeyAs(ByRef KeyAscii As Integer)
         If KeyAscii = 13 Then Exit Sub
         If KeyAscii = 45 Then Exit Sub
         If KeyAscii = 8 Then Exit Sub
@@ -202,7 +199,7 @@ ll3:    If Mid(Names, 1, 1) <> "G" Then Exit Sub
         If KeyAscii = 46 Or KeyAscii = 44 Then KeyAscii = Rzdlt
     End Sub
 
-    Public Sub KeyAs1(ByVal KeyAscii As Integer)
+    Public Sub KeyAs1(ByRef KeyAscii As Integer)
         If KeyAscii = 13 Then Exit Sub
         If KeyAscii = 45 Then Exit Sub
         If KeyAscii = 8 Then Exit Sub

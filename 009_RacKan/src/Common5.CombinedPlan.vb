@@ -30,7 +30,7 @@ Partial Module Common5
 206:
     End Sub
 
-    Sub GranYzl(ByVal nac1, ByVal Dob_y) 'нижний пикет
+    Sub GranYzl(ByVal nac1, ByRef Dob_y) 'нижний пикет
         Dim T3(2) As Double
         Dob_y = 0
         TempWork3(0) = T2(0) + 1 : TempWork3(1) = T2(1) + 1

@@ -37,7 +37,7 @@ Vyxod:
 
     End Sub
 
-    Sub GranYzl(ByVal nac1 As Object, ByVal Dob_y As Object)
+    Sub GranYzl(ByVal nac1 As Object, ByRef Dob_y As Object)
 
         Dob_y = 0
         tw3(0) = T2(0) + 1
@@ -444,6 +444,7 @@ tqq:
         ReadShechBKTG() ' читаю характеристикилинии B
 ' Reached both after an error and after normal completion.
 Vyxod:
+        FileClose(nom)
         ReadShechBKTG() ' читаю характеристикилинии B
 
     End Sub

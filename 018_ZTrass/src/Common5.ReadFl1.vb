@@ -247,7 +247,7 @@ Partial Module Common5
             ' A label whose third-from-last character is a comma and that does not end in ",00"
             ' jumps to 897 and gets only text at the raw point. Labels ending in ",00", or with no
             ' comma there, get the block and tick lines too.
-            If Not (Mid(Stroka1, Len(Stroka1) - 2, 1) = ",") Then
+            If Len(Stroka1) < 3 OrElse Not (Mid(Stroka1, Len(Stroka1) - 2, 1) = ",") Then
             Else
                 If Not (Mid(Stroka1, Len(Stroka1) - 2, 3) = ",00") Then
                     GoTo 897

@@ -235,7 +235,7 @@ Dim i1 As Integer
             If dl(j - 1) < 0.01 Then dl(j - 1) = Math.Sqrt((KoordX(j) - KoordXc(j)) ^ 2 + (KoordY(j) - KoordYc(j)) ^ 2)
         Next j
         For j = 2 To Nz
-            If dl(j - 1) < 0.01 Then Ykl(j - 1) = (oci(j) - oci(j - 1)) / dl(j - 1)
+            If dl(j - 1) >= 0.01 Then Ykl(j - 1) = (oci(j) - oci(j - 1)) / dl(j - 1)
         Next j
         Profi_v.ОпредПривязок()
     End Sub

@@ -5,7 +5,7 @@ Partial Module Common5
         Dim itw As Integer = 0
         Dim jLay As Long
 
-        FileOpen(1, Nastr.DirR + "PriV.sec", OpenMode.Output)
+        FileOpen(2, Nastr.DirR + "PriV.sec", OpenMode.Output)
         Dim p As Boolean = True
         Dim h As ZWCAD.ZcadHatch
         Dim Hat(3) As ZWCAD.ZcadEntity
@@ -41,13 +41,13 @@ Partial Module Common5
         nnkk = 0
         Do Until EOF(1)
             For i = 0 To n_Ctol
-                Cto_iz(i, nnkk) = LineInput(1)
+                Cto_iz(nnkk, i) = LineInput(1)
             Next
             ' Widths and offsets are stretched by 1/cos(angel_s), in radians, for a skewed cut. At
             ' 0.5236 (30°), a width of 1000 becomes about 1154.7.
-            Cto_iz(1, nnkk) = Cto_iz(1, nnkk) / Math.Cos(angel_s)
-            Cto_iz(4, nnkk) = Cto_iz(4, nnkk) / Math.Cos(angel_s)
-            Cto_iz(5, nnkk) = Cto_iz(5, nnkk) / Math.Cos(angel_s)
+            Cto_iz(nnkk, 1) = Cto_iz(nnkk, 1) / Math.Cos(angel_s)
+            Cto_iz(nnkk, 4) = Cto_iz(nnkk, 4) / Math.Cos(angel_s)
+            Cto_iz(nnkk, 5) = Cto_iz(nnkk, 5) / Math.Cos(angel_s)
             nnkk = nnkk + 1
 199:    Loop
 err_ras_1:
@@ -55,13 +55,14 @@ err_ras_1:
         nPPL = nnkk
 
         On Error GoTo m5
+        nnkk = 0
         If Dir(Nastr.DirR + "Kanal.tryb") = "" Then
             GoTo m5
         End If
 
         FileOpen(1, Nastr.DirR + "Kanal.tryb", OpenMode.Input)
         nLo_Ka = LineInput(1)
-        For i = 0 To n_Ctol
+        For i = 0 To nLo_Ka
             Stroka = LineInput(1)
         Next
         Stroka = LineInput(1)
@@ -70,9 +71,9 @@ err_ras_1:
         GoTo m2
 m1:
         For i = 0 To nLo_Ka
-            TRyb(i, nnkk) = LineInput(1)
+            TRyb(nnkk, i) = LineInput(1)
         Next
-        TRyb(3, nnkk) = LineInput(1)
+        TRyb(nnkk, 3) = LineInput(1)
         nnkk = nnkk + 1
         Stroka = LineInput(1)
 299:
@@ -127,8 +128,8 @@ m5:
                 End If
 2:          Next
 
-            ' Iyk = 0 means one level and no span to dimension. The jump goes straight to ZoomAll.
-            If Iyk = 0 Then GoTo 8199
+            ' Iyk < 0 means no levels in this section. The jump goes to the next section.
+            If Iyk < 0 Then GoTo 3
             ' This exchange sort orders the levels ascending and swaps ktip with them so each type
             ' stays with its level. Uroven holds at most 101 entries.
             For ii = 0 To Iyk - 1
@@ -210,7 +211,8 @@ m5:
 8299:
             Next
 m6:
-99:         On Error GoTo m8
+99:         On Error GoTo -1
+            On Error GoTo m8
             For ii = 0 To nLo_Ka - 1
                 If Val(TRyb(ii, 0)) <> itw Then GoTo onc
                 tw2(0) = tw1(0) + Val(TRyb(ii, 3))
@@ -285,6 +287,7 @@ onc:
 3:      Next
 m8:
 8199:   ThisDrawing.Application.ZoomAll()
+        FileClose(2)
 
     End Sub
     ''' <summary>

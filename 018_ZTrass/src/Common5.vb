@@ -63,20 +63,22 @@ Partial Module Common5
             If ((KoordX(k1 + 1) - KoordXc(k1 + 1)) ^ 2 + (KoordY(k1 + 1) - KoordYc(k1 + 1)) ^ 2) < 0.0001 Then Continue For
 
             LL = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-            If LL.Length < 0.01 Then Continue For
-            If LL.Length > 200 Then Continue For
+            If LL.Length < 0.01 Then LL.Delete() : Continue For
+            If LL.Length > 200 Then LL.Delete() : Continue For
             ' Outlines are drawn only when column 9 exceeds column 1 by at least 0.1. The offset
             ' is never under 0.6.
-            If DLOK(Nse(k1), 1) + 0.1 > DLOK(Nse(k1), 9) Then Continue For
+            If DLOK(Nse(k1), 1) + 0.1 > DLOK(Nse(k1), 9) Then LL.Delete() : Continue For
             y1 = DLOK(Nse(k1), 9)
             If y1 < 0.6 Then y1 = 0.6
             LL.TrueColor = Color
             LL.Lineweight = ZCAD_LWEIGHT.zcLnWt070
             LL.Offset(y1)
+            LL.Delete()
             LL = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             LL.TrueColor = Color
             LL.Lineweight = ZCAD_LWEIGHT.zcLnWt070
             LL.Offset(-y1)
+            LL.Delete()
 3911:
         Next k1
 
@@ -167,9 +169,8 @@ Partial Module Common5
                 POLYLINe = ThisDrawing.ModelSpace.AddPolyline(Po_li)
                 POLYLINe.Lineweight = ZCAD_LWEIGHT.zcLnWt020
                 POLYLINe.TrueColor = Color
-                ' After the loop i equals k2 + 1, so the half-width comes from the node just after
-                ' the run.
-                y = DLOK(Nse(i), 1) * 0.5
+                ' The half-width comes from the last node of the run.
+                y = DLOK(Nse(k2), 1) * 0.5
                 ' Half-widths under 0.2 drop to 0.1, not to 0.2; a diameter of 0.3 gives 0.15,
                 ' which becomes 0.1.
                 If y < 0.2 Then y = 0.1
@@ -207,10 +208,9 @@ Partial Module Common5
                 Ygol = LL.Angle
                 y = LL.Length
                 LL.Delete()
-                ' A segment under 0.5 or over 150 jumps past the run-start update below, so the
-                ' next run begins again at the old k.
-                If y < 0.5 Then GoTo 2011
-                If y > 150 Then GoTo 2011
+                ' A segment under 0.5 or over 150 gets no dimension. The run still advances.
+                If y < 0.5 Then Continue For
+                If y > 150 Then Continue For
                 ' The dimension line sits 10 units from the midpoint at 45 degrees (pi/4) to the
                 ' segment.
                 tw3(0) = (tw1(0) + tw2(0)) / 2 + 10 * Cos(Ygol + 0.7853981633974475)

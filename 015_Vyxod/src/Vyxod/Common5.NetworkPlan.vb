@@ -77,11 +77,11 @@ Partial Module Common5
             If Mid(nt(j), 3, 1) = "K" Then GoTo 3911
             If Mid(nt(j), 4, 1) = "K" Then GoTo 3911
             Aline = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-            If Aline.Length < 0.01 Then GoTo 3911
-            If Aline.Length > 200 Then GoTo 3911
+            If Aline.Length < 0.01 Then Aline.Delete() : GoTo 3911
+            If Aline.Length > 200 Then Aline.Delete() : GoTo 3911
             ' A casing is drawn only if its diameter exceeds the pipe diameter by at least 0.1.
             ' Its half-width is never below 0.6.
-            If DLOK(Nse(j), 1) + 0.1 > DLOK(Nse(j), 9) Then GoTo 3911
+            If DLOK(Nse(j), 1) + 0.1 > DLOK(Nse(j), 9) Then Aline.Delete() : GoTo 3911
             DiN = DLOK(Nse(j), 9)
             If DiN < 0.6 Then DiN = 0.6
             Aline.TrueColor = Color
@@ -90,6 +90,7 @@ Partial Module Common5
             Aline.TrueColor = Color
             Aline.Lineweight = ACAD_LWEIGHT.acLnWt070
             Aline.Offset(-DiN)
+            Aline.Delete()
             ' The line is redrawn from left to right so that its Angle keeps the rotated captions
             ' readable. It is deleted once the angle is taken.
             If tw1(0) > tw2(0) Then

@@ -74,10 +74,10 @@ Partial Module Common5
             If Mid(nt(j), 3, 1) = "K" Then GoTo 3911
             If Mid(nt(j), 4, 1) = "K" Then GoTo 3911
             view = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-            If view.Length < 0.01 Then GoTo 3911
-            If view.Length > 200 Then GoTo 3911
+            If view.Length < 0.01 Then view.Delete() : GoTo 3911
+            If view.Length > 200 Then view.Delete() : GoTo 3911
             ' A casing is drawn only when its diameter exceeds the pipe size by more than 0.1.
-            If DLOK(Nse(j), 1) + 0.1 > DLOK(Nse(j), 9) Then GoTo 3911
+            If DLOK(Nse(j), 1) + 0.1 > DLOK(Nse(j), 9) Then view.Delete() : GoTo 3911
             Dliniy = DLOK(Nse(j), 9)     'Диаметр трубы из доски данных заполняется
             ' Each casing edge sits at least 0.6 from the axis, so a 0.4 casing is drawn 1.2 wide.
             If Dliniy < 0.6 Then Dliniy = 0.6
@@ -87,6 +87,7 @@ Partial Module Common5
             view.TrueColor = Color
             view.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt070
             view.Offset(-Dliniy)
+            view.Delete()
             '_____Надпись длины футляра и надпись диаметра трубы
             If tw1(0) > tw2(0) Then
                 view = ThisDrawing.ModelSpace.AddLine(tw2, tw1)

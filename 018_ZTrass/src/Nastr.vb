@@ -26,6 +26,7 @@ Module Nastr
         Kod_Error = CSng(s) '.7 Ошибка на Desktop
         ' Reached only when the conversion succeeded; after an error Rzdlt stays 44.
         Rzdlt = 46
+        On Error GoTo 0
 skp:
         GoTo m99
 m01:
@@ -60,10 +61,12 @@ m99:
         Ms_mas = 1
         i = 1
         ' DirR must end with a path separator because the file name is appended directly.
+        FileClose(1)
         FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
         While Not EOF(1)
-            ' Lines start at index 1, so the file may hold at most 99 entries; an empty file
+            ' Lines start at index 1, and the list grows past 99 entries; an empty file
             ' leaves obekt_pro_kol unchanged.
+            If i > UBound(obekt_pro) Then ReDim Preserve obekt_pro(i)
             obekt_pro(i) = LineInput(1)
             obekt_pro_kol = i
             i = i + 1

@@ -122,12 +122,8 @@ Module Panel
                 Next
 
                 '----------------------------
-                Massivy.El.Delete()
-
-
-                ' The coordinates were copied before the delete above, so the rebuilt line does
-                ' not depend on the deleted entity.
                 Pline_u = ThisDrawing.ModelSpace.Add3DPoly(Koordx1)
+                Massivy.El.Delete()
                 Common5.запись()
             End If
         End If

@@ -84,9 +84,9 @@ Module Panel
                 tp(j + 2) = 0
                 j += 3
 2:          Next j2
+            Dim El2 As ZWCAD.Zcad3DPolyline
+            El2 = ThisDrawing.ModelSpace.Add3DPoly(tp)
             El.Delete()
-            Dim El2 As ZWCAD.ZcadPolyline
-            El2 = ThisDrawing.ModelSpace.AddPolyline(tp)
             запись()
         End If
     End Sub
@@ -232,17 +232,18 @@ Module Panel
                 n += 1
             Next qq
 2:      Next bb
+        If dd Is Nothing Then Exit Sub
         fg = 0 : D_min2 = 9999999 : n2 = 0
-        For bb = 0 To t Step 3
+        For bb = 0 To t Step 2
             fg += 1
             If D_min2 < Sqrt((dd(bb) - tw1(0)) ^ 2 + (dd(bb + 1) - tw1(1)) ^ 2) Then GoTo 1
             n2 = fg
             D_min2 = Sqrt((dd(bb) - tw1(0)) ^ 2 + (dd(bb + 1) - tw1(1)) ^ 2)
 1:      Next bb
         b0 = n2
-        Nz = Int((t + 1) / 3)
+        Nz = Int((t + 1) / 2)
         bb0 = 1
-        For qq = 0 To t Step 3
+        For qq = 0 To t Step 2
             KoordX(bb0) = dd(qq)
             KoordY(bb0) = dd(qq + 1)
             KoordXc(bb0) = KoordX(bb0) : KoordYc(bb0) = KoordY(bb0)
@@ -261,7 +262,7 @@ Module Panel
         Dim El_Lin As ZWCAD.Zcad3DPolyline
         Dim k As Integer
 
-        ' Holds at most 233 kept vertices, three values each.
+        ' Resized below to hold every vertex of the line, three values each.
         Dim dx(700) As Double
         k = 0
         On Error GoTo 999
@@ -270,6 +271,7 @@ Module Panel
         If El.ObjectName <> "AcDb3dPolyline" Then GoTo 999
 1:      dd = El.Coordinates 'массив координат вершин 3D полилинии
         Dim UB As Long = UBound(dd)
+        ReDim dx(UB)
         ' j always points at the Z of the last kept vertex, so (j + 1) \ 3 is the kept vertex
         ' count.
         Dim j As Long = 2
@@ -314,7 +316,7 @@ Module Panel
                 qText = ThisDrawing.ModelSpace.AddText(Str(im), tw4, 2) : qText.TrueColor = Color : qText.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt030
                 Dim KoordHatch As Long
                 Dim hatchObj As ZWCAD.ZcadHatch
-                hatchObj = ThisDrawing.ModelSpace.AddHatch(KoordHatch, "solid", True)
+                hatchObj = ThisDrawing.ModelSpace.AddHatch(1, "solid", True)
                 Dim outerLoopArray(0) As ZWCAD.ZcadEntity
                 outerLoopArray(0) = ThisDrawing.ModelSpace.AddCircle(tw2, 0.4)
                 hatchObj.AppendOuterLoop(outerLoopArray)
@@ -384,7 +386,7 @@ Module Panel
             qText.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt030
             Dim KoordHatch As Long
             Dim hatchObj As ZWCAD.ZcadHatch
-            hatchObj = ThisDrawing.ModelSpace.AddHatch(KoordHatch, "solid", True)
+            hatchObj = ThisDrawing.ModelSpace.AddHatch(1, "solid", True)
             Dim outerLoopArray(0) As ZWCAD.ZcadEntity
             outerLoopArray(0) = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
             hatchObj.AppendOuterLoop(outerLoopArray)

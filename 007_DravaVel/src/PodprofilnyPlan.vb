@@ -52,15 +52,15 @@ Module PodprofilnyPlan
         tw2(0) = -10 : tw1(1) = (Otm_min + dkah) * 10 : tw2(1) = tw1(1)
         tw3(0) = tw1(0) - 5 : tw4(0) = tw1(0) + 5
         tw2(0) = tw1(0) - 15 : tw3(1) = tw1(1) : tw2(1) = tw1(1) : tw4(1) = tw1(1)
-        ' Once a label would sit below y = 1 the whole Sub exits, so the fine and coarse ticks
-        ' below are not drawn either.
+        ' A label that would sit below y = 1 is skipped.
         For j = Otm_min To Otm_max
-            If tw2(1) < 1 Then Exit Sub
+            If tw2(1) >= 1 Then
             lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
             lineLi.Lineweight = 15
             Stroka = Str(j) + ".00"
 
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.8)
+            End If
             tw1(1) = tw1(1) + 10
             tw3(1) = tw1(1) : tw2(1) = tw1(1) : tw4(1) = tw1(1)
 

@@ -53,12 +53,12 @@ Module PodprofilnyPlan
         TempWork3(0) = TempWork1(0) - 5 : TempWork4(0) = TempWork1(0) + 5 : TempWork2(0) = TempWork1(0) - 15
         TempWork3(1) = TempWork1(1) : TempWork2(1) = TempWork1(1) : TempWork4(1) = TempWork1(1)
         For i = Otm_min To Otm_max
-            ' If a label would fall below y = 1, the sub ends here, so the small ticks below are
-            ' not drawn.
-            If TempWork2(1) < 1 Then GoTo L0
+            ' A label that would fall below y = 1 is skipped.
+            If TempWork2(1) >= 1 Then
             lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
             Stroka = i & ".00"
             qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.8)
+            End If
             TempWork1(1) = TempWork1(1) + 10 : TempWork3(1) = TempWork1(1) : TempWork2(1) = TempWork1(1) : TempWork4(1) = TempWork1(1)
         Next
         TempWork3(0) = TempWork1(0) - 1.5 : TempWork4(0) = TempWork1(0)

@@ -64,12 +64,13 @@ Module PodprofilnyPlan
         tw3(1) = tw1(1) : tw2(1) = tw1(1) : tw4(1) = tw1(1)
         '-----------------------------------------------------------------------
         For ii = Otm_min To Otm_max
-            If tw2(1) < 1 Then Exit Sub
+            If tw2(1) >= 1 Then
             lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
             lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt015
             ' Str puts a leading space before positive numbers, so 118 becomes " 118.00".
             Stroka = Str(ii) + ".00"
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.8)
+            End If
             tw1(1) = tw1(1) + 10
             tw3(1) = tw1(1) : tw2(1) = tw1(1) : tw4(1) = tw1(1)
         Next ii
@@ -103,7 +104,7 @@ Module PodprofilnyPlan
         For i = NaCris To Konris - 1
             No_k(No(i))
             If Mid$(haim(No_i), 1, 9) = "Начало от" Then
-                For j = i + NaCris To Konris
+                For j = i + 1 To Konris
                     No_k(No(j))
                     If Mid$(haim(No_i), 1, 8) = "Конец от" Then GoTo Otkos
                 Next j
@@ -111,7 +112,7 @@ Module PodprofilnyPlan
             ' From an end marker, a slope is drawn only if a start marker comes before the next
             ' end marker.
             If Mid$(haim(No_i), 1, 8) <> "Конец от" Then Continue For
-            For j = i + NaCris To Konris
+            For j = i + 1 To Konris
                 No_k(No(j))
                 If Mid$(haim(No_i), 1, 8) = "Конец от" Then GoTo SledTochka
                 If Mid$(haim(No_i), 1, 9) = "Начало от" Then GoTo Otkos

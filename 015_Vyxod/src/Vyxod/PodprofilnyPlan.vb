@@ -65,14 +65,14 @@ Module PodprofilnyPlan
         tw2(1) = tw1(1)
         tw4(1) = tw1(1)
         For i = Otm_min To Otm_max
-            ' A label below y = 1 ends the whole routine, so the fine ticks below are not drawn
-            ' either.
-            If tw2(1) < 1 Then Exit Sub
+            ' A label below y = 1 is skipped.
+            If tw2(1) >= 1 Then
             'Line
             LineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
             LineLi.Lineweight = ACAD_LWEIGHT.acLnWt015
             Stroka = Str(i) + ".00"
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.8)
+            End If
             tw1(1) = tw1(1) + 10
             tw3(1) = tw1(1)
             tw2(1) = tw1(1)

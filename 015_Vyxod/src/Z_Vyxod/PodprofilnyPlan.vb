@@ -62,14 +62,15 @@ Module PodprofilnyPlan
         tw3(1) = tw1(1)
         tw2(1) = tw1(1)
         tw4(1) = tw1(1)
-        ' If the lowest whole metre lies below y = 1, the jump leaves only the two axis lines
-        ' drawn. Labels sit 15 units left, and Str adds a leading space.
+        ' A whole metre that lies below y = 1 gets no label. Labels sit 15 units left, and Str
+        ' adds a leading space.
         For haim = Otm_min To Otm_max
-            If tw2(1) < 1 Then GoTo M999
+            If tw2(1) >= 1 Then
             lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
             lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt015
             Stroka = Str(haim) & ".00"
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.8)
+            End If
             tw1(1) = tw1(1) + 10
             tw3(1) = tw1(1)
             tw2(1) = tw1(1)

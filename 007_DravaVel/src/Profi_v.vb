@@ -661,12 +661,12 @@ Module Profi_v
         B_minProf = 111111
         For i = NaCris To Konris
             If h(i) = 0 Then Continue For
-            ' B_minProf moves to 10 below any level lower than itself. Points with h = 0 are left
-            ' out entirely, and those with Ho < 0.1 only for Ho.
-            If h(i) < B_minProf Then B_minProf = h(i) - 10
-            If HAT(i) < B_minProf Then B_minProf = HAT(i) - 10
+            ' B_minProf ends 10 below the lowest level. Points with h = 0 are left out entirely,
+            ' and those with Ho < 0.1 only for Ho.
+            If h(i) - 10 < B_minProf Then B_minProf = h(i) - 10
+            If HAT(i) - 10 < B_minProf Then B_minProf = HAT(i) - 10
             If Ho(i) < 0.1 Then Continue For
-            If Ho(i) < B_minProf Then B_minProf = Ho(i) - 10
+            If Ho(i) - 10 < B_minProf Then B_minProf = Ho(i) - 10
         Next i
         B_minProf = Int(B_minProf - 3)
         NaCris = 1
@@ -706,7 +706,7 @@ Module Profi_v
             lineLi.Lineweight = 80
             tw3(0) = tw1(0) - 2
             tw4(0) = tw1(0) + 2
-            tw3(1) = (Ho(i) - Xhh(No_i) - DLOK(Nse(i - 1), 1) + dkah) * 10
+            tw3(1) = (Ho(i) - Xhh(No_i) - DLOK(Nse(If(i > 1, i - 1, i)), 1) + dkah) * 10
             tw4(1) = tw3(1)
             lineLi.Color = Color_gen
             lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)

@@ -391,10 +391,10 @@ M7: Next Ii
    If h(ii) = 0 Then GoTo M46
    ' Points with h = 0 are ignored; the result sits at least 13 below the lowest level and is made
    ' whole.
-   If h(ii) < B_minProf Then B_minProf = h(ii) - 10
-   If HAT(ii) < B_minProf Then B_minProf = HAT(ii) - 10
+   If h(ii) - 10 < B_minProf Then B_minProf = h(ii) - 10
+   If HAT(ii) - 10 < B_minProf Then B_minProf = HAT(ii) - 10
    If Ho(ii) < 0.1 Then GoTo M46
-   If Ho(ii) < B_minProf Then B_minProf = Ho(ii) - 10
+   If Ho(ii) - 10 < B_minProf Then B_minProf = Ho(ii) - 10
 M46: Next ii
   B_minProf = Int(B_minProf - 3)
   '---------------------------------------------------------
@@ -436,7 +436,7 @@ M7: tw1(0) = tw2(0)
    lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt080
    tw3(0) = tw1(0) - 2
    tw4(0) = tw1(0) + 2
-   tw3(1) = (Ho(ii) - Xhh(No_i) - DLOK(Nse(ii - 1), 1) + dkah) * 10
+   tw3(1) = (Ho(ii) - Xhh(No_i) - DLOK(Nse(If(ii > 1, ii - 1, ii)), 1) + dkah) * 10
    tw4(1) = tw3(1)
    lineLi.TrueColor = Color_GEN
    lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)

@@ -602,7 +602,7 @@ Module Profi_v
             ' 10.
             tw3(0) = tw1(0) - 2
             tw4(0) = tw1(0) + 2
-            tw3(1) = (Ho(i) - Xhh(No_i) - DLOK(Nse(i - 1), 1) + dkah) * 10
+            tw3(1) = (Ho(i) - Xhh(No_i) - DLOK(Nse(If(i > 1, i - 1, i)), 1) + dkah) * 10
             tw4(1) = tw3(1)
             lineLi.TrueColor = Color_GEN
             lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)

@@ -448,7 +448,7 @@ met11:  Next j
                         lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt080
                         ' Each limit gets a tick 4 units wide centred on the station.
                         tw3(0) = tw1(0) - 2 : tw4(0) = tw1(0) + 2
-                        tw3(1) = (Ho(n) - Xhh(No_i) - DLOK(Nse(n - 1), 1) + dkah) * 10
+                        tw3(1) = (Ho(n) - Xhh(No_i) - DLOK(Nse(If(n > 1, n - 1, n)), 1) + dkah) * 10
                         tw4(1) = tw3(1)
                         lineLi.TrueColor = Color_GEN
                         lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)

@@ -50,9 +50,13 @@ Partial Module Profil
                 ABC1(0) = PAB(k) * 10 : ABC1(1) = (Ho(k) + dkah) * 10 + Dia_Gas * 0.5 : ABC1(2) = 0
                 TM = ThisDrawing.ModelSpace.AddEllipse((ABC1), (ABC_lo), (ABC_rz))
                 TM.Lineweight = ZwCAD.ZCAD_LWEIGHT.zcLnWt025
-                If j = 1 Then Color_GEN.SetRGB(255, 0, 0) : j = j + 1
-                If j = 2 Then Color_GEN.SetRGB(245, 40, 255) : j = j + 1
-                If j = 3 Then Color_GEN.SetRGB(245, 40, 90) : j = j + 1
+                If j = 1 Then
+                    Color_GEN.SetRGB(255, 0, 0) : j = j + 1
+                ElseIf j = 2 Then
+                    Color_GEN.SetRGB(245, 40, 255) : j = j + 1
+                ElseIf j = 3 Then
+                    Color_GEN.SetRGB(245, 40, 90) : j = 1
+                End If
                 TM.TrueColor = Color_GEN
             Next n
         Next k
@@ -70,9 +74,13 @@ Partial Module Profil
                 Dog(k) = DLOK(Nse(n - 1), 1) : Ho(k) = НизТрубы(n)
                 If Dog(k) < 0.05 Then Continue For
 
-                If j = 1 Then Color_GEN.SetRGB(255, 0, 0) : j = j + 1
-                If j = 2 Then Color_GEN.SetRGB(245, 40, 255) : j = j + 1
-                If j = 3 Then Color_GEN.SetRGB(245, 40, 90) : j = j + 1
+                If j = 1 Then
+                    Color_GEN.SetRGB(255, 0, 0) : j = j + 1
+                ElseIf j = 2 Then
+                    Color_GEN.SetRGB(245, 40, 255) : j = j + 1
+                ElseIf j = 3 Then
+                    Color_GEN.SetRGB(245, 40, 90) : j = 1
+                End If
 
                 ' These are short ticks 4 units below the crossing bottom and 4 units above its
                 ' top.
@@ -134,7 +142,7 @@ Partial Module Profil
                 ' m runs on across all segments, so BL_zem and Red_zem hold the samples of the
                 ' whole route in order.
                 BL_zem(m) = Ht_sped : Red_zem(m) = Ht_cont : m = m + 1
-                tw4(0) = tw3(0) + (tw2(0) - tw1(0)) / (DLYNA)
+                tw4(0) = tw1(0) + (s * (tw2(0) - tw1(0))) / (DLYNA - 1)
                 ' Ht_spol and Ht_conc carry the previous sample, so each piece starts where the
                 ' last one ended. Both sampled surfaces are drawn, with different weights and
                 ' colours.
@@ -208,7 +216,7 @@ Dalee:
         For k = 1 To Nz
 
             If Bv = "7" Then
-                Call mos_ord()
+                If k = 1 Then Call mos_ord()
             Else
                 tw1(0) = PAB(k) * 10 : tw1(1) = 5 : Call No_k(No(k))
                 Stroka = haim(No_i) + " " + (NOMKOL(k))
@@ -252,7 +260,7 @@ Dalee:
                         dim1 = ThisDrawing.ModelSpace.AddDimRotated(tw2, tw3, tw4, Math.PI / 2)
                         dim1.Arrowhead1Type = ZwCAD.ZcDimArrowheadType.zcArrowOblique
                         dim1.Arrowhead2Type = ZwCAD.ZcDimArrowheadType.zcArrowOblique
-                        If Ho(k) + Dog(k) - НизТрубы(k) - DLOK(Nse(k), 3) > Xhh(No_i) Then
+                        If Ho(k) + Dog(k) - НизТрубы(k) + DLOK(Nse(k), 3) > Xhh(No_i) Then
                             dim1.DimensionLineColor = ZwCAD.ZCAD_COLOR.zcRed : dim1.TextColor = ZwCAD.ZCAD_COLOR.zcRed
                         Else
                             dim1.DimensionLineColor = ZwCAD.ZCAD_COLOR.zcGreen : dim1.TextColor = ZwCAD.ZCAD_COLOR.zcGreen
@@ -270,6 +278,7 @@ Dalee:
             TM = ThisDrawing.ModelSpace.AddEllipse((ABC1), (ABC_lo), (ABC_rz))
             TM.Lineweight = ZwCAD.ZCAD_LWEIGHT.zcLnWt025
             Color_GEN.SetRGB(0, 0, 255)
+            TM.TrueColor = Color_GEN
 30:
         Next k
 

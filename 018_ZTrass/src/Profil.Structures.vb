@@ -150,6 +150,7 @@ Partial Module Profil
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt040
             lineLi.TrueColor = Color_GEN
+            tw1(0) = (PAB(n_t) - 0.5 * AX) * 10
             tw1(1) = (h(n_t) + dkah - 0.8) * 10
             tw2(1) = (h(n_t) - 0.8 + dkah) * 10
 

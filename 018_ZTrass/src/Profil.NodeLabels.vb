@@ -19,6 +19,7 @@ Partial Module Profil
             No_k(No(j))
             ' No below 3000 marks a manhole; otherwise the entry is a crossing.
             If No(j) < 3000 Then
+                Stroka = ""
                 If Len(haim(No_i)) > 2 Then
                     Stroka = haim(No_i)
                     ' Diameter is scaled by 1000 and truncated. The 0.0001 stops 0.3 stored as
@@ -85,7 +86,7 @@ Partial Module Profil
                     End If
 
                     tw1(1) = tw1(1) + 10
-                    tw1(2) = tw1(1) + 8
+                    tw2(1) = tw1(1) + 8
                     lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
                     lineLi.TrueColor = Color
                     lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt100

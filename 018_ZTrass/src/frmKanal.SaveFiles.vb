@@ -89,7 +89,7 @@ Partial Public Class frmKanal
         PrintLine(1, "__________________________________________________________")
 
         ij = DataGridView4.Rows.Count
-        ' These are set once before the section loop. Between sections only X2 is cleared.
+        ' These are cleared before the section loop and again at the start of each section.
         X2 = 0.0 : L2R2 = 0.0 : L4R4 = 0.0 : Z2 = 0.0 : Pust = 0.0 : Pkr = 0.0 : malfa = 0.0 : Pkr_l = 0.0 : Pkr_p = 0.0 : R2 = 0.0
         ReDim sgrade(Macs + 1)
 
@@ -98,11 +98,11 @@ Partial Public Class frmKanal
         For h = 1 To 20
 
             fl = 0
+            X2 = 0.0 : L2R2 = 0.0 : L4R4 = 0.0 : Z2 = 0.0 : Pust = 0.0 : Pkr = 0.0 : malfa = 0.0 : Pkr_l = 0.0 : Pkr_p = 0.0 : R2 = 0.0
             For ij = 0 To DataGridView4.Rows.Count - 2
                 dF = DataGridView4.Rows(ij).Cells(0).Value
-                ' Every row with section number h starts the values again from itself. What
-                ' reaches the file is therefore built from the last such row and the rows
-                ' below it.
+                ' The first row with section number h starts the values, and the rows below
+                ' it with the same number are then taken in.
                 If dF <> h Then
                     GoTo 6199
                 Else
@@ -127,6 +127,7 @@ Partial Public Class frmKanal
                             L2R2 = L2R2 + DataGridView4.Rows(i).Cells(4).Value + 2 * DataGridView4.Rows(i).Cells(5).Value
                         End If
 710:                    Next i
+                    Exit For
                 End If
 6199:           Next ij
 
@@ -162,6 +163,7 @@ Partial Public Class frmKanal
                     If L2R2 < 0.1 Then L2R2 = 2 * (malfa + 2 * Pkr_l + 2 * Pkr_p) + 250
                     If R2 < 0.1 Then R2 = Pkr_l
                     Pkr = Val(TextBox5.Text)
+                    Exit For
                 End If
 7199:           Next ij
 
@@ -263,10 +265,10 @@ Partial Public Class frmKanal
         DataGridView5.Visible = True
         DataGridView4.Visible = False
 
-        ' Rows.Add returns the index of the row it just appended to DataGridView6, so n_te - 1
-        ' is the last row before it. The loop copies every earlier row, and each click leaves
-        ' one more empty row in DataGridView6.
-        n_te = DataGridView6.Rows.Add
+        ' n_te is the number of filled rows in DataGridView6, so n_te - 1 is the last of them.
+        ' The loop copies every filled row.
+        n_te = DataGridView6.Rows.Count
+        If DataGridView6.AllowUserToAddRows Then n_te = n_te - 1
 
         n_te = n_te - 1
         For i = 0 To n_te

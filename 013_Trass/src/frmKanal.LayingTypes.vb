@@ -338,7 +338,7 @@ Partial Public Class frmKanal
         Dim m As Double = 0
         DataGridView5.Visible = True
         DataGridView4.Visible = False
-        n_te = DataGridView1.Rows.Add() - 1
+        n_te = If(DataGridView1.NewRowIndex >= 0, DataGridView1.NewRowIndex, DataGridView1.Rows.Count) - 1
         For pos = 0 To n_te
             n_tryb = DataGridView5.Rows.Add()
             DataGridView5.Rows(n_tryb).Cells(0).Value = Val(TextBox12.Text)

@@ -18,9 +18,9 @@ Partial Public Class frmKanal
         Dim mb As Double = 0
         DataGridView5.Visible = True
         DataGridView4.Visible = False
-        ' Rows.Add returns the index of the row it just added, so minus one is the last row that
-        ' existed before the click. With an empty grid the value is -1 and the loop does not run.
-        n_te = DataGridView1.Rows.Add() - 1 ' Задаем количество строк в таблице - 1
+        ' The last data row is the one before the new-row placeholder, or the last row when there
+        ' is no placeholder. With an empty grid the value is -1 and the loop does not run.
+        n_te = If(DataGridView1.NewRowIndex >= 0, DataGridView1.NewRowIndex, DataGridView1.Rows.Count) - 1 ' Задаем количество строк в таблице - 1
         For i As Integer = 0 To n_te
             n_tryb = DataGridView5.Rows.Add()
             DataGridView5.Rows(n_tryb).Cells(0).Value = Val(TextBox12.Text) ' код участка

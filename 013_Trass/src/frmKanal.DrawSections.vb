@@ -86,7 +86,7 @@ Partial Public Class frmKanal
 2002:
             Next I
 
-            If Stroka = 0 Then GoTo 199
+            If Stroka = 0 Then GoTo 557
 
             ' Sort ascending by elevation. The type in OTM_arr moves with its value, so each
             ' elevation keeps its "c" or pipe diameter.
@@ -151,7 +151,7 @@ Partial Public Class frmKanal
 2:
             Next I
 
-            If Stroka = 0 Then Exit For
+            If Stroka = 0 Then GoTo 99
 
             For I = 0 To Stroka - 1
                 For J = I + 1 To Stroka
@@ -174,7 +174,7 @@ Partial Public Class frmKanal
                 If Val(Cto_iz(I, 4)) < 1 Then GoTo 299 'проверка нет ли нулевых размеров сечения
                     If Val(Cto_iz(I, 4)) * Val(Cto_iz(I, 3)) < 1 Then GoTo 299
 
-                    hat1 = ThisDrawing.ModelSpace.AddHatch(PatternType, "ANSI31", OPAK)
+                    hat1 = ThisDrawing.ModelSpace.AddHatch(1, "ANSI31", OPAK)
                     hat1.PatternScale = 25
                     Tw2(0) = Tw1(0) + Val(Cto_iz(I, 1)) : Tw2(1) = Tw1(1)
                     Tw3(0) = Tw2(0) + Val(Cto_iz(I, 4)) : Tw3(1) = Tw2(1)
@@ -200,9 +200,6 @@ Partial Public Class frmKanal
                 obj(3) = ThisDrawing.ModelSpace.AddLine(Tw2, Tw3)
 
 
-                ' The outer loop must be appended before the inner loop. The outer rectangle is
-                ' cell 4 wide and cell 3 high, starting at cell 1.
-                hat1.AppendOuterLoop(obj)
                     lineLi.Lineweight = ACAD_LWEIGHT.acLnWt080
 
 
@@ -237,12 +234,16 @@ Partial Public Class frmKanal
                 bb(3) = ThisDrawing.ModelSpace.AddLine(Tw2, Tw3)
                     lineLi.Lineweight = ACAD_LWEIGHT.acLnWt080
 
-                    hat1.AppendInnerLoop(bb)
+                    ' The outer loop, the larger frame, must be appended before the inner loop,
+                    ' the rectangle cell 4 wide and cell 3 high, starting at cell 1.
+                    hat1.AppendOuterLoop(bb)
+                    hat1.AppendInnerLoop(obj)
 
 299:
 
             Next I
 99:
+            On Error GoTo -1
             ' чертим трубопроводы
 
             On Error GoTo 199
@@ -345,10 +346,11 @@ Partial Public Class frmKanal
             DimJ1.Arrowhead1Type = AcDimArrowheadType.acArrowArchTick
             DimJ1.Arrowhead2Type = AcDimArrowheadType.acArrowArchTick
 3:
-
+            On Error GoTo -1
         Next kol
 
 199:
+        FileClose(1)
 
         ThisDrawing.Application.ZoomAll()
     End Sub

@@ -107,9 +107,9 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
 2002:
             Next i
 
-            ' A section holding a single pipe and no channel gives j = 0, and this ends the whole
-            ' write loop. An empty section (j = -1) carries on.
-            If j = 0 Then GoTo 4
+            ' A section holding a single pipe and no channel gives j = 0 and is not written. An
+            ' empty section (j = -1) carries on.
+            If j = 0 Then GoTo 557
 
             ' This exchange sort orders entries ascending by position. MU2 is swapped with Mu, so
             ' each tag stays with its position.
@@ -206,9 +206,9 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
 2:
             Next i
 
-            ' As when writing, a lone-pipe section stops the drawing of it and of every later
-            ' section.
-            If j = 0 Then Exit For
+            ' A lone-pipe section has nothing to sort and no channel, so it goes straight to its
+            ' pipe.
+            If j = 0 Then GoTo 99
 
             For i = 0 To j - 1
                 js = i + 1
@@ -237,7 +237,7 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
 
                     ' The hatch is created empty and gets its boundaries as loops below. The outer
                     ' loop has to be appended before any inner loop.
-                    Hatch2 = ThisDrawing.ModelSpace.AddHatch(im, HatchName, st)
+                    Hatch2 = ThisDrawing.ModelSpace.AddHatch(1, HatchName, st)
                     Hatch2.PatternScale = 25.0#
 
                     Massivy.tw2(0) = Massivy.tw1(0) + Val(Common5.Cto_iz(i, 1))
@@ -274,8 +274,6 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
 
                     Massivy.lineLi = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
                     Pust1(3) = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
-
-                    Hatch2.AppendOuterLoop(Pust1)
 
                     Massivy.lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt080
 
@@ -322,21 +320,23 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
                     Pust2(3) = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw3)
 
                     Massivy.lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt080
-                    Hatch2.AppendInnerLoop(Pust2)
+                    Hatch2.AppendOuterLoop(Pust2)
+                    Hatch2.AppendInnerLoop(Pust1)
 0:
                 End If
 299:
             Next i
 99:
+            On Error GoTo -1
             On Error GoTo 4
 
-            ' Here w2 is the row count, so the loop below still covers rows 0 to Count - 1.
-            w2 = Me.DataGridView5.Rows.Count
+            ' Here w2 is again the last row index, so the loop below covers rows 0 to Count - 1.
+            w2 = Me.DataGridView5.Rows.Count - 1
 
             ' An error while drawing pipes skips the remaining pipes and goes on to the
             ' dimensions.
             On Error GoTo 3990
-            For i = 0 To (w2 - 1)
+            For i = 0 To w2
                 If Val(Common5.TRyb(i, 0)) = c Then
 
 
@@ -436,10 +436,12 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
             DimOS.Arrowhead2Type = ZcDimArrowheadType.zcArrowArchTick
 
 3:
+            On Error GoTo -1
         Next c
 
 
 4:
+        FileClose(1)
 199:
         ThisDrawing.Application.ZoomAll()
 

@@ -90,6 +90,7 @@ Partial Class frmNapr0
         '
         'Button4
         '
+        Me.Button4.Enabled = False
         Me.Button4.Location = New System.Drawing.Point(74, 140)
         Me.Button4.Name = "Button4"
         Me.Button4.Size = New System.Drawing.Size(57, 22)

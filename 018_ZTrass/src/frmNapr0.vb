@@ -58,6 +58,7 @@ Public Class frmNapr0
     End Sub
 
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
+        If Button2.Enabled Then lineLi.Delete()
         ' This temporary line is only there to read the last segment's angle, and is deleted at
         ' once.
         lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
@@ -95,6 +96,7 @@ Public Class frmNapr0
     End Sub
 
     Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
+        If Button2.Enabled Then lineLi.Delete()
         lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
         ygol = lineLi.Angle
         lineLi.Delete()
@@ -130,6 +132,7 @@ Public Class frmNapr0
     ''' This button ignores the angle presets and always goes straight ahead.
     ''' </summary>
     Private Sub Button4_Click(sender As System.Object, e As System.EventArgs) Handles Button4.Click
+        If Button2.Enabled Then lineLi.Delete()
 
         EvnoTec.ZaldeLix.ApplicationServices.Application.ShowModelessDialog(Me)
 

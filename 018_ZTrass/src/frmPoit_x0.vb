@@ -243,10 +243,10 @@ Public Class frmPoit_x0
             ' Compares squared distance, so points within 1 unit of nac count as close.
             If (KoordX(i) - KoordX(nac)) ^ 2 + (KoordY(i) - KoordY(nac)) ^ 2 > 1 Then GoTo 22
             Dim msgParts() As String = {" Точка ", Str(i), " и точка ", Str(nac), " имеют близкие координаты. Записать одинаковые реквезиты?"}
-            ' Information + OkCancel + AbortRetryIgnore adds up to a Yes/No/Cancel box. Only No
-            ' (7) skips the copy; Yes and Cancel both copy.
+            ' Information + OkCancel + AbortRetryIgnore adds up to a Yes/No/Cancel box. No
+            ' (7) and Cancel (2) skip the copy; only Yes copies.
             answer = MsgBox(String.Concat(msgParts), MsgBoxStyle.Information + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore, "ИНЖКАД")
-            If answer = 7 Then GoTo 22
+            If answer = 7 Or answer = 2 Then GoTo 22
             No(i) = No(nac)
             NOMKOL(i) = NOMKOL(nac)
             NOMPG(i) = NOMPG(nac)
@@ -429,7 +429,7 @@ Public Class frmPoit_x0
             x.AppendOuterLoop(XObjects)
             If i = nac Then
                 Color_GEN.SetRGB(0, 0, 255)
-                x.TrueColor = Color
+                x.TrueColor = Color_GEN
             Else
                 Color_GEN.SetRGB(255, 0, 0)
                 x.TrueColor = Color_GEN
@@ -509,7 +509,7 @@ Public Class frmPoit_x0
             XObjects(0) = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
             x.AppendOuterLoop(XObjects)
             Color_GEN.SetRGB(255, 0, 0)
-            x.TrueColor = Color
+            x.TrueColor = Color_GEN
         Next
         ThisDrawing.Regen(ZcRegenType.zcActiveViewport)
 

@@ -169,7 +169,7 @@ Partial Module ris
             cecolor = Massivy.ox56
         End If
         ' Short
-        Massivy.Stroka = Format(Math.Abs(Massivy.Ykl(Massivy.njc - 1) * AX), "n0")
+        Massivy.Stroka = Format(Math.Abs(Massivy.Ykl(Massivy.njc - 1) * AX), "n1")
         Call Zap_Toc()
 
         If Massivy.Dli_t > 2 Then

@@ -361,7 +361,7 @@ Namespace Vyxod
             If Mid(Names, 1, 1) = "T" Then cil = ox46
             If Mid(Names, 1, 1) = "G" Then cil = ox56
 
-            Stroka = String.Format("{0:n0}", Abs(Ykl(njc - 1) * Koloorw))
+            Stroka = String.Format("{0:n1}", Abs(Ykl(njc - 1) * Koloorw))
             Zap_Toc()
             If Dli_t > 2 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
 1:          LinePazm(Y_kor)

@@ -110,7 +110,7 @@ p1:
         If Mid(Names, 1, 1) = "T" Then sh1 = ox46
         If Mid(Names, 1, 1) = "G" Then sh1 = ox56
 
-        Stroka = String.Format("{0:n0}", Math.Abs(Ykl(njc - 1) * SharfPlash))
+        Stroka = String.Format("{0:n1}", Math.Abs(Ykl(njc - 1) * SharfPlash))
         Call Zap_Toc()
         If Dli_t > 2 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
 m11:

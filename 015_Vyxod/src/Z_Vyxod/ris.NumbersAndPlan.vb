@@ -66,6 +66,7 @@ L1:
         Dim Pat$
         Dim IsAssociative As Boolean
         Dim Metka As Long
+        Dim X_toch As Double = tw1(0)
         No_k(No(njc))
         Stroka = PodPlan(No_i)
         Stroka = EckPlan(No_i)
@@ -79,10 +80,12 @@ L1:
         tw1(1) = Верх_Табл + Y_kor + 12
         tw3(1) = tw1(1) + 4
         tw4(1) = tw3(1) - 1
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
         tw1(1) = Верх_Табл + Y_kor + 8
         tw3(1) = tw1(1) - 4
         tw4(1) = tw3(1) - 2.5
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
 
         Dim nnn1 As String
@@ -221,6 +224,7 @@ L1:
 
 L3:
 19329:
+        tw1(0) = X_toch
         Exit Sub
 
     End Sub

@@ -61,7 +61,7 @@ Partial Public Class FrmGeoCloi0
         For i = 1 To 100
             pod = pod + 0.1
         Next
-        Call FrmGeoCloi.ComboBox1.Clear()
+        Call FrmGeoCloi.ComboBox2.Clear()
         pod = -Math.Abs(Val(FrmGeoCloi.ComboBox1.Text))
         For i = 1 To 100
             Call FrmGeoCloi.ComboBox2.AddItem(Format(pod, "###0.##"))

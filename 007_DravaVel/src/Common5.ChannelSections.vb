@@ -262,6 +262,7 @@ L6:
 L7:
 99:
             ' From here on, an error ends the whole drawing and only the zoom is run.
+            On Error GoTo -1
             On Error GoTo L8
             ' Размерные scnfhf
             For ix = 0 To Nom_Sech - 1

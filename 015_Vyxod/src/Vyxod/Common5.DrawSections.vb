@@ -98,9 +98,9 @@ Partial Module Common5
                     n = n + 1 : xa(n) = Val(TRyb(k1, 3)) : param(n) = TRyb(k1, 5)
                 End If
 2:          Next k1
-            ' Exactly one collected point skips just this section. With
-            ' none, n stays -1 and the loop goes on.
-            If n = 0 Then GoTo 3
+            ' Exactly one collected point skips the chain and goes to the pipes at label 99.
+            ' With none, n stays -1 and the loop goes on.
+            If n = 0 Then GoTo 99
 
             ' This is an exchange sort, ascending. param is swapped with xa so each station keeps
             ' its label.
@@ -187,7 +187,8 @@ Partial Module Common5
 
             'Trybi
 
-99:         On Error GoTo 8199
+99:         On Error GoTo -1
+            On Error GoTo 8199
 
             For k1 = 0 To k2 - 1
                 If Val(TRyb(k1, 0)) = i Then

@@ -133,9 +133,9 @@ Partial Module Common5
                 End If
 2:
             Next jj
-            ' A single point cannot form a chain, so that section is skipped. With no points at all
-            ' (n_Razm = -1) the section is drawn without a chain.
-            If n_Razm = 0 Then GoTo 3
+            ' A single point cannot form a chain, so the section goes straight to its pipes at
+            ' label 99. With no points at all (n_Razm = -1) the section is drawn without a chain.
+            If n_Razm = 0 Then GoTo 99
             ' Ascending exchange sort. Tip is swapped together with Razm so each type stays with
             ' its position.
             For ii As Integer = 0 To n_Razm - 1
@@ -216,6 +216,7 @@ Partial Module Common5
 99:
             ' An error in pipe or dimension drawing abandons all remaining sections and goes
             ' straight to the zoom.
+            On Error GoTo -1
             On Error GoTo 8199
             For jj As Integer = 0 To kCto - 1
                 If Val(TRyb(jj, 0)) = Sek Then

@@ -40,6 +40,7 @@ Partial Module Common5
                     ' last index: 4 points give 11, and ReDim then gives 12 elements.
                     TChislo_Line = TChislo_Line + 3 'кол-во точек чтобы установить массив
                 Next Izm
+                If TChislo_Line < 5 Then I1 = Изм1 - 1 : Continue For
                 ReDim Po_li(TChislo_Line)
 
                 Ind = 0

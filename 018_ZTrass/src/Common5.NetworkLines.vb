@@ -58,6 +58,7 @@ Partial Module Common5
                         S_col = S_col + 3
                     End If
                 Next
+                If S_col < 5 Then K = K2 - 1 : Continue For
 
                 ReDim Po_li(0 To S_col)
                 Ugol1 = 0
@@ -227,10 +228,10 @@ Partial Module Common5
         ' This test must stay after the K1 test. "K12" also starts with "K1", so the later
         ' assignment wins. Option Compare Text makes these comparisons ignore case.
         If Mid(Names, 1, 3) = "K12" Then
-            Name_Plan_cet = "_ПР_Канализация_ОС " + Name_Plan_cet
+            Name_Plan_cet = "_ПР_Канализация_ОС " + Nam
         End If
         If Mid(Names, 1, 3) = "K13" Then
-            Name_Plan_cet = "_ПР_ Канализация_дренаж " + Name_Plan_cet
+            Name_Plan_cet = "_ПР_ Канализация_дренаж " + Nam
         End If
 
         If Mid(Names, 1, 2) = "K2" Then
@@ -390,7 +391,7 @@ Partial Module Common5
 
 
 
-                If tw1(0) > tw2(0) Then
+                If tw1(0) >= tw2(0) Then
                     lineObj = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                     If Mid(Names, 1, 1) = "T" Then
                         lineObj.TrueColor = Massivy.Color
@@ -401,8 +402,8 @@ Partial Module Common5
 
 
                 End If
-                If tw1(0) > tw2(0) Then tw3(0) = (tw1(0) + tw2(0)) * 0.5 - 14.25 * Sin(Ygol)
-                If tw1(0) > tw2(0) Then tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 14.25 * Cos(Ygol)
+                If tw1(0) >= tw2(0) Then tw3(0) = (tw1(0) + tw2(0)) * 0.5 - 14.25 * Sin(Ygol)
+                If tw1(0) >= tw2(0) Then tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 14.25 * Cos(Ygol)
 
 
 

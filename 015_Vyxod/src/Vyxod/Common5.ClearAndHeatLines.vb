@@ -264,6 +264,7 @@ End If
 ncc = ncc + 3
 133:
 Next kk
+If ncc < 5 Then i = In2 - 1 : GoTo 132
 
 ReDim Po_li(ncc)
 k = 0

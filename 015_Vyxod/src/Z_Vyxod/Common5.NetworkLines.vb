@@ -41,6 +41,7 @@ Partial Module Common5
                 ' give prr = 11 and Po_li(0..11), holding X, Y, Z triples.
                 If No(nomer) <= 2999 Then prr = prr + 3
             Next
+            If prr < 5 Then pr = Dnomer2 - 1 : Continue For
 
             ReDim Po_li(prr)
             Dim col As Object = 0

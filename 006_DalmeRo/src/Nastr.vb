@@ -15,6 +15,7 @@ Module Nastr
         On Error GoTo 28
         Proba = CSng(Tekst)
         Rzdlt = 46
+        On Error GoTo 0
 28:
         Color.SetRGB(250, 0, 0)
         Stil = 272

@@ -24,6 +24,7 @@ Module Nastr
         On Error GoTo 28
         Dim s2 As String = CStr(CSng(s)) 'Если в системе зпт, то присвоение cng(s)
         Rzdlt = 46
+        On Error GoTo 0
 28:     If Rzdlt = 44 Then
             ' With a comma separator only this message is shown; the settings and obekt.pro are
             ' not read.
@@ -53,6 +54,7 @@ Module Nastr
             i = 1
             ' Lines of obekt.pro go into obekt_pro from index 1, and index 0 stays unused. An
             ' empty file leaves obekt_pro_kol unchanged.
+            FileClose(1)
             FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
 
             Do While Not EOF(1)

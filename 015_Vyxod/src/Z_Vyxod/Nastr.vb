@@ -19,6 +19,7 @@ Module Nastr
         On Error GoTo m999
         Dim t0 = CSng(cmd1)
         Rzdlt = 46
+        On Error GoTo 0
 m999:
         Dim Vs As Integer
         Vs = 272
@@ -51,6 +52,7 @@ m999:
         obs = 1
         ' Lines are stored from index 1; the array grows past 99 lines. An empty file leaves
         ' obekt_pro_kol unchanged.
+        FileClose(1)
         FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
         Do Until EOF(1)
             If obs > UBound(obekt_pro) Then ReDim Preserve obekt_pro(obs)

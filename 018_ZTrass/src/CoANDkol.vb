@@ -38,17 +38,16 @@ Module CoANDkol
 
         On Error GoTo metka1
         kol = 1
-        ' Three characters win when both tests pass, because the second assignment overwrites the
-        ' first.
-        If Mid(Names, 3, 1) <> "-" Then nam_SE = Mid(Names, 1, 2)
-        If Mid(Names, 4, 1) <> "-" Then nam_SE = Mid(Names, 1, 3)
-        If Mid(Names, 3, 1) <> "-" Then Pk = Mid(Names, 2, 1)
-        If Mid(Names, 4, 1) <> "-" Then Pk = Mid(Names, 2, 2)
+        ' A "-" third gives two characters, anything else three.
+        If Mid(Names, 3, 1) = "-" Then nam_SE = Mid(Names, 1, 2)
+        If Mid(Names, 3, 1) <> "-" Then nam_SE = Mid(Names, 1, 3)
+        If Mid(Names, 3, 1) = "-" Then Pk = Mid(Names, 2, 1)
+        If Mid(Names, 3, 1) <> "-" Then Pk = Mid(Names, 2, 2)
 
         FileOpen(1, DirR & "obekt.pro", OpenMode.Input) '         "K1.pro"
         Do While Not EOF(1)
-            obekt_pro(i) = LineInput(1)
-            obekt_pro_kol = i
+            obekt_pro(kol) = LineInput(1)
+            obekt_pro_kol = kol
             kol = kol + 1
         Loop
         Dim d
@@ -57,7 +56,7 @@ Module CoANDkol
         Dim nf
         FileClose(1)
         n_nomkol = 0
-        For j = 1 To kol
+        For j = 1 To kol - 1
 
             S = obekt_pro(j)
             If Dir(DirR & S & ".kol") = "" Then GoTo metka3
@@ -97,6 +96,7 @@ metka3:
         Next j
         GoTo metka991
 metka1:
+        FileClose(1, 2)
         If d = 0 Then GoTo metka10
         nom = 1
 
@@ -106,6 +106,7 @@ metka10:
 
         n_nomkol = 0
         nom = 1
+        If Dir(DirR & "obekt.pro") = "" Then GoTo metka991
 
         FileOpen(nom, DirR & "obekt.pro", OpenMode.Input) '         "K1.pro"
         Do While Not EOF(nom)
@@ -135,6 +136,7 @@ metka1103:
         Loop
 
 metka99:
+        FileClose(nom)
         If d = 0 Then GoTo metka991
         nom = 1
 metka991:
@@ -193,6 +195,7 @@ metka764:
         End While
 metka765:
         FileClose(1)
+        On Error GoTo 0
         h = -700 'начальная высота в м от верха до верха грунта в заголовке
         jkonc = 6000
 
@@ -646,6 +649,7 @@ metkaa_21:
         tw1(0) = -1219
         tw1(1) = 439
         Stroka = " Ливневая канализация"
+        symbol(tw1(0), tw1(1), Hb, Stroka, Len(Stroka), 0)
 
 metka733:
 metka999:
@@ -653,7 +657,7 @@ metka999:
         FileClose(3)
         ' The inlet table is drawn only when dog.KOL exists.
         If Dir(DirR & "dog.KOL") = "" Then Exit Sub
-        tw1(0) = -100
+        tw1(0) = -100.0 * h
         ykrr = ykrr - 5.0
         tw1(1) = ykrr : dd = 3
         FileOpen(dd, DirR & "dog.KOL", OpenMode.Input)

@@ -42,11 +42,11 @@ Module CoANDkol
         Dim i As Integer = 1
         Dim SS As Integer
 
-        If Mid$(Names, 3, 1) <> "-" Then nam_SE = Mid$(Names, 1, 2)
-        If Mid$(Names, 4, 1) <> "-" Then nam_SE = Mid$(Names, 1, 3)
+        If Mid$(Names, 3, 1) = "-" Then nam_SE = Mid$(Names, 1, 2)
+        If Mid$(Names, 3, 1) <> "-" Then nam_SE = Mid$(Names, 1, 3)
 
-        If Mid$(Names, 3, 1) <> "-" Then Pk = Mid$(Names, 2, 1)
-        If Mid$(Names, 4, 1) <> "-" Then Pk = Mid$(Names, 2, 2)
+        If Mid$(Names, 3, 1) = "-" Then Pk = Mid$(Names, 2, 1)
+        If Mid$(Names, 3, 1) <> "-" Then Pk = Mid$(Names, 2, 2)
 
         FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
 
@@ -102,6 +102,7 @@ m3:
         nom = 1
 10: n_nomkol = 0
         nom = 1
+        If Dir$(DirR & "obekt.pro") = "" Then GoTo 991
 
         FileOpen(nom, DirR & "obekt.pro", OpenMode.Input)
         Do While Not EOF(nom)
@@ -648,6 +649,7 @@ m3:
         tw1(0) = -1219
         tw1(1) = 439
         Stroka = " Ливневая канализация"
+        symbol(tw1(0), tw1(1), sk, Stroka, Len(Stroka))
 999:
         FileClose(3)
         ' The rain-inlet table is drawn only when dog.KOL exists.

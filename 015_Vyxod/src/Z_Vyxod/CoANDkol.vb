@@ -36,21 +36,21 @@ Module CoANDkol
         On Error GoTo L2
         k = 1
 
-        ' The fourth-character test runs last and wins. Example: "K12-4" gives nam_SE "K1" and Pk
-        ' "1". Pk is ByVal, so the caller never sees it.
-        If Mid(Nastr.Names, 3, 1) <> "-" Then
+        ' A "-" third gives two characters, anything else three. Example: "K12-4" gives nam_SE
+        ' "K12" and Pk "12", "K1-4" gives "K1" and "1". Pk is ByVal, so the caller never sees it.
+        If Mid(Nastr.Names, 3, 1) = "-" Then
             nam_SE = Mid(Nastr.Names, 1, 2)
         End If
 
-        If Mid(Nastr.Names, 4, 1) <> "-" Then
+        If Mid(Nastr.Names, 3, 1) <> "-" Then
             nam_SE = Mid(Nastr.Names, 1, 3)
         End If
 
-        If Mid(Nastr.Names, 3, 1) <> "-" Then
+        If Mid(Nastr.Names, 3, 1) = "-" Then
             Pk = Mid(Nastr.Names, 2, 1)
         End If
 
-        If Mid(Nastr.Names, 4, 1) <> "-" Then
+        If Mid(Nastr.Names, 3, 1) <> "-" Then
             Pk = Mid(Nastr.Names, 2, 2)
         End If
 
@@ -122,6 +122,7 @@ L2:
 10:
         n_nomkol = 0
         nom = 1
+        If Dir(Nastr.DirR & "obekt.pro") = "" Then GoTo 991
 
         FileOpen(nom, Nastr.DirR & "obekt.pro", OpenMode.Input) ' Открываем файл 
         While Not (EOF(nom))
@@ -186,6 +187,7 @@ L2:
         Dim Tsb(999, 20) As Object
         Dim mm As Object, n2 As Object, Hko As Object, PoiScr As Object, PoiZr As Object
         Dim n1 As Integer
+        Dim nTsb As Integer
 
         '================== Расчет КанКол =================
         IdNormativ = "<КанКол>"
@@ -220,6 +222,7 @@ L0:
 765:
         FileClose(1)
         On Error GoTo 0
+        nTsb = k
 
         '---------------------------------------
 
@@ -347,7 +350,7 @@ L0:
                 PoiZr = Vvodd + 40
 
 100:
-                For j221 = 0 To k
+                For j221 = 0 To nTsb
 
                     ' A table row matches only when type, cone height, both inlet bounds and
                     ' outlet all agree. If none match, Ttr stays zeroed from the loop above, so
@@ -769,6 +772,7 @@ L0:
         tw1(0) = -1219
         tw1(1) = 439
         Stroka = " Ливневая канализация"
+        Call symbol(tw1(0), tw1(1), mm, Stroka, Len(Stroka), 0)
 
 999:
         FileClose(3)

@@ -72,7 +72,8 @@ Module ModIsh
             ' current route.
             If Mid$(Stroka, 1, 1) <> "B" And Mid$(Stroka, 1, 1) <> "K" And Mid$(Stroka, 1, 1) <> "T" And Mid$(Stroka, 1, 1) <> "G" Then GoTo 128
             If Stroka = Names Then GoTo 128
-            kob += 1 : cet(kob) = Stroka
+            kob += 1 : If kob > UBound(cet) Then ReDim Preserve cet(kob)
+            cet(kob) = Stroka
 128:    End While
         FileClose(nom) : ce = Mid$(Names, 1, 1) : ncp = 0 : Ns_ogr = 0 : nam_GrpE = "per" : nkod = 0
         For i = 1 To Razmer
@@ -186,7 +187,8 @@ Module ModIsh
         Call ОпредПривязок()
         Call IshFlS()
         Exit Sub
-5:      If Nz > (Razmer - 5) Then _
+5:      FileClose(nom)
+        If Nz > (Razmer - 5) Then _
         MsgBox("Количество точек сети после вставки точек взаимных пересечений больше допустимого (" & Razmer - 6 & ")" & Chr(13) & Chr(10) & _
         "Вставка точек прекращена. Рекомендуем удалить группу последних точек. Сохранить и запустить программу заново. Удаленные точки построить в отдельном профиле.")
         If Nz <= (Razmer - 5) Then MsgBox(Err.Description)

@@ -224,7 +224,7 @@ Partial Module Profil
         For j = 1 To Nz Step 1
             ' With Bv = "7" the labels are replaced by mos_ord. The pipe outline is still drawn.
             If Bv = "7" Then
-                Call mos_ord()
+                If j = 1 Then Call mos_ord()
                 GoTo 4027
             End If
             '*****************************************************

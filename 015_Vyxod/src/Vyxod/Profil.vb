@@ -372,7 +372,7 @@ Module Profil
 
         For k = 1 To Nz
             If Bv = "7" Then
-                mos_ord()
+                If k = 1 Then mos_ord()
             Else
                 tw1(0) = PAB(k) * 10 - 1 : tw1(1) = 5
                 No_k(No(k))
@@ -424,7 +424,7 @@ Module Profil
                         Dim_k = ThisDrawing.ModelSpace.AddDimRotated(tw2, tw3, tw4, 1.570796326794895)
                         Dim_k.Arrowhead1Type = Autodesk.AutoCAD.Interop.Common.AcDimArrowheadType.acArrowOblique
                         Dim_k.Arrowhead2Type = Autodesk.AutoCAD.Interop.Common.AcDimArrowheadType.acArrowOblique
-                        If Ho(k) + Dog(k) - НизТрубы(k) - DLOK(Nse(k), 3) > Xhh(No_i) Then
+                        If Ho(k) + Dog(k) - НизТрубы(k) + DLOK(Nse(k), 3) > Xhh(No_i) Then
                             Dim_k.DimensionLineColor = Autodesk.AutoCAD.Interop.Common.ACAD_COLOR.acRed
                             Dim_k.TextColor = Autodesk.AutoCAD.Interop.Common.ACAD_COLOR.acRed
                         Else
@@ -449,6 +449,7 @@ Module Profil
             Galka = ThisDrawing.ModelSpace.AddEllipse(CeVe, ST, Koop)
             Galka.Lineweight = 40
             Color_GEN.SetRGB(0, 0, 255)
+            Galka.TrueColor = Color_GEN
             ' Points from 3000 up also get a red ellipse on layer ЗонаПересечек, 2 units (0.2 m)
             ' larger.
             If No(k) < 3000 Then
@@ -772,9 +773,8 @@ Module Profil
             End If
 
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
-            ' Scm is the drawn length of the upper casing line in drawing units, so it includes
-            ' both the AX and the ×10 factors.
-            Scm = Math.Pow((tw1(0) - tw2(0)) ^ 2 + (tw1(1) - tw2(1)) ^ 2, 0.5)
+            ' Scm is the casing length in metres along the slope.
+            Scm = dl(k - 1) * (1 + Ykl(k - 1) ^ 2) ^ 0.5
             lineLi.Lineweight = 40
             lineLi.TrueColor = Color_GEN
             tw3(1) = (h(k - 1) + dkah) * 10 + 20
@@ -784,7 +784,7 @@ Module Profil
             Te_k = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2)
             tw3(1) = tw3(1) - 4
             ' %%C is the diameter sign, and the value is printed in millimetres.
-            Stroka = " %%C" & Str(Int(DLOK(Nse(k - 1), 9) * 1000))
+            Stroka = " %%C" & Str(Int((DLOK(Nse(k - 1), 9) + 0.0001) * 1000))
             Te_k = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2)
 
 3854:
@@ -1158,7 +1158,7 @@ Module Profil
     Function ВерхТрубыT(ByVal ii) As Double
         If ii = 0 Then ii = 1
         If ii = 1 Then Diam = DLOK(Nse(ii), 1) - DLOK(Nse(ii), 5) - DLOK(Nse(ii), 4)
-        If ii = Nz Then Diam = DLOK(Nse(ii - 1), 1) - DLOK(Nse(ii), 5) - DLOK(Nse(ii - 1), 4)
+        If ii = Nz Then Diam = DLOK(Nse(ii - 1), 1) - DLOK(Nse(ii - 1), 5) - DLOK(Nse(ii - 1), 4)
 
         If ii <> 1 And ii <> Nz Then
             Diam = DLOK(Nse(ii), 1) - DLOK(Nse(ii), 5) - DLOK(Nse(ii), 4)

@@ -197,11 +197,14 @@ m2:         Profi_v.ОпредПривязок()
                 centr_el(0) = PAB(i) * 10 : centr_el(1) = (Ho(i) + dkah) * 10 + T2 * 0.5 : centr_el(2) = 0
                 ent1 = ThisDrawing.ModelSpace.AddEllipse(centr_el, os_el, T4)
                 If No(i) > 4000 Then ent1.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt040
-                ' The three tests run one after another, so the first match steps iy from 1 to 4
-                ' in one pass. The ring then gets the last of the three colours.
-                If iy = 1 Then Color_GEN.SetRGB(255, 0, 0) : iy = iy + 1
-                If iy = 2 Then Color_GEN.SetRGB(245, 40, 255) : iy = iy + 1
-                If iy = 3 Then Color_GEN.SetRGB(245, 40, 90) : iy = iy + 1
+                ' Successive rings take the three colours in turn.
+                If iy = 1 Then
+                    Color_GEN.SetRGB(255, 0, 0) : iy = iy + 1
+                ElseIf iy = 2 Then
+                    Color_GEN.SetRGB(245, 40, 255) : iy = iy + 1
+                ElseIf iy = 3 Then
+                    Color_GEN.SetRGB(245, 40, 90) : iy = 1
+                End If
                 ent1.TrueColor = Color_GEN
             Next j
         Next i
@@ -299,7 +302,7 @@ m3:
         Привязка(Cm_x, Cm_y)
         For i = 1 To Nz
             If Bv = "7" Then
-                mos_ord()
+                If i = 1 Then mos_ord()
             Else
                 tw1(0) = PAB(i) * 10 - 1
                 tw1(1) = 5
@@ -355,7 +358,7 @@ m3:
                             ' When the crossing lies below the pipe, the span from the pipe bottom
                             ' minus column 3 up to the crossing top is dimensioned. It turns red
                             ' when it exceeds Xhh.
-                            If (Ho(i) + Dog(i) - НизТрубы(i) - DLOK(Nse(i), 3) > Xhh(No_i)) Then
+                            If (Ho(i) + Dog(i) - НизТрубы(i) + DLOK(Nse(i), 3) > Xhh(No_i)) Then
                                 ent24.DimensionLineColor = ZWCAD.ZCAD_COLOR.zcRed
                                 ent24.TextColor = ZWCAD.ZCAD_COLOR.zcRed
                             Else
@@ -378,6 +381,7 @@ m3:
             ent1 = ThisDrawing.ModelSpace.AddEllipse(centr_el, os_el, T4)
             ent1.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt040
             Color_GEN.SetRGB(0, 0, 255)
+            ent1.TrueColor = Color_GEN
             ' Points numbered 3000 or more also get a second ring on layer ЗонаПересечек. That
             ' ring is 2 units taller and shifted down 1 unit so that it surrounds the first ring
             ' evenly.
@@ -604,6 +608,7 @@ m3:
             If DLOK(Nse(nac - 1), 9) < 0.001 Then Continue For
             tw1(0) = PAB(nac - 1) * 10
             tw2(0) = PAB(nac) * 10
+            tw1(1) = (OKT(nac - 1) - DLOK(Nse(nac - 1), 9) * 0.5 + dkah) * 10
             If Mid(Names, 1, 1) = "K" Then tw1(1) = (OKT(nac - 1) - DLOK(Nse(nac - 1), 9) * 0.5 - DLOK(Nse(nac - 1), 1) * 0.5 + dkah) * 10
             tw2(1) = (OKT(nac - 1) - DLOK(Nse(nac - 1), 9) * 0.5 + Ykl(nac - 1) * dL(nac - 1) + dkah) * 10
             If Mid(Names, 1, 1) = "K" Then tw2(1) = (OKT(nac - 1) - DLOK(Nse(nac - 1), 9) * 0.5 - DLOK(Nse(nac - 1), 1) * 0.5 + Ykl(nac - 1) * dL(nac - 1) + dkah) * 10
@@ -615,7 +620,7 @@ m3:
             tw2(1) = (OKT(nac - 1) + DLOK(Nse(nac - 1), 9) * 0.5 + Ykl(nac - 1) * dL(nac - 1) + dkah) * 10
             If Mid(Names, 1, 1) = "K" Then tw2(1) = (OKT(nac - 1) + DLOK(Nse(nac - 1), 9) * 0.5 - DLOK(Nse(nac - 1), 1) * 0.5 + Ykl(nac - 1) * dL(nac - 1) + dkah) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
-            dl29 = ((tw1(0) - tw2(0)) ^ 2 + (tw1(1) - tw2(1)) ^ 2) ^ 0.5
+            dl29 = dL(nac - 1) * (1 + Ykl(nac - 1) ^ 2) ^ 0.5
             lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt040
             lineLi.TrueColor = Color_GEN
             tw3(1) = (h(nac - 1) + dkah) * 10 + 20
@@ -623,7 +628,7 @@ m3:
             Stroka = "Футляр L=" & String.Format("{0:n1}", dl29)
             ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2)
             tw3(1) = tw3(1) - 4
-            Stroka = " %%C" & Str(Int(DLOK(Nse(nac - 1), 9) * 1000))
+            Stroka = " %%C" & Str(Int((DLOK(Nse(nac - 1), 9) + 0.0001) * 1000))
             ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2)
         Next nac
         For i = 1 To Nz
@@ -956,7 +961,7 @@ m3:
     Function ВерхТрубыT(ii) As Double
         If ii = 0 Then ii = 1
         If ii = 1 Then Diam = DLOK(Nse(ii), 1) - DLOK(Nse(ii), 5) - DLOK(Nse(ii), 4)
-        If ii = Nz Then Diam = DLOK(Nse(ii - 1), 1) - DLOK(Nse(ii), 5) - DLOK(Nse(ii - 1), 4)
+        If ii = Nz Then Diam = DLOK(Nse(ii - 1), 1) - DLOK(Nse(ii - 1), 5) - DLOK(Nse(ii - 1), 4)
         If ii <> 1 And ii <> Nz Then
             Diam = DLOK(Nse(ii), 1) - DLOK(Nse(ii), 5) - DLOK(Nse(ii), 4)
             If dL(ii - 1) < 0.1 Then

@@ -45,12 +45,14 @@ L1:
     ''' Checking a category loads its table file into the list.
     ''' </summary>
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
+        If Not RadioButton1.Checked Then Exit Sub
         Iw = 1
 
         V_Podp()
     End Sub
 
     Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
+        If Not RadioButton2.Checked Then Exit Sub
         Iw = 2
 
         ' Base, pipe and soil each raise T1(1) by 5 on every check, which moves the snapping
@@ -62,6 +64,7 @@ L1:
     End Sub
 
     Private Sub RadioButton3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton3.CheckedChanged
+        If Not RadioButton3.Checked Then Exit Sub
         Iw = 3
 
         T1(1) = T1(1) + 5
@@ -71,6 +74,7 @@ L1:
     End Sub
 
     Private Sub RadioButton4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton4.CheckedChanged
+        If Not RadioButton4.Checked Then Exit Sub
         Iw = 4
         ' Coating loads no list when Names starts with "G"; the load handler also disables it
         ' there.
@@ -80,6 +84,7 @@ L1:
     End Sub
 
     Private Sub RadioButton5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton5.CheckedChanged
+        If Not RadioButton5.Checked Then Exit Sub
         Iw = 5
         V_Podp()
     End Sub
@@ -315,6 +320,7 @@ L1:
     End Sub
 
     Private Sub RadioButton6_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton6.CheckedChanged
+        If Not RadioButton6.Checked Then Exit Sub
         Iw = 6
 
         T1(1) = T1(1) + 5

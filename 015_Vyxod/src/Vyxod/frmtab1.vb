@@ -44,21 +44,23 @@ L1:
     End Sub
 
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
+        If Not RadioButton1.Checked Then Exit Sub
         Iw = 1
         V_Podp()
     End Sub
 
     Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
+        If Not RadioButton2.Checked Then Exit Sub
         'точка вставки M
         Iw = 2
-        ' CheckedChanged fires on both check and uncheck, so every switch to or from this option
-        ' raises T1(1) by 5 again. Button2 restores T1 from tw1.
+        ' Every check of this option raises T1(1) by 5 again. Button2 restores T1 from tw1.
         T1(1) += 5
         V_Podp()
 
     End Sub
 
     Private Sub RadioButton3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton3.CheckedChanged
+        If Not RadioButton3.Checked Then Exit Sub
         ' точка вставки
         Iw = 3
         T1(1) += 5
@@ -68,6 +70,7 @@ L1:
     End Sub
 
     Private Sub RadioButton4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton4.CheckedChanged
+        If Not RadioButton4.Checked Then Exit Sub
         Iw = 4
         ' Load disables this option for "G"; here it only sets Iw.
         If Mid$(Names, 1, 1) = "G" Then Exit Sub
@@ -75,6 +78,7 @@ L1:
     End Sub
 
     Private Sub RadioButton5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton5.CheckedChanged
+        If Not RadioButton5.Checked Then Exit Sub
         Iw = 5
         V_Podp()
     End Sub
@@ -284,6 +288,7 @@ L2:
     End Sub
 
     Private Sub RadioButton6_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton6.CheckedChanged
+        If Not RadioButton6.Checked Then Exit Sub
         Iw = 6
         T1(1) += 5
         V_Podp()

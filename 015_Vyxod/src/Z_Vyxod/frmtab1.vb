@@ -48,11 +48,13 @@ L0:
     End Sub
 
     Private Sub RadioButton1_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton1.CheckedChanged
+        If Not RadioButton1.Checked Then Exit Sub
         Iw = 1
         V_Podp()
     End Sub
 
     Private Sub RadioButton2_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton2.CheckedChanged
+        If Not RadioButton2.Checked Then Exit Sub
         Iw = 2
         ' Each time this handler runs, the point moves another 5 units up; only Button2 resets it
         ' from tw1.
@@ -61,6 +63,7 @@ L0:
     End Sub
 
     Private Sub RadioButton3_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton3.CheckedChanged
+        If Not RadioButton3.Checked Then Exit Sub
         Iw = 3
         T1(1) += 5
 
@@ -68,6 +71,7 @@ L0:
     End Sub
 
     Private Sub RadioButton4_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton4.CheckedChanged
+        If Not RadioButton4.Checked Then Exit Sub
         Iw = 4
         ' For settings starting with "G" the list is never loaded; load also disables this button
         ' for them.
@@ -76,6 +80,7 @@ L0:
     End Sub
 
     Private Sub RadioButton5_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton5.CheckedChanged
+        If Not RadioButton5.Checked Then Exit Sub
         Iw = 5
         V_Podp()
     End Sub
@@ -271,6 +276,7 @@ L0:
     End Sub
 
     Private Sub RadioButton6_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton6.CheckedChanged
+        If Not RadioButton6.Checked Then Exit Sub
         Iw = 6
         T1(1) += 5
         V_Podp()

@@ -29,8 +29,9 @@ Public Class frmtab1
         RadioButton2.Enabled = True
         RadioButton3.Enabled = True
         RadioButton4.Enabled = True
-        RadioButton2.Enabled = True
+        RadioButton5.Enabled = True
 
+        Me.Hide()
         EvnoTec.ZaldeLix.ApplicationServices.Application.ShowModalDialog(Me)
 L0:
     End Sub
@@ -38,6 +39,7 @@ L0:
     '---текст подписи = содержимое файла
 
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
+        If Not RadioButton1.Checked Then Exit Sub
 
         Iw = 1
 
@@ -46,6 +48,7 @@ L0:
     End Sub
 
     Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
+        If Not RadioButton2.Checked Then Exit Sub
         Iw = 2
 
         T1(1) = T1(1) + 5
@@ -56,12 +59,14 @@ L0:
 
 
     Private Sub RadioButton3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton3.CheckedChanged
+        If Not RadioButton3.Checked Then Exit Sub
         Iw = 3
         T1(1) = T1(1) + 5
         V_Podp()
     End Sub
 
     Private Sub RadioButton4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton4.CheckedChanged
+        If Not RadioButton4.Checked Then Exit Sub
         Iw = 4
 
         ' Names starting with "G" never load the cover list. Button1 re-enables this button even
@@ -75,6 +80,7 @@ L0:
 
   
     Private Sub RadioButton5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton5.CheckedChanged
+        If Not RadioButton5.Checked Then Exit Sub
         Iw = 5
 
         V_Podp()
@@ -225,8 +231,8 @@ lapo_0:
         Dim os1 As String
         Dim n1, n2, n3 As Object
 
-        ' The radio handlers for base and pipe raise T1(1) by 5 on every CheckedChanged, both when
-        ' checked and when unchecked, and V_Podp moves T1(0). Restoring the point picked in
+        ' The radio handlers for base and pipe raise T1(1) by 5 each time they are checked, and
+        ' V_Podp moves T1(0). Restoring the point picked in
         ' Button1 keeps those shifts out of the written text.
         T1(0) = tw1(0)
         T1(1) = tw1(1)

@@ -47,8 +47,8 @@ Partial Module Profil
         nom = FreeFile()
         B_minProf = 0
         SelObj = ThisDrawing.ModelSpace.Count - 1
-        ' With zero or one entity in model space, nothing is erased.
-        If SelObj <= 0 Then GoTo 991
+        ' With an empty model space, nothing is erased.
+        If SelObj < 0 Then GoTo 991
         Dim myObj(SelObj) As ZWCAD.ZcadEntity
         stroka = TimeOfDay
         ssetObj = ThisDrawing.SelectionSets.Add(stroka)
@@ -58,6 +58,7 @@ Partial Module Profil
         Next
         ssetObj.AddItems(myObj)
         ssetObj.Erase()
+        ssetObj.Delete()
 991:
 34442:
         jkonc = 100
@@ -168,6 +169,7 @@ Sub Нарисовать()
     FileOpen(1, Disk & "\san\BAS\rus\NormativTxt\ОбщПроф.txt", OpenMode.Input)
     LineInput(1)
     LineInput(1)
+    FileClose(1)
     For i = 1 To Nz
         ' Needs values at indices 0 and Nz+1. Distances are measured in plan, e.g. Dl1=30, DL2=10,
         ' h 100 and 104 give h(i)=103.

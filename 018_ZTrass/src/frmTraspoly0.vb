@@ -403,6 +403,7 @@ noi2:
 
         End If
         FileOpen(1, DirR & "Koord_nad.txt", OpenMode.Input)
+        Dim i As Integer
 
         ' File layout: the first line is the last marker index N, then N + 1 records of six lines
         ' each. Example: a first line of 1 is followed by 12 lines. M7_m holds at most 3000
@@ -417,6 +418,7 @@ noi2:
 
 
 3:
+        If Err.Number <> 0 Then N_M7_m = i - 1
         FileClose(1)
 8888:
     End Sub

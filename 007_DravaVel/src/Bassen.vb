@@ -39,7 +39,7 @@ Public Class Bassen
         Stron.color = 5
 11:     PoitX(N_T_ob) = T1(0)
         PoitY(N_T_ob) = T1(1)
-        PointArrayP(2) = TextBox1.Text
+        PointArrayP(2) = Val(TextBox1.Text)
         Dim Nom As Integer = 2
         N_T_ob = N_T_ob + 1
         Me.Show()
@@ -56,7 +56,7 @@ Public Class Bassen
         T1(1) = T2(1)
         PointArrayP(Nom + 1) = T2(0)
         PointArrayP(Nom + 2) = T2(1)
-        PointArrayP(Nom + 3) = TextBox1.Text
+        PointArrayP(Nom + 3) = Val(TextBox1.Text)
         tw1(0) = T1(0)
         tw1(1) = T1(1)
         
@@ -87,7 +87,7 @@ Public Class Bassen
         GoTo 5
 3:      PointArrayP(Nom + 1) = PointArrayP(0)
         PointArrayP(Nom + 2) = PointArrayP(1)
-        PointArrayP(Nom + 3) = TextBox1.Text
+        PointArrayP(Nom + 3) = Val(TextBox1.Text)
         tw1(0) = T1(0)
         tw1(1) = T1(1)
         For k = 1 To N_xyz
@@ -99,13 +99,13 @@ Public Class Bassen
         P_Y(N_xyz) = tw1(1)
         tw1(2) = Val(TextBox1.Text)
         P_Z(N_xyz) = tw1(2)
-4:      Circus = ThisDrawing.ModelSpace.AddCircle(tw1, 0.3)
+        Circus = ThisDrawing.ModelSpace.AddCircle(tw1, 0.3)
         Circus.color = 5
         Circus.Lineweight = 20
         Circus.Update()
         Stron = ThisDrawing.ModelSpace.AddText(TextBox1.Text, tw1, 0.5)
         Stron.color = 5
-        Nom = Nom + 3
+4:      Nom = Nom + 3
 5:      Dim PointArray(0 To Nom) As Double
         For i = 0 To Nom
             PointArray(i) = PointArrayP(i)

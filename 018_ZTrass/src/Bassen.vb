@@ -70,7 +70,7 @@ Public Class Bassen
 
 12:     PoitX(N_T_ob) = T1(0)
         PoitY(N_T_ob) = T1(1)
-        plinea(2) = TextBox1.Text
+        plinea(2) = Val(TextBox1.Text)
         Dim n As Integer = 2
         N_T_ob = N_T_ob + 1
         EvnoTec.ZaldeLix.ApplicationServices.Application.ShowModalDialog(Me)
@@ -91,7 +91,7 @@ Public Class Bassen
         If n + 6 > UBound(plinea) Then ReDim Preserve plinea(2 * UBound(plinea) + 1)
         plinea(n + 1) = T2(0)
         plinea(n + 2) = T2(1)
-        plinea(n + 3) = TextBox1.Text
+        plinea(n + 3) = Val(TextBox1.Text)
         tw1(0) = T1(0)
         tw1(1) = T1(1)
         For ii = 1 To N_xyz
@@ -118,7 +118,7 @@ Public Class Bassen
         GoTo 3
 2:      plinea(n + 1) = plinea(0)
         plinea(n + 2) = plinea(1)
-        plinea(n + 3) = TextBox1.Text
+        plinea(n + 3) = Val(TextBox1.Text)
         tw1(0) = T1(0)
         tw1(1) = T1(1)
         For ii = 1 To N_xyz

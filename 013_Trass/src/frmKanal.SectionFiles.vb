@@ -96,6 +96,7 @@ Partial Public Class frmKanal
         ' dropped.
         For nsk = 1 To 20
             cto_prinadl = 0
+            H17 = 0 : H18 = 0 : H19 = 0 : H20 = 0 : H21 = 0 : H22 = 0 : H23 = 0 : H24 = 0 : H25 = 0 : H26 = 0
             For i = 0 To k
                 l3 = DataGridView4.Rows(i).Cells(0).Value
                 If l3 <> nsk Then Continue For
@@ -118,6 +119,7 @@ Partial Public Class frmKanal
                     H18 = H18 + DataGridView4.Rows(j).Cells(4).Value + 2 * DataGridView4.Rows(j).Cells(5).Value
 710:
                 Next j
+                Exit For
 6199:
             Next i
             nru = DataGridView5.Rows.Count
@@ -149,6 +151,7 @@ Partial Public Class frmKanal
                 If H18 < 0.1 Then H18 = 2 * (H25 + 2 * H26 + 2 * H24) + 250
                 If H19 < 0.1 Then H19 = H26
                 H22 = Val(TextBox5.Text)
+                Exit For
 7199:
             Next i
 
@@ -234,7 +237,8 @@ Partial Public Class frmKanal
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         DataGridView5.Visible = True
         DataGridView4.Visible = False
-        n_te = DataGridView6.Rows.Add - 1
+        n_te = DataGridView6.Rows.Count - 1
+        If DataGridView6.AllowUserToAddRows Then n_te = n_te - 1
         For i As Integer = 0 To n_te
             n_tryb = DataGridView5.Rows.Add
             ' Each copied pipe gets the section number from TextBox10 and centre anchoring. Rows
@@ -327,9 +331,11 @@ Partial Public Class frmKanal
         DataGridView1.Rows(n_te).Cells(0).Value = "Труба "
         If i_fyt = 0 Then
         ElseIf RadioButton1.Checked = False Then
+            If n_te > 0 Then
             If DataGridView1.Rows(n_te - 1).Cells(2).Value - dia_trTr < 50 Then MsgBox("Мал диаметр футляра")
             DataGridView1.Rows(n_te).Cells(1).Value = DataGridView1.Rows(n_te - 1).Cells(1).Value
             DataGridView1.Rows(n_te).Cells(5).Value = DataGridView1.Rows(n_te - 1).Cells(5).Value + 0.5 * (DataGridView1.Rows(n_te - 1).Cells(2).Value - dia_trTr)
+            End If
         Else
             ' With RadioButton1 checked and i_fyt nonzero, the new row is labelled as a casing.
             DataGridView1.Rows(n_te).Cells(0).Value = "Футляр"
@@ -337,7 +343,7 @@ Partial Public Class frmKanal
         DataGridView1.Rows(n_te).Cells(2).Value = dia_trTr
         DataGridView1.Rows(n_te).Cells(3).Value = tol_st
         DataGridView1.Rows(n_te).Cells(4).Value = 0
-        DataGridView1.Rows(n_te).Cells(5).Value = 0
+        If DataGridView1.Rows(n_te).Cells(5).Value Is Nothing Then DataGridView1.Rows(n_te).Cells(5).Value = 0
         DataGridView1.Rows(n_te).Cells(6).Value = DataGridView7.Rows(kol).Cells(0).Value
         DataGridView1.Rows(n_te).Cells(7).Value = DataGridView7.Rows(kol).Cells(1).Value
     End Sub

@@ -15,6 +15,7 @@ Partial Public Class frmKanal
     Private Sub DataGridView7_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView7.CellContentClick
 
 
+        If e.RowIndex < 0 Then Exit Sub
         Dim k As Object = e.RowIndex
         Rez_KodCoz = DataGridView7.Rows(k).Cells(0).Value
         dia_trTr = DataGridView7.Rows(k).Cells(2).Value
@@ -30,12 +31,14 @@ Partial Public Class frmKanal
         If i_fyt = 0 Then
 
         ElseIf RadioButton1.Checked = False Then
+            If y > 0 Then
             ' Row y - 1 must be the casing chosen just before this pipe. A diameter gap under 50
             ' mm only raises a warning, and the row is still added.
             If DataGridView1.Rows(y - 1).Cells(2).Value - dia_trTr < 50 Then MsgBox("Мал диаметр футляра")
             ' The pipe takes the horizontal position of the casing it sits in.
             DataGridView1.Rows(y).Cells(1).Value = DataGridView1.Rows(y - 1).Cells(1).Value
             DataGridView1.Rows(y).Cells(5).Value = DataGridView1.Rows(y - 1).Cells(5).Value + 0.5 * (DataGridView1.Rows(y - 1).Cells(2).Value - dia_trTr)
+            End If
         Else
             DataGridView1.Rows(y).Cells(0).Value = "Футляр"
 
@@ -44,7 +47,7 @@ Partial Public Class frmKanal
         DataGridView1.Rows(y).Cells(2).Value = dia_trTr
         DataGridView1.Rows(y).Cells(3).Value = tol_st
         DataGridView1.Rows(y).Cells(4).Value = 0
-        DataGridView1.Rows(y).Cells(5).Value = 0
+        If DataGridView1.Rows(y).Cells(5).Value Is Nothing Then DataGridView1.Rows(y).Cells(5).Value = 0
 
         DataGridView1.Rows(y).Cells(6).Value = DataGridView7.Rows(k).Cells(0).Value
         DataGridView1.Rows(y).Cells(7).Value = DataGridView7.Rows(k).Cells(1).Value

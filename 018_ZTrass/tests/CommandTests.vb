@@ -90,33 +90,18 @@ Public Class CommandTests
 
     <Fact>
     Public Sub SechObStartsTheSectionsEditorAndReadsTheSections()
-        NewFolder("sechob")
-        Dim before = SechTProcesses()
+        Dim dir = NewFolder("sechob")
+        Dim disk = TempDir("ztrass_sechob_disk")
+        Directory.CreateDirectory(disk & "/san/prof")
+        ' A stand-in editor: a moment after it starts, it saves section 1 with a 300 mm pipe (200 in
+        ' the object folder's SechK.txt) and exits.
+        File.WriteAllText(disk & "/san/prof/SechT.exe", "#!/bin/sh" & vbLf & "sleep 1" & vbLf & "sed -i 's/^200$/300/' " & dir & "SechK.txt" & vbLf)
+        Process.Start("chmod", "+x " & disk & "/san/prof/SechT.exe").WaitForExit()
+        Setting("Disk", disk)
         DLOK(1, 1) = 0
         RunCommand(ZTrass, "SechOb")
-        ' SechK.txt of the object folder: section 1 holds a 200 mm pipe.
-        Assert.Equal(0.2, DLOK(1, 1), 6)
-        Dim started = SechTProcesses().Except(before).ToList()
-        Assert.NotEmpty(started)
-        For Each id In started
-            Process.GetProcessById(id).Kill()
-        Next
+        Assert.Equal(0.3, DLOK(1, 1), 6)
     End Sub
-
-    ''' <summary>The processes running Disk\san\prof\SechT.exe.</summary>
-    Shared Function SechTProcesses() As List(Of Integer)
-        Dim ids As New List(Of Integer)
-        For Each d In Directory.GetDirectories("/proc")
-            Dim id As Integer
-            If Not Integer.TryParse(Path.GetFileName(d), id) Then Continue For
-            Try
-                If File.ReadAllText(d & "/cmdline").Contains("SechT.exe") Then ids.Add(id)
-            Catch ex As IOException
-            Catch ex As UnauthorizedAccessException
-            End Try
-        Next
-        Return ids
-    End Function
 End Class
 
 Public Class FormCommandTests
@@ -167,6 +152,43 @@ Public Class FormCommandTests
         RunCommand(ZTrass, "sech_t")
         form = OpenForm(Of frmKanal)()
         Assert.Equal("1200", CStr(form.DataGridView4.Rows(0).Cells(4).Value).Trim())
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub sech_tSumsTheChannelWidthsOfASectionInTheSummary()
+        Dim dir = NewFolder("secht_sum")
+        RunCommand(ZTrass, "sech_t")
+        Dim form = OpenForm(Of frmKanal)()
+        form.DataGridView4.Rows.Add(1, 0, "Левый", 1000, 1200, 150, 0, 0, 0, 0)
+        form.DataGridView4.Rows.Add(1, 2000, "Левый", 800, 600, 100, 0, 0, 0, 0)
+        form.DataGridView5.Rows.Add(1, "Труба", "Центр", 500, 100, 325, 8, 0, 0, 0)
+        form.Button10.PerformClick()
+        form.Close()
+        ' Section 1's record follows the 24 header lines: number, the largest X2, and the summed
+        ' widths L2R2 = (1200 + 2*150) + (600 + 2*100).
+        Dim sech = File.ReadAllLines(dir & "SechK.txt").Select(Function(l) l.Trim()).ToArray()
+        Assert.Equal({"1", "1000", "2300"}, sech.Skip(24).Take(3).ToArray())
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub sech_tCentresAPipeInTheCasingPickedJustBeforeIt()
+        NewFolder("secht_casing")
+        RunCommand(ZTrass, "sech_t")
+        Dim form = OpenForm(Of frmKanal)()
+        form.TabControl1.SelectedTab = form.TabPage8
+        form.Button21.PerformClick()
+        form.DataGridView7.Rows.Clear()
+        form.DataGridView7.Rows.Add("1", "Футляр", 530, 8)
+        form.DataGridView7.Rows.Add("2", "Труба", 325, 8)
+        Dim click = GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        click.Invoke(form.DataGridView7, {New DataGridViewCellEventArgs(0, 0)})
+        form.RadioButton2.Checked = True
+        click.Invoke(form.DataGridView7, {New DataGridViewCellEventArgs(0, 1)})
+        ' The pipe's bottom is half the diameter gap above the casing's: 0 + 0.5 * (530 - 325).
+        Assert.Equal("Футляр", form.DataGridView1.Rows(0).Cells(0).Value)
+        Assert.Equal(102.5, CDbl(form.DataGridView1.Rows(1).Cells(5).Value))
         CloseAll()
     End Sub
 

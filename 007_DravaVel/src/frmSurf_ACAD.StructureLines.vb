@@ -169,7 +169,7 @@ Partial Public Class frmSurf_ACAD
                 ' A hatch needs a closed boundary, so a second circle is made to serve as its
                 ' outer loop.
                 Dim lbObjs(0) ' Определяем массив объектов
-                objHatch = ModSP.AddHatch(iHatchObjectType, sHatchPatternName, bAssocholean)
+                objHatch = ModSP.AddHatch(1, sHatchPatternName, bAssocholean)
                 lbObjs(0) = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
                 objHatch.AppendOuterLoop(lbObjs)
                 objHatch.Color = Common.Color
@@ -212,7 +212,7 @@ Partial Public Class frmSurf_ACAD
         Dim iHatchObjectType As Long
         Dim objHatch
         Dim lbObjs(0) ' Определяем массив объектов
-        objHatch = ThisDrawing.ModelSpace.AddHatch(iHatchObjectType, sHatchPatternName, bAssocholean)
+        objHatch = ThisDrawing.ModelSpace.AddHatch(1, sHatchPatternName, bAssocholean)
         lbObjs(0) = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
         objHatch.AppendOuterLoop(lbObjs)
         objHatch.Color = Color_gen

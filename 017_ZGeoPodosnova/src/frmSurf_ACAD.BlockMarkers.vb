@@ -372,7 +372,7 @@ net2:   ' прыжок после успешного чтения точки
                 Dim bAssociativity As Boolean = True
 
                 ' Создаем новый гатч 
-                HatchObj = ThisDrawing.ModelSpace.AddHatch(PatternType, PatternName, bAssociativity)
+                HatchObj = ThisDrawing.ModelSpace.AddHatch(1, PatternName, bAssociativity)
 
                 ' Создаем внешний контур гатча 
                 Dim oOuterLoop(0) As ZcadEntity
@@ -382,7 +382,7 @@ net2:   ' прыжок после успешного чтения точки
                 HatchObj.AppendOuterLoop(oOuterLoop)
 
                 Color_GEN.SetRGB(255, 0, 0) ' красный
-                HatchObj.TrueColor = Color
+                HatchObj.TrueColor = Color_GEN
 
             Next i
 

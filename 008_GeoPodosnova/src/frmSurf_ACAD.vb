@@ -19,8 +19,12 @@ Partial Public Class frmSurf_ACAD
         Obj = ThisDrawing
         Dim t As Object
         t = " "
-        ThisDrawing.Utility.GetEntity(Obj, t, "Укажите объект, принадлежащий искомому слою")
-        Obj.Update()
+        Try
+            ThisDrawing.Utility.GetEntity(Obj, t, "Укажите объект, принадлежащий искомому слою")
+            Obj.Update()
+        Catch
+            Obj = Nothing
+        End Try
 
         If Obj Is Nothing Then Exit Sub
         Obj.Update()
@@ -106,6 +110,7 @@ yuyu2:
 plp:
         Next
         Obj = Picked
+        GoTo yuu12
 dddd:
         Err.Number = 0
         If Obj.ObjectName = "AcDbCircle" Then
@@ -1030,14 +1035,14 @@ helya:
                 qText = ThisDrawing.ModelSpace.AddText(Str(tt0), tw1, 2)
                 qText.TrueColor = Massivy.Color
                 Dim Hat As Autodesk.AutoCAD.Interop.Common.AcadHatch 'Объявляем переменную Hat как заливку
-                Hat = ThisDrawing.ModelSpace.AddHatch(PatternType, "solid", True) 'Добавляем заливку в переменную Hat
+                Hat = ThisDrawing.ModelSpace.AddHatch(1, "solid", True) 'Добавляем заливку в переменную Hat
 
                 Dim Ptr(0) As Autodesk.AutoCAD.Interop.Common.AcadEntity
                 Ptr(0) = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
                 Hat.AppendOuterLoop(Ptr)
                 Color_GEN.SetRGB(255, 0, 0)
 
-                Hat.TrueColor = Massivy.Color
+                Hat.TrueColor = Color_GEN
             Next
 
             ThisDrawing.Regen(Autodesk.AutoCAD.Interop.Common.AcRegenType.acActiveViewport)
@@ -1070,7 +1075,7 @@ helya:
         Cir = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
         Cir.TrueColor = Massivy.Color
         Dim Hat As Autodesk.AutoCAD.Interop.Common.AcadHatch 'Объявляем переменную Hat как заливку
-        Hat = ThisDrawing.ModelSpace.AddHatch(PatternType, "solid", True) 'Добавляем заливку в переменную Hat
+        Hat = ThisDrawing.ModelSpace.AddHatch(1, "solid", True) 'Добавляем заливку в переменную Hat
 
         Dim Ptr(0) As Autodesk.AutoCAD.Interop.Common.AcadEntity
         Ptr(0) = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
@@ -1094,7 +1099,7 @@ helya:
             MsgBox(" Внимание!!! Не задана последняя отметка линии")
             Exit Sub
         End If
-        On Error Resume Next
+        On Error GoTo 9998
 
         Dim ll(N_poi * 3 + 2) As Double ' Массив известных точек линии
 
@@ -1110,8 +1115,9 @@ helya:
         aaappp.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt040
         aaappp.TrueColor = Massivy.Color
         ' The sign of the offset distance picks the side: Button8 passes -1, Button9 +1.
-        aaappp.Offset(Val(TextBox4.Text) * inap)
+        Dim offs As Object = aaappp.Offset(Val(TextBox4.Text) * inap)
         aaappp.Delete()
+        aaappp = offs(0)
         Color_GEN.SetRGB(255, 0, 0)
         aaappp.TrueColor = Color_GEN
 
@@ -1130,7 +1136,7 @@ helya:
         L_p(0) = 0
 
         For i = 1 To N_poi
-            L_p(i) = L_p(i - 1) + (((ll(i * 3 - 3) - ll(i * 3 - 6)) ^ 2 + (ll(i * 3 - 2) - ll(i * 3 - 5)) ^ 2) ^ 0.5)
+            L_p(i) = L_p(i - 1) + (((ll(i * 3) - ll(i * 3 - 3)) ^ 2 + (ll(i * 3 + 1) - ll(i * 3 - 2)) ^ 2) ^ 0.5)
             X_p(i) = X_p(i - 1) + (((X_st(i) - X_st(i - 1)) ^ 2 + (Y_st(i) - Y_st(i - 1)) ^ 2) ^ 0.5)
         Next
 
@@ -1174,6 +1180,8 @@ helya:
             Next
 
         Next
+        Exit Sub
+9998:   MsgBox(Err.Description)
 9999:
     End Sub
 

@@ -33,7 +33,7 @@ Partial Public Class frmSurf_ACAD
         'Обводим 
         Dim pattern As String, Hatch As ZWCAD.ZcadHatch, associate As Boolean
         pattern = "solid" : associate = True
-        Hatch = ThisDrawing.ModelSpace.AddHatch(0, pattern, associate)
+        Hatch = ThisDrawing.ModelSpace.AddHatch(1, pattern, associate)
         Dim objects(0) As ZWCAD.ZcadEntity
         ' The hatch needs its own boundary object, so a second circle is added for its outer loop.
         objects(0) = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
@@ -52,7 +52,7 @@ Partial Public Class frmSurf_ACAD
         If Z_st(N_poi) = 0 Then
             MsgBox(" Внимание!!! Не задана последняя отметка линии") : GoTo 9999
         End If
-        On Error Resume Next
+        On Error GoTo 9998
 
         Dim prom_mass() As Double, prom_mass1() As Double, prom_mass2() As Double, smech As Integer, mem As Integer
         Dim Line_opora As ZWCAD.ZcadPolyline, Pointsline() As Double
@@ -70,8 +70,9 @@ Partial Public Class frmSurf_ACAD
         Line_opora.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt040
         Line_opora.TrueColor = Color
         ' inap is -1 from Button8 and +1 from Button9, which chooses the side of the offset.
-        Line_opora.Offset(Val(TextBox4.Text) * inap)
+        Dim offs As Object = Line_opora.Offset(Val(TextBox4.Text) * inap)
         Line_opora.Delete()  'ликвидируем временный обьект
+        Line_opora = offs(0)
         Color_GEN.SetRGB(255, 0, 0)
         Line_opora.TrueColor = Color_GEN
 
@@ -87,7 +88,7 @@ Partial Public Class frmSurf_ACAD
         For i = 1 To N_poi
             ' prom_mass2 measures along the offset copy and prom_mass1 along the original
             ' vertices; the spacing below uses prom_mass1.
-            prom_mass2(i) = prom_mass2(i - 1) + ((Pointsline(i * 3 - 3) - Pointsline(i * 3 - 6)) ^ 2 + (Pointsline(i * 3 - 2) - Pointsline(i * 3 - 5)) ^ 2) ^ 0.5
+            prom_mass2(i) = prom_mass2(i - 1) + ((Pointsline(i * 3) - Pointsline(i * 3 - 3)) ^ 2 + (Pointsline(i * 3 + 1) - Pointsline(i * 3 - 2)) ^ 2) ^ 0.5
             prom_mass1(i) = prom_mass1(i - 1) + ((X_st(i) - X_st(i - 1)) ^ 2 + (Y_st(i) - Y_st(i - 1)) ^ 2) ^ 0.5
         Next
         mem = 0
@@ -122,6 +123,8 @@ Partial Public Class frmSurf_ACAD
                 Cir.TrueColor = Color
             Next ''smech
         Next ''i
+        Exit Sub
+9998:   MsgBox(Err.Description)
 9999:
     End Sub
 
@@ -204,7 +207,7 @@ L1:
                 GoTo L1
             End If
         End If
-L0:     MsgBox(" Указанная отметка лежит за границей диапазона отметок. Запись не производится. Повторите!!!") : Exit Sub
+L0:     MsgBox(" Указанная отметка лежит за границей диапазона отметок. Запись не производится. Повторите!!!") : Me.Show() : Exit Sub
 L1:     Me.Show()
         StartPosition = FormStartPosition.WindowsDefaultBounds
 
@@ -278,6 +281,7 @@ L0:
         Me.Hide()
         Dim Obj1 As Object = " "
         Dim pos1 As ZWCAD.ZcadModelSpace
+        KolT = 0
         On Error GoTo 1
         ThisDrawing.Utility.GetEntity(Obj1, T1, "Укажите грань")
         If Obj1 Is Nothing Then GoTo 999
@@ -286,7 +290,6 @@ L0:
         CommandButton7.Enabled = False
         pos1 = ThisDrawing.ModelSpace
         Dim promass() As Double
-        KolT = 0
         For Each Obj In pos1
             ' Only faces on the same layer as the picked face are collected.
             If Not Obj1.Layer = Obj.Layer Then GoTo 99

@@ -84,15 +84,13 @@ nastroj:
             njc = i
             tw1(0) = Massivy.PAB(njc) * 10.0
             ZapPlan(-235)
-            ' Points with No above 3000 get no sequential number and no ZapEeCH call. So No values
+            ' Points with No above 3000 get no sequential number. So No values
             ' 1, 3001, 2 are labelled 1 and 2.
             If Massivy.No(njc) > 3000 Then GoTo nanr
             i2 = i2 + 1 : tw1(1) = -5.0 : tw1(0) = (Massivy.PAB(njc)) * 10.0 - 2.0
             qText = ThisDrawing.ModelSpace.AddText(Str(i2), tw1, High:=2.8)
-            ZapEeCH(-175)
 nanr:
         Next i
-        ' Runs once more after the loop, for the point the loop left in njc.
         ZapEeCH(-175)
     End Sub
 

@@ -80,10 +80,10 @@ Partial Module ris
         '-----труба отметка "П"
         ZapOtmet(POT1, Pot_ka, 20, 0, ox43)
 
-        If Pol_Hat < 0 Then ZapOtmet(HAT(njc - 1) - POl1, Pol_Hat, 20, 0, ox43)
-        If Pol_H < 0 Then ZapOtmet(h(njc - 1) - POl1, Pol_H, 20, 0, ox43)
-        If Pot_Hat < 0 Then ZapOtmet(HAT(njc - 1) - POT1, Pot_Hat, 20, 0, ox43)
-        If Pot_H < 0 Then ZapOtmet(h(njc - 1) - POT1, Pot_H, 20, 0, ox43)
+        If Pol_Hat < 0 Then ZapOtmet(HAT(njc) - POl1, Pol_Hat, 20, 0, ox43)
+        If Pol_H < 0 Then ZapOtmet(h(njc) - POl1, Pol_H, 20, 0, ox43)
+        If Pot_Hat < 0 Then ZapOtmet(HAT(njc) - POT1, Pot_Hat, 20, 0, ox43)
+        If Pot_H < 0 Then ZapOtmet(h(njc) - POT1, Pot_H, 20, 0, ox43)
 
         If pecok_ka = 0 Then 'Пикетаж уже поставили
         Else

@@ -103,4 +103,67 @@ Public Class ProfileTests
         ChertProf()
         Assert.Contains("AcDbText text=X=1040,00", Sheet(dir & "K1"))
     End Sub
+
+    ''' <summary>With the ordinate band (Bv 7) each of the 4 points gets one depth label, not one per point drawn.</summary>
+    <Fact>
+    Public Sub ChertProfLabelsEachPointOnceInTheOrdinateBand()
+        Dim dir = NewFolder("ordinates")
+        WriteRoute()
+        File.WriteAllText(dir & "Podprf.pro", "7, 5,1P,1,1,1, 1, 1" & vbCrLf & " 2.5, 8, 1" & vbCrLf)
+        ChertProf()
+        Assert.Equal(4, Sheet(dir & "K1").Count(Function(l) l.StartsWith("AcDbText text=H=")))
+    End Sub
+
+    ''' <summary>The texts of the current drawing with the x and y of their insertion points.</summary>
+    Shared Function Placed() As (Text As String, X As Double, Y As Double)()
+        Return CadHost.Drawing.Current.ModelSpace.Cast(Of Object)().Where(Function(e) e.ObjectName = "AcDbText").Select(Function(e) (CStr(e.TextString), Math.Round(CDbl(e.InsertionPoint(0)), 3), Math.Round(CDbl(e.InsertionPoint(1)), 3))).ToArray()
+    End Function
+
+    ''' <summary>A heat channel route (T1): wells 40 m apart, ground rising 0.5 a well, section 1 then 2 from well 3.</summary>
+    Shared Sub ChannelRoute()
+        NewFolder("channel", "T1")
+        WriteRoute()
+        CadHost.Drawing.Activate(New CadHost.Drawing())
+        NaCris = 1 : Konris = Nz : Верх_Табл = 0
+        For p As Integer = 1 To Nz
+            PAB(p) = 8 * (p - 1) : HAT(p) = 100 + 0.5 * (p - 1) : h(p) = HAT(p) : OKT(p) = 98 : oci(p) = 98
+            Nse(p) = If(p < 3, 1, 2)
+        Next
+        DLOK(1, 6) = 0.5 : DLOK(2, 6) = 0.3
+    End Sub
+
+    <Fact>
+    Public Sub ZapTabT_4MarksEachSectionOnceAndTakesThePreviousSectionsDepthFromThisWellsGround()
+        ChannelRoute()
+        ris.ZapTabT_4(0)
+        Dim texts = Placed()
+        Assert.Equal(1, texts.Count(Function(t) t.Text = " 1- 1"))
+        Assert.Equal(1, texts.Count(Function(t) t.Text = " 2- 2"))
+        ' well 3, section 1 (axis 98, 0.5 wide) beside section 2: ground 101 - 97.75, not well 2's 100.5
+        Assert.Contains(texts, Function(t) t.Text = "3,250" AndAlso t.Y = -114 AndAlso t.X = 157)
+    End Sub
+
+    ''' <summary>A point with a structure rectangle (ZapPlan), then its number (ZapNomToch).</summary>
+    <Fact>
+    Public Sub AStructureRectangleLeavesThePointNumberAtThePoint()
+        ChannelRoute()
+        njc = 2 : tw1(0) = 80 : Kod_ogr(0) = 1001 : EckPlan(0) = "" : PodPlan(0) = ""
+        Profil.Nto_c = 0 : Profil.nt_co(0) = 2 : Profil.Lev_dl_co(0) = 2000 : Profil.Dl_co(0) = 4000 : Profil.Lev_sir_co(0) = 1000 : Profil.Sir_co(0) = 2000
+        ris.ZapPlan(-155)
+        ris.ZapNomToch(-165, 20)
+        Profil.Nto_c = Nothing : Profil.nt_co(0) = Nothing : Kod_ogr(0) = 0
+        Assert.Equal({80.0}, Placed().Where(Function(t) t.Text = "2").Select(Function(t) t.X).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ThePicketAndSectionMarksSitInsideTheirSpans()
+        ChannelRoute()
+        Setting("TipPic", "-1") : Setting("Nom_pic", "0") : Setting("Vel_pic", "0")
+        ris.Picek_NomR(-135)
+        ris.ZapEeCH(-175)
+        ' chainage 0, -40, -80, -120 at x 0, 80, 160, 240: ПК0 at x 0 and ПК-1 at x 200, each drawn 1 to the left
+        Assert.Equal({("ПК 0", -1.0), ("ПК-1", 199.0)}, Placed().Where(Function(t) t.Text.StartsWith("ПК") AndAlso Not t.Text.Contains("+")).Select(Function(t) (t.Text, t.X)).ToArray())
+        ' each section's mark is centred on its run (x 0..160 and 160..240), less 5
+        Assert.Equal({75.0, 195.0}, Placed().Where(Function(t) t.Text = " 1- 1" OrElse t.Text = " 2- 2").Select(Function(t) t.X).ToArray())
+    End Sub
 End Class

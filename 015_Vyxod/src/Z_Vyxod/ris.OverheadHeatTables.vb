@@ -152,10 +152,9 @@ Partial Module ris
 
             ' Str puts a leading space before positive numbers, so 1 is written as " 1".
             qText = ThisDrawing.ModelSpace.AddText(Str(js), tw1, 2.8)
-            Call ZapEeCH(-175)
 600:
         Next j
-        ' Runs once more after the loop, with njc left at Konris.
+        ' Runs once, after the loop, with njc left at Konris.
         Call ZapEeCH(-175)
     End Sub
 

@@ -337,7 +337,7 @@ Partial Module ris
                 For i = 2 To Nz
                     ' i becomes the first point lying past the mark, so the mark falls between
                     ' points i-1 and i. The loop starts at 2 so that i-1 is always a valid point.
-                    If PAB(i) * 10 > tw1(0) Then GoTo 77
+                    If PAB(i) * 10 > Pik_et_Priv(njc) Then GoTo 77
                 Next
                 ' A mark beyond the last point gets no elevations. The flow jumps past the
                 ' interpolation, and so does any runtime error in that block.
@@ -346,15 +346,15 @@ Partial Module ris
                 ' Linear interpolation between points i-1 and i. With PAB 10 and 20, h 100.0 and
                 ' 101.0 and a mark at x = 150 (15 in PAB units), otm = 100 + 1 * (15 - 10) / 10 =
                 ' 100.5.
-                otm = h(i - 1) + (h(i) - h(i - 1)) * (tw1(0) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
+                otm = h(i - 1) + (h(i) - h(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
                 ' The z_* rows must be set by the caller before this routine runs. ZapTabBK_3P
                 ' sets them to the same rows its ZapOtmet calls use.
                 ZapOtmet_piket(otm, z_h)
 
-                otm = HAT(i - 1) + (HAT(i) - HAT(i - 1)) * (tw1(0) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
+                otm = HAT(i - 1) + (HAT(i) - HAT(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
                 ZapOtmet_piket(otm, Z_HAT)
 
-                otm = Profil.НизТрубыG(i - 1) + (Profil.НизТрубыG(i) - Profil.НизТрубыG(i - 1)) * (tw1(0) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
+                otm = Profil.НизТрубыG(i - 1) + (Profil.НизТрубыG(i) - Profil.НизТрубыG(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
                 ZapOtmet_piket(otm, z_НизТрубыG)
 88:
                 On Error GoTo -1

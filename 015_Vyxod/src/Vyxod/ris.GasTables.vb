@@ -44,17 +44,17 @@ Partial Module ris
             For Ind = 2 To Nz
                 ' Finds the first node from 2 to Nz whose x (PAB * 10) lies right of the picket.
                 ' If none does, the picket gets no elevations.
-                If PAB(Ind) * 10 > tw1(0) Then GoTo 77
+                If PAB(Ind) * 10 > Pik_et_Priv(njc) Then GoTo 77
             Next Ind
             GoTo 88
 77:
             ' Linear interpolation between nodes Ind-1 and Ind. For example, PAB 0 and 0.5, h 100
             ' and 101, picket at x 2.5 gives fraction 0.25 / 0.5 and Otm 100.5.
-            Otm = h(Ind - 1) + (h(Ind) - h(Ind - 1)) * (tw1(0) * 0.1 - PAB(Ind - 1)) / (PAB(Ind) - PAB(Ind - 1))
+            Otm = h(Ind - 1) + (h(Ind) - h(Ind - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(Ind - 1)) / (PAB(Ind) - PAB(Ind - 1))
             ZapOtmet_piket(Otm, z_h)
-            Otm = HAT(Ind - 1) + (HAT(Ind) - HAT(Ind - 1)) * (tw1(0) * 0.1 - PAB(Ind - 1)) / (PAB(Ind) - PAB(Ind - 1))
+            Otm = HAT(Ind - 1) + (HAT(Ind) - HAT(Ind - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(Ind - 1)) / (PAB(Ind) - PAB(Ind - 1))
             ZapOtmet_piket(Otm, Z_HAT)
-            Otm = НизТрубыG(Ind - 1) + (НизТрубыG(Ind) - НизТрубыG(Ind - 1)) * (tw1(0) * 0.1 - PAB(Ind - 1)) / (PAB(Ind) - PAB(Ind - 1))
+            Otm = НизТрубыG(Ind - 1) + (НизТрубыG(Ind) - НизТрубыG(Ind - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(Ind - 1)) / (PAB(Ind) - PAB(Ind - 1))
             ZapOtmet_piket(Otm, z_НизТрубыG)
 88:
             On Error GoTo -1
@@ -637,7 +637,7 @@ Partial Module ris
         '=========================================== Бровки каналов
         For NC = NaCris To Konris
             njc = NC
-            Dim ll = 0
+            Dim ll As Double = 0
             If njc = 1 Then
             ElseIf PAB(njc) - PAB(njc - 1) < 0.28 Then
                 ll = 2.8

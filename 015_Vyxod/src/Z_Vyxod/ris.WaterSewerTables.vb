@@ -385,7 +385,7 @@ Partial Module ris
                 ' Finds the first point whose x (PAB*10) lies past the station. Starting at 2
                 ' keeps i-1 at 1 or above.
                 For i = 2 To Nz
-                    If PAB(i) * 10 > tw1(0) Then GoTo l
+                    If PAB(i) * 10 > Pik_et_Priv(njc) Then GoTo l
 
                 Next
                 ' A station past the last point gets no interpolated elevations.
@@ -395,11 +395,11 @@ l:
 77:
                 ' Linear interpolation between points i-1 and i, in PAB units (x*0.1). Example:
                 ' PAB 10 and 20, h 100.0 and 102.0, station x 150 gives 15, so h1 = 101.0.
-                h1 = h(i - 1) + (h(i) - h(i - 1)) * (tw1(0) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
+                h1 = h(i - 1) + (h(i) - h(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
                 ZapOtmet_piket(h1, z_h)
-                h1 = HAT(i - 1) + (HAT(i) - HAT(i - 1)) * (tw1(0) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
+                h1 = HAT(i - 1) + (HAT(i) - HAT(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
                 ZapOtmet_piket(h1, Z_HAT)
-                h1 = НизТрубыG(i - 1) + (НизТрубыG(i) - НизТрубыG(i - 1)) * (tw1(0) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
+                h1 = НизТрубыG(i - 1) + (НизТрубыG(i) - НизТрубыG(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
                 ZapOtmet_piket(h1, z_НизТрубыG)
 e2:
 88:

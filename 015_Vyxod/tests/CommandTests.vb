@@ -176,6 +176,23 @@ Public Class CommandTests
         Assert.NotEmpty(Entities("AcDbHatch"))
     End Sub
 
+    ''' <summary>A second soil chosen without its bottom ends the column after the first layer: one hatch, none without its boundary.</summary>
+    <Fact>
+    Public Sub GeoStopsAtALayerWithoutItsBottom()
+        NewFolder("geo_stop")
+        WriteRoute()
+        RunCommand(App, "Geo")
+        Dim form = OpenForm(Of frmGeo0)()
+        Console.SetIn(New StringReader("200,900"))
+        form.Button1.PerformClick()
+        form.ComboBox2.SelectedIndex = 2
+        form.ComboBox3.SelectedIndex = 30
+        form.ComboBox4.SelectedIndex = 1
+        form.Button2.PerformClick()
+        form.Close()
+        Assert.Single(Entities("AcDbHatch"))
+    End Sub
+
     <Fact>
     Public Sub GeoCloiListsTheLayersAndTakesTheChosenOne()
         NewFolder("geocloi")
@@ -200,6 +217,11 @@ Public Class CommandTests
         form.Close()
         Assert.Equal("zem", Entities("AcDbMInsertBlock").Single().Name)
         Assert.NotEmpty(Texts())
+        ' segment 1: depths 2.1 and 2.2, width 0.7, slope 0.5 (row 4, band 2): a trapezoid's end
+        ' areas (0.7 + 0.5·2.1)·2.1 and (0.7 + 0.5·2.2)·2.2 over 40 m give 152.7
+        Assert.Contains(Format(152.7, "n1"), Texts())
+        ' each segment row gets its own rule above it: y -300, -305, -310
+        Assert.Equal({-300.0, -305.0, -310.0}, Entities("AcDbLine").Where(Function(l) l.StartPoint(0) = 0 AndAlso l.EndPoint(0) = 366).Take(3).Select(Function(l) CDbl(l.StartPoint(1))).ToArray())
     End Sub
 
     <Fact>

@@ -166,6 +166,32 @@ Public Class CommandTests
         Assert.NotEmpty(Entities("AcDbHatch"))
     End Sub
 
+    ''' <summary>
+    ''' Layers 1-4 with bottoms 1, 2, 3 and 4 m deep: the fourth bottom unlocks the fifth soil and
+    ''' lists the fifth depths from 4 m. A fifth bottom equal to the fourth ends the column: four
+    ''' hatches, none without its boundary.
+    ''' </summary>
+    <Fact>
+    Public Sub GeoTakesTheFourthBottomAndStopsAtAnEqualBottom()
+        NewFolder("geo_layers")
+        WriteRoute()
+        RunCommand(Plugin, "Geo")
+        Dim form = OpenForm(Of frmGeo0)()
+        Console.SetIn(New StringReader("200,900"))
+        Record.Exception(Sub() form.Button1.PerformClick())
+        form.ComboBox2.SelectedIndex = 0 : form.ComboBox3.SelectedIndex = 10
+        form.ComboBox4.SelectedIndex = 1 : form.ComboBox5.SelectedIndex = 10
+        form.ComboBox6.SelectedIndex = 2 : form.ComboBox7.SelectedIndex = 10
+        form.ComboBox8.SelectedIndex = 3 : form.ComboBox9.SelectedIndex = 10
+        Assert.True(form.ComboBox10.Enabled)
+        Assert.Equal(100, form.ComboBox9.Items.Count)
+        Assert.Equal("-4.00", form.ComboBox11.Items(0))
+        form.ComboBox10.SelectedIndex = 0 : form.ComboBox11.SelectedIndex = 0
+        form.Button2.PerformClick()
+        form.Close()
+        Assert.Equal(4, Entities("AcDbHatch").Count)
+    End Sub
+
     <Fact>
     Public Sub GeoCloiListsTheLayersAndTakesTheChosenOne()
         NewFolder("geocloi")
@@ -193,6 +219,11 @@ Public Class CommandTests
         form.Close()
         Assert.Equal("zem", Entities("AcDbMInsertBlock").Single().Name)
         Assert.NotEmpty(Texts())
+        ' segment 1: depths 2.1 and 2.2, width 0.7, slope 0.5 (row 4, band 2): a trapezoid's end
+        ' areas (0.7 + 0.5·2.1)·2.1 and (0.7 + 0.5·2.2)·2.2 over 40 m give 152.7
+        Assert.Contains(Format(152.7, "n1"), Texts())
+        ' each segment row gets its own rule above it: y -300, -305, -310
+        Assert.Equal({-300.0, -305.0, -310.0}, Entities("AcDbLine").Where(Function(l) l.StartPoint(0) = 0 AndAlso l.EndPoint(0) = 366).Take(3).Select(Function(l) CDbl(l.StartPoint(1))).ToArray())
     End Sub
 
     <Fact>

@@ -406,6 +406,7 @@ Public Class frmGeo0
             puti = HtryhGeo(nnGeo(i))
             ' An empty hatch name stops the whole loop, not just this layer.
             If puti = "" Then GoTo 3
+            If NizCloy(i) = NizCloy(i - 1) Then GoTo 3
             [iN] = 0
             ' If creating the hatch fails, iN stays 0 and the layer is drawn as an outline without
             ' a fill.
@@ -419,7 +420,6 @@ Public Class frmGeo0
             [iN] = 1
 L1:
 54:
-            If NizCloy(i) = NizCloy(i - 1) Then GoTo 3
             If NomCloy(i) = 0 Then GoTo 31
 
             tw4(0) = tw1(0)

@@ -261,15 +261,15 @@ w2:
     End Sub
 
     Private Sub ComboBox9_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox9.SelectedIndexChanged
-        pod = -Abs(Val(ComboBox7.Text))
-        NizCloy(3) = HAT(Nomm1) + pod
+        ComboBox11.Items.Clear()
+        ComboBox11.Text = ComboBox9.Text
+        pod = -Abs(Val(ComboBox9.Text))
+        NizCloy(4) = HAT(Nomm1) + pod
         For j = 1 To 100
-            ComboBox9.Items.Add(String.Format("{0:n2}", pod))
+            ComboBox11.Items.Add(String.Format("{0:n2}", pod))
             pod = pod - 0.1
         Next
-        ComboBox8.Enabled = True
-
-        ComboBox9.Enabled = False
+        ComboBox10.Enabled = True
 
         ComboBox11.Enabled = False
 
@@ -387,6 +387,8 @@ w1:
             Name1 = HtryhGeo(nnGeo(j))
             ' A layer with no hatch pattern ends the column.
             If Name1 = "" Then Exit For
+            ' A bottom equal to the previous one ends the column.
+            If NizCloy(j) = NizCloy(j - 1) Then Exit For
 
             oHatch = ThisDrawing.ModelSpace.AddHatch(ip, Name1, verhLoop)
 
@@ -394,8 +396,6 @@ w1:
             scale1 = ScalGeo(nnGeo(j))
             oHatch.PatternAngle = angel1 * Math.PI / 180
             oHatch.PatternScale = scale1 / 5    'из=за (с*5)
-            ' A bottom equal to the previous one ends the column.
-            If NizCloy(j) = NizCloy(j - 1) Then Exit For
             tw4(0) = tw1(0)
 
             tw4(0) = tw1(0)

@@ -347,7 +347,7 @@ mm:
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10
-            ZapPlanOTR(-110)
+            ZapPlanOTR(-125)
         Next njc
         For njc = NaCris To Konris
             Zsm = 0

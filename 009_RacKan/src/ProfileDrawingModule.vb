@@ -487,7 +487,7 @@ L2:             LinePazm(-110)
                 ' Finds the first point whose X (PAB times 10) lies past the picket. If none does,
                 ' no elevations are written for this picket.
                 For i = 2 To Nz
-                    If PAB(i) * 10 > TempWork1(0) Then
+                    If PAB(i) * 10 > Pik_et_Priv(njc) Then
                         GoTo L1
                     End If
                 Next i
@@ -496,9 +496,9 @@ L2:             LinePazm(-110)
 ' Linear interpolation between points i-1 and i. The picket X is divided back by 10 into PAB
 ' units. For example, PAB 10 and 20 with the picket at X 150 gives a factor of 0.5, so the label
 ' is the midpoint value.
-L1:             ZapOtmet_piket((PipeHeight(i - 1) + (PipeHeight(i) - PipeHeight(i - 1)) * (TempWork1(0) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), LabelYHeight)
-                ZapOtmet_piket((HAT(i - 1) + (HAT(i) - HAT(i - 1)) * (TempWork1(0) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), LabelYHat)
-                ZapOtmet_piket((НизТрубыG(i - 1) + (НизТрубыG(i) - НизТрубыG(i - 1)) * (TempWork1(0) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), z_НизТрубыG)
+L1:             ZapOtmet_piket((PipeHeight(i - 1) + (PipeHeight(i) - PipeHeight(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), LabelYHeight)
+                ZapOtmet_piket((HAT(i - 1) + (HAT(i) - HAT(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), LabelYHat)
+                ZapOtmet_piket((НизТрубыG(i - 1) + (НизТрубыG(i) - НизТрубыG(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), z_НизТрубыG)
 
             End If
 L2:     Next njc
@@ -835,7 +835,7 @@ L1:
         Stroka = Disk + "\san\BAS\" + ru + "\Tp_5.dwg"
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-110)
+            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-125)
         Next njc
         Dim yyy
         For njc = NaCris To Konris
@@ -1619,8 +1619,10 @@ L1:     If No(njc) <= 20 Then
         TempWork3(2) = 0 : TempWork1(2) = 0 : TempWork3(0) = TempWork1(0)
         TempWork4(2) = 0 : TempWork4(0) = TempWork1(0)
         TempWork1(1) = Верх_Табл + Y_kor + 12 : TempWork3(1) = TempWork1(1) + 4 : TempWork4(1) = TempWork3(1) - 1
+        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
         lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
         TempWork1(1) = Верх_Табл + Y_kor + 8 : TempWork3(1) = TempWork1(1) - 4 : TempWork4(1) = TempWork3(1) - 2.5
+        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
         lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
         Dim NOMKO As String
         NOMKO = NOMKOL(njc) : If No(njc) < 20 Then Stroka = Stroka + NOMKO

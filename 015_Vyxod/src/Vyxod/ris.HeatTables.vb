@@ -22,7 +22,7 @@ Partial Module ris
 
         For njc = NaCris To Konris            'На полный табл.
             tw1(0) = PAB(njc) * 10
-            Call ZapPlanOTR(-110)
+            Call ZapPlanOTR(-125)
         Next
         For njc = NaCris To Konris
             dobavka = 0

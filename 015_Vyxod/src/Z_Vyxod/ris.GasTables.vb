@@ -376,7 +376,7 @@ Partial Module ris
         NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(Tw1, Stroka, 1.0, 1.0, 1.0, 0.0, 1, 1, 1, 1)
         For njc = NaCris To Konris
             Tw1(0) = PAB(njc) * 10
-            ZapPlanOTR(-110)
+            ZapPlanOTR(-125)
         Next njc
         '
         For njc = NaCris To Konris

@@ -63,10 +63,10 @@ Partial Module ris
         ZapOtmet(POl1, pol_ka, 20, 0, ox44)
         ZapOtmet(POT1, Pot_ka, 20, 0, ox43)
 
-        If Pol_Hat < 0 Then ZapOtmet(HAT(njc - 1) - POl1, Pol_Hat, 20, 0, ox43)
-        If Pol_H < 0 Then ZapOtmet(h(njc - 1) - POl1, Pol_H, 20, 0, ox43)
-        If Pot_Hat < 0 Then ZapOtmet(HAT(njc - 1) - POl1, Pot_Hat, 20, 0, ox43)
-        If Pot_H < 0 Then ZapOtmet(h(njc - 1) - POl1, Pot_H, 20, 0, ox43)
+        If Pol_Hat < 0 Then ZapOtmet(HAT(njc) - POl1, Pol_Hat, 20, 0, ox43)
+        If Pol_H < 0 Then ZapOtmet(h(njc) - POl1, Pol_H, 20, 0, ox43)
+        If Pot_Hat < 0 Then ZapOtmet(HAT(njc) - POT1, Pot_Hat, 20, 0, ox43)
+        If Pot_H < 0 Then ZapOtmet(h(njc) - POT1, Pot_H, 20, 0, ox43)
 
         If pecok_ka = 0 Then GoTo 11
         If DLOK(Nse(njc - 1), 11) > 0.001 Then ZapOtmet(DLOK(Nse(njc - 1), 11) * 1000, pecok_ka, 20, 0, 0)

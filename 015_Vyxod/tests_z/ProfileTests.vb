@@ -74,6 +74,20 @@ Public Class ProfileTests
         Assert.Contains("AcDbText text=X=1040,00", Sheet(dir & "K1"))
     End Sub
 
+    ''' <summary>With the ordinate band (Bv 7) each of the 4 points gets one depth label, not one per point drawn.</summary>
+    <Fact>
+    Public Sub ChertProfLabelsEachPointOnceInTheOrdinateBand()
+        Dim dir = NewFolder("ordinates")
+        WriteRoute()
+        File.WriteAllText(dir & "Podprf.pro", "7, 5,1P,1,1,1, 1, 1" & vbCrLf & " 2.5, 8, 1" & vbCrLf)
+        read12()
+        CadHost.Drawing.OpenFile(dir & "Zaldatra.dwg")
+        Load_Surface()
+        Sloi_Active(Names & "_prof")
+        ChertProf()
+        Assert.Equal(4, Sheet(dir & "K1").Count(Function(l) l.StartsWith("AcDbText text=H=")))
+    End Sub
+
     ''' <summary>The ground model (Black.pnt/.fac: two faces) gives the level inside its last face too.</summary>
     <Fact>
     Public Sub TheGroundLevelIsFoundInTheLastFace()
@@ -98,5 +112,109 @@ Public Class ProfileTests
         Assert.Equal(4, Nz)
         Assert.Equal(before, {OKT(3), h(4), dl(1), KoordX(4), oci(2), Ykl(1)})
         Assert.Equal({"К-2", 2, 0.125, 1.5, 0.7, 3.0}, {NOMKOL(2), Nse(3), DLOK(2, 16), hgm, Cka_Hat(3), Pere_Ot(4)})
+    End Sub
+
+    ''' <summary>Нарисовать_сечения: a section whose only chain point is one pipe still gets the pipe drawn.</summary>
+    <Fact>
+    Public Sub ASectionWithASinglePipeGetsThePipeDrawn()
+        Dim dir = NewFolder("sections")
+        Dim d = CadHost.Drawing.Activate(New CadHost.Drawing())
+        ' Kanal.tryb: the last column (7), 8 header lines and one more; then section 1's pipe,
+        ' columns 0..7 (bottom 100, diameter 530, wall 8, insulation 50), the x that replaces
+        ' column 3, and a trailing line. There is no Kanal.sec.
+        File.WriteAllLines(dir & "Kanal.tryb", {"7", "a", "b", "c", "d", "e", "f", "g", "h", "head",
+            "1", "0", "0", "0", "100", "530", "8", "50", "1000", "-"})
+        nom = FreeFile()
+        Common5.Нарисовать_сечения(1, 0)
+        Dim radii = d.ModelSpace.Cast(Of Object)().Where(Function(e) e.ObjectName = "AcDbCircle").Select(Function(e) CDbl(e.Radius)).ToArray()
+        Assert.Equal({265.0, 257.0, 315.0}, radii)
+    End Sub
+
+    ''' <summary>ПЛАН_сетей: the helper line of a segment with no casing does not stay in the drawing.</summary>
+    <Fact>
+    Public Sub ThePlanLeavesNoHelperLineOnASegmentWithoutCasing()
+        NewFolder("plan")
+        WriteRoute()
+        read12()
+        Dim d = CadHost.Drawing.Activate(New CadHost.Drawing())
+        Common5.ПЛАН_сетей()
+        Assert.Empty(d.ModelSpace.Cast(Of Object)().Where(Function(e) e.ObjectName = "AcDbLine"))
+    End Sub
+
+    ''' <summary>cbopk merges the manhole files (.kol) of the listed parts of the network, and no other's.</summary>
+    <Fact>
+    Public Sub CbopkMergesThePartsOfANetworkWithAThreeCharacterPrefix()
+        Dim dir = NewFolder("cbopk")
+        File.WriteAllText(dir & "obekt.pro", "K12-4" & vbCrLf & "K12-5" & vbCrLf & "K1-6" & vbCrLf)
+        For Each part In {"K12-4", "K12-5", "K1-6"}
+            File.WriteAllText(dir & part & ".kol", part.Substring(part.IndexOf("-") + 1) & ",1,1,100.5,99,98,1,3,0,0,0" & vbCrLf)
+        Next
+        Nastr.Names = "K12-4"
+        cbopk("")
+        Assert.Equal({"4", "5"}, Enumerable.Range(1, n_nomkol).Select(Function(r) CStr(Tsbor(r, 1))).ToArray())
+    End Sub
+
+    ''' <summary>The route of WriteRoute on the sheet: columns 8 apart (40 m at AX 0.2), at x 0, 80, 160, 240.</summary>
+    Shared Function SheetRoute(name As String) As CadHost.Drawing
+        NewFolder(name)
+        WriteRoute()
+        For p As Integer = 1 To Nz
+            PAB(p) = 8 * (p - 1)
+        Next
+        NaCris = 1 : Konris = Nz : Верх_Табл = 0
+        Return CadHost.Drawing.Activate(New CadHost.Drawing())
+    End Function
+
+    ''' <summary>The x of each entity of that kind whose text (or, with "", any) is given.</summary>
+    Shared Function Xs(d As CadHost.Drawing, kind As String, Optional text As String = "") As Double()
+        Return d.ModelSpace.Cast(Of Object)().Where(Function(e) e.ObjectName = kind AndAlso (text = "" OrElse e.TextString = text)).Select(Function(e) Math.Round(CType(If(kind = "AcDbCircle", e.Center, e.InsertionPoint), Double())(0), 3)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub FallingPicketsStartAtTheFirstPointAndMarkTheHundredsTheyCross()
+        Dim d = SheetRoute("pickets")
+        Setting("TipPic", "-1") : Setting("Nom_pic", "0") : Setting("Vel_pic", "0")
+        tw2(0) = 555
+        Picek_NomR(-135)
+        ' chainage 0, -40, -80, -120: hundreds 0 and -100 are crossed at x 0 and 200
+        Assert.Equal({0.0}, Xs(d, "AcDbText", "ПК0+0"))
+        Assert.Equal({0.0, 200.0}, Xs(d, "AcDbCircle"))
+    End Sub
+
+    <Fact>
+    Public Sub TheSectionMarkStandsMidwayAlongItsRun()
+        Dim d = SheetRoute("sections")
+        Nse(3) = 2 : Nse(4) = 2
+        ZapEeCH(-90)
+        Assert.Equal({80.0}, Xs(d, "AcDbText", " 1- 1"))
+        Assert.Equal({200.0}, Xs(d, "AcDbText", " 2- 2"))
+    End Sub
+
+    ''' <summary>A point with a plan mark and a structure rectangle (ZapPlan), then its number (ZapNomToch).</summary>
+    <Fact>
+    Public Sub APlanMarkAndRectangleLeaveThePointNumberAtThePoint()
+        Dim d = SheetRoute("plan")
+        njc = 2 : tw1(0) = 80 : No(2) = 1001 : Kod_ogr(0) = 1001 : EckPlan(0) = "Mark" : PodPlan(0) = ""
+        Nto_c = 0 : nt_co(0) = 2 : Lev_dl_co(0) = 2000 : Dl_co(0) = 4000 : Lev_sir_co(0) = 1000 : Sir_co(0) = 2000
+        ZapPlan(-155)
+        ZapNomToch(-165, 20)
+        Nto_c = -1 : EckPlan(0) = "" : Kod_ogr(0) = 0
+        Dim marks = d.ModelSpace.Cast(Of Object)().Where(Function(e) e.ObjectName = "AcDbLine" AndAlso e.StartPoint(0) = 80 AndAlso e.EndPoint(0) = 80).SelectMany(Function(e) {Math.Round(e.StartPoint(1), 3), Math.Round(e.EndPoint(1), 3)}).ToArray()
+        Assert.Equal({-139.0, -140.0, -151.0, -153.5}, marks)
+        Assert.Equal({80.0}, Xs(d, "AcDbText", "2"))
+    End Sub
+
+    <Fact>
+    Public Sub TheFifthTopographyTableDrawsThePlanLinesInItsPlanRow()
+        Dim d = SheetRoute("tp5")
+        read12()
+        For p As Integer = 1 To Nz
+            PAB(p) = 8 * (p - 1)
+        Next
+        ZapTabT_5(0)
+        Dim rows = d.ModelSpace.Cast(Of Object)().Where(Function(e) e.ObjectName = "AcDbLine" AndAlso e.StartPoint(1) = e.EndPoint(1)).Select(Function(e) Math.Round(e.StartPoint(1), 3)).Distinct().ToArray()
+        ' the plan row is -125 .. -105, its centre line pair at -115 -/+ 0.6
+        Assert.Contains(-114.4, rows)
+        Assert.DoesNotContain(-99.4, rows)
     End Sub
 End Class

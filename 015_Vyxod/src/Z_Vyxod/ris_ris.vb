@@ -45,7 +45,7 @@ Partial Module ris
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
 
-            tw4(0) = (pod_razryv + (PAB(i - 1) - pod_razryv) * 0.5) * 10
+            tw4(0) = (pod_razryv + (PAB(i) - pod_razryv) * 0.5) * 10
             Stroka = Str(Nse(i - 1)) + "-" + Str(Nse(i - 1))
             tw4(1) = Верх_Табл + Y_kor + 9
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw4, 3)
@@ -201,6 +201,7 @@ Partial Module ris
                 Text.Rotate(tw2, Math.PI / 2)
             Else
                 ' A zero-length segment restarts chainage at ПК0+0.
+                tw2(0) = PAB(i) * 10
                 Nom_pic1 = 0
                 Nom_pic = "0"
                 H_pic = "0"
@@ -209,7 +210,7 @@ Partial Module ris
                 Text.Rotate(tw2, Math.PI / 2)
             End If
         Next
-        Nom_pic1 = 0
+        Nom_pic1 = Val(NP) * 100 + Val(NP1)
         For i As Integer = 1 To Nz
             tw2(0) = PAB(i) * 10
             If dl(i - 1) > 0.01 Then
@@ -225,8 +226,8 @@ Partial Module ris
             If Nom_pic_pred = Nom_pic Then GoTo 7
             ' Linear interpolation to the hundred boundary: from 180 at x=0 to 230 at x=500,
             ' boundary 200 lands at x=200.
-            tw3(0) = xyz + (tw2(0) - xyz) / (Nom_pic1 - H_pic1) * (Int(Nom_pic1 / 100) * 100 - H_pic1)
-            Stroka = "ПК" + Nom_pic
+            tw3(0) = xyz + (tw2(0) - xyz) / (Nom_pic1 - H_pic1) * (If(TipP < 0 And dl(i - 1) > 0.01, Int(H_pic1 / 100), Int(Nom_pic1 / 100)) * 100 - H_pic1)
+            Stroka = "ПК" + If(TipP < 0 And dl(i - 1) > 0.01, Str(Int(H_pic1 / 100)), Nom_pic)
             tw3(1) = Верх_Табл + Y_kor + 6
             ' Нарисуем кружочек
             tw1(0) = tw3(0) : tw1(1) = tw3(1) - 3

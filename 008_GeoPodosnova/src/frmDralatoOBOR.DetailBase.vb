@@ -52,18 +52,18 @@ Partial Public Class frmDralatoOBOR
             Stroka = LineInput(kn)
             ' Row i must match array index i, so the grid has to be empty before loading.
             DataGridView12.Rows.Add()
-            _imageNames(i) = LineInput(kn)
-            DataGridView12.Rows(i).Cells(0).Value = _imageNames(i)
+            Im_n(i) = LineInput(kn)
+            DataGridView12.Rows(i).Cells(0).Value = Im_n(i)
             ' Val reads a leading number with a period as the decimal sign and gives 0 for text.
             ' For example, "12.5mm" gives 12.5 and "abc" gives 0.
-            _maxDiameters(i) = Val(LineInput(kn))
-            DataGridView12.Rows(i).Cells(1).Value = _maxDiameters(i)
-            _minDiameters(i) = Val(LineInput(kn))
-            DataGridView12.Rows(i).Cells(2).Value = _minDiameters(i)
-            _lengthDeltas(i) = Val(LineInput(kn))
-            DataGridView12.Rows(i).Cells(3).Value = _lengthDeltas(i)
-            _latitudes(i) = Val(LineInput(kn))
-            DataGridView12.Rows(i).Cells(4).Value = _latitudes(i)
+            Dma_x(i) = Val(LineInput(kn))
+            DataGridView12.Rows(i).Cells(1).Value = Dma_x(i)
+            Dmi_n(i) = Val(LineInput(kn))
+            DataGridView12.Rows(i).Cells(2).Value = Dmi_n(i)
+            DLi_n(i) = Val(LineInput(kn))
+            DataGridView12.Rows(i).Cells(3).Value = DLi_n(i)
+            Sir_x(i) = Val(LineInput(kn))
+            DataGridView12.Rows(i).Cells(4).Value = Sir_x(i)
             ' Each record spans 16 lines: one leading line, five values, nine skipped lines and
             ' one trailing line.
             For j As Integer = 6 To 14

@@ -51,11 +51,11 @@ Partial Public Class frmDralatoOBOR
     ''' <summary>
     ''' All five tables share bounds 0 to 999, 1000 entries each.
     ''' </summary>
-    Dim _imageNames(999) As String
-    Dim _minDiameters(999) As Integer
-    Dim _maxDiameters(999) As Integer
-    Dim _lengthDeltas(999) As Integer
-    Dim _latitudes(999) As Integer
+    Dim Im_n(999) As String
+    Dim Dmi_n(999) As Integer
+    Dim Dma_x(999) As Integer
+    Dim DLi_n(999) As Integer
+    Dim Sir_x(999) As Integer
 
     Dim _scale As Double = 0.001
 

@@ -18,7 +18,7 @@ Partial Public Class frmDralatoOBOR
     ''' VB bounds are upper indices, so this holds 17 values, 0 to 16; every array below follows the
     ''' same rule.
     ''' </summary>
-    Dim _xCoefficients(16) As Double
+    Dim X_oci(16) As Double
     ''' <summary>
     ''' Each center holds three values, indices 0 to 2.
     ''' </summary>
@@ -39,7 +39,7 @@ Partial Public Class frmDralatoOBOR
     Dim Zn_ctyk(20) As Double
     Dim Nn_ctyk As Integer = 0
 
-    Dim _yCoefficients(16) As Double
+    Dim y_oci(16) As Double
 
     Public OutputCount As Integer = 1
 
@@ -59,17 +59,17 @@ Partial Public Class frmDralatoOBOR
 
     Dim _scale As Double = 0.001
 
-    Dim _lengthSet(20) As Double
+    Dim L_S(20) As Double
     Dim Name_Row(30) As String
     Dim N_Si_Row(30) As Integer
 
     Dim Nom_Kod_str As Integer = 0
-    Dim _codeArm As Integer = 0
+    Dim Nom_Kod_arm As Integer = 0
     ''' <summary>
     ''' 201 rows by 3 columns.
     ''' </summary>
-    Dim _codeTable(200, 2) As Integer
-    Dim _additionalTransfers As Integer = 0
+    Dim Nom_Kod(200, 2) As Integer
+    Dim N_dop_tr As Integer = 0
     Dim Rasst_x As Double = 1.0
     Dim Rasst_y As Double = -1.0
 

@@ -86,11 +86,11 @@ Partial Public Class frmDralatoOBOR
     ''' </summary>
     Public N_DataGridView5 As Integer
     Public nn_DataGridView4 As Integer
-    Public _countGroupTwo As Integer
+    Public Nct_g2 As Integer
     Public n_DataGridView1 As Integer
     Dim _angle1, _angle2, _angle3, _angle4, _diameter1, _diameter2, _diameter3, _diameter4 As Double
     Dim LineAngle, _angleVertical As Double
-    Dim _polePart As Object
+    Dim p_pol As Object
     Dim N_obor As Integer
     Public Kolod As String
     Dim N_detbas As Integer
@@ -104,14 +104,14 @@ Partial Public Class frmDralatoOBOR
     Dim _rus As String
     Dim _nodeNumber As String
     Dim Stroka As String
-    Dim _volumeBase, _volumeCo As Integer
+    Dim Vol_bas, Vol_CO As Integer
     Dim Diam As String
     Dim Creda As String
     Dim Mater As String
     Dim NamOgrawBegin, NamOgrawEnd As String
     Dim Nam_Tab_xml As String
     Dim n_Ctol As Integer
-    Dim _countOb As Integer
+    Dim n_Ob As Integer
     Dim Nom_sech_In, Nom_sech_Out As String
     Dim n_strok_sech As Integer
     ''' <summary>
@@ -120,7 +120,7 @@ Partial Public Class frmDralatoOBOR
     ''' where it is assigned.
     ''' </summary>
     Dim Materialy, Diametry, Nas As Object
-    Dim _transitDiameter, _diameterOne, _diameterTwo As Object
+    Dim dia_tr, _diameterOne, _diameterTwo As Object
     Dim Name_yz, _countYz As Object
     Dim _angleDetail As Double
     Dim Name_d As Object

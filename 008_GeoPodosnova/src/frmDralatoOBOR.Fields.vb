@@ -41,12 +41,12 @@ Partial Public Class frmDralatoOBOR
 
     Dim y_oci(16) As Double
 
-    Public OutputCount As Integer = 1
+    Public N_p_o As Integer = 1
 
-    Public Group135Count As Integer = 0
-    Public Group7911Count As Integer = 0
-    Public Band246Count As Integer = 0
-    Public Band81012Count As Integer = 0
+    Public G135 As Integer = 0
+    Public G7911 As Integer = 0
+    Public B246 As Integer = 0
+    Public B81012 As Integer = 0
 
     ''' <summary>
     ''' All five tables share bounds 0 to 999, 1000 entries each.

@@ -31,12 +31,12 @@ Partial Public Class frmDralatoOBOR
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         Names = GetSetting("ZaldaTra", "Startup", "Names", "")
         Kolod = GetSetting("ZaldaTra", "Startup", "Kolod", "")
-        _rus = GetSetting("ZaldaTra", "Startup", "Rus", "")
+        ru = GetSetting("ZaldaTra", "Startup", "Rus", "")
         Dim i As Object
         kn = FreeFile()
         ' Disk must not end with a backslash. For example, Disk "D:" and Rus "X" give
         ' D:\san\BAS\X\NormativTXT\DETBAZ.Txt.
-        FileOpen(kn, Disk + "\san\BAS\" + _rus + "\NormativTXT\DETBAZ.Txt", OpenMode.Input)
+        FileOpen(kn, Disk + "\san\BAS\" + ru + "\NormativTXT\DETBAZ.Txt", OpenMode.Input)
         i = 0
         For k As Object = 0 To 20
             Stroka = LineInput(kn)

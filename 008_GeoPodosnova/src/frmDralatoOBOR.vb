@@ -101,7 +101,7 @@ Partial Public Class frmDralatoOBOR
     Dim Disk As String
     Dim DirR As String
     Dim Names As String
-    Dim _rus As String
+    Dim ru As String
     Dim _nodeNumber As String
     Dim Stroka As String
     Dim Vol_bas, Vol_CO As Integer

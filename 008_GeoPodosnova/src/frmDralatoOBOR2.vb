@@ -15,11 +15,11 @@ Partial Public Class frmDralatoOBOR
         Dim Ox, Oy As Double
         Dim Dlina2 As Double
         Dim I_ctr As Object
-        Dim unitScale, f, g As Double
+        Dim nom, f, g As Double
         Dim n_ctr As Object
         Dim DimlineL As AcadDimAligned
 
-        unitScale = 1
+        nom = 1
         Ox = 100
         Oy = 100
         ' With n_CtR_Tryb = -1, no row exists at that index. The call raises an error, and On

@@ -8,7 +8,7 @@ Partial Public Class frmGeoPodocnova
     Dim ItemPosition As Integer
     Dim InsertionPoint
     Dim CodeNumbers() As String
-    Dim ExtraFilter As String
+    Dim N_dop_ogr As String
     Dim SelectedRowIndex As Integer
     Public CodeCount As Integer
     ''' <summary>
@@ -172,15 +172,15 @@ Partial Public Class frmGeoPodocnova
 
         If ListBox1.Text = "Колодец" Then
             N_Gryp = 1000
-            ExtraFilter = "kol"
+            N_dop_ogr = "kol"
         ElseIf ListBox1.Text = "Хар.точка" Then
             N_Gryp = 2000
-            ExtraFilter = "xart"
+            N_dop_ogr = "xart"
         ElseIf ListBox1.Text = "Сущ.Пересечка" Then
-            ExtraFilter = "sych"
+            N_dop_ogr = "sych"
             N_Gryp = 3000
         ElseIf ListBox1.Text = "Пр.Пересечка" Then
-            ExtraFilter = "per"
+            N_dop_ogr = "per"
             N_Gryp = 4000
 
         ElseIf ListBox1.Text = "Сечение" Then
@@ -246,15 +246,15 @@ Partial Public Class frmGeoPodocnova
 
         If ListBox1.Text = "Колодец" Then
             N_Gryp = 1000
-            ExtraFilter = "kol"
+            N_dop_ogr = "kol"
         ElseIf ListBox1.Text = "Хар.точка" Then
             N_Gryp = 2000
-            ExtraFilter = "xart"
+            N_dop_ogr = "xart"
         ElseIf ListBox1.Text = "Сущ.Пересечка" Then
-            ExtraFilter = "sych"
+            N_dop_ogr = "sych"
             N_Gryp = 3000
         ElseIf ListBox1.Text = "Пр.Пересечка" Then
-            ExtraFilter = "per"
+            N_dop_ogr = "per"
             N_Gryp = 4000
 
         ElseIf ListBox1.Text = "Сечение" Then

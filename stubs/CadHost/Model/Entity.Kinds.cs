@@ -69,8 +69,6 @@ namespace CadHost
             Data[key] = before.Length == 0 ? loop : before + ";" + loop;
         }
 
-        /// <summary>The stand-in shows nothing, so there is no pattern to compute.</summary>
-
         // ----- dimensions: the points they measure, and how they show -----
 
         /// <summary>The measured value: an angle in radians for an angular dimension, else a length.</summary>

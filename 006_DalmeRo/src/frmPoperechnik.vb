@@ -894,7 +894,7 @@ Public Class frmPoperechnik
         Next
 
 10:
-        Dim VecToAngle As Double = PI / 2
+        Dim ang_90 As Double = PI / 2
 
         tw1(0) = -500
         tw1(1) = 0

@@ -528,10 +528,10 @@ metka3:
                 pnt2d(0) = 0
                 pnt2d(1) = 1
                 pnt2d(2) = 0
-                Dim radius As Double = 1
+                Dim radiusRatio As Double = 1
                 ' A major axis of length 1 along Y with ratio 1 makes a circle of radius 1,
                 ' centred 0.5 above the utility point.
-                ACD = ThisDrawing.ModelSpace.AddEllipse(pnt1d, pnt2d, radius)
+                ACD = ThisDrawing.ModelSpace.AddEllipse(pnt1d, pnt2d, radiusRatio)
             End If
 m_per:
         Next I7

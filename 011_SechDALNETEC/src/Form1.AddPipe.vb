@@ -74,11 +74,11 @@ Partial Public Class Form1
 
         X_MAX = 1
         Y_MAX = 1
-        Dim Val_vys
         Dim Val_Shir
+        Dim Val_vys
 
-        Val_vys = 0
         Val_Shir = 0
+        Val_vys = 0
 
         Y = 480
 
@@ -141,8 +141,8 @@ Partial Public Class Form1
         If (DataGridView3.Rows(N_Posl_Punkt).Cells(1).Value = "Футляр") Then
             Dim Max_xy
 
-            Max_xy = Val_vys
-            If Max_xy < Val_Shir Then Max_xy = Val_Shir
+            Max_xy = Val_Shir
+            If Max_xy < Val_vys Then Max_xy = Val_vys
 
 
             Rez_Priv_X(N_Rez) = Max_xy / 2
@@ -194,8 +194,8 @@ Partial Public Class Form1
                 If Not (DataGridView3.Rows(ii - 1).Cells(0).Value = DataGridView3.Rows(ii).Cells(0).Value) Then
                     X_MAX = 1
                     Y_MAX = 1
-                    Val_vys = 0
                     Val_Shir = 0
+                    Val_vys = 0
                     oGraphics.Clear(Color.Teal)
                 End If
             End If
@@ -216,8 +216,8 @@ Partial Public Class Form1
 
             X_0 = Rez_Priv_X(ii) - R_vn
             Y_0 = Rez_Priv_Y(ii) - R_vn
-            If Val_vys < Rez_Priv_X(ii) + R_vn Then Val_vys = Rez_Priv_X(ii) + R_vn + (Rez_tol_st(ii) + Rez_TolIzol(ii)) * mas * 2
-            If Val_Shir < Rez_dia_tr(ii) + 2 * Rez_tol_st(ii) + Rez_TolIzol(ii) + Val(ComboBox7.Text) + Val(ComboBox10.Text) Then Val_Shir = Rez_dia_tr(ii) + 2 * Rez_tol_st(ii) + Rez_TolIzol(ii) + Val(ComboBox7.Text) + Val(ComboBox10.Text)
+            If Val_Shir < Rez_Priv_X(ii) + R_vn Then Val_Shir = Rez_Priv_X(ii) + R_vn + (Rez_tol_st(ii) + Rez_TolIzol(ii)) * mas * 2
+            If Val_vys < Rez_dia_tr(ii) + 2 * Rez_tol_st(ii) + Rez_TolIzol(ii) + Val(ComboBox7.Text) + Val(ComboBox10.Text) Then Val_vys = Rez_dia_tr(ii) + 2 * Rez_tol_st(ii) + Rez_TolIzol(ii) + Val(ComboBox7.Text) + Val(ComboBox10.Text)
 
             D_vn = 2 * R_vn
             oBrush = New SolidBrush(Color.Red)
@@ -246,8 +246,8 @@ Partial Public Class Form1
 
         ' The width is divided by mas to show mm. The height was collected in mm, so it is shown
         ' as is.
-        Label14.Text = "Ширина " & Str(Val_vys / mas)
-        Label13.Text = "Высота " & Str(Val_Shir)
+        Label14.Text = "Ширина " & Str(Val_Shir / mas)
+        Label13.Text = "Высота " & Str(Val_vys)
 
         oGraphics.Dispose()
         ooPen1.Dispose()

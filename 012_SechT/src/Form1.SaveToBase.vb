@@ -30,7 +30,7 @@ Partial Public Class Form1
         Next
         PrintLine(1, "__________________________________________________________")
         N_bas_s = DataGridView3.Rows.Count
-        Dim Stroka(22) As Object
+        Dim massiv(22) As Object
         Dim Nlast As Integer = N_bas_s - 2
         ' Rows.Count minus 2 leaves out the last grid row, and fewer than two rows writes no
         ' section; the scan stops at the first row whose section number is 0.

@@ -453,14 +453,12 @@ lllb:
             If Yp(i) > Yklo Then
                 Stroka = Disk & "\Dorogi\bas\" & Ru & "\Koryto_l_n.dwg"
             End If
-            Dim ActModel = ThisDrawing.ModelSpace
-            Dim bLandLt = ActModel.AddMInsertBlock(tw2, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+            Dim bLandLt = ThisDrawing.ModelSpace.AddMInsertBlock(tw2, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
             Stroka = Disk & "\Dorogi\bas\" & Ru & "\Koryto_P.dwg"
             If Yp(i) > Yklo Then
                 Stroka = Disk & "\Dorogi\bas\" & Ru & "\Koryto_P_n.dwg"
             End If
-            Dim ActModel1 = ThisDrawing.ModelSpace
-            Dim bLandLt1 = ActModel1.AddMInsertBlock(tw3, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+            Dim bLandLt1 = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
             lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw2)
 
             tw5(0) = tw2(0) : tw5(1) = tw2(1) + 5

@@ -284,13 +284,13 @@ L3:
 
                 Else
                     ' Outside 43..57 everything becomes 0. Within that range, '/' and space are
-                    ' cleared, '.' and ',' become SeparatorCheckStage, and '+' stays.
+                    ' cleared, '.' and ',' become Rzdlt, and '+' stays.
                     If KeyAscii < 43 Or KeyAscii > 57 Then
                         KeyAscii = 0
                     End If
                     If KeyAscii = 47 Then KeyAscii = 0 ' это "/"
                     If KeyAscii = 32 Then KeyAscii = 0 ' это "пробел"
-                    If KeyAscii = 46 Or KeyAscii = 44 Then KeyAscii = SeparatorCheckStage
+                    If KeyAscii = 46 Or KeyAscii = 44 Then KeyAscii = Rzdlt
                 End If
         End Select
     End Sub
@@ -308,7 +308,7 @@ L3:
                     End If
                     If KeyAscii = 47 Then KeyAscii = 0 ' это "/"
                     If KeyAscii = 32 Then KeyAscii = 0 ' это "пробел"
-                    If KeyAscii = 46 Or KeyAscii = 44 Then KeyAscii = SeparatorCheckStage
+                    If KeyAscii = 46 Or KeyAscii = 44 Then KeyAscii = Rzdlt
                 End If
         End Select
     End Sub

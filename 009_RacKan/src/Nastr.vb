@@ -1,15 +1,15 @@
 Module Nastr
-    Public Const PiValue As Double = 3.14159265358979
+    Public Const Pi0 As Double = 3.14159265358979
     Public DirR, Names As String
     Public cmd, SecondaryConnectionString, CoConnectionString, sql, SecondarySqlText, CoSqlText As String
     Public MainConnection, SecondaryConnection, CoConnection, ThirdConnection, FourthConnection, FifthConnection As ADODB.Connection
     Public MainRecordset, SecondaryRecordset As ADODB.Recordset
-    Public ObjectCount As Integer
+    Public obekt_pro_kol As Integer
     Public CoRecordset As ADODB.Recordset
     Public Disk, FolderWork As String
-    Public SeparatorCheckStage As Integer
+    Public Rzdlt As Integer
 
-    Public ObjectList(99) As String
+    Public obekt_pro(99) As String
     Public Formaty(3) As String
 
     '-----------------Загрузка Настроек Плагина сапр------------------------------------------------
@@ -21,16 +21,16 @@ Module Nastr
         ' Str always writes a period as the decimal separator, while CSng parses with the current
         ' system settings, so this conversion fails when the system separator is not a dot.
         a = Str(0.8)
-        SeparatorCheckStage = 44
+        Rzdlt = 44
         On Error GoTo 1
         Zap = CSng(a)
-        SeparatorCheckStage = 46
+        Rzdlt = 46
 1:      GoTo 3
 3:      On Error GoTo 0
         GoTo 5
 5:
         ' The routine stops before any settings are read when the separator check failed.
-        If SeparatorCheckStage = 44 Then
+        If Rzdlt = 44 Then
             NO = (MsgBox("В системе разделитель дробной и целой частей числа должна быть точка" & vbCrLf &
                          "См.документ Установка ИНЖКАД на компьютере" & vbCrLf & "Задача снимается с выполнения", vbInformation, "ИНЖКАД"))
             GoTo 999
@@ -67,13 +67,13 @@ Module Nastr
         i = 1
 
         ' Lines are stored from index 1, so index 0 stays unused; the list grows past 99 lines.
-        ' ObjectCount is the last filled index and keeps its earlier value when the file is empty.
+        ' obekt_pro_kol is the last filled index and keeps its earlier value when the file is empty.
         FileOpen(1, DirR & "obekt.pro", OpenMode.Input)
         On Error GoTo 998
         Do While Not EOF(1)
-            If i > UBound(ObjectList) Then ReDim Preserve ObjectList(i)
-            ObjectList(i) = LineInput(1)
-            ObjectCount = i
+            If i > UBound(obekt_pro) Then ReDim Preserve obekt_pro(i)
+            obekt_pro(i) = LineInput(1)
+            obekt_pro_kol = i
             i = i + 1
         Loop
         FileClose(1)

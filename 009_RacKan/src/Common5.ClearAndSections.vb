@@ -115,19 +115,19 @@ Partial Module Common5
         ' Pod_pic_tryb, one row per section.
         Dim i%, d2$, nachZnach%, kolZnach%
         '#############################################################################################################
-        Dim ErrorTryN As Integer
+        Dim sechs As Integer
 
         '#############################################################################################################
         Dim Voda_V_Zak As Object
 
-        ErrorTryN = 0
+        sechs = 0
 
         ' Parse errors, such as a section number beyond the DLOK bounds, are skipped silently.
         On Error Resume Next
 
         d2 = Mid(Nastr.Names, 1, 1)
 
-        ErrorTryN = 0
+        sechs = 0
 
         ' With no section file for this network type, DLOK keeps whatever CleanFl1 or an earlier
         ' read left there.
@@ -141,8 +141,8 @@ Partial Module Common5
                 Case Is <> 0
                     Exit While
             End Select
-            ' Each pass of the outer loop reads one section. ErrorTryN is its 1-based row in DLOK.
-            ErrorTryN = ErrorTryN + 1
+            ' Each pass of the outer loop reads one section. sechs is its 1-based row in DLOK.
+            sechs = sechs + 1
 
             Select Case d2
                 Case "T"
@@ -166,52 +166,52 @@ Partial Module Common5
                         kolZnach = InStr(nachZnach, Massivy.Stroka, "</") - nachZnach
                         Select Case True
                             Case InStr(1, Massivy.Stroka, "<ВысотаКан>") <> 0
-                                Massivy.DLOK(ErrorTryN, 1) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 1) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<ШиринаКан>") <> 0
-                                Massivy.DLOK(ErrorTryN, 2) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 2) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<ТолщПола>") <> 0
-                                Massivy.DLOK(ErrorTryN, 3) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 3) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<ТолщПерекр>") <> 0
-                                Massivy.DLOK(ErrorTryN, 4) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 4) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<ПривязкаПолуканала>") <> 0
-                                Massivy.DLOK(ErrorTryN, 5) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 5) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<ДиамТрубы>") <> 0
-                                Massivy.DLOK(ErrorTryN, 6) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 6) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<ТолщСтенки>") <> 0
-                                Massivy.DLOK(ErrorTryN, 7) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 7) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<ТолщИзоляции>") <> 0
-                                Massivy.DLOK(ErrorTryN, 8) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 8) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<ВысотаСечения>") <> 0
-                                Massivy.DLOK(ErrorTryN, 9) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 9) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<MinГлубинаЗаложения>") <> 0
-                                Massivy.DLOK(ErrorTryN, 10) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 10) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             ' The sand-base tag and the caption tags are checked only when none of
                             ' the numeric tags above matched.
                             Case Else
                                 If InStr(1, Massivy.Stroka, "<ТолщинаПесчаногоОснования>") <> 0 Then
-                                    Massivy.DLOK(ErrorTryN, 11) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                    Massivy.DLOK(sechs, 11) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                                 End If
                                 '******************
                                 'В программе не должно быть мусора
                                 '******************
                                 Select Case True
                                     Case InStr(1, Massivy.Stroka, "<PodpNaPlane1>") <> 0
-                                        Massivy.Pod_pic_tryb(ErrorTryN, 1) = Mid(Massivy.Stroka, nachZnach, kolZnach)
+                                        Massivy.Pod_pic_tryb(sechs, 1) = Mid(Massivy.Stroka, nachZnach, kolZnach)
                                     Case InStr(1, Massivy.Stroka, "<PodpNaPlane2>") <> 0
-                                        Massivy.Pod_pic_tryb(ErrorTryN, 2) = Mid(Massivy.Stroka, nachZnach, kolZnach)
+                                        Massivy.Pod_pic_tryb(sechs, 2) = Mid(Massivy.Stroka, nachZnach, kolZnach)
                                     Case InStr(1, Massivy.Stroka, "<PodpNaProfile1>") <> 0
-                                        Massivy.Pod_pic_tryb(ErrorTryN, 3) = Mid(Massivy.Stroka, nachZnach, kolZnach)
+                                        Massivy.Pod_pic_tryb(sechs, 3) = Mid(Massivy.Stroka, nachZnach, kolZnach)
                                     Case InStr(1, Massivy.Stroka, "<PodpNaProfile2>") <> 0
-                                        Massivy.Pod_pic_tryb(ErrorTryN, 4) = Mid(Massivy.Stroka, nachZnach, kolZnach)
+                                        Massivy.Pod_pic_tryb(sechs, 4) = Mid(Massivy.Stroka, nachZnach, kolZnach)
                                     Case InStr(1, Massivy.Stroka, "<PodpNaProfile3>") <> 0
-                                        Massivy.Pod_pic_tryb(ErrorTryN, 5) = Mid(Massivy.Stroka, nachZnach, kolZnach)
+                                        Massivy.Pod_pic_tryb(sechs, 5) = Mid(Massivy.Stroka, nachZnach, kolZnach)
                                 End Select
                         End Select
                     Next
                     ' A channel height under 0.001 counts as unset and falls back to the pipe
                     ' diameter (slot 6), then to the section height (slot 9).
-                    If Massivy.DLOK(ErrorTryN, 1) < 0.001 Then Massivy.DLOK(ErrorTryN, 1) = Massivy.DLOK(ErrorTryN, 6)
-                    If Massivy.DLOK(ErrorTryN, 1) < 0.001 Then Massivy.DLOK(ErrorTryN, 1) = Massivy.DLOK(ErrorTryN, 9)
+                    If Massivy.DLOK(sechs, 1) < 0.001 Then Massivy.DLOK(sechs, 1) = Massivy.DLOK(sechs, 6)
+                    If Massivy.DLOK(sechs, 1) < 0.001 Then Massivy.DLOK(sechs, 1) = Massivy.DLOK(sechs, 9)
                 ' Pipe networks use a different slot layout: 1 diameter, 2 wall, 3 catalogue code,
                 ' 9–11 casing, 14–15 nominal sizes.
                 Case Else
@@ -230,37 +230,37 @@ Partial Module Common5
                         kolZnach = InStr(nachZnach, Massivy.Stroka, "</") - nachZnach
                         Select Case True
                             Case InStr(1, Massivy.Stroka, "<Диаметр>") <> 0
-                                Massivy.DLOK(ErrorTryN, 1) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 1) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<ТолщСтенки>") <> 0
-                                Massivy.DLOK(ErrorTryN, 2) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 2) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<КодПоБазе>") <> 0
-                                Massivy.DLOK(ErrorTryN, 3) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 3) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<ДиаметрФутляра>") <> 0
-                                Massivy.DLOK(ErrorTryN, 9) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 9) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<ТолщСтенкиФутл>") <> 0
-                                Massivy.DLOK(ErrorTryN, 10) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 10) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<КoдПоБазеФутл>") <> 0
-                                Massivy.DLOK(ErrorTryN, 11) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 11) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case InStr(1, Massivy.Stroka, "<ДиаметрУсл>") <> 0
-                                Massivy.DLOK(ErrorTryN, 14) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                Massivy.DLOK(sechs, 14) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                             Case Else
                                 If InStr(1, Massivy.Stroka, "<ДиаметрУслФутляра>") <> 0 Then
-                                    Massivy.DLOK(ErrorTryN, 15) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
+                                    Massivy.DLOK(sechs, 15) = Val(Mid(Massivy.Stroka, nachZnach, kolZnach))
                                 End If
                                 '******************
                                 'В программе не должно быть мусора
                                 '******************
                                 Select Case True
                                     Case InStr(1, Massivy.Stroka, "<PodpNaPlane1>") <> 0
-                                        Massivy.Pod_pic_tryb(ErrorTryN, 1) = Mid(Massivy.Stroka, nachZnach, kolZnach)
+                                        Massivy.Pod_pic_tryb(sechs, 1) = Mid(Massivy.Stroka, nachZnach, kolZnach)
                                     Case InStr(1, Massivy.Stroka, "<PodpNaPlane2>") <> 0
-                                        Massivy.Pod_pic_tryb(ErrorTryN, 2) = Mid(Massivy.Stroka, nachZnach, kolZnach)
+                                        Massivy.Pod_pic_tryb(sechs, 2) = Mid(Massivy.Stroka, nachZnach, kolZnach)
                                     Case InStr(1, Massivy.Stroka, "<PodpNaProfile1>") <> 0
-                                        Massivy.Pod_pic_tryb(ErrorTryN, 3) = Mid(Massivy.Stroka, nachZnach, kolZnach)
+                                        Massivy.Pod_pic_tryb(sechs, 3) = Mid(Massivy.Stroka, nachZnach, kolZnach)
                                     Case InStr(1, Massivy.Stroka, "<PodpNaProfile2>") <> 0
-                                        Massivy.Pod_pic_tryb(ErrorTryN, 4) = Mid(Massivy.Stroka, nachZnach, kolZnach)
+                                        Massivy.Pod_pic_tryb(sechs, 4) = Mid(Massivy.Stroka, nachZnach, kolZnach)
                                     Case InStr(1, Massivy.Stroka, "<PodpNaProfile3>") <> 0
-                                        Massivy.Pod_pic_tryb(ErrorTryN, 5) = Mid(Massivy.Stroka, nachZnach, kolZnach)
+                                        Massivy.Pod_pic_tryb(sechs, 5) = Mid(Massivy.Stroka, nachZnach, kolZnach)
                                 End Select
                         End Select
                     Next

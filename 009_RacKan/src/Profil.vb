@@ -423,7 +423,7 @@ E9:
         B_Prof1 = Верх_Табл * 0.1 - B_minProf
 
         Dim XX1, XX2, XX3, YY0, YY1 As Double
-        Dim SearchStartAddress As Double
+        Dim HalfSegment As Double
         Dim it1, it As Integer
 
         '------------------------------------------------
@@ -438,8 +438,8 @@ E9:
             End If
             ' This is half the segment in drawing units minus 0.3. Example: stations 10 and 14
             ' give XX1 = 100 and XX3 = 119.7, with the text at 116.7.
-            XX1 = PAB(it - 1) * 10 : SearchStartAddress = (PAB(it) - PAB(it - 1)) * 5 - 0.3
-            XX3 = XX1 + SearchStartAddress
+            XX1 = PAB(it - 1) * 10 : HalfSegment = (PAB(it) - PAB(it - 1)) * 5 - 0.3
+            XX3 = XX1 + HalfSegment
             ' Draws 45° ticks, 2.4 units across, at both ends of each dimension segment.
             TempWork1(0) = XX1 - 1.2 : TempWork1(1) = YY0 - 1.2
             TempWork2(0) = XX1 + 1.2 : TempWork2(1) = YY0 + 1.2

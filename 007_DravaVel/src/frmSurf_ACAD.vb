@@ -258,9 +258,9 @@ u:          If xx(2) > 0.001 Then
         Me.Show()
     End Sub
     Private Sub frmSurf_ACAD_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim Prof1, i As Long
+        Dim nn, i As Long
         Dim r As String
-        Dim Proof As Object
+        Dim layeractive1 As Object
 
 
         Button10.Enabled = False
@@ -301,10 +301,10 @@ u:          If xx(2) > 0.001 Then
 
         With ThisDrawing.Layers
 
-            Prof1 = .Count
-            For i = 0 To Prof1 - 1
-                Proof = .Item(i)
-                r = Proof.Name
+            nn = .Count
+            For i = 0 To nn - 1
+                layeractive1 = .Item(i)
+                r = layeractive1.Name
             Next i
         End With
         'Выбор для комбинированного значения в форме

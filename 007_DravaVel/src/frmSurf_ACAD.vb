@@ -29,7 +29,7 @@ Partial Public Class frmSurf_ACAD
         Dim M As Object
         Dim LayNow As String
         Dim Kol As Long
-        Dim Errors As Integer = 999
+        Dim NomAtr As Integer = 999
         ' —————— select the object and take the coordinates X and Y and Z ———
         On Error Resume Next
         Me.Hide() '---эта операция необходима - чтобы горела кнопка выбора объекта
@@ -98,7 +98,7 @@ LayerFound:
                         ' This keeps the chosen attribute position. Every block with this name is
                         ' read at the same position. It stays 999 until a Yes, and that value
                         ' keeps the unknown-marker message possible.
-                        Errors = Kol
+                        NomAtr = Kol
                         TextBox8.Text = M.Name
                         ModSP = ThisDrawing.ModelSpace
                         ' M is reused as the loop variable, so the picked block is kept in Picked
@@ -110,8 +110,8 @@ LayerFound:
                             If TextBox8.Text <> M.Name Then GoTo 19000
                             xx = M.insertionPoint
                             yy = M.GetAttributes
-                            If Errors > UBound(yy, 1) Then GoTo 19000
-                            Stroka = yy(Errors).TextString
+                            If NomAtr > UBound(yy, 1) Then GoTo 19000
+                            Stroka = yy(NomAtr).TextString
 
                             n = Len(Stroka)
                             ' A comma becomes a dot and only two digits are kept after it. For
@@ -218,7 +218,7 @@ LayerFound:
                 xx = M.Coordinates
 
             Else
-                If Errors = 999 Then MsgBox("В базе данных ИНЖКАД указанный  вид маркера не зарегестрирован.", vbInformation, "ИНЖКАД")
+                If NomAtr = 999 Then MsgBox("В базе данных ИНЖКАД указанный  вид маркера не зарегестрирован.", vbInformation, "ИНЖКАД")
                 GoTo 19200
             End If
 ' An elevation of 0.001 or less counts as no mark found. In that case the checkbox is hidden and

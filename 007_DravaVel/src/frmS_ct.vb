@@ -194,7 +194,6 @@ Public Class frmS_ct
 
         ' The angle grows by about 6° per row, so neighbouring sections hatch differently. Row 0
         ' gives 0.105 rad and row 4 gives 0.523 rad.
-        Dim o As Double = (N_STV + 1) * 3.14 / 30
         Dim s As Double = 1
         oHatch.PatternAngle = (N_STV + 1) * 3.14 / 30
         oHatch.PatternScale = s

@@ -33,7 +33,7 @@ Partial Module Common5
     Sub GranYzl(ByVal nac1, ByRef Dob_y) 'нижний пикет
         Dim T3(2) As Double
         Dob_y = 0
-        TempWork3(0) = T2(0) + 1 : TempWork3(1) = T2(1) + 1
+        tw3(0) = T2(0) + 1 : tw3(1) = T2(1) + 1
         'ГАЗ
         If Mid(Names, 1, 1) = "B" Then
             ' Gas object names starting with "B" give 1 for No 11 to 20. Both K1 and K2 names
@@ -127,12 +127,12 @@ Partial Module Common5
                 ' and Y, the end X and Y, kod and nom1.
                 klo = FreeFile() : FileOpen(klo, DirR & "Kloto.mpl", OpenMode.Output)
 
-                TempWork1(0) = KoordXc(1) : TempWork1(1) = KoordYc(1)
+                tw1(0) = KoordXc(1) : tw1(1) = KoordYc(1)
                 kod = 0
                 For nt = 2 To Nz
-                    TempWork2(0) = KoordX(nt) : TempWork2(1) = KoordY(nt)
+                    tw2(0) = KoordX(nt) : tw2(1) = KoordY(nt)
                     kod = 0
-                    ' Points with an angle below 0.01 are skipped and TempWork1 is not
+                    ' Points with an angle below 0.01 are skipped and tw1 is not
                     ' advanced. A straight run is therefore written as one segment from the
                     ' last kept point.
                     If Math.Abs(CalcAngle(nt)) < 0.01 Then Continue For
@@ -144,15 +144,15 @@ Partial Module Common5
                     nom1 = 1
                     ' nom1 = 0 marks a segment shorter than 0.001.
                     If SegmentLength(nt - 1) < 0.001 Then nom1 = 0
-                    PrintLine(klo, TempWork1(0), TempWork1(1), TempWork2(0), TempWork2(1), kod, nom1)
-                    TempWork1(0) = TempWork2(0) : TempWork1(1) = TempWork2(1)
+                    PrintLine(klo, tw1(0), tw1(1), tw2(0), tw2(1), kod, nom1)
+                    tw1(0) = tw2(0) : tw1(1) = tw2(1)
                     kod = 0
                 Next nt
                 ' After the loop nt is one past Nz. This line writes from the last kept point
                 ' to the last loaded point.
                 nom1 = 1
                 If SegmentLength(nt - 1) < 0.001 Then nom1 = 0
-                PrintLine(klo, TempWork1(0), TempWork1(1), TempWork2(0), TempWork2(1), kod, nom1)
+                PrintLine(klo, tw1(0), tw1(1), tw2(0), tw2(1), kod, nom1)
                 FileClose(klo)
                 FileClose(nom)
                 nom = FreeFile()

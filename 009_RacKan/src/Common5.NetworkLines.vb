@@ -21,19 +21,19 @@ Partial Module Common5
                 Else
                     ReDim LinePoints(5)
 
-                    Massivy.TempWork1(0) = Massivy.KoordXc(i)
-                    Massivy.TempWork1(1) = Massivy.KoordYc(i)
+                    Massivy.tw1(0) = Massivy.KoordXc(i)
+                    Massivy.tw1(1) = Massivy.KoordYc(i)
 
-                    Massivy.TempWork1(2) = Massivy.HHT(i - 1)
+                    Massivy.tw1(2) = Massivy.HHT(i - 1)
 
-                    Massivy.TempWork2(0) = Massivy.KoordX(i)
-                    Massivy.TempWork2(1) = Massivy.KoordY(i)
+                    Massivy.tw2(0) = Massivy.KoordX(i)
+                    Massivy.tw2(1) = Massivy.KoordY(i)
 
-                    Massivy.TempWork2(2) = Massivy.HHT(i)
+                    Massivy.tw2(2) = Massivy.HHT(i)
 
                     ' This line only supplies angle and length and is deleted right after. Both
                     ' points carry HHT as Z, so Length includes the height difference.
-                    lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork2, Massivy.TempWork1)
+                    lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw1)
                     Massivy.Ygol = lineObj.Angle
 
                     Len = lineObj.Length
@@ -42,21 +42,21 @@ Partial Module Common5
 
                     ' (-Sin, Cos) of the angle is the left-hand normal, so the two lines sit 0.4
                     ' to each side of the axis. For Ygol=0 they run at Y+0.4 and Y-0.4.
-                    Massivy.TempWork3(0) = Massivy.TempWork1(0) - 0.4 * Sin(Massivy.Ygol)
-                    Massivy.TempWork3(1) = Massivy.TempWork1(1) + 0.4 * Cos(Massivy.Ygol)
+                    Massivy.tw3(0) = Massivy.tw1(0) - 0.4 * Sin(Massivy.Ygol)
+                    Massivy.tw3(1) = Massivy.tw1(1) + 0.4 * Cos(Massivy.Ygol)
 
-                    Massivy.TempWork4(0) = Massivy.TempWork2(0) - 0.4 * Sin(Massivy.Ygol)
-                    Massivy.TempWork4(1) = Massivy.TempWork2(1) + 0.4 * Cos(Massivy.Ygol)
-                    lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork3, Massivy.TempWork4)
+                    Massivy.tw4(0) = Massivy.tw2(0) - 0.4 * Sin(Massivy.Ygol)
+                    Massivy.tw4(1) = Massivy.tw2(1) + 0.4 * Cos(Massivy.Ygol)
+                    lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw3, Massivy.tw4)
                     lineObj.Lineweight = ACAD_LWEIGHT.acLnWt040
                     lineObj.TrueColor = Massivy.Color
 
-                    Massivy.TempWork3(0) = Massivy.TempWork1(0) + 0.4 * Sin(Massivy.Ygol)
-                    Massivy.TempWork3(1) = Massivy.TempWork1(1) - 0.4 * Cos(Massivy.Ygol)
+                    Massivy.tw3(0) = Massivy.tw1(0) + 0.4 * Sin(Massivy.Ygol)
+                    Massivy.tw3(1) = Massivy.tw1(1) - 0.4 * Cos(Massivy.Ygol)
 
-                    Massivy.TempWork4(0) = Massivy.TempWork2(0) + 0.4 * Sin(Massivy.Ygol)
-                    Massivy.TempWork4(1) = Massivy.TempWork2(1) - 0.4 * Cos(Massivy.Ygol)
-                    lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork3, Massivy.TempWork4)
+                    Massivy.tw4(0) = Massivy.tw2(0) + 0.4 * Sin(Massivy.Ygol)
+                    Massivy.tw4(1) = Massivy.tw2(1) - 0.4 * Cos(Massivy.Ygol)
+                    lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw3, Massivy.tw4)
                     lineObj.Lineweight = ACAD_LWEIGHT.acLnWt040
                     lineObj.TrueColor = Massivy.Color
                 End If
@@ -67,37 +67,37 @@ Partial Module Common5
             Else
                 If Massivy.DLOK(Massivy.Nse(i), 9) < 0.01 Then
                 Else
-                    Massivy.TempWork1(0) = Massivy.KoordX(i)
-                    Massivy.TempWork1(1) = Massivy.KoordY(i)
-                    Massivy.TempWork1(2) = 0
-                    Massivy.TempWork2(2) = 0
+                    Massivy.tw1(0) = Massivy.KoordX(i)
+                    Massivy.tw1(1) = Massivy.KoordY(i)
+                    Massivy.tw1(2) = 0
+                    Massivy.tw2(2) = 0
                     For j = i + 1 To Massivy.Nz
-                        Massivy.TempWork2(0) = Massivy.KoordX(j)
-                        Massivy.TempWork2(1) = Massivy.KoordY(j)
+                        Massivy.tw2(0) = Massivy.KoordX(j)
+                        Massivy.tw2(1) = Massivy.KoordY(j)
                         'пользуемся тем что перепад бпг всегда в первой точке
                         If Massivy.No(j) <= 25 Then
                             ' The temporary line goes from the smaller X to the larger, so its
                             ' angle keeps the rotated text reading left to right.
-                            If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then
-                                lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork1, Massivy.TempWork2)
+                            If Massivy.tw1(0) <= Massivy.tw2(0) Then
+                                lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw1, Massivy.tw2)
                                 Len = lineObj.Length
                                 Massivy.Ygol = lineObj.Angle
                                 lineObj.Delete()
 
                                 ' The anchor is the left end of the run, moved 4.75 to its left
                                 ' side.
-                                Massivy.TempWork3(0) = Massivy.TempWork1(0) - 4.75 * Sin(Massivy.Ygol)
-                                Massivy.TempWork3(1) = Massivy.TempWork1(1) + 4.75 * Cos(Massivy.Ygol)
+                                Massivy.tw3(0) = Massivy.tw1(0) - 4.75 * Sin(Massivy.Ygol)
+                                Massivy.tw3(1) = Massivy.tw1(1) + 4.75 * Cos(Massivy.Ygol)
                             End If
 
-                            If Massivy.TempWork1(0) > Massivy.TempWork2(0) Then
-                                lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork2, Massivy.TempWork1)
+                            If Massivy.tw1(0) > Massivy.tw2(0) Then
+                                lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw1)
                                 Len = lineObj.Length
                                 Massivy.Ygol = lineObj.Angle
                                 lineObj.Delete()
 
-                                Massivy.TempWork3(0) = Massivy.TempWork2(0) - 4.75 * Sin(Massivy.Ygol)
-                                Massivy.TempWork3(1) = Massivy.TempWork2(1) + 4.75 * Cos(Massivy.Ygol)
+                                Massivy.tw3(0) = Massivy.tw2(0) - 4.75 * Sin(Massivy.Ygol)
+                                Massivy.tw3(1) = Massivy.tw2(1) + 4.75 * Cos(Massivy.Ygol)
                             End If
                             ' %%c is the AutoCAD code for the diameter sign. The DLOK column 9
                             ' value is multiplied by 1000, so 0.53 prints as 530.
@@ -106,8 +106,8 @@ Partial Module Common5
                                 " %%c=" & Format(Massivy.DLOK(Massivy.Nse(i), 9) * 1000, "n0")
                             ' Box width equals the run length, and the middle-centre attachment
                             ' keeps the label centred on its anchor.
-                            Text = ThisDrawing.ModelSpace.AddMText(Massivy.TempWork3, Len, Massivy.Stroka)
-                            Text.Rotate(Massivy.TempWork3, Massivy.Ygol)
+                            Text = ThisDrawing.ModelSpace.AddMText(Massivy.tw3, Len, Massivy.Stroka)
+                            Text.Rotate(Massivy.tw3, Massivy.Ygol)
 
                             Text.Height = 1
                             Text.Lineweight = ACAD_LWEIGHT.acLnWt040
@@ -136,16 +136,16 @@ Partial Module Common5
         Dim Text As AcadMText
         For i = 1 To Massivy.Nz
 
-            Massivy.TempWork1(0) = Massivy.KoordX(i)
-            Massivy.TempWork1(1) = Massivy.KoordY(i)
+            Massivy.tw1(0) = Massivy.KoordX(i)
+            Massivy.tw1(1) = Massivy.KoordY(i)
             ' The last point has no following segment, so its block keeps the angle of the
             ' previous segment.
             If i <> Massivy.Nz Then
-                Massivy.TempWork1(2) = Massivy.OKT(i)
-                Massivy.TempWork2(0) = Massivy.KoordX(i + 1)
-                Massivy.TempWork2(1) = Massivy.KoordY(i + 1)
-                Massivy.TempWork2(2) = Massivy.OKT(i + 1)
-                Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork1, Massivy.TempWork2)
+                Massivy.tw1(2) = Massivy.OKT(i)
+                Massivy.tw2(0) = Massivy.KoordX(i + 1)
+                Massivy.tw2(1) = Massivy.KoordY(i + 1)
+                Massivy.tw2(2) = Massivy.OKT(i + 1)
+                Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw1, Massivy.tw2)
                 Massivy.Ygol = Massivy.lineObj.Angle
                 Massivy.lineObj.Delete()
             End If
@@ -159,7 +159,7 @@ Partial Module Common5
 
                 ' The block is scaled 0.5 in X and Y, rotated to the segment angle, with one row
                 ' and one column.
-                Massivy.NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(Massivy.TempWork1, Massivy.EckPlan(Massivy.No(i)), 0.5, 0.5, 1, Massivy.Ygol, 1, 1, 1, 1)
+                Massivy.NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(Massivy.tw1, Massivy.EckPlan(Massivy.No(i)), 0.5, 0.5, 1, Massivy.Ygol, 1, 1, 1, 1)
                 GoTo 501
 
             End If
@@ -167,33 +167,33 @@ Partial Module Common5
             On Error GoTo 0
         Next i
         For i = 1 To Massivy.Nz - 1
-            Massivy.TempWork1(0) = Massivy.KoordX(i)
-            Massivy.TempWork1(1) = Massivy.KoordY(i)
-            Massivy.TempWork1(2) = 0
-            Massivy.TempWork2(2) = 0
+            Massivy.tw1(0) = Massivy.KoordX(i)
+            Massivy.tw1(1) = Massivy.KoordY(i)
+            Massivy.tw1(2) = 0
+            Massivy.tw2(2) = 0
             For j = i + 1 To Massivy.Nz
-                Massivy.TempWork2(0) = Massivy.KoordX(j)
-                Massivy.TempWork2(1) = Massivy.KoordY(j)
+                Massivy.tw2(0) = Massivy.KoordX(j)
+                Massivy.tw2(1) = Massivy.KoordY(j)
                 'пользуемся тем что перепад бпг всегда в первой точке
                 If Massivy.No(j) <= 25 Then
 
-                    If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then
-                        Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork1, Massivy.TempWork2)
+                    If Massivy.tw1(0) <= Massivy.tw2(0) Then
+                        Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw1, Massivy.tw2)
 
                         Massivy.Ygol = Massivy.lineObj.Angle
                     End If
                     ' The label anchor is the chord midpoint moved 1.75 to the left of the
                     ' left-to-right direction.
-                    If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then Massivy.TempWork3(0) = (Massivy.TempWork1(0) + Massivy.TempWork2(0)) * 0.5 - 1.75 * Sin(Massivy.Ygol)
-                    If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then Massivy.TempWork3(1) = (Massivy.TempWork1(1) + Massivy.TempWork2(1)) * 0.5 + 1.75 * Cos(Massivy.Ygol)
+                    If Massivy.tw1(0) <= Massivy.tw2(0) Then Massivy.tw3(0) = (Massivy.tw1(0) + Massivy.tw2(0)) * 0.5 - 1.75 * Sin(Massivy.Ygol)
+                    If Massivy.tw1(0) <= Massivy.tw2(0) Then Massivy.tw3(1) = (Massivy.tw1(1) + Massivy.tw2(1)) * 0.5 + 1.75 * Cos(Massivy.Ygol)
 
-                    If Massivy.TempWork1(0) > Massivy.TempWork2(0) Then
-                        Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork2, Massivy.TempWork1)
+                    If Massivy.tw1(0) > Massivy.tw2(0) Then
+                        Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw1)
 
                         Massivy.Ygol = Massivy.lineObj.Angle
                     End If
-                    If Massivy.TempWork1(0) > Massivy.TempWork2(0) Then Massivy.TempWork3(0) = (Massivy.TempWork1(0) + Massivy.TempWork2(0)) * 0.5 - 1.75 * Sin(Massivy.Ygol)
-                    If Massivy.TempWork1(0) > Massivy.TempWork2(0) Then Massivy.TempWork3(1) = (Massivy.TempWork1(1) + Massivy.TempWork2(1)) * 0.5 + 1.75 * Cos(Massivy.Ygol)
+                    If Massivy.tw1(0) > Massivy.tw2(0) Then Massivy.tw3(0) = (Massivy.tw1(0) + Massivy.tw2(0)) * 0.5 - 1.75 * Sin(Massivy.Ygol)
+                    If Massivy.tw1(0) > Massivy.tw2(0) Then Massivy.tw3(1) = (Massivy.tw1(1) + Massivy.tw2(1)) * 0.5 + 1.75 * Cos(Massivy.Ygol)
 
 
                     Dim Dlina As Double
@@ -204,8 +204,8 @@ Partial Module Common5
                                     " %%c=" & Format(Massivy.DLOK(Massivy.Nse(i), 1) * 1000, "n0")
 
 
-                    Text = ThisDrawing.ModelSpace.AddMText(Massivy.TempWork3, 1.5, Massivy.Stroka)
-                    Text.Rotate(Massivy.TempWork3, Massivy.Ygol)
+                    Text = ThisDrawing.ModelSpace.AddMText(Massivy.tw3, 1.5, Massivy.Stroka)
+                    Text.Rotate(Massivy.tw3, Massivy.Ygol)
 
                     Text.Height = 1
                     Text.Lineweight = ACAD_LWEIGHT.acLnWt040
@@ -230,14 +230,14 @@ Partial Module Common5
 
         Dim i, j As Integer
         For i = 1 To Massivy.Nz - 1
-            Massivy.TempWork1(0) = Massivy.KoordX(i)
-            Massivy.TempWork1(1) = Massivy.KoordY(i)
+            Massivy.tw1(0) = Massivy.KoordX(i)
+            Massivy.tw1(1) = Massivy.KoordY(i)
             For j = i + 1 To Massivy.Nz
-                Massivy.TempWork2(0) = Massivy.KoordX(j)
-                Massivy.TempWork2(1) = Massivy.KoordY(j)
+                Massivy.tw2(0) = Massivy.KoordX(j)
+                Massivy.tw2(1) = Massivy.KoordY(j)
                 'пользуемся тем что перепад бпг всегда в первой точке
                 If Massivy.No(j) <= 25 Then
-                    Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork1, Massivy.TempWork2)
+                    Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw1, Massivy.tw2)
                     Massivy.Ygol = Massivy.lineObj.Angle
 
 
@@ -247,8 +247,8 @@ Partial Module Common5
                     Massivy.lineObj.Delete()
 
 
-                    Massivy.TempWork3(0) = (Massivy.TempWork1(0) + Massivy.TempWork2(0)) * 0.5
-                    Massivy.TempWork3(1) = (Massivy.TempWork1(1) + Massivy.TempWork2(1)) * 0.5
+                    Massivy.tw3(0) = (Massivy.tw1(0) + Massivy.tw2(0)) * 0.5
+                    Massivy.tw3(1) = (Massivy.tw1(1) + Massivy.tw2(1)) * 0.5
 
                     i = j - 1
                     Exit For
@@ -307,14 +307,14 @@ Partial Module Common5
 
         For i = 1 To Massivy.Nz
             If i <> Massivy.Nz Then
-                Massivy.TempWork1(0) = Massivy.KoordX(i)
-                Massivy.TempWork1(1) = Massivy.KoordY(i)
-                Massivy.TempWork1(2) = Massivy.OKT(i)
-                Massivy.TempWork2(0) = Massivy.KoordX(i + 1)
-                Massivy.TempWork2(1) = Massivy.KoordY(i + 1)
-                Massivy.TempWork2(2) = Massivy.OKT(i + 1)
+                Massivy.tw1(0) = Massivy.KoordX(i)
+                Massivy.tw1(1) = Massivy.KoordY(i)
+                Massivy.tw1(2) = Massivy.OKT(i)
+                Massivy.tw2(0) = Massivy.KoordX(i + 1)
+                Massivy.tw2(1) = Massivy.KoordY(i + 1)
+                Massivy.tw2(2) = Massivy.OKT(i + 1)
 
-                Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork1, Massivy.TempWork2)
+                Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw1, Massivy.tw2)
                 Massivy.Ygol = Massivy.lineObj.Angle
                 Massivy.lineObj.Delete()
             End If
@@ -338,12 +338,12 @@ Partial Module Common5
         Dim i, j As Integer
         For i = 1 To Massivy.Nz
             If i <> Massivy.Nz Then
-                Massivy.TempWork1(0) = Massivy.KoordX(i)
-                Massivy.TempWork1(1) = Massivy.KoordY(i)
-                Massivy.TempWork2(0) = Massivy.KoordX(i + 1)
-                Massivy.TempWork2(1) = Massivy.KoordY(i + 1)
+                Massivy.tw1(0) = Massivy.KoordX(i)
+                Massivy.tw1(1) = Massivy.KoordY(i)
+                Massivy.tw2(0) = Massivy.KoordX(i + 1)
+                Massivy.tw2(1) = Massivy.KoordY(i + 1)
 
-                Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork1, Massivy.TempWork2)
+                Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw1, Massivy.tw2)
                 Massivy.Ygol = Massivy.lineObj.Angle
                 Massivy.lineObj.Delete()
             End If
@@ -359,17 +359,17 @@ Partial Module Common5
 
 
         For i = 1 To Massivy.Nz - 1
-            Massivy.TempWork1(0) = Massivy.KoordX(i)
-            Massivy.TempWork1(1) = Massivy.KoordY(i)
+            Massivy.tw1(0) = Massivy.KoordX(i)
+            Massivy.tw1(1) = Massivy.KoordY(i)
 
             For j = i + 1 To Massivy.Nz
-                Massivy.TempWork2(0) = Massivy.KoordX(j)
-                Massivy.TempWork2(1) = Massivy.KoordY(j)
+                Massivy.tw2(0) = Massivy.KoordX(j)
+                Massivy.tw2(1) = Massivy.KoordY(j)
                 'пользуемся тем что перепад бпг всегда в первой точке
                 If Massivy.No(j) <= 25 Then
 
-                    If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then
-                        Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork1, Massivy.TempWork2)
+                    If Massivy.tw1(0) <= Massivy.tw2(0) Then
+                        Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw1, Massivy.tw2)
 
                         Massivy.Ygol = Massivy.lineObj.Angle
                         Dlina = Massivy.lineObj.length
@@ -378,18 +378,18 @@ Partial Module Common5
                     End If
 
                     ' Same midpoint rule as the casing labels, with a 14.25 offset.
-                    If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then Massivy.TempWork3(0) = (Massivy.TempWork1(0) + Massivy.TempWork2(0)) * 0.5 - 14.25 * Sin(Massivy.Ygol)
-                    If Massivy.TempWork1(0) <= Massivy.TempWork2(0) Then Massivy.TempWork3(1) = (Massivy.TempWork1(1) + Massivy.TempWork2(1)) * 0.5 + 14.25 * Cos(Massivy.Ygol)
-                    If Massivy.TempWork1(0) > Massivy.TempWork2(0) Then
-                        Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.TempWork2, Massivy.TempWork1)
+                    If Massivy.tw1(0) <= Massivy.tw2(0) Then Massivy.tw3(0) = (Massivy.tw1(0) + Massivy.tw2(0)) * 0.5 - 14.25 * Sin(Massivy.Ygol)
+                    If Massivy.tw1(0) <= Massivy.tw2(0) Then Massivy.tw3(1) = (Massivy.tw1(1) + Massivy.tw2(1)) * 0.5 + 14.25 * Cos(Massivy.Ygol)
+                    If Massivy.tw1(0) > Massivy.tw2(0) Then
+                        Massivy.lineObj = ThisDrawing.ModelSpace.AddLine(Massivy.tw2, Massivy.tw1)
                         If Mid(Names, 1, 1) = "T" Then Massivy.lineObj.TrueColor = Massivy.Color
                         Massivy.Ygol = Massivy.lineObj.Angle
                         Dlina = Massivy.lineObj.length
 
                     End If
 
-                    If Massivy.TempWork1(0) > Massivy.TempWork2(0) Then Massivy.TempWork3(0) = (Massivy.TempWork1(0) + Massivy.TempWork2(0)) * 0.5 - 14.25 * Sin(Massivy.Ygol)
-                    If Massivy.TempWork1(0) > Massivy.TempWork2(0) Then Massivy.TempWork3(1) = (Massivy.TempWork1(1) + Massivy.TempWork2(1)) * 0.5 + 14.25 * Cos(Massivy.Ygol)
+                    If Massivy.tw1(0) > Massivy.tw2(0) Then Massivy.tw3(0) = (Massivy.tw1(0) + Massivy.tw2(0)) * 0.5 - 14.25 * Sin(Massivy.Ygol)
+                    If Massivy.tw1(0) > Massivy.tw2(0) Then Massivy.tw3(1) = (Massivy.tw1(1) + Massivy.tw2(1)) * 0.5 + 14.25 * Cos(Massivy.Ygol)
 
                     Massivy.lineObj.Delete()
 
@@ -399,8 +399,8 @@ Partial Module Common5
                     ' as "1,500" or "1 500".
                     Massivy.Stroka = Massivy.Stroka & Format(Massivy.DLOK(Massivy.Nse(i), 2) * 1000, "n0") & "xH" & Format(Massivy.DLOK(Massivy.Nse(i), 1) * 1000, "n0")
                     Massivy.Stroka = Massivy.Stroka & "  L=" & Format(Dlina, "n1")
-                    Text = ThisDrawing.ModelSpace.AddMText(Massivy.TempWork3, 2.25, Massivy.Stroka)
-                    Text.Rotate(Massivy.TempWork3, Massivy.Ygol)
+                    Text = ThisDrawing.ModelSpace.AddMText(Massivy.tw3, 2.25, Massivy.Stroka)
+                    Text.Rotate(Massivy.tw3, Massivy.Ygol)
                     Text.Height = 1.2
                     Text.TrueColor = Massivy.Color
                     Text.Lineweight = ACAD_LWEIGHT.acLnWt000

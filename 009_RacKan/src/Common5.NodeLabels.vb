@@ -93,8 +93,8 @@ m1:
         k8 = 1
         ' The label goes 1 unit right of and above T2. T2 is only moved to this node's coordinates
         ' at m3, so the labels and circles use T2 as it stands on entry.
-        TempWork3(0) = T2(0) + 1
-        TempWork3(1) = T2(1) + 1
+        tw3(0) = T2(0) + 1
+        tw3(1) = T2(1) + 1
         If Mid(Names, 1, 1) <> "B" Then GoTo m8
         ' For B networks a node of type 10 gets an УГ label with no circle. With a zero number it
         ' falls through to m1, which does not match type 10.
@@ -105,8 +105,8 @@ m1:
             ' characters, so the background block is 0.625 * Koef_mas wide.
             dlsi = Len(Stroka1) / 8
             ' When Ris_Te = 1, a "text" block is inserted under the label first, rotated by Ygol.
-            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
-            TextObj = ThisDrawing.ModelSpace.AddText(Stroka1, TempWork3, k8 * Koef_mas)
+            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
+            TextObj = ThisDrawing.ModelSpace.AddText(Stroka1, tw3, k8 * Koef_mas)
             TextObj.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt030
             GoTo m8
         End If
@@ -116,10 +116,10 @@ m1:
             Stroka1 = Str$(NOMKOL(nac1))
             dlsi = Len(Stroka1) / 8
 
-            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
+            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
 
 
-            TextObj = ThisDrawing.ModelSpace.AddText(Stroka1, TempWork3, k8 * Koef_mas)
+            TextObj = ThisDrawing.ModelSpace.AddText(Stroka1, tw3, k8 * Koef_mas)
             TextObj.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt030
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, Koef_mas)
             Ccir.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt060
@@ -127,11 +127,11 @@ m1:
             If NOMPG(nac1) < 1 Then GoTo m8
             ' The hydrant label sits 1.5 units below the node number. It is added only when NOMPG
             ' is at least 1.
-            TempWork3(1) = TempWork3(1) - 1.5
+            tw3(1) = tw3(1) - 1.5
             Stroka1 = "ПГ-" & Str$(NOMPG(nac1))
             dlsi = Len(Stroka1) / 8
-            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
-            TextObj = ThisDrawing.ModelSpace.AddText(Stroka1, TempWork3, k8 * Koef_mas)
+            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
+            TextObj = ThisDrawing.ModelSpace.AddText(Stroka1, tw3, k8 * Koef_mas)
             TextObj.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt060
         End If
 m8:
@@ -142,9 +142,9 @@ m8:
             Stroka1 = Str$(NOMKOL(nac1))
             dlsi = Len(Stroka1) / 8
 
-            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
+            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
 
-            TextObj = ThisDrawing.ModelSpace.AddText(Stroka1, TempWork3, k8 * Koef_mas)
+            TextObj = ThisDrawing.ModelSpace.AddText(Stroka1, tw3, k8 * Koef_mas)
             TextObj.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt060
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, Koef_mas)
             Ccir.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt060
@@ -156,9 +156,9 @@ m2:
             Stroka1 = "ДK-" & Str$(NOMKOL(nac1))
             dlsi = Len(Stroka1) / 8
 
-            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
+            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
 
-            TextObj = ThisDrawing.ModelSpace.AddText(Stroka1, TempWork3, k8 * Koef_mas)
+            TextObj = ThisDrawing.ModelSpace.AddText(Stroka1, tw3, k8 * Koef_mas)
             TextObj.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt060
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, Koef_mas)
             Ccir.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt060
@@ -180,14 +180,14 @@ m3:
     ''' </summary>
     Public Sub YzlPlan_Abt_1(ByVal nac1 As Object)
         Dim tw(2) As Double
-        TempWork3(0) = T2(0) + 1
-        TempWork3(1) = T2(1) + 1
+        tw3(0) = T2(0) + 1
+        tw3(1) = T2(1) + 1
         If Mid(Names, 1, 1) <> "B" Then GoTo m8
         If No(nac1) = 10 Then
             If NOMKOL(nac1) = 0 Then GoTo m1
 
-            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
-            qText = ThisDrawing.ModelSpace.AddText("УГ-" & Str$(NOMKOL(nac1)), TempWork3, Koef_mas)
+            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
+            qText = ThisDrawing.ModelSpace.AddText("УГ-" & Str$(NOMKOL(nac1)), tw3, Koef_mas)
             qText.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt030
             GoTo m8
         End If
@@ -196,20 +196,20 @@ m1:
             If NOMKOL(nac1) = 0 Then GoTo m8
 
 
-            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
+            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
 
-            qText = ThisDrawing.ModelSpace.AddText("B-" & Str$(NOMKOL(nac1)), TempWork3, Koef_mas)
+            qText = ThisDrawing.ModelSpace.AddText("B-" & Str$(NOMKOL(nac1)), tw3, Koef_mas)
             qText.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt030
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, Koef_mas)
             Ccir.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt060
 
 
             If NOMPG(nac1) < 1 Then GoTo m8
-            TempWork3(1) = TempWork3(1) - 1.5
+            tw3(1) = tw3(1) - 1.5
 
-            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
+            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
 
-            qText = ThisDrawing.ModelSpace.AddText("ПГ-" & Str$(NOMPG(nac1)), TempWork3, Koef_mas)
+            qText = ThisDrawing.ModelSpace.AddText("ПГ-" & Str$(NOMPG(nac1)), tw3, Koef_mas)
             qText.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt060
         End If
 m8:
@@ -217,9 +217,9 @@ m8:
         If No(nac1) >= 1 And No(nac1) <= 20 Then
             If NOMKOL(nac1) = 0 Then GoTo m2
 
-            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
+            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
 
-            qText = ThisDrawing.ModelSpace.AddText("K-" & Str$(NOMKOL(nac1)), TempWork3, Koef_mas)
+            qText = ThisDrawing.ModelSpace.AddText("K-" & Str$(NOMKOL(nac1)), tw3, Koef_mas)
 
             qText.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt060
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, Koef_mas)
@@ -231,9 +231,9 @@ m2:
             If NOMKOL(nac1) = 0 Then GoTo m3
 
 
-            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
+            If Ris_Te = 1 Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
 
-            qText = ThisDrawing.ModelSpace.AddText("ДK-" & Str$(NOMKOL(nac1)), TempWork3, Koef_mas)
+            qText = ThisDrawing.ModelSpace.AddText("ДK-" & Str$(NOMKOL(nac1)), tw3, Koef_mas)
             qText.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt060
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, Koef_mas)
             Ccir.Lineweight = ACAD.ACAD_LWEIGHT.acLnWt060

@@ -202,12 +202,12 @@ Final:
             Input(nom, x)
             Input(nom, y)
             Input(nom, s)
-            TempWork1(0) = x
-            TempWork1(1) = y
+            tw1(0) = x
+            tw1(1) = y
             v = 0
             b = 999999
             For k = 1 To Nz
-                A = Math.Sqrt(Math.Pow((KoordX(k) - TempWork1(0)), 2) + Math.Pow((KoordY(k) - TempWork1(1)), 2))
+                A = Math.Sqrt(Math.Pow((KoordX(k) - tw1(0)), 2) + Math.Pow((KoordY(k) - tw1(1)), 2))
                 If A < b Then
                     b = A
                     v = k
@@ -242,32 +242,32 @@ Final:
             End If
 898:
             'стрелки нет, выносной пикет есть
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, "1piket", Koef_mas * 0.125, Koef_mas * 0.125, 0.5, Ygol, 1, 1, 1, 1)
-            T1(0) = TempWork1(0)
-            T1(1) = TempWork1(1)
+            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "1piket", Koef_mas * 0.125, Koef_mas * 0.125, 0.5, Ygol, 1, 1, 1, 1)
+            T1(0) = tw1(0)
+            T1(1) = tw1(1)
             A = 5
-            ' TempWork4 keeps the previous leader start; -999 means there is none. A mark within
+            ' tw4 keeps the previous leader start; -999 means there is none. A mark within
             ' 10 units of the previous one gets a 7-unit leader instead of 5, so the labels do not
             ' overlap.
-            If TempWork4(0) <> -999 Then 'селектор - если -999 то не обрабатываем
-                If Math.Sqrt(((T1(0) - TempWork4(0)) ^ 2) + ((T1(1) - TempWork4(1)) ^ 2)) < 10 Then A = 7
+            If tw4(0) <> -999 Then 'селектор - если -999 то не обрабатываем
+                If Math.Sqrt(((T1(0) - tw4(0)) ^ 2) + ((T1(1) - tw4(1)) ^ 2)) < 10 Then A = 7
             End If
 543:
-            TempWork4(0) = T1(0)
-            TempWork4(1) = T1(1)
+            tw4(0) = T1(0)
+            tw4(1) = T1(1)
             ' Leader end is the point shifted by A along (sin, cos) of the line angle; a 5-unit
             ' shelf then runs left, and the text starts at its left end.
-            TempWork1(0) = x + A * Math.Sin(Ygol)
-            TempWork1(1) = y + A * Math.Cos(Ygol)
-            T2(0) = TempWork1(0)
-            T2(1) = TempWork1(1)
+            tw1(0) = x + A * Math.Sin(Ygol)
+            tw1(1) = y + A * Math.Cos(Ygol)
+            T2(0) = tw1(0)
+            T2(1) = tw1(1)
             l1 = ThisDrawing.ModelSpace.AddLine(T1, T2)
             T1(0) = T2(0) - 5
             T1(1) = T2(1)
             l1 = ThisDrawing.ModelSpace.AddLine(T1, T2)
 897:
-            TempWork1(0) = TempWork1(0) - 5
-            qText = ThisDrawing.ModelSpace.AddText(s, TempWork1, Koef_mas * 0.75)
+            tw1(0) = tw1(0) - 5
+            qText = ThisDrawing.ModelSpace.AddText(s, tw1, Koef_mas * 0.75)
         End While
 
         FileClose(nom)

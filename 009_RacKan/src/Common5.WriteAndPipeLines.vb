@@ -266,8 +266,8 @@ n3:
                     End If
                 End If
             End If
-            TempWork1(0) = KoordX(n) : TempWork1(1) = KoordY(n)
-            dop2 = ThisDrawing.ModelSpace.AddCircle(TempWork1, varea)
+            tw1(0) = KoordX(n) : tw1(1) = KoordY(n)
+            dop2 = ThisDrawing.ModelSpace.AddCircle(tw1, varea)
             dop2.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt040
             dop2.TrueColor = Color
             'Заштриховка
@@ -279,7 +279,7 @@ n3:
             ReDim ob(0)
             ' The hatch boundary is a second circle at 98% of the radius, so radius 1 gives 0.98,
             ' and the fill stays inside the outline.
-            biu2 = ThisDrawing.ModelSpace.AddCircle(TempWork1, varea * 0.98)
+            biu2 = ThisDrawing.ModelSpace.AddCircle(tw1, varea * 0.98)
             ob(0) = CType(biu2, Autodesk.AutoCAD.Interop.Common.AcadEntity)
             biu.AppendOuterLoop(ob)
             Color_GEN.SetRGB(255, 255, 255)
@@ -289,7 +289,7 @@ np:
 
         'Номерки колодцев
         For n = 1 To Nz
-            TempWork2(0) = KoordX(n) + 1.5 : TempWork2(1) = KoordY(n) + 1.5
+            tw2(0) = KoordX(n) + 1.5 : tw2(1) = KoordY(n) + 1.5
             ' Empty or "0" well numbers get no label.
             If NOMKOL(n) = "" Then GoTo nmk1
             If NOMKOL(n) = "0" Then GoTo nmk1
@@ -305,7 +305,7 @@ np:
                 If (Massivy.No(n) = 12) Then Stroka = NOMKOL(n)
             End If
 
-            TextObj = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 1.25)
+            TextObj = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 1.25)
             TextObj.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt040
             TextObj.TrueColor = Color
 nmk1:

@@ -192,12 +192,12 @@ ppp:
 
 
         If nac1 < Nz Then
-            TempWork3(0) = KoordX(nac1 + 1)
-            TempWork3(1) = KoordY(nac1 + 1)
+            tw3(0) = KoordX(nac1 + 1)
+            tw3(1) = KoordY(nac1 + 1)
 
-            TempWork4(0) = KoordXc(nac1 + 1)
-            TempWork4(1) = KoordYc(nac1 + 1)
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
+            tw4(0) = KoordXc(nac1 + 1)
+            tw4(1) = KoordYc(nac1 + 1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt080
             lineLi.TrueColor = Color_GEN
         End If
@@ -213,8 +213,8 @@ ppp:
         lineLi.TrueColor = Color_GEN
         Prompt = vbCrLf + "  "
 
-        TempWork3(0) = T2(0) + 1
-        TempWork3(1) = T2(1) + 1
+        tw3(0) = T2(0) + 1
+        tw3(1) = T2(1) + 1
 
         ' The label style depends on the network prefix in Names: "B", "K1", "K2" or "G". Labels
         ' sit at T2 offset by (1, 1).
@@ -227,10 +227,10 @@ ppp:
             ' characters), so dlsi = 0.625.
             dlsi = Len(b4) / 8
             If Ris_Te = 1 Then
-                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
+                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", dlsi * Koef_mas, 0.6 * Koef_mas, 1, Ygol, 1, 1, 1, 1)
             End If
 
-            qText = ThisDrawing.ModelSpace.AddText(b4, TempWork3, 1)
+            qText = ThisDrawing.ModelSpace.AddText(b4, tw3, 1)
             GoTo L20:
         End If
 ' A zero NOMKOL for type 10 jumps here, but 10 is outside 11..20, so the flow falls through to
@@ -238,39 +238,39 @@ ppp:
 L2:     If No(nac1) >= 11 And No(nac1) <= 20 Then
             If NOMKOL(nac1) = 0 Then GoTo L20:
             If Ris_Te = 1 Then
-                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
+                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
             End If
             ' The implicit conversion adds no leading space, unlike Str.
             b4 = NOMKOL(nac1)
             If NOMPG(nac1) > 0 Then
                 b4 = b4 + " ПГ-" + Str(NOMPG(nac1))
             End If
-            qText = ThisDrawing.ModelSpace.AddText("B-" & b4, TempWork3, 1)
+            qText = ThisDrawing.ModelSpace.AddText("B-" & b4, tw3, 1)
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 1)
         End If
 L20:    If Mid(Names, 1, 2) <> "K1" Then GoTo L21
         If No(nac1) >= 1 And No(nac1) <= 20 Then
             If NOMKOL(nac1) = 0 Then GoTo L21:
             If Ris_Te = 1 Then
-                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
+                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
             End If
-            qText = ThisDrawing.ModelSpace.AddText("K-" & Str(NOMKOL(nac1)), TempWork3, 1)
+            qText = ThisDrawing.ModelSpace.AddText("K-" & Str(NOMKOL(nac1)), tw3, 1)
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 1)
         End If
 L21:    If Mid(Names, 1, 2) <> "K2" Then GoTo L22
         If No(nac1) >= 1 And No(nac1) <= 20 Then
             If NOMKOL(nac1) = 0 Then GoTo L22:
             If Ris_Te = 1 Then
-                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
+                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, "text", 0.6 * Koef_mas, 0.6 * Koef_mas, 1, 0, 1, 1, 1, 1)
             End If
-            qText = ThisDrawing.ModelSpace.AddText("ДK-" & Str(NOMKOL(nac1)), TempWork3, 1)
+            qText = ThisDrawing.ModelSpace.AddText("ДK-" & Str(NOMKOL(nac1)), tw3, 1)
             Ccir = ThisDrawing.ModelSpace.AddCircle(T2, 1)
 
         End If
 L22:    If Mid(Names, 1, 1) <> "G" Then GoTo L3
         If NOMKOL(nac1) = 0 Then GoTo L3:
         b4 = "УП-" + Str(NOMKOL(nac1))
-        qText = ThisDrawing.ModelSpace.AddText(b4, TempWork3, 1)
+        qText = ThisDrawing.ModelSpace.AddText(b4, tw3, 1)
 L3:
     End Sub
     Sub KeyAs(ByRef KeyAscii As Integer)

@@ -93,16 +93,16 @@ Module Panel
                 KoordZ1 = Massivy.El.Coordinates
                 N_vert_iskh = UBound(KoordZ1)
 
-                Massivy.TempWork1(0) = Massivy.T1(0)
-                Massivy.TempWork1(1) = Massivy.T1(1)
+                Massivy.tw1(0) = Massivy.T1(0)
+                Massivy.tw1(1) = Massivy.T1(1)
                 DL1_min = 9999999.0
                 ' Finds the vertex nearest to the picked point in XY only, stepping 3 values per
                 ' vertex. Because the test is "<", a tie goes to the later vertex.
                 For I_v = 0 To N_vert_iskh Step 3
-                    If DL1_min < Sqrt((KoordZ1(I_v) - Massivy.TempWork1(0)) ^ 2 + (KoordZ1(I_v + 1) - Massivy.TempWork1(1)) ^ 2) Then
+                    If DL1_min < Sqrt((KoordZ1(I_v) - Massivy.tw1(0)) ^ 2 + (KoordZ1(I_v + 1) - Massivy.tw1(1)) ^ 2) Then
                     Else
                         Nom_vert_izm = I_v
-                        DL1_min = Sqrt((KoordZ1(I_v) - Massivy.TempWork1(0)) ^ 2 + (KoordZ1(I_v + 1) - Massivy.TempWork1(1)) ^ 2)
+                        DL1_min = Sqrt((KoordZ1(I_v) - Massivy.tw1(0)) ^ 2 + (KoordZ1(I_v + 1) - Massivy.tw1(1)) ^ 2)
                     End If
                 Next
                 ' The new upper bound is 3 lower, so the array holds exactly one vertex fewer. For
@@ -153,14 +153,14 @@ Module Panel
             Massivy.El.TrueColor = Massivy.Color
             Massivy.El.Update()
             N_vert_iskh = UBound(KoordZ1)
-            Massivy.TempWork1(0) = Massivy.T1(0)
-            Massivy.TempWork1(1) = Massivy.T1(1)
+            Massivy.tw1(0) = Massivy.T1(0)
+            Massivy.tw1(1) = Massivy.T1(1)
             DL1_min = 9999999.0
             For I_v = 0 To N_vert_iskh Step 3
-                If DL1_min < Sqrt((KoordZ1(I_v) - Massivy.TempWork1(0)) ^ 2 + (KoordZ1(I_v + 1) - Massivy.TempWork1(1)) ^ 2) Then
+                If DL1_min < Sqrt((KoordZ1(I_v) - Massivy.tw1(0)) ^ 2 + (KoordZ1(I_v + 1) - Massivy.tw1(1)) ^ 2) Then
                 Else
                     Nom_vert_izm = I_v
-                    DL1_min = Sqrt((KoordZ1(I_v) - Massivy.TempWork1(0)) ^ 2 + (KoordZ1(I_v + 1) - Massivy.TempWork1(1)) ^ 2)
+                    DL1_min = Sqrt((KoordZ1(I_v) - Massivy.tw1(0)) ^ 2 + (KoordZ1(I_v + 1) - Massivy.tw1(1)) ^ 2)
                 End If
             Next
             ' Px = -1 inserts the picked point before the nearest vertex, and Px = 1 inserts it
@@ -169,8 +169,8 @@ Module Panel
             If Nom_vert_izm <= 0 Then
                 Px = 1
             Else
-                L1 = Sqrt((KoordZ1(Nom_vert_izm - 3) - Massivy.TempWork1(0)) ^ 2 + (KoordZ1(Nom_vert_izm - 2) - Massivy.TempWork1(1)) ^ 2)
-                L2 = Sqrt((KoordZ1(Nom_vert_izm) - Massivy.TempWork1(0)) ^ 2 + (KoordZ1(Nom_vert_izm + 1) - Massivy.TempWork1(1)) ^ 2)
+                L1 = Sqrt((KoordZ1(Nom_vert_izm - 3) - Massivy.tw1(0)) ^ 2 + (KoordZ1(Nom_vert_izm - 2) - Massivy.tw1(1)) ^ 2)
+                L2 = Sqrt((KoordZ1(Nom_vert_izm) - Massivy.tw1(0)) ^ 2 + (KoordZ1(Nom_vert_izm + 1) - Massivy.tw1(1)) ^ 2)
                 DL11 = Sqrt((KoordZ1(Nom_vert_izm - 3) - KoordZ1(Nom_vert_izm)) ^ 2 + (KoordZ1(Nom_vert_izm - 2) - KoordZ1(Nom_vert_izm + 1)) ^ 2)
                 ' If the pick lies on the segment from the previous vertex, L1 + L2 equals that
                 ' segment's length within 0.1. For example, with previous (0,0), nearest (10,0)
@@ -187,8 +187,8 @@ Module Panel
             For I_v = 0 To N_vert_iskh Step 3
                 If I_v = Nom_vert_izm Then
                     If Px = -1 Then
-                        Koordx1(dl2) = Massivy.TempWork1(0)
-                        Koordx1(dl2 + 1) = Massivy.TempWork1(1)
+                        Koordx1(dl2) = Massivy.tw1(0)
+                        Koordx1(dl2 + 1) = Massivy.tw1(1)
                         Koordx1(dl2 + 2) = 0
                         dl2 = dl2 + 3
 
@@ -201,8 +201,8 @@ Module Panel
                         Koordx1(dl2 + 1) = KoordZ1(I_v + 1)
                         Koordx1(dl2 + 2) = 0
                         dl2 = dl2 + 3
-                        Koordx1(dl2) = Massivy.TempWork1(0)
-                        Koordx1(dl2 + 1) = Massivy.TempWork1(1)
+                        Koordx1(dl2) = Massivy.tw1(0)
+                        Koordx1(dl2 + 1) = Massivy.tw1(1)
                         Koordx1(dl2 + 2) = 0
                         dl2 = dl2 + 3
                     End If
@@ -311,8 +311,8 @@ Module Panel
 
         Prompt = vbCrLf & "Укажите точку 1   :"
         T1 = ThisDrawing.Utility.GetPoint(Type.Missing, Prompt)
-        Massivy.TempWork1(0) = Massivy.T1(0)
-        Massivy.TempWork1(1) = Massivy.T1(1)
+        Massivy.tw1(0) = Massivy.T1(0)
+        Massivy.tw1(1) = Massivy.T1(1)
 
         '--------------------------------------------------
         Layer_pl = "V_Красная_RED-CNT-MIN"
@@ -346,10 +346,10 @@ Module Panel
         ' the later vertex.
         For i = 0 To N_max_Iskh1 Step 2
             DL1 = DL1 + 1
-            If DL1_min < Sqrt((KoordXop(i) - Massivy.TempWork1(0)) ^ 2 + (KoordXop(i + 1) - Massivy.TempWork1(1)) ^ 2) Then
+            If DL1_min < Sqrt((KoordXop(i) - Massivy.tw1(0)) ^ 2 + (KoordXop(i + 1) - Massivy.tw1(1)) ^ 2) Then
             Else
                 Nu_iskh_izm = DL1
-                DL1_min = Sqrt((KoordXop(i) - Massivy.TempWork1(0)) ^ 2 + (KoordXop(i + 1) - Massivy.TempWork1(1)) ^ 2)
+                DL1_min = Sqrt((KoordXop(i) - Massivy.tw1(0)) ^ 2 + (KoordXop(i + 1) - Massivy.tw1(1)) ^ 2)
             End If
         Next
         Ns = Nu_iskh_izm
@@ -462,16 +462,16 @@ Module Panel
             ' A circle of radius 0.6 marks each segment start. One more circle is added at the
             ' last point.
             For i = 1 To Massivy.Nz
-                Massivy.TempWork1(0) = Massivy.KoordXc(i)
-                Massivy.TempWork1(1) = Massivy.KoordYc(i)
+                Massivy.tw1(0) = Massivy.KoordXc(i)
+                Massivy.tw1(1) = Massivy.KoordYc(i)
 
-                Massivy.Cir = ThisDrawing.ModelSpace.AddCircle(Massivy.TempWork1, 0.6)
+                Massivy.Cir = ThisDrawing.ModelSpace.AddCircle(Massivy.tw1, 0.6)
                 Massivy.Cir.TrueColor = Massivy.Color
             Next
 
-            Massivy.TempWork1(0) = Massivy.KoordX(Massivy.Nz)
-            Massivy.TempWork1(1) = Massivy.KoordY(Massivy.Nz)
-            Massivy.Cir = ThisDrawing.ModelSpace.AddCircle(Massivy.TempWork1, 0.6)
+            Massivy.tw1(0) = Massivy.KoordX(Massivy.Nz)
+            Massivy.tw1(1) = Massivy.KoordY(Massivy.Nz)
+            Massivy.Cir = ThisDrawing.ModelSpace.AddCircle(Massivy.tw1, 0.6)
             Massivy.Cir.TrueColor = Massivy.Color
             запись()
             ThisDrawing.Regen(AcRegenType.acActiveViewport)

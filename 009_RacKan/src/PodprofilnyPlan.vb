@@ -42,43 +42,43 @@ Module PodprofilnyPlan
         Otm_max = Int(Otm_max + 2)
         Otm_min = Int(Otm_min)
         Ramka_H = (Otm_min + s) * 10 + 25
-        TempWork1(0) = -10 : TempWork1(1) = (Otm_min + s) * 10 - 5
+        tw1(0) = -10 : tw1(1) = (Otm_min + s) * 10 - 5
         ' Keeps the scale's vertical line from starting below y = 1.
-        If TempWork1(1) < 1 Then TempWork1(1) = 1
-        TempWork2(0) = TempWork1(0) : TempWork2(1) = (Otm_max + s) * 10 + 5
+        If tw1(1) < 1 Then tw1(1) = 1
+        tw2(0) = tw1(0) : tw2(1) = (Otm_max + s) * 10 + 5
         'ramka   
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
-        TempWork1(1) = (Otm_min + s) * 10 : TempWork2(1) = TempWork1(1)
-        TempWork3(0) = TempWork1(0) - 5 : TempWork4(0) = TempWork1(0) + 5 : TempWork2(0) = TempWork1(0) - 15
-        TempWork3(1) = TempWork1(1) : TempWork2(1) = TempWork1(1) : TempWork4(1) = TempWork1(1)
+        tw1(1) = (Otm_min + s) * 10 : tw2(1) = tw1(1)
+        tw3(0) = tw1(0) - 5 : tw4(0) = tw1(0) + 5 : tw2(0) = tw1(0) - 15
+        tw3(1) = tw1(1) : tw2(1) = tw1(1) : tw4(1) = tw1(1)
         For i = Otm_min To Otm_max
             ' A label that would fall below y = 1 is skipped.
-            If TempWork2(1) >= 1 Then
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
+            If tw2(1) >= 1 Then
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
             Stroka = i & ".00"
-            qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.8)
+            qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.8)
             End If
-            TempWork1(1) = TempWork1(1) + 10 : TempWork3(1) = TempWork1(1) : TempWork2(1) = TempWork1(1) : TempWork4(1) = TempWork1(1)
+            tw1(1) = tw1(1) + 10 : tw3(1) = tw1(1) : tw2(1) = tw1(1) : tw4(1) = tw1(1)
         Next
-        TempWork3(0) = TempWork1(0) - 1.5 : TempWork4(0) = TempWork1(0)
-        TempWork1(1) = (Otm_min + s) * 10 - 5
+        tw3(0) = tw1(0) - 1.5 : tw4(0) = tw1(0)
+        tw1(1) = (Otm_min + s) * 10 - 5
         ' Draws 1.5-unit ticks every 0.1 m, starting half a metre below Otm_min.
         For i = Otm_min * 10 - 5 To Otm_max * 10 + 5
-            TempWork3(1) = TempWork1(1) : TempWork2(1) = TempWork1(1) : TempWork4(1) = TempWork1(1)
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
+            tw3(1) = tw1(1) : tw2(1) = tw1(1) : tw4(1) = tw1(1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt020
-            TempWork1(1) = TempWork1(1) + 1
+            tw1(1) = tw1(1) + 1
         Next
-        TempWork3(0) = TempWork1(0) - 2.5
-        TempWork1(1) = (Otm_min + s) * 10 - 5
+        tw3(0) = tw1(0) - 2.5
+        tw1(1) = (Otm_min + s) * 10 - 5
         ' Draws 2.5-unit ticks every 0.5 m over the same span.
         For i = Otm_min * 10 - 5 To Otm_max * 10 + 5 Step 5
-            TempWork3(1) = TempWork1(1) : TempWork2(1) = TempWork1(1) : TempWork4(1) = TempWork1(1)
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
+            tw3(1) = tw1(1) : tw2(1) = tw1(1) : tw4(1) = tw1(1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt020
 
-            TempWork1(1) = TempWork1(1) + 5
+            tw1(1) = tw1(1) + 5
         Next
 L0:
     End Sub
@@ -103,10 +103,10 @@ L0:
             Next
             GoTo L2
 L1:
-            TempWork1(0) = PAB(j) * 10 : TempWork1(1) = 130.5 - Cm_y
+            tw1(0) = PAB(j) * 10 : tw1(1) = 130.5 - Cm_y
             ' The X scale stretches the block over the span. Marks at 12 and 20 give an insert at
             ' x 120 with X scale 80.
-            NewMBlock = CType(ThisDrawing.ModelSpace, IAcadModelSpace).AddMInsertBlock(TempWork1, "Otkoc", (PAB(ik) - PAB(j)) * 10, 1, 1, 0, 1, 1, 1, 1)
+            NewMBlock = CType(ThisDrawing.ModelSpace, IAcadModelSpace).AddMInsertBlock(tw1, "Otkoc", (PAB(ik) - PAB(j)) * 10, 1, 1, 0, 1, 1, 1, 1)
 L2:
         Next
     End Sub
@@ -122,17 +122,17 @@ L2:
                     J1 = J1 + SegmentLength(j2)
                     If Nse(j) <> Nse(j2 + 1) Then Exit For
                 Next
-201:            I4 = 1 : TempWork1(1) = Верх_Табл - Y_so : TempWork1(0) = PAB(j) * 10 + 2
+201:            I4 = 1 : tw1(1) = Верх_Табл - Y_so : tw1(0) = PAB(j) * 10 + 2
                 j3 = 0 : ig = 2 : i3 = 1
                 On Error GoTo L0
-                TempWork2(0) = TempWork1(0) - 2 : TempWork2(1) = TempWork1(1) + 5 : TempWork4(0) = TempWork2(0) : TempWork4(1) = TempWork2(1) - 15
-                lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork4)
+                tw2(0) = tw1(0) - 2 : tw2(1) = tw1(1) + 5 : tw4(0) = tw2(0) : tw4(1) = tw2(1) - 15
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw4)
                 For k4 = 3 To 5
                     ' Empty caption lines are skipped, but they still take up their 2.5-unit step.
                     If Pod_pic_tryb(Nse(j), k4) = "" Then GoTo 689
-                    NewMText = ThisDrawing.ModelSpace.AddMText(TempWork1, 70, Pod_pic_tryb(Nse(j), k4))
+                    NewMText = ThisDrawing.ModelSpace.AddMText(tw1, 70, Pod_pic_tryb(Nse(j), k4))
                     NewMText.Height = 2.5
-689:                TempWork1(1) = TempWork1(1) - 2.5 * i3
+689:                tw1(1) = tw1(1) - 2.5 * i3
                 Next
             End If
 L0:
@@ -154,27 +154,27 @@ L0:
 
     Public Sub PoldpicPokrut(ByVal Y_so As Double)
         Dim i As Object, i1 As Object
-        TempWork4(0) = 0 : TempWork3(0) = 0
-        TempWork3(1) = Y_so + 10 : TempWork4(1) = Y_so 'nacal pokrutka A1
-        TempWork1(0) = 5 : TempWork1(1) = Y_so + 3
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
+        tw4(0) = 0 : tw3(0) = 0
+        tw3(1) = Y_so + 10 : tw4(1) = Y_so 'nacal pokrutka A1
+        tw1(0) = 5 : tw1(1) = Y_so + 3
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
         ' IDOR 1 marks soil; any other value marks asphalt.
-        If IDOR(njc) <> 1 Then Text = ThisDrawing.ModelSpace.AddText("Acфальт", TempWork1, 2)
-        If IDOR(njc) = 1 Then Text = ThisDrawing.ModelSpace.AddText("Грунт", TempWork1, 2)
+        If IDOR(njc) <> 1 Then Text = ThisDrawing.ModelSpace.AddText("Acфальт", tw1, 2)
+        If IDOR(njc) = 1 Then Text = ThisDrawing.ModelSpace.AddText("Грунт", tw1, 2)
         For i = NaCris + 1 To Konris - 1
             ' A divider and a new label are placed wherever the surface type changes after segment
             ' i.
             If IDOR(i) <> IDOR(i + 1) Then
-                TempWork4(0) = PAB(i) * 10 : TempWork3(0) = PAB(i) * 10
-                TempWork3(1) = Y_so + 10 : TempWork4(1) = Y_so 'nacal pokrutka A1
-                lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
-                TempWork1(0) = PAB(i) * 10 + 5 : TempWork1(1) = Y_so + 3
-                If IDOR(i + 1) <> 1 Then Text = ThisDrawing.ModelSpace.AddText("Acфальт", TempWork1, 2)
-                If IDOR(i + 1) = 1 Then Text = ThisDrawing.ModelSpace.AddText("Грунт", TempWork1, 2)
+                tw4(0) = PAB(i) * 10 : tw3(0) = PAB(i) * 10
+                tw3(1) = Y_so + 10 : tw4(1) = Y_so 'nacal pokrutka A1
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
+                tw1(0) = PAB(i) * 10 + 5 : tw1(1) = Y_so + 3
+                If IDOR(i + 1) <> 1 Then Text = ThisDrawing.ModelSpace.AddText("Acфальт", tw1, 2)
+                If IDOR(i + 1) = 1 Then Text = ThisDrawing.ModelSpace.AddText("Грунт", tw1, 2)
             End If
         Next
-        TempWork4(0) = PAB(Konris) * 10 : TempWork3(0) = PAB(Konris) * 10
-        TempWork3(1) = Y_so + 10 : TempWork4(1) = Y_so 'nacal pokrutka A1
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
+        tw4(0) = PAB(Konris) * 10 : tw3(0) = PAB(Konris) * 10
+        tw3(1) = Y_so + 10 : tw4(1) = Y_so 'nacal pokrutka A1
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
     End Sub
 End Module

@@ -78,12 +78,12 @@ Module Profil
             End If
         Next
 
-        TempWork1(0) = PAB(NaCris) * 10
-        TempWork1(1) = (HAT(NaCris) + B_Prof1) * 10
+        tw1(0) = PAB(NaCris) * 10
+        tw1(1) = (HAT(NaCris) + B_Prof1) * 10
 
         For i = NaCris + 1 To Konris
-            TempWork2(0) = PAB(i) * 10
-            TempWork2(1) = (HAT(i) + B_Prof1) * 10
+            tw2(0) = PAB(i) * 10
+            tw2(1) = (HAT(i) + B_Prof1) * 10
             ' A skipped segment still moves the start point to its end at Continue1, so the next
             ' segment starts from the skipped point.
             If SegmentLength(i - 1) < 0.01 Then
@@ -92,57 +92,57 @@ Module Profil
 
             '********** линия земли **********************
             Dim dx, Ny, Ni As Double
-            dx = Sqrt((TempWork2(0) - TempWork1(0)) ^ 2 + (TempWork2(1) - TempWork1(1)) ^ 2)
+            dx = Sqrt((tw2(0) - tw1(0)) ^ 2 + (tw2(1) - tw1(1)) ^ 2)
             Ny = Int(dx / 10)
-            TempWork3(0) = TempWork1(0)
-            TempWork3(1) = TempWork1(1)
+            tw3(0) = tw1(0)
+            tw3(1) = tw1(1)
             For Ni = 1 To Ny
-                TempWork4(0) = TempWork3(0) + 7 * (TempWork2(0) - TempWork1(0)) / dx
-                TempWork4(1) = TempWork3(1) + 7 * (TempWork2(1) - TempWork1(1)) / dx
-                lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
-                TempWork3(0) = TempWork4(0) + 3 * (TempWork2(0) - TempWork1(0)) / dx
-                TempWork3(1) = TempWork4(1) + 3 * (TempWork2(1) - TempWork1(1)) / dx
+                tw4(0) = tw3(0) + 7 * (tw2(0) - tw1(0)) / dx
+                tw4(1) = tw3(1) + 7 * (tw2(1) - tw1(1)) / dx
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
+                tw3(0) = tw4(0) + 3 * (tw2(0) - tw1(0)) / dx
+                tw3(1) = tw4(1) + 3 * (tw2(1) - tw1(1)) / dx
             Next
             ' The tail is drawn only while the cursor is still left of the end point. When dx is
             ' under 10 the loop does not run, and the whole segment becomes one line.
-            If TempWork2(0) > TempWork3(0) Then
-                lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork3)
+            If tw2(0) > tw3(0) Then
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
             End If
 Continue1:
-            TempWork1(0) = TempWork2(0)
-            TempWork1(1) = TempWork2(1)
+            tw1(0) = tw2(0)
+            tw1(1) = tw2(1)
         Next i
         '*****************************************************************
-        TempWork1(0) = PAB(NaCris) * 10
-        TempWork1(1) = (PipeHeight(NaCris) + B_Prof1) * 10
+        tw1(0) = PAB(NaCris) * 10
+        tw1(1) = (PipeHeight(NaCris) + B_Prof1) * 10
         For i = NaCris + 1 To Konris
-            TempWork2(0) = PAB(i) * 10
-            TempWork2(1) = (PipeHeight(i) + B_Prof1) * 10
+            tw2(0) = PAB(i) * 10
+            tw2(1) = (PipeHeight(i) + B_Prof1) * 10
             ' The threshold here is 0.001, while the ground line uses 0.01.
             If SegmentLength(i - 1) < 0.001 Then
                 GoTo Continue11
             End If
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
 Continue11:
-            TempWork1(0) = TempWork2(0)
-            TempWork1(1) = TempWork2(1)
+            tw1(0) = tw2(0)
+            tw1(1) = tw2(1)
         Next i
         '******************* подпятники ***************
         If Mid$(names, 1, 1) = "G" Then
             For i = NaCris + 1 To Konris
                 If No(i) = 23 Or No(i) = 24 Then
-                    TempWork2(0) = PAB(i) * 10
-                    TempWork2(1) = (PipeHeight(i) + B_Prof1) * 10
-                    TempWork1(0) = TempWork2(0)
-                    TempWork1(1) = (OKT(i) - 0.1 + B_Prof1) * 10
-                    lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+                    tw2(0) = PAB(i) * 10
+                    tw2(1) = (PipeHeight(i) + B_Prof1) * 10
+                    tw1(0) = tw2(0)
+                    tw1(1) = (OKT(i) - 0.1 + B_Prof1) * 10
+                    lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                     lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
 
-                    TempWork2(0) = TempWork2(0) - 1
-                    TempWork2(1) = TempWork1(1)
-                    TempWork1(0) = TempWork2(0) + 2
-                    lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+                    tw2(0) = tw2(0) - 1
+                    tw2(1) = tw1(1)
+                    tw1(0) = tw2(0) + 2
+                    lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                     lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
 
                 End If
@@ -151,18 +151,18 @@ Continue11:
 
         '***************** OGraw ************************************
 
-        TempWork3(0) = 0 : TempWork3(1) = 0 : TempWork3(2) = 0
-        TempWork1(0) = PAB(NaCris) * 10
-        TempWork1(1) = (PipeHeight(NaCris) + B_Prof1) * 10
+        tw3(0) = 0 : tw3(1) = 0 : tw3(2) = 0
+        tw1(0) = PAB(NaCris) * 10
+        tw1(1) = (PipeHeight(NaCris) + B_Prof1) * 10
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
 
         Dim sk
         sk = 0
-        TempWork1(1) = Верх_Табл
+        tw1(1) = Верх_Табл
         For i = NaCris To Konris
-            TempWork1(0) = PAB(i) * 10
-            TempWork2(0) = PAB(i) * 10
-            TempWork2(1) = (PipeHeight(i) + B_Prof1) * 10
+            tw1(0) = PAB(i) * 10
+            tw2(0) = PAB(i) * 10
+            tw2(1) = (PipeHeight(i) + B_Prof1) * 10
 
             ' The first point and point Nz always take the vertical up to PipeHeight. Other points
             ' stop at Ho when Dog is at least 0.01 and Ho lies within 10 of PipeHeight.
@@ -171,20 +171,20 @@ Continue11:
 
                 If Dog(i) < 0.01 Then GoTo Continue3
                 If Abs(PipeHeight(i) - Ho(i)) < 10 Then
-                    TempWork2(1) = (Ho(i) + B_Prof1) * 10
+                    tw2(1) = (Ho(i) + B_Prof1) * 10
                 End If
             End If
 Continue3:
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
         Next i
 
         rotationAngle = PI / 2
-        TempWork1(1) = Верх_Табл + 1
+        tw1(1) = Верх_Табл + 1
         Dim OKS = 1
         For i = NaCris To Konris
-            TempWork1(0) = PAB(i) * 10
-            TempWork3(0) = TempWork1(0)
-            TempWork4(0) = TempWork1(0)
+            tw1(0) = PAB(i) * 10
+            tw3(0) = tw1(0)
+            tw4(0) = tw1(0)
             Stroka = EckHaim(No(i))
 
             Stroka = haim(No(i))
@@ -195,9 +195,9 @@ Continue3:
             If RTrim(Stroka) = RTrim("ОСЬ Ж/Д  ПУТИ") Then GoTo Continue4
             GoTo Continue5
 Continue4:
-            TempWork3(1) = (HAT(i) + B_Prof1) * 10
-            TempWork3(0) = PAB(i) * 10 - 0.84
-            qText = ThisDrawing.ModelSpace.AddText("T", TempWork3, 2)
+            tw3(1) = (HAT(i) + B_Prof1) * 10
+            tw3(0) = PAB(i) * 10 - 0.84
+            qText = ThisDrawing.ModelSpace.AddText("T", tw3, 2)
             ' This overwrites Ho for these axis points, and the "Г.Р." label and the ellipse
             ' further down this loop read the new value.
             Ho(i) = HAT(i) + 0.2
@@ -231,7 +231,7 @@ E1:
             Stroka = Stroka & Str(Int(Ygl_to(i) + 0.5)) & Chr(37) & Chr(37) & "d"
 
 Continue7:
-            TempWork1(0) = TempWork1(0) - 2.5
+            tw1(0) = tw1(0) - 2.5
 
             ' Prints a depth label for points with No up to 40: |PipeHeight + Ok2 - bottom|, where
             ' Ok2 = 0.2 only for "K" with IDOR = 1. Example: 120.50 over a bottom of 118.30 gives
@@ -253,11 +253,11 @@ E7:
 
                 k = Abs(PipeHeight(i) + Ok2 - s)
                 Stroka5 = Format(k, "n2")
-                TempWork2(0) = PAB(i) * 10
-                TempWork2(1) = (PipeHeight(i) + B_Prof1) * 10 + 5
-                qText = ThisDrawing.ModelSpace.AddText(Stroka5, TempWork2, 2)
+                tw2(0) = PAB(i) * 10
+                tw2(1) = (PipeHeight(i) + B_Prof1) * 10 + 5
+                qText = ThisDrawing.ModelSpace.AddText(Stroka5, tw2, 2)
                 qText.Height = 2
-                qText.Rotate(TempWork2, rotationAngle)
+                qText.Rotate(tw2, rotationAngle)
 
             End If
 E4:
@@ -270,11 +270,11 @@ E4:
                 End If
             Next
 
-            MText = ThisDrawing.ModelSpace.AddMText(TempWork1, 80, Stroka)
+            MText = ThisDrawing.ModelSpace.AddMText(tw1, 80, Stroka)
             MText.Height = 2
-            MText.Rotate(TempWork1, rotationAngle)
-            TempWork2(0) = TempWork1(0)
-            TempWork2(1) = Верх_Табл + 30
+            MText.Rotate(tw1, rotationAngle)
+            tw2(0) = tw1(0)
+            tw2(1) = Верх_Табл + 30
 
 
 
@@ -284,33 +284,33 @@ E4:
             ' including the ellipse.
             If RTrim(Stroka) = "Nol" Or Mid(Stroka, 1, 5) = "Kolod" Then GoTo E3
             If Stroka = "KT" Then
-                TempWork3(1) = (OKT(i) + B_Prof1) * 10
-                TempWork4(1) = (PipeHeight(i) + B_Prof1) * 10 - 3
-                TempWork3(0) = PAB(i) * 10 - 0.5
-                TempWork4(0) = TempWork3(0)
-                lineLi = ThisDrawing.ModelSpace.AddLine(TempWork4, TempWork3)
+                tw3(1) = (OKT(i) + B_Prof1) * 10
+                tw4(1) = (PipeHeight(i) + B_Prof1) * 10 - 3
+                tw3(0) = PAB(i) * 10 - 0.5
+                tw4(0) = tw3(0)
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw4, tw3)
                 lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
-                TempWork3(0) = PAB(i) * 10 + 0.5
-                TempWork4(0) = TempWork3(0)
-                lineLi = ThisDrawing.ModelSpace.AddLine(TempWork4, TempWork3)
+                tw3(0) = PAB(i) * 10 + 0.5
+                tw4(0) = tw3(0)
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw4, tw3)
                 lineLi.Lineweight = ACAD_LWEIGHT.acLnWt020
 
-                TempWork3(0) = PAB(i) * 10
-                TempWork4(0) = TempWork3(0)
-                TempWork3(1) = 130.5
-                TempWork4(1) = TempWork4(1) + 25
-                TempWork4(0) = TempWork4(0) - 25
+                tw3(0) = PAB(i) * 10
+                tw4(0) = tw3(0)
+                tw3(1) = 130.5
+                tw4(1) = tw4(1) + 25
+                tw4(0) = tw4(0) - 25
                 Stroka = haim(No(i))
-                MText = ThisDrawing.ModelSpace.AddMText(TempWork4, 2, Stroka)
-                TempWork4(1) = TempWork4(1) - 4
+                MText = ThisDrawing.ModelSpace.AddMText(tw4, 2, Stroka)
+                tw4(1) = tw4(1) - 4
 
-                qText = ThisDrawing.ModelSpace.AddText("в ковере", TempWork4, 2)
+                qText = ThisDrawing.ModelSpace.AddText("в ковере", tw4, 2)
 
                 GoTo SKIP111
             End If
 
 
-            TempWork3(1) = (OKT(i) + B_Prof1) * 10
+            tw3(1) = (OKT(i) + B_Prof1) * 10
             ' These codes get no block from the library folder.
             If Stroka = "" Then GoTo E5
             If Stroka = "Nol" Then GoTo E5
@@ -322,11 +322,11 @@ E4:
             If Stroka = "HO" Then GoTo E5
             If Stroka = "Zad" Then GoTo E5
 
-            TempWork3(0) = PAB(i) * 10
+            tw3(0) = PAB(i) * 10
             Stroka = Disk & "\san\BAS\RUS\" & Stroka
 
             ' One row and one column give a single insert, with X scale AxisX * 5 and Y scale 1.
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork3, Stroka, 1 * AxisX * 5, 1, 1, 0, 1, 1, 1, 1)
+            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, Stroka, 1 * AxisX * 5, 1, 1, 0, 1, 1, 1, 1)
 E5:
 
 SKIP111:
@@ -337,9 +337,9 @@ SKIP111:
             GoTo E66
 
 E6:
-            TempWork3(1) = (HAT(i) + B_Prof1) * 10 + 7
-            TempWork3(0) = PAB(i) * 10 + 4
-            qText = ThisDrawing.ModelSpace.AddText("Г.Р.", TempWork3, 1.2)
+            tw3(1) = (HAT(i) + B_Prof1) * 10 + 7
+            tw3(0) = PAB(i) * 10 + 4
+            qText = ThisDrawing.ModelSpace.AddText("Г.Р.", tw3, 1.2)
             If Mid(names, 1, 1) = "G" Then GoTo E3
 E66:
             ' The crossing is an upright ellipse of height Dog * 10 (at least 2 units) and half
@@ -362,37 +362,37 @@ E66:
             If Mid(names, 1, 1) <> "G" Then GoTo E8
 
             If Podpic_Внимание = 0 Then GoTo E8
-            TempWork4(0) = PAB(i) * 10 + 10
+            tw4(0) = PAB(i) * 10 + 10
             ' Leader ends for successive points are stacked 40, 30, 20, 10 and 0 units above
             ' PipeHeight as OKS cycles 1..5, so neighbouring labels do not overlap.
-            TempWork4(1) = (PipeHeight(i) + B_Prof1) * 10 + 50 - 10 * OKS
+            tw4(1) = (PipeHeight(i) + B_Prof1) * 10 + 50 - 10 * OKS
             OKS = OKS + 1
             If OKS > 5 Then OKS = 1
-            TempWork4(2) = 0
+            tw4(2) = 0
             center(1) = center(1) + d * 0.5
-            lineLi = ThisDrawing.ModelSpace.AddLine(center, TempWork4)
-            TempWork5(0) = PAB(i) * 10 + 40
-            TempWork5(1) = TempWork4(1)
-            TempWork4(2) = 0
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork4, TempWork5)
-            TempWork4(1) = TempWork4(1) + 0.5
+            lineLi = ThisDrawing.ModelSpace.AddLine(center, tw4)
+            tw5(0) = PAB(i) * 10 + 40
+            tw5(1) = tw4(1)
+            tw4(2) = 0
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw4, tw5)
+            tw4(1) = tw4(1) + 0.5
 
             Stroka = "Внимание!"
             ' "Внимание!" appears only when OKT < Ho. When OKT > Ho the text reads "под газом" and
             ' moves up 3; when they are equal it reads "над газом" with no warning.
             If OKT(i) < Ho(i) Then
-                Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork4, 2)
+                Text = ThisDrawing.ModelSpace.AddText(Stroka, tw4, 2)
             End If
-            TempWork4(1) = TempWork4(1) - 3
+            tw4(1) = tw4(1) - 3
             Stroka = Stroka2 & " над газом "
-            If OKT(i) > Ho(i) Then TempWork4(1) = TempWork4(1) + 3
+            If OKT(i) > Ho(i) Then tw4(1) = tw4(1) + 3
             If OKT(i) > Ho(i) Then Stroka = Stroka2 & " под газом "
 
-            qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork4, 2)
+            qText = ThisDrawing.ModelSpace.AddText(Stroka, tw4, 2)
             center(1) = center(1) - d
 E8:
-            TempWork3(0) = center(0)
-            TempWork2(0) = TempWork3(0)
+            tw3(0) = center(0)
+            tw2(0) = tw3(0)
 
 E3:
 
@@ -427,7 +427,7 @@ E9:
         Dim it1, it As Integer
 
         '------------------------------------------------
-        TempWork1(0) = PAB(it1) * 10 : TempWork1(1) = (PipeHeight(it1) + B_Prof1) * 10 + 1
+        tw1(0) = PAB(it1) * 10 : tw1(1) = (PipeHeight(it1) + B_Prof1) * 10 + 1
         YY0 = Верх_Табл + 35 : YY1 = YY0 + 1
         For it = NaCris + 1 To Konris
             XX2 = PAB(it) * 10
@@ -441,18 +441,18 @@ E9:
             XX1 = PAB(it - 1) * 10 : HalfSegment = (PAB(it) - PAB(it - 1)) * 5 - 0.3
             XX3 = XX1 + HalfSegment
             ' Draws 45° ticks, 2.4 units across, at both ends of each dimension segment.
-            TempWork1(0) = XX1 - 1.2 : TempWork1(1) = YY0 - 1.2
-            TempWork2(0) = XX1 + 1.2 : TempWork2(1) = YY0 + 1.2
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(0) = XX1 - 1.2 : tw1(1) = YY0 - 1.2
+            tw2(0) = XX1 + 1.2 : tw2(1) = YY0 + 1.2
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
-            TempWork1(0) = XX1 : TempWork1(1) = YY0 : TempWork2(0) = XX2 : TempWork2(1) = YY0
+            tw1(0) = XX1 : tw1(1) = YY0 : tw2(0) = XX2 : tw2(1) = YY0
 
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
-            TempWork1(0) = XX2 - 1.2 : TempWork1(1) = YY0 - 1.2
-            TempWork2(0) = XX2 + 1.2 : TempWork2(1) = YY0 + 1.2
+            tw1(0) = XX2 - 1.2 : tw1(1) = YY0 - 1.2
+            tw2(0) = XX2 + 1.2 : tw2(1) = YY0 + 1.2
 
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             ADL(it) = Abs(ADL(it))
             Stroka = Format(SegmentLength(it - 1), "n2")
@@ -460,16 +460,16 @@ E9:
             ' Wide segments get horizontal text 3 units left of the midpoint. Narrow ones get text
             ' rotated 90° just right of it so it fits.
             If ADL(it) * AxisX > 1 Then
-                TempWork1(0) = XX3 - 3 : TempWork1(1) = YY1
-                qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork1, 2)
+                tw1(0) = XX3 - 3 : tw1(1) = YY1
+                qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2)
                 lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             Else
-                TempWork1(0) = XX3 + 1 : TempWork1(1) = YY1
+                tw1(0) = XX3 + 1 : tw1(1) = YY1
 
 
-                qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork1, 2)
+                qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2)
                 lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
-                qText.Rotate(TempWork1, PI / 2)
+                qText.Rotate(tw1, PI / 2)
 
             End If
         Next it
@@ -488,79 +488,79 @@ E9:
             ' For names starting with "K", OKT is the pipe top, with walls at OKT and OKT - D. For
             ' the other letters OKT is the axis, with walls at OKT ± D/2. D is DLOK(Nse(i-1), 1),
             ' the same convention НизТрубыK and ВерхТрубыK keep.
-            TempWork1(0) = PAB(i - 1) * 10
-            TempWork2(0) = PAB(i) * 10
+            tw1(0) = PAB(i - 1) * 10
+            tw2(0) = PAB(i) * 10
 
-            TempWork1(1) = (OKT(i - 1) + B_Prof1) * 10
+            tw1(1) = (OKT(i - 1) + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                TempWork1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
+                tw1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
             End If
             ' The end elevation is the start plus slope times length. Example: OKT = 120.00, Ykl =
             ' -0.005 and SegmentLength = 40 give 119.80.
-            TempWork2(1) = (OKT(i - 1) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (OKT(i - 1) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                TempWork2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+                tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             End If
             If SegmentLength(i - 1) < 0.001 Then GoTo RP
             ' For "K" the thin axis line is not drawn, only the two walls.
             If Mid(names, 1, 1) = "K" Then GoTo TR
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
 TR:
 
-            TempWork2(0) = PAB(i) * 10
-            TempWork1(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
+            tw2(0) = PAB(i) * 10
+            tw1(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                TempWork1(1) = (OKT(i - 1) + B_Prof1) * 10
+                tw1(1) = (OKT(i - 1) + B_Prof1) * 10
             End If
-            TempWork2(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                TempWork2(1) = (OKT(i - 1) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+                tw2(1) = (OKT(i - 1) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             End If
 
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
 
 
-            TempWork1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
+            tw1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                TempWork1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) + B_Prof1) * 10
+                tw1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) + B_Prof1) * 10
             End If
-            TempWork2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                TempWork2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+                tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             End If
 
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
 RP:
             ' A second contour from DLOK column 9 is drawn only when it is wider than 0.001,
             ' centred on the same axis as the pipe.
             If DLOK(Nse(i - 1), 9) < 0.001 Then GoTo E20
 
-            TempWork1(0) = PAB(i - 1) * 10
-            TempWork2(0) = PAB(i) * 10
+            tw1(0) = PAB(i - 1) * 10
+            tw2(0) = PAB(i) * 10
 
-            TempWork1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 + B_Prof1) * 10
+            tw1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                TempWork1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
+                tw1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
             End If
-            TempWork2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                TempWork2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+                tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             End If
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
 
-            TempWork1(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 + B_Prof1) * 10
+            tw1(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                TempWork1(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
+                tw1(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
             End If
-            TempWork2(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                TempWork2(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+                tw2(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             End If
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
 E20:
         Next i
@@ -568,8 +568,8 @@ E20:
         Чтение_OGraw()
         '------------------------------------------------
         For i = NaCris To Konris
-            TempWork1(0) = PAB(i) * 10
-            TempWork1(1) = (PipeHeight(i) + B_Prof1) * 10
+            tw1(0) = PAB(i) * 10
+            tw1(1) = (PipeHeight(i) + B_Prof1) * 10
             ' KolodZ blocks run from PipeHeight down to the pipe bottom, with X scale 0.3 * AxisX
             ' * 5.
             If EckProf(No(i)) <> "KolodZ" Then
@@ -577,7 +577,7 @@ E20:
             End If
             Stroka = Disk & "\san\BAS\блоки\KolodS1.dwg"
             h_otm = Abs(PipeHeight(i) - НизТрубы(i))
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 0.3 * AxisX * 5, h_otm, 1, 0, 1, 1, 1, 1)
+            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 0.3 * AxisX * 5, h_otm, 1, 0, 1, 1, 1, 1)
 E10:
         Next i
     End Sub
@@ -593,104 +593,104 @@ E10:
         h_otm = 0
         For i = NaCris + 1 To Konris
 
-            TempWork1(0) = PAB(i - 1) * 10
-            TempWork2(0) = PAB(i) * 10
+            tw1(0) = PAB(i - 1) * 10
+            tw2(0) = PAB(i) * 10
             ' Channel lines stack outward from the axis: DLOK column 6 (half each side), then 7,
             ' then 8.
             Vozvish = DLOK(Nse(i - 1), 6) * 0.5 + DLOK(Nse(i - 1), 8)
             h_otm = OKT(i - 1)          ' ОТМЕТКА ОСИ НИЗА i-1-ой трубы
-            TempWork1(1) = (h_otm + B_Prof1) * 10
-            TempWork2(1) = (h_otm + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10       ' отметка начала i-ой трубы
+            tw1(1) = (h_otm + B_Prof1) * 10
+            tw2(1) = (h_otm + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10       ' отметка начала i-ой трубы
 
             If SegmentLength(i - 1) < 0.001 Then GoTo Canal
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.LinetypeScale = 0.3
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
 
             i_kml = Nse(i - 1)
-            TempWork1(1) = (h_otm - DLOK(i_kml, 6) * 0.5 + B_Prof1) * 10
-            TempWork2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw1(1) = (h_otm - DLOK(i_kml, 6) * 0.5 + B_Prof1) * 10
+            tw2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             If SegmentLength(i - 1) < 0.001 Then GoTo Canal
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt020
             '****************************************
-            TempWork1(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + B_Prof1) * 10
-            TempWork2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw1(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + B_Prof1) * 10
+            tw2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             If SegmentLength(i - 1) < 0.001 Then GoTo Canal
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt020
             '***********************************************************
 
 
-            TempWork1(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) + B_Prof1) * 10
-            TempWork2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw1(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) + B_Prof1) * 10
+            tw2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             If SegmentLength(i - 1) < 0.001 Then GoTo Canal
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             '***********************************************************
-            TempWork1(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + B_Prof1) * 10
-            TempWork2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw1(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + B_Prof1) * 10
+            tw2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             If SegmentLength(i - 1) < 0.001 Then GoTo Canal
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             '***********************************************************
-            TempWork1(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) - DLOK(i_kml, 8) + B_Prof1) * 10
-            TempWork2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) - DLOK(i_kml, 8) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw1(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) - DLOK(i_kml, 8) + B_Prof1) * 10
+            tw2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) - DLOK(i_kml, 8) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             If SegmentLength(i - 1) < 0.001 Then GoTo Canal
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
             '***********************************************************
-            TempWork1(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + DLOK(i_kml, 8) + B_Prof1) * 10
-            TempWork2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + DLOK(i_kml, 8) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw1(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + DLOK(i_kml, 8) + B_Prof1) * 10
+            tw2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + DLOK(i_kml, 8) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
             If SegmentLength(i - 1) < 0.001 Then GoTo Canal
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
             '***********************************************************
             d = 0.8
             If OKT(i) < PipeHeight(i) Then d = 2
             If DLOK(Nse(i), 1) < 0.25 Then d = 0.8
 
-            TempWork1(1) = 79 - d - Cm_y : TempWork2(1) = TempWork1(1)
+            tw1(1) = 79 - d - Cm_y : tw2(1) = tw1(1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
-            TempWork1(1) = 79 + d - Cm_y : TempWork2(1) = TempWork1(1)
+            tw1(1) = 79 + d - Cm_y : tw2(1) = tw1(1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
-            TempWork1(1) = 79 - Cm_y : TempWork2(1) = TempWork1(1)
-            TempWork1(1) = (h_otm - DLOK(Nse(i - 1), 5) + B_Prof1) * 10
-            TempWork2(1) = (h_otm - DLOK(Nse(i - 1), 5) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(1) = 79 - Cm_y : tw2(1) = tw1(1)
+            tw1(1) = (h_otm - DLOK(Nse(i - 1), 5) + B_Prof1) * 10
+            tw2(1) = (h_otm - DLOK(Nse(i - 1), 5) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
 
             ' When PipeHeight is below OKT, only the line at DLOK column 5 is drawn, and the
             ' remaining inner lines are skipped.
             If PipeHeight(i) < OKT(i) Then lineLi.LinetypeScale = 1.2
             If PipeHeight(i) < OKT(i) Then GoTo Canal
-            TempWork2(0) = PAB(i) * 10
-            TempWork1(1) = (h_otm + DLOK(i_kml, 1) - DLOK(i_kml, 5) + B_Prof1) * 10
-            TempWork2(1) = (h_otm + DLOK(i_kml, 1) - DLOK(i_kml, 5) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw2(0) = PAB(i) * 10
+            tw1(1) = (h_otm + DLOK(i_kml, 1) - DLOK(i_kml, 5) + B_Prof1) * 10
+            tw2(1) = (h_otm + DLOK(i_kml, 1) - DLOK(i_kml, 5) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             lineLi.LinetypeScale = 0.3
 
-            TempWork2(0) = PAB(i) * 10
-            TempWork1(1) = (h_otm + DLOK(Nse(i - 1), 1) - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 4) + B_Prof1) * 10
-            TempWork2(1) = (h_otm + DLOK(Nse(i - 1), 1) - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 4) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw2(0) = PAB(i) * 10
+            tw1(1) = (h_otm + DLOK(Nse(i - 1), 1) - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 4) + B_Prof1) * 10
+            tw2(1) = (h_otm + DLOK(Nse(i - 1), 1) - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 4) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.LinetypeScale = 0.3
-            TempWork1(1) = (h_otm - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 3) + B_Prof1) * 10
-            TempWork2(1) = (h_otm - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 3) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(1) = (h_otm - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 3) + B_Prof1) * 10
+            tw2(1) = (h_otm - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 3) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             lineLi.LinetypeScale = 0.3
 
-            TempWork1(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(Nse(i - 1), 7) - DLOK(Nse(i - 1), 8) - DLOK(Nse(i - 1), 11) + B_Prof1) * 10
-            TempWork2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(Nse(i - 1), 7) - DLOK(Nse(i - 1), 8) + Ykl(i - 1) * SegmentLength(i - 1) - DLOK(Nse(i - 1), 11) + B_Prof1) * 10
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(Nse(i - 1), 7) - DLOK(Nse(i - 1), 8) - DLOK(Nse(i - 1), 11) + B_Prof1) * 10
+            tw2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(Nse(i - 1), 7) - DLOK(Nse(i - 1), 8) + Ykl(i - 1) * SegmentLength(i - 1) - DLOK(Nse(i - 1), 11) + B_Prof1) * 10
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             lineLi.LinetypeScale = 0.3
 
-            TempWork1(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(Nse(i - 1), 7) + DLOK(Nse(i - 1), 8) + B_Prof1) * 10
-            TempWork2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(Nse(i - 1), 7) + DLOK(Nse(i - 1), 8) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(Nse(i - 1), 7) + DLOK(Nse(i - 1), 8) + B_Prof1) * 10
+            tw2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(Nse(i - 1), 7) + DLOK(Nse(i - 1), 8) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             lineLi.LinetypeScale = 0.3
 Canal:
@@ -701,8 +701,8 @@ Canal:
         For i = NaCris To Konris
             Stroka = EckProf(No(i))
             x = НизТрубыT(i)
-            TempWork1(0) = PAB(i) * 10
-            TempWork1(1) = (PipeHeight(i) + B_Prof1) * 10
+            tw1(0) = PAB(i) * 10
+            tw1(1) = (PipeHeight(i) + B_Prof1) * 10
             ' Only codes starting with "Opor" qualify. The block is added only when PipeHeight
             ' lies below the T bottom minus 0.1, and it uses НизТрубыT whatever the first letter
             ' of names is.
@@ -710,9 +710,9 @@ Canal:
                 GoTo E8
             End If
             x = НизТрубыT(i) - 0.1
-            TempWork1(1) = (x + B_Prof1) * 10
+            tw1(1) = (x + B_Prof1) * 10
             If PipeHeight(i) - x < 0 Then
-                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, "KolodZ", 0.12 * AxisX * 5, Abs(PipeHeight(i) - x), 1, 0, 1, 1, 1, 1)
+                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.12 * AxisX * 5, Abs(PipeHeight(i) - x), 1, 0, 1, 1, 1, 1)
             End If
 E8:
         Next i
@@ -720,8 +720,8 @@ E8:
         For i = NaCris To Konris
             Stroka = EckProf(No(i))
             x = НизТрубыT(i)
-            TempWork1(0) = PAB(i) * 10
-            TempWork1(1) = (PipeHeight(i) + B_Prof1) * 10
+            tw1(0) = PAB(i) * 10
+            tw1(1) = (PipeHeight(i) + B_Prof1) * 10
             If Stroka <> "KolodZ" Then
                 GoTo E7
             End If
@@ -732,47 +732,47 @@ E8:
             If Abs(PipeHeight(i) - x) + 0.5 > d1 Then
                 d1 = Abs(PipeHeight(i) - x) + 0.5
             End If
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, "KolodZ", 0.6 * AxisX * 5, d1, 1, 0, 1, 1, 1, 1)
+            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.6 * AxisX * 5, d1, 1, 0, 1, 1, 1, 1)
             GoTo E61
 ' When PipeHeight is below x, the block is rotated by PI with height x - PipeHeight. d1 becomes
 ' negative, so the mark lands on x and reads x.
 E6:
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, "KolodZ", 0.3 * AxisX * 5, x - PipeHeight(i), 1, PI, 1, 1, 1, 1)
+            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.3 * AxisX * 5, x - PipeHeight(i), 1, PI, 1, 1, 1, 1)
             d1 = -x + PipeHeight(i)
 E61:
-            TempWork1(0) = PAB(i) * 10
-            TempWork1(1) = (PipeHeight(i) + B_Prof1) * 10 - d1 * 10
-            TempWork2(0) = TempWork1(0) + 11
-            TempWork2(1) = TempWork1(1)
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(0) = PAB(i) * 10
+            tw1(1) = (PipeHeight(i) + B_Prof1) * 10 - d1 * 10
+            tw2(0) = tw1(0) + 11
+            tw2(1) = tw1(1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
-            TempWork2(0) = TempWork2(0) - 6
+            tw2(0) = tw2(0) - 6
 
-            TempWork1(0) = TempWork2(0) - 3
-            TempWork1(1) = TempWork2(1) + 2
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
-            lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
-
-            TempWork1(0) = TempWork2(0) + 3
-            TempWork1(1) = TempWork2(1) + 2
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(0) = tw2(0) - 3
+            tw1(1) = tw2(1) + 2
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
 
-            TempWork1(0) = TempWork2(0)
-            TempWork1(1) = TempWork2(1) + 4
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(0) = tw2(0) + 3
+            tw1(1) = tw2(1) + 2
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
 
-            TempWork2(0) = TempWork1(0) + 11
-            TempWork2(1) = TempWork1(1)
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(0) = tw2(0)
+            tw1(1) = tw2(1) + 4
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
 
-            TempWork1(1) = TempWork1(1) + 1
-            TempWork1(0) = TempWork1(0) + 3
+            tw2(0) = tw1(0) + 11
+            tw2(1) = tw1(1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
+            lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
+
+            tw1(1) = tw1(1) + 1
+            tw1(0) = tw1(0) + 3
             Stroka = Format(PipeHeight(i) - d1, "n2")
 
-            qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork1, 2)
+            qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2)
 
 E7:
         Next i
@@ -921,72 +921,72 @@ E7:
             If Ho(i) > НизТрубы(i) Then GoTo E2
 
             WT1 = Ho(i) + Dog(i)
-            TempWork1(0) = PAB(i) * 10 : TempWork1(1) = (B_Prof1 + WT1) * 10
-            TempWork2(0) = TempWork1(0) + 11 : TempWork2(1) = TempWork1(1)
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(0) = PAB(i) * 10 : tw1(1) = (B_Prof1 + WT1) * 10
+            tw2(0) = tw1(0) + 11 : tw2(1) = tw1(1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
 
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
-            TempWork2(0) = TempWork2(0) - 6
-            TempWork1(0) = TempWork2(0) - 2 : TempWork1(1) = TempWork2(1) - 3
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw2(0) = tw2(0) - 6
+            tw1(0) = tw2(0) - 2 : tw1(1) = tw2(1) - 3
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
 
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
-            TempWork1(0) = TempWork2(0) + 2 : TempWork1(1) = TempWork2(1) - 3
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(0) = tw2(0) + 2 : tw1(1) = tw2(1) - 3
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
 
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
-            TempWork1(0) = TempWork2(0) : TempWork1(1) = TempWork2(1) - 3
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(0) = tw2(0) : tw1(1) = tw2(1) - 3
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
 
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
-            TempWork2(0) = TempWork1(0) + 11 : TempWork2(1) = TempWork1(1)
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw2(0) = tw1(0) + 11 : tw2(1) = tw1(1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
 
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
-            TempWork1(1) = TempWork1(1) + 1 : TempWork1(0) = TempWork1(0) + 2
+            tw1(1) = tw1(1) + 1 : tw1(0) = tw1(0) + 2
             Stroka = Format(Ho(i), "n2")
-            qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork1, 2)
+            qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2)
 
-            TempWork1(1) = TempWork1(1) - 3.5
+            tw1(1) = tw1(1) - 3.5
             ' "%%C" is the AutoCAD diameter sign. 0.0001 is added before Int so a value like 0.159
             ' stored slightly low still gives 159 rather than 158.
             Stroka = " " & Chr(37) & Chr(37) & "C" & Str(Int((Dog(i) + 0.0001) * 1000))
-            qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork1, 2)
+            qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2)
 
             GoTo E1
 E2:
             WT1 = Ho(i)
-            TempWork1(0) = PAB(i) * 10 : TempWork1(1) = (B_Prof1 + WT1) * 10
-            TempWork2(0) = TempWork1(0) + 11 : TempWork2(1) = TempWork1(1)
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(0) = PAB(i) * 10 : tw1(1) = (B_Prof1 + WT1) * 10
+            tw2(0) = tw1(0) + 11 : tw2(1) = tw1(1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
 
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
-            TempWork2(0) = TempWork2(0) - 6
-            TempWork1(0) = TempWork2(0) - 2 : TempWork1(1) = TempWork2(1) + 3
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw2(0) = tw2(0) - 6
+            tw1(0) = tw2(0) - 2 : tw1(1) = tw2(1) + 3
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
 
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
-            TempWork1(0) = TempWork2(0) + 2 : TempWork1(1) = TempWork2(1) + 3
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
-
-            lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
-
-            TempWork1(0) = TempWork2(0) : TempWork1(1) = TempWork2(1) + 4
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(0) = tw2(0) + 2 : tw1(1) = tw2(1) + 3
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
 
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
 
-            TempWork2(0) = TempWork1(0) + 11 : TempWork2(1) = TempWork1(1)
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(0) = tw2(0) : tw1(1) = tw2(1) + 4
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
 
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
-            TempWork1(1) = TempWork1(1) + 1 : TempWork1(0) = TempWork1(0) + 2
+
+            tw2(0) = tw1(0) + 11 : tw2(1) = tw1(1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
+
+            lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
+            tw1(1) = tw1(1) + 1 : tw1(0) = tw1(0) + 2
             Stroka = Format(Ho(i), "n2")
-            qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork1, 2)
+            qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2)
 
-            TempWork1(1) = TempWork1(1) - 3.5
+            tw1(1) = tw1(1) - 3.5
             Stroka = " " & Chr(37) & Chr(37) & "C" & Str(Int((Dog(i) + 0.0001) * 1000))
-            qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork1, 2)
+            qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2)
 E1:
         Next i
 

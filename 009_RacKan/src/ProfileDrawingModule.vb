@@ -19,12 +19,12 @@ Module ProfileDrawingModule
     ' ====================          Table база данных BK-2
     Public Sub ZapTabBK_2фффффффф(ByVal Razph)
         Razph = 120
-        TempWork1(0) = PAB(Nz) * 10 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0 : Pas_t = 0 : Dli_t = 0
+        tw1(0) = PAB(Nz) * 10 : tw1(1) = Верх_Табл : tw1(2) = 0 : Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\BK_2_MIP.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10
+            tw1(0) = PAB(njc) * 10
             LinePazm(0)
             LinePazm(-5) : Color_GEN.SetRGB(255, 0, 0)
             If Math.Abs(PipeHeight(njc) - HAT(njc)) > 0.01 Then
@@ -37,45 +37,45 @@ Module ProfileDrawingModule
             LinePazm(-45)
             LinePazm(-50)
             If Math.Abs(PipeHeight(njc) - HAT(njc)) > 0.01 Then
-                TempWork1(2) = 1
+                tw1(2) = 1
                 ZapOtmet(НизТрубыK(njc), -65, 20, Cka_H(njc), FlagSlot22) : Color_GEN.SetRGB(255, 0, 0) : Text.TrueColor = Color_GEN
             End If
-            TempWork1(2) = 0 : LinePazm(-65)
+            tw1(2) = 0 : LinePazm(-65)
             ZapOtmet(HAT(njc) - НизТрубыK(njc), -75, 20, Cka_H(njc), FlagSlot22) : Color_GEN.SetRGB(0, 0, 255) : Text.TrueColor = Color_GEN
             LinePazm(-75)
             ZapOtmet(НизТрубыK(njc), -90, 20, Cka_H(njc), FlagSlot22)
             LinePazm(-90)
             If No(njc) >= 2 And No(njc) <= 40 And njc <> Nz Then
-                TempWork2(0) = TempWork1(0) : TempWork2(1) = -93
+                tw2(0) = tw1(0) : tw2(1) = -93
 
                 Stroka = "L=" + String.Format("{0:n1}", SegmentLength(njc))
-                qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
+                qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
 
-                TempWork2(1) = -96
+                tw2(1) = -96
                 Stroka = "D=" & Int(DLOK(Nse(njc), 1) * 1000)
-                qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
+                qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
 
-                TempWork2(1) = -99.5
+                tw2(1) = -99.5
                 Stroka = "i=" + String.Format("{0:n3}", Ykl(njc))
-                qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
+                qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
 
-                TempWork2(1) = 0
+                tw2(1) = 0
                 LinePazm(-100)
 
                 Dim HD, b : HD = 0 : b = 1
-                TempWork2(1) = -103
+                tw2(1) = -103
                 Stroka = "q=" + Str(5 * njc)
-                qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
+                qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
 
-                TempWork2(1) = -106.5
+                tw2(1) = -106.5
                 Stroka = "H/d=" + String.Format("{0:n2}", HD)
-                qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
+                qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
 
-                TempWork2(1) = -109.5
+                tw2(1) = -109.5
                 Stroka = "V=" + String.Format("{0:n2}", b)
-                qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
+                qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
 
-                TempWork2(1) = 0
+                tw2(1) = 0
             End If
             LinePazm(-100)
             LinePazm(-110)
@@ -96,20 +96,20 @@ Module ProfileDrawingModule
     End Sub
     ''' <summary>
     ''' Writes the q, H/d and V labels for the current point njc. The labels sit 20 units to the
-    ''' right of the X held in TempWork1(0). Only intermediate points with No between 2 and 40 get
+    ''' right of the X held in tw1(0). Only intermediate points with No between 2 and 40 get
     ''' labels, and the last point Nz is skipped.
     ''' </summary>
     Public Sub CalcFlowLabels(ByRef Y_lin As Double)
         If No(njc) >= 2 And No(njc) <= 40 And njc <> Nz Then
-            TempWork2(0) = TempWork1(0) + 20
+            tw2(0) = tw1(0) + 20
             Dim ha, v As Object : ha = 1 : v = 1
             ' GroundLevel(njc) is the flow target passed to RACKA and printed as q. Below 0.001 no
             ' labels are written.
             If GroundLevel(njc) < 0.001 Then Exit Sub
             RACKA(DLOK(Nse(njc), 1), Ykl(njc), GroundLevel(njc), ha, v, DLOK(Nse(njc), 1), 1)
-            TempWork2(1) = Y_lin - 3.0# : Stroka = "q=" + Str(GroundLevel(njc)) : qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
-            TempWork2(1) = Y_lin - 6.5 : Stroka = "H/d=" + String.Format("{0:n2}", ha) : qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
-            TempWork2(1) = Y_lin - 9.5 : Stroka = "V=" + String.Format("{0:n2}", v) : qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
+            tw2(1) = Y_lin - 3.0# : Stroka = "q=" + Str(GroundLevel(njc)) : qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
+            tw2(1) = Y_lin - 6.5 : Stroka = "H/d=" + String.Format("{0:n2}", ha) : qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
+            tw2(1) = Y_lin - 9.5 : Stroka = "V=" + String.Format("{0:n2}", v) : qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
         End If
     End Sub
     ''' <summary>
@@ -226,14 +226,14 @@ L1:             v = (QP / m) * 0.001
         Razph = 100
         ' The template block is inserted at the table origin. Pas_t and Dli_t must be zeroed here,
         ' because ZapRassto and ZapDlina keep adding to them from the previous table.
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\rus\BK_1.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
-        ' The helpers read the module-level njc and use TempWork1(0) as the current column X (PAB
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        ' The helpers read the module-level njc and use tw1(0) as the current column X (PAB
         ' times 10). Each helper sets its own Y.
         For njc = NaCris To Konris
-            LinePazm(0) : TempWork1(0) = PAB(njc) * 10
+            LinePazm(0) : tw1(0) = PAB(njc) * 10
 
             ' The first letter of Names selects which pipe-bottom series is printed.
             If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
@@ -262,19 +262,19 @@ L1:             v = (QP / m) * 0.001
     ' ====================          Table база данных BK-2
     Public Sub DrawTableBk2(ByVal Razph)
         Razph = 120
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\rus\BK_2.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
         For njc = NaCris To Konris
             ' All casing strips are drawn before the per-point loop, so Подпись_Футляра sees the
             ' whole table.
-            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-120)
+            tw1(0) = PAB(njc) * 10 : ZapPlanOTR(-120)
         Next njc
         Подпись_Футляра(-5, -120)
 
         For njc = NaCris To Konris
-            LinePazm(0) : TempWork1(0) = PAB(njc) * 10
+            LinePazm(0) : tw1(0) = PAB(njc) * 10
             LinePazm(0)
 
             If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
@@ -308,11 +308,11 @@ L1:             v = (QP / m) * 0.001
     ' ====================          Table база данных BK-3П
     Public Sub ZapTabBK_3P(ByVal Razph)
         Razph = 125
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
-        Stroka = Disk + "\san\BAS\" + ru + "\BK_3.dwg" : NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        Stroka = Disk + "\san\BAS\" + ru + "\BK_3.dwg" : NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
         For njc = NaCris To Konris
-            LinePazm(0) : TempWork1(0) = PAB(njc) * 10
+            LinePazm(0) : tw1(0) = PAB(njc) * 10
             LinePazm(0)
             If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
             If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
@@ -334,17 +334,17 @@ L1:             v = (QP / m) * 0.001
     ' ====================          Table база данных BK-4
     Public Sub DrawTableBk4(ByVal Razph)
         Razph = 150
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\BK_4.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-120)
+            tw1(0) = PAB(njc) * 10 : ZapPlanOTR(-120)
         Next njc
         Подпись_Футляра(-5, -120)
 
         For njc = NaCris To Konris
-            LinePazm(0) : TempWork1(0) = PAB(njc) * 10
+            LinePazm(0) : tw1(0) = PAB(njc) * 10
             If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
             If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -30, 20, Cka_H(njc), FlagSlot22)
@@ -375,12 +375,12 @@ L1:             v = (QP / m) * 0.001
     Public Sub DrawTableBk5(ByVal Razph)
         Dim aa As Integer
         Razph = 140
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\BK_5.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
         For njc = NaCris To Konris
-            LinePazm(0) : TempWork1(0) = PAB(njc) * 10
+            LinePazm(0) : tw1(0) = PAB(njc) * 10
             LinePazm(0)
 
             If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
@@ -404,7 +404,7 @@ L1:             v = (QP / m) * 0.001
             ZapPlan(-140)
         Next njc
         For aa = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10
+            tw1(0) = PAB(njc) * 10
         Next aa
         Подпись_Футляра(-5, -140)
         Подпись_трубы(-5, 50.3)
@@ -417,15 +417,15 @@ L1:             v = (QP / m) * 0.001
         Dim TD As Object : TD = 0.001
         Razph = 140
         Dim aa As Integer
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\BK_6.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
 
         For j = NaCris To Konris
             ' The helpers read the module-level njc, so it is kept equal to j.
             njc = j
-            LinePazm(0) : TempWork1(0) = PAB(njc) * 10
+            LinePazm(0) : tw1(0) = PAB(njc) * 10
             LinePazm(0)
 
             If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
@@ -445,10 +445,10 @@ L1:             v = (QP / m) * 0.001
                 If GroundLevel(njc) < 0.1 Then GoTo L2
                 ' Toc and TD receive the filling and velocity through RACKA's ByRef parameters.
                 RACKA(DLOK(Nse(njc), 1), Ykl(njc), GroundLevel(njc), Toc, TD, DLOK(Nse(njc), 1), 1)
-                TempWork2(1) = -103 : Stroka = "q=" & GroundLevel(njc) : Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
-                TempWork2(1) = -106.5 : Stroka = "H/d=" + String.Format("{0:n2}", Toc) : Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
-                TempWork2(1) = -109.5 : Stroka = "V=" + String.Format("{0:n2}", TD) : Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
-                TempWork2(1) = 0
+                tw2(1) = -103 : Stroka = "q=" & GroundLevel(njc) : Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
+                tw2(1) = -106.5 : Stroka = "H/d=" + String.Format("{0:n2}", Toc) : Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
+                tw2(1) = -109.5 : Stroka = "V=" + String.Format("{0:n2}", TD) : Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
+                tw2(1) = 0
 L2:             LinePazm(-110)
                 LinePazm(-130)
                 ZapUgol(-130)
@@ -457,7 +457,7 @@ L2:             LinePazm(-110)
             ZapPlan(-130)
         Next j
         For aa = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10
+            tw1(0) = PAB(njc) * 10
         Next aa
         Подпись_Футляра(-5, -140)
         Подпись_трубы(-5, 50.3)
@@ -472,14 +472,14 @@ L2:             LinePazm(-110)
         Dim i
         For njc = 0 To 100
             If Pik_et_Priv(njc) = -0.25 Then Pik_et_Priv(njc) = 0
-            TempWork1(0) = Pik_et_Priv(njc) - 0.25 : TempWork1(1) = Верх_Табл + Y_kor + 3 : TempWork1(2) = 0
+            tw1(0) = Pik_et_Priv(njc) - 0.25 : tw1(1) = Верх_Табл + Y_kor + 3 : tw1(2) = 0
             Stroka = Pik_et_Nom(njc)
             If Mid(Pik_et_Nom(njc), 1, 1) = "П" Then
-                qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork1, 2.4) : qText.Rotate(TempWork1, 1.570796326794895)
-                TempWork1(0) = TempWork1(0) : TempWork1(1) = Верх_Табл + Y_kor + 12
+                qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.4) : qText.Rotate(tw1, 1.570796326794895)
+                tw1(0) = tw1(0) : tw1(1) = Верх_Табл + Y_kor + 12
                 ' A computed X of -2 is snapped onto the table start at 0.
-                If TempWork1(0) = -2 Then TempWork1(0) = 0
-                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, "1piket", 0.5, 0.5, 0.5, 0, 1, 1, 1, 1)
+                If tw1(0) = -2 Then tw1(0) = 0
+                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "1piket", 0.5, 0.5, 0.5, 0, 1, 1, 1, 1)
 
                 ' Any runtime error from here on abandons this picket and continues with the next
                 ' slot.
@@ -508,14 +508,14 @@ L2:     Next njc
     Public Sub DrawTableGn1(ByVal Razph)
         Razph = 100
 
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\GN_1.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
-        TempWork5(0) = PAB(NaCris) * 10
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        tw5(0) = PAB(NaCris) * 10
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 : LinePazm(0)
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
 
             LinePazm(-15)
@@ -536,19 +536,19 @@ L2:     Next njc
     Public Sub ZapTabGn_2P(ByVal Razph)
 
         Razph = 115
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\GN_2.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
 
-        TempWork5(0) = PAB(NaCris) * 10
+        tw5(0) = PAB(NaCris) * 10
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-115)
+            tw1(0) = PAB(njc) * 10 : ZapPlanOTR(-115)
         Next njc
         Подпись_Футляра(-5, -115)
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 : LinePazm(0)
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot52)
@@ -575,19 +575,19 @@ L2:     Next njc
 
         Razph = 155
 
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\GP_1.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
-        TempWork5(0) = PAB(NaCris) * 10
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        tw5(0) = PAB(NaCris) * 10
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-155)
+            tw1(0) = PAB(njc) * 10 : ZapPlanOTR(-155)
         Next njc
         Подпись_Футляра(-5, -155)
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 - 5
+            tw1(0) = PAB(njc) * 10 - 5
 
             ' At a section change, the adjusted levels are written 5 units left of the point. The
             ' adjustment is half the diameter change; for example, 0.5 to 0.3 adds 0.1.
@@ -600,7 +600,7 @@ L2:     Next njc
 
                 End If
             End If
-            TempWork1(0) = PAB(njc) * 10 : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 : LinePazm(0)
 
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
@@ -635,8 +635,8 @@ L2:     Next njc
 
 
 
-        TempWork3(0) = 20
-        TempWork3(1) = -95
+        tw3(0) = 20
+        tw3(1) = -95
 
     End Sub
     ' ====================          Table база данных GP_2П
@@ -655,16 +655,16 @@ L2:     Next njc
         ThisDrawing.Regen(Autodesk.AutoCAD.Interop.Common.AcRegenType.acActiveViewport)
         Razph = 155
 
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\GP_1.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
-        TempWork5(0) = PAB(NaCris) * 10
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        tw5(0) = PAB(NaCris) * 10
         ' Rows whose labels are thinned are drawn once across the whole table, because ZapOtmet1
         ' draws no per-segment lines.
         LinePazm1(0) : LinePazm1(-15) : LinePazm1(-30) : LinePazm1(-45) : LinePazm1(-60) : LinePazm1(-75)
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-155)
+            tw1(0) = PAB(njc) * 10 : ZapPlanOTR(-155)
         Next njc
         Подпись_Футляра(-5, -155)
         ' ipr and VINO hold the index of the last point that got labels. Both start at 0, and the
@@ -672,7 +672,7 @@ L2:     Next njc
         ipr = 0
         VINO = 0
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10
+            tw1(0) = PAB(njc) * 10
 
             ' Labels are thinned so the rotated 2.5-high texts cannot overlap. The elevation group
             ' needs PAB to advance more than 0.27, which is 2.7 drawing units. The depth row needs
@@ -691,12 +691,12 @@ L2:     Next njc
                 ZapOtmet1(HAT(njc) - НизТрубыG(njc) + NaimTo * 0.001, -75, 20, 0, FlagSlot55)
                 If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then
 
-                    TempWork2(0) = TempWork1(0) : TempWork2(1) = -74 : TempWork3(0) = TempWork1(0) : TempWork3(1) = -65
-                    lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork3)
+                    tw2(0) = tw1(0) : tw2(1) = -74 : tw3(0) = tw1(0) : tw3(1) = -65
+                    lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
 
-                    ' Shifts the second depth label 3 units right of the first. TempWork1(0) is
+                    ' Shifts the second depth label 3 units right of the first. tw1(0) is
                     ' reset at the start of the next point.
-                    TempWork1(0) = TempWork1(0) + 3
+                    tw1(0) = tw1(0) + 3
 
                     ZapOtmet1(PipeHeight(njc) - НизТрубыG(njc), -75, 24, 0, FlagSlot55)
                 End If
@@ -715,8 +715,8 @@ L2:     Next njc
         Подпись_трубы(-5, 80)
 
 
-        TempWork3(0) = 20 : TempWork3(1) = -95
-        qText = ThisDrawing.ModelSpace.AddText(Naim, TempWork3, 2.0)
+        tw3(0) = 20 : tw3(1) = -95
+        qText = ThisDrawing.ModelSpace.AddText(Naim, tw3, 2.0)
 
     End Sub
     '
@@ -736,19 +736,19 @@ L1:
         ThisDrawing.Regen(Autodesk.AutoCAD.Interop.Common.AcRegenType.acActiveViewport)
 
         Razph = 180
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\GP_3.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
-        TempWork5(0) = PAB(NaCris) * 10
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        tw5(0) = PAB(NaCris) * 10
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-155)
+            tw1(0) = PAB(njc) * 10 : ZapPlanOTR(-155)
         Next njc
         Подпись_Футляра(-5, -155)
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 - 5
+            tw1(0) = PAB(njc) * 10 - 5
 
             If njc <> 1 And njc <> Nz Then
                 If Nse(njc) <> Nse(njc - 1) Then
@@ -756,7 +756,7 @@ L1:
                     ZapOtmet(ВерхТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -60, 20, 0, FlagSlot53)
                 End If
             End If
-            TempWork1(0) = PAB(njc) * 10 : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 : LinePazm(0)
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot52)
@@ -772,10 +772,10 @@ L1:
             If Abris_to(njc) = Nothing Then
             ElseIf Abris_to(njc) = " " Then
             Else
-                TempWork5(1) = -165 : TempWork4(0) = TempWork5(0) : TempWork4(1) = -155
-                lineLi = ThisDrawing.ModelSpace.AddLine(TempWork4, TempWork5) : TempWork5(1) = TempWork5(1) + 4 : TempWork5(0) = TempWork5(0) + 10
+                tw5(1) = -165 : tw4(0) = tw5(0) : tw4(1) = -155
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw4, tw5) : tw5(1) = tw5(1) + 4 : tw5(0) = tw5(0) + 10
 
-                qText = ThisDrawing.ModelSpace.AddText(Abris_to(njc), TempWork5, 2.3)
+                qText = ThisDrawing.ModelSpace.AddText(Abris_to(njc), tw5, 2.3)
             End If
 
             LinePazm(-165)
@@ -788,7 +788,7 @@ L1:
         Подпись_трубы(-5, 80)
 
 
-        TempWork3(0) = 20 : TempWork3(1) = -95
+        tw3(0) = 20 : tw3(1) = -95
 
     End Sub
     '
@@ -796,12 +796,12 @@ L1:
     ' ====================          Table база данных T-1
     Public Sub DrawTableT1(ByVal Razph)
         Razph = 110
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\Tp_1.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-110)
+            tw1(0) = PAB(njc) * 10 : ZapPlanOTR(-110)
         Next njc
         Dim yyy
         For njc = NaCris To Konris
@@ -812,7 +812,7 @@ L1:
                 If PAB(njc) - PAB(njc - 1) < 0.28 Then yyy = 2.8
 
             End If
-            TempWork1(0) = PAB(njc) * 10 + yyy : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 + yyy : LinePazm(0)
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
@@ -830,12 +830,12 @@ L1:
     ' ====================          Table база данных T-5
     Public Sub DrawTableT5(ByVal Razph)
         Razph = 110
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\Tp_5.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-125)
+            tw1(0) = PAB(njc) * 10 : ZapPlanOTR(-125)
         Next njc
         Dim yyy
         For njc = NaCris To Konris
@@ -844,7 +844,7 @@ L1:
                 If PAB(njc) - PAB(njc - 1) < 0.28 Then yyy = 2.8
 
             End If
-            TempWork1(0) = PAB(njc) * 10 + yyy : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 + yyy : LinePazm(0)
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
@@ -901,7 +901,7 @@ L1:
                 Ox = OKT(njc)
 
                 Dim XX
-                XX = TempWork1(0) : TempWork1(0) = TempWork1(0) - 3
+                XX = tw1(0) : tw1(0) = tw1(0) - 3
                 BottomLevel = Ox - DLOK(Nse(njc - 1), 6) * 0.5 - DLOK(Nse(njc - 1), 7) - DLOK(Nse(njc - 1), 8) - DLOK(Nse(njc - 1), 11)
                 If DLOK(Nse(njc - 1), 16) = 3 Then BottomLevel = Ox - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
                 If DLOK(Nse(njc - 1), 16) = 4 Then BottomLevel = Ox - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
@@ -919,7 +919,7 @@ L1:
                 ElseIf DLOK(Nse(njc - 1), 11) > 0.001 Then
                     ZapOtmet(DLOK(Nse(njc - 1), 11) * 1000, pecok_ka, 20, 0, 0)
                 End If
-                TempWork1(0) = XX : TempWork1(0) = XX
+                tw1(0) = XX : tw1(0) = XX
             End If
 
         End If
@@ -928,15 +928,15 @@ L0:
     ' ====================          Table база данных T-2
     Public Sub DrawTableT2(ByVal Razph)
         Razph = 110
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\Tp_2.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-110)
+            tw1(0) = PAB(njc) * 10 : ZapPlanOTR(-110)
         Next njc
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 : LinePazm(0)
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
@@ -954,18 +954,18 @@ L0:
     ' ====================          Table база данных T-3
     Public Sub DrawTableT3(ByVal Razph)
         Razph = 110
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\Tp_3.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-110)
+            tw1(0) = PAB(njc) * 10 : ZapPlanOTR(-110)
         Next njc
         Подпись_Футляра(-5, -110)
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 : LinePazm(0)
 
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
@@ -995,16 +995,16 @@ L0:
         Next iY : FileClose(iVid)
 L1:
         Razph = 210
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\Tp_4.dwg"
-        If Dir(Stroka) <> "" Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        If Dir(Stroka) <> "" Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10
+            tw1(0) = PAB(njc) * 10
         Next njc
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 : LinePazm(0)
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -25, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-25)
             ZapOtmet(HAT(njc), -40, 20, Cka_Hat(njc), FlagSlot42)
@@ -1020,21 +1020,21 @@ L1:
             ZapDlina(-160, 15)
             ZapRassto(-170, 20)
 
-            TempWork5(0) = PAB(njc) * 10
-            TempWork5(1) = Верх_Табл - 195
+            tw5(0) = PAB(njc) * 10
+            tw5(1) = Верх_Табл - 195
             If Abris_to(njc) = Nothing Then
             ElseIf Abris_to(njc) = " " Then
             Else
-                qText = ThisDrawing.ModelSpace.AddText(Abris_to(njc), TempWork5, 2.3)
+                qText = ThisDrawing.ModelSpace.AddText(Abris_to(njc), tw5, 2.3)
             End If
 
 
-            TempWork5(1) = Верх_Табл - 135
+            tw5(1) = Верх_Табл - 135
             If Osnov_to(njc) = Nothing Then
             ElseIf Osnov_to(njc) = " " Then
             Else
 
-                Text = ThisDrawing.ModelSpace.AddText(Osnov_to(njc), TempWork5, 2.3)
+                Text = ThisDrawing.ModelSpace.AddText(Osnov_to(njc), tw5, 2.3)
             End If
             If njc <> Konris Then
                 LinePazm(-10)
@@ -1050,10 +1050,10 @@ L1:
         Подпись_Футляра(-5, -190)
         znip = 0
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlan(-190)
+            tw1(0) = PAB(njc) * 10 : ZapPlan(-190)
             If No(njc) <= 21 Then
                 znip = znip + 1
-                TempWork1(1) = -5 : TempWork1(0) = PAB(njc) * 10 - 2 : qText = ThisDrawing.ModelSpace.AddText(Str(znip), TempWork1, 2.8)
+                tw1(1) = -5 : tw1(0) = PAB(njc) * 10 - 2 : qText = ThisDrawing.ModelSpace.AddText(Str(znip), tw1, 2.8)
             End If
         Next njc
     End Sub
@@ -1070,16 +1070,16 @@ L1:
         Next iY : FileClose(iVid)
 L1:
         Razph = -260
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\Tp_4.dwg"
-        If Dir(Stroka) <> "" Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        If Dir(Stroka) <> "" Then NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10
+            tw1(0) = PAB(njc) * 10
         Next njc
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10
+            tw1(0) = PAB(njc) * 10
             If Nse(njc) <> Nse(njc - 1) Then
 
             End If
@@ -1091,21 +1091,21 @@ L1:
             ZapDlina(-205, 15)
             ZapRassto(-215, 20)
 
-            TempWork5(0) = PAB(njc) * 10
-            TempWork5(1) = Верх_Табл - 240
+            tw5(0) = PAB(njc) * 10
+            tw5(1) = Верх_Табл - 240
             If Abris_to(njc) = Nothing Then
             ElseIf Abris_to(njc) = " " Then
             Else
-                qText = ThisDrawing.ModelSpace.AddText(Abris_to(njc), TempWork5, 2.3)
+                qText = ThisDrawing.ModelSpace.AddText(Abris_to(njc), tw5, 2.3)
             End If
 
 
-            TempWork5(1) = Верх_Табл - 180
+            tw5(1) = Верх_Табл - 180
             If Osnov_to(njc) = Nothing Then
             ElseIf Osnov_to(njc) = " " Then
             Else
 
-                Text = ThisDrawing.ModelSpace.AddText(Osnov_to(njc), TempWork5, 2.3)
+                Text = ThisDrawing.ModelSpace.AddText(Osnov_to(njc), tw5, 2.3)
             End If
             If njc <> Konris Then
                 LinePazm(-10)
@@ -1122,10 +1122,10 @@ L1:
         Next njc
         ЭМ = 0
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlan(-235)
+            tw1(0) = PAB(njc) * 10 : ZapPlan(-235)
             If No(njc) <= 21 Then
                 ЭМ = ЭМ + 1
-                TempWork1(1) = -5 : TempWork1(0) = PAB(njc) * 10 - 2 : qText = ThisDrawing.ModelSpace.AddText(Str(ЭМ), TempWork1, 2.8)
+                tw1(1) = -5 : tw1(0) = PAB(njc) * 10 - 2 : qText = ThisDrawing.ModelSpace.AddText(Str(ЭМ), tw1, 2.8)
                 DrawGridLines(-175)
             End If
         Next njc
@@ -1136,18 +1136,18 @@ L1:
     ' ====================          Table база данных TN-1
     Public Sub DrawTableTn1(ByVal Razph)
         Razph = 110
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\Tn_1.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10
+            tw1(0) = PAB(njc) * 10
         Next njc
         Подпись_Футляра(-5, -110)
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 : LinePazm(0)
 
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), 2)
             LinePazm(-15)
@@ -1180,18 +1180,18 @@ L1:
     ' ====================          Table база данных TN-2
     Public Sub DrawTableTn2(ByVal Razph)
         Razph = 110
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\Tn_2.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : ZapPlanOTR(-115)
+            tw1(0) = PAB(njc) * 10 : ZapPlanOTR(-115)
         Next njc
 
         Подпись_Футляра(-5, -115)
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 : LinePazm(0)
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot41)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
             LinePazm(-15)
@@ -1217,17 +1217,17 @@ L1:
     ' ====================          Table база данных TN-3
     Public Sub DrawTableTn3(ByVal Razph)
         Razph = 140
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\Tn_3.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10
+            tw1(0) = PAB(njc) * 10
 
         Next njc
         Подпись_Футляра(-5, -110)
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 : LinePazm(0)
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), 2)
 
             LinePazm(-15)
@@ -1260,19 +1260,19 @@ L1:
     ' ====================          Table база данных Tn-4
     Public Sub DrawTableTn4(ByVal Razph)
         Razph = 140
-        TempWork1(0) = -5 : TempWork1(1) = Верх_Табл : TempWork1(2) = 0
+        tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
         Stroka = Disk + "\san\BAS\" + ru + "\Tn_4.dwg"
-        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
+        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 1, 1, 1, 0, 1, 1, 1, 1)
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10
+            tw1(0) = PAB(njc) * 10
 
         Next njc
         Подпись_Футляра(-5, -110)
 
         For njc = NaCris To Konris
-            TempWork1(0) = PAB(njc) * 10 : LinePazm(0)
+            tw1(0) = PAB(njc) * 10 : LinePazm(0)
 
             If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), 2)
 
@@ -1315,39 +1315,39 @@ L1:
         ' The per-point flags read above are overridden here, so slopes always print per mille.
         ' For example, a slope of 0.005 prints as "5".
         Smeshenie = 1000
-        TempWork1(1) = Верх_Табл + Y_kor
-        TempWork2(1) = Верх_Табл + Y_kor + Smech
+        tw1(1) = Верх_Табл + Y_kor
+        tw2(1) = Верх_Табл + Y_kor + Smech
         ' A zero-length previous segment shifts X 50 units left while the cell is drawn. The last
-        ' line of this method adds Shag back, so TempWork1(0) is returned unchanged.
+        ' line of this method adds Shag back, so tw1(0) is returned unchanged.
         Dim Shag : Shag = 0 : If SegmentLength(njc - 1) < 0.01 Then Shag = -50
-        TempWork1(0) = TempWork1(0) + Shag
+        tw1(0) = tw1(0) + Shag
         ' The first point only starts the accumulation. Points where the slope stays within 1e-5
         ' of the previous one, or where the previous segment is shorter than 0.1, just add their
         ' length and move on.
         If NaCris <> njc Then
             If Math.Abs(Ykl(njc) - Ykl(njc - 1)) < 0.00001 Then GoTo L1
             If SegmentLength(njc - 1) < 0.1 Then GoTo L1
-            ' TempWork2(0) is the X where the run began: the accumulated length times AxisX times
+            ' tw2(0) is the X where the run began: the accumulated length times AxisX times
             ' 10, measured back from the current point.
-            TempWork2(0) = TempWork1(0) - Dli_t * AxisX * 10 : TempWork4(0) = TempWork1(0)
+            tw2(0) = tw1(0) - Dli_t * AxisX * 10 : tw4(0) = tw1(0)
             Dim XX As Integer
 
             ' A non-positive slope draws the diagonal from the top at the run start to the bottom
             ' at this point. The rising case below mirrors it.
             If Ykl(njc - 1) <= 0 Then
-                TempWork2(1) = Верх_Табл + Y_kor + Smech
-                TempWork4(1) = TempWork2(1)
-                TempWork1(1) = Верх_Табл + Y_kor
-                lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+                tw2(1) = Верх_Табл + Y_kor + Smech
+                tw4(1) = tw2(1)
+                tw1(1) = Верх_Табл + Y_kor
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
                 lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-                TempWork3(0) = TempWork1(0)
-                TempWork3(1) = TempWork2(1)
-                lineLi = ThisDrawing.ModelSpace.AddLine(TempWork4, TempWork3)
+                tw3(0) = tw1(0)
+                tw3(1) = tw2(1)
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw4, tw3)
                 lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-                lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork1)
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw1)
                 lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
 
-                TempWork3(1) = TempWork2(1) - 3
+                tw3(1) = tw2(1) - 3
                 If Mid(Names, 1, 1) = "B" Then XX = FlagSlot25
                 If Mid(Names, 1, 1) = "K" Then XX = FlagSlot25
                 If Mid(Names, 1, 1) = "T" Then XX = FlagSlot46
@@ -1358,12 +1358,12 @@ L1:
                 ' Text width is estimated as 2 units per character, so the label ends near the
                 ' current point. For "12,50" the offset is 10.
                 Smech = Len(Stroka) * 2
-                TempWork3(0) = TempWork1(0) - Smech
+                tw3(0) = tw1(0) - Smech
                 ReplaceDecimalPoint()
-                If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork3, 2.5)
+                If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
 
-                TempWork3(0) = TempWork2(0) + 0.2
-                TempWork3(1) = TempWork1(1) + 1
+                tw3(0) = tw2(0) + 0.2
+                tw3(1) = tw1(1) + 1
                 If Mid(Names, 1, 1) = "B" Then XX = FlagSlot26
                 If Mid(Names, 1, 1) = "K" Then XX = FlagSlot26
                 If Mid(Names, 1, 1) = "T" Then XX = FlagSlot47
@@ -1371,18 +1371,18 @@ L1:
                 Stroka = String.Format("{0:n2}", Dli_t)
 
                 ReplaceDecimalPoint()
-                If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork3, 2.5)
+                If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
                 GoTo L0
             End If
-            TempWork1(1) = Верх_Табл + Y_kor + Smech
-            TempWork2(1) = Верх_Табл + Y_kor
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            tw1(1) = Верх_Табл + Y_kor + Smech
+            tw2(1) = Верх_Табл + Y_kor
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-            TempWork3(0) = TempWork1(0)
-            TempWork3(1) = TempWork2(1)
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork1)
+            tw3(0) = tw1(0)
+            tw3(1) = tw2(1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw1)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-            TempWork3(1) = TempWork2(1) + 3
+            tw3(1) = tw2(1) + 3
             ' In the rising case the length label is written only for runs of 1 or more.
             If Dli_t >= 1 Then
                 If Mid(Names, 1, 1) = "B" Then XX = FlagSlot26
@@ -1392,11 +1392,11 @@ L1:
                 Stroka = String.Format("{0:n2}", Dli_t)
                 ReplaceDecimalPoint()
                 Smech = Len(Stroka) * 2
-                TempWork3(0) = TempWork1(0) - Smech * 0.8
-                If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork3, 2.5)
+                tw3(0) = tw1(0) - Smech * 0.8
+                If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
             End If
-            TempWork3(0) = TempWork2(0) + 0.3
-            TempWork3(1) = TempWork1(1) - 3
+            tw3(0) = tw2(0) + 0.3
+            tw3(1) = tw1(1) - 3
 
             ' Slopes steeper than 1 get no slope label.
             If Math.Abs(Ykl(njc - 1)) <= 1 Then
@@ -1407,41 +1407,41 @@ L1:
 
                 Stroka = String.Format("{0:n0}", Math.Abs(Ykl(njc - 1) * Smeshenie))
                 ReplaceDecimalPoint()
-                If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork3, 2.5)
+                If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
             End If
 
 L0:
             LinePazm(Y_kor)
             Dli_t = 0
-            TempWork2(0) = TempWork1(0)
+            tw2(0) = tw1(0)
         End If
 
 ' Runs for every point, including those that jumped to L1. This is how skipped points still count
 ' toward the run length.
-L1:     Dli_t = Dli_t + SegmentLength(njc) : TempWork1(0) = TempWork1(0) - Shag
+L1:     Dli_t = Dli_t + SegmentLength(njc) : tw1(0) = tw1(0) - Shag
     End Sub
     ''' <summary>
     ''' Writes the distance between consecutive points with No up to 20. Points with higher No only
     ''' add their length to Pas_t, so one label spans them. Callers must zero Pas_t before a table.
     ''' </summary>
     Public Sub ZapRassto(ByVal Y_kor, ByVal Smech)
-        TempWork1(1) = Верх_Табл + Y_kor
-        TempWork1(2) = 0
-        TempWork2(0) = TempWork1(0)
-        TempWork2(1) = Верх_Табл + Y_kor + 10
-        TempWork1(2) = 0
+        tw1(1) = Верх_Табл + Y_kor
+        tw1(2) = 0
+        tw2(0) = tw1(0)
+        tw2(1) = Верх_Табл + Y_kor + 10
+        tw1(2) = 0
 
         ' The leading tick at the table start is drawn only while nothing has accumulated yet.
         If Pas_t <> 0 Then GoTo L1
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
         lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
 
 L1:     If No(njc) <= 20 Then
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             ' Centres the label half a run back from the current point. For example, Pas_t = 40
             ' with AxisX = 1 puts it 200 units to the left.
-            TempWork2(0) = TempWork1(0) - Pas_t * AxisX * 0.5 * 10 : TempWork2(1) = Верх_Табл + Y_kor + 5
+            tw2(0) = tw1(0) - Pas_t * AxisX * 0.5 * 10 : tw2(1) = Верх_Табл + Y_kor + 5
 
             Dim XX As Double
 
@@ -1453,7 +1453,7 @@ L1:     If No(njc) <= 20 Then
 
             ReplaceDecimalPoint()
             ' Distances of 0.9 or less get a tick but no number.
-            If Math.Abs(Pas_t) > 0.9 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
+            If Math.Abs(Pas_t) > 0.9 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
             LinePazm(Y_kor)
             Pas_t = 0
         End If
@@ -1461,22 +1461,22 @@ L1:     If No(njc) <= 20 Then
     End Sub
     '
     Public Sub ZapRassto_GG(ByVal Y_kor, ByVal Smech)
-        TempWork1(1) = Верх_Табл + Y_kor
-        TempWork1(2) = 0
-        TempWork2(0) = TempWork1(0)
-        TempWork2(1) = Верх_Табл + Y_kor + 5
-        TempWork1(2) = 0
+        tw1(1) = Верх_Табл + Y_kor
+        tw1(2) = 0
+        tw2(0) = tw1(0)
+        tw2(1) = Верх_Табл + Y_kor + 5
+        tw1(2) = 0
         If Pas_t <> 0 Then GoTo L1
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
         lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
 L1:     If No(njc) <= 20 Then
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork1)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-            TempWork2(0) = TempWork1(0) - Pas_t * AxisX * 0.5 * 10 : TempWork2(1) = Верх_Табл + Y_kor + 2
+            tw2(0) = tw1(0) - Pas_t * AxisX * 0.5 * 10 : tw2(1) = Верх_Табл + Y_kor + 2
             Stroka = String.Format("{0:n1}", Pas_t)
 
             ReplaceDecimalPoint()
-            If Math.Abs(Pas_t) > 0.09 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork2, 2.5)
+            If Math.Abs(Pas_t) > 0.09 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
             Pas_t = 0
         End If
         Pas_t = Pas_t + SegmentLength(njc)
@@ -1487,19 +1487,19 @@ L1:     If No(njc) <= 20 Then
     ''' </summary>
     Public Sub LinePazm(ByVal Y_kor As Object)
         If njc <> Konris Then
-            TempWork2(0) = PAB(njc) * 10 : TempWork2(1) = Верх_Табл + Y_kor : TempWork2(2) = 0
-            TempWork3(0) = PAB(njc + 1) * 10 : TempWork3(1) = Верх_Табл + Y_kor : TempWork3(2) = 0
+            tw2(0) = PAB(njc) * 10 : tw2(1) = Верх_Табл + Y_kor : tw2(2) = 0
+            tw3(0) = PAB(njc + 1) * 10 : tw3(1) = Верх_Табл + Y_kor : tw3(2) = 0
 
-            If SegmentLength(njc) > 0.001 Then lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork3)
+            If SegmentLength(njc) > 0.001 Then lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
 
         End If
     End Sub
     ' ====================          LinePazm
     Public Sub LinePazm1(ByVal Y_kor As Object)
-        TempWork2(0) = PAB(NaCris) * 10 : TempWork2(1) = Верх_Табл + Y_kor : TempWork2(2) = 0
-        TempWork3(0) = PAB(Konris) * 10 : TempWork3(1) = Верх_Табл + Y_kor : TempWork3(2) = 0
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork3)
+        tw2(0) = PAB(NaCris) * 10 : tw2(1) = Верх_Табл + Y_kor : tw2(2) = 0
+        tw3(0) = PAB(Konris) * 10 : tw3(1) = Верх_Табл + Y_kor : tw3(2) = 0
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
         lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
         lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
     End Sub
@@ -1509,18 +1509,18 @@ L1:     If No(njc) <= 20 Then
         ' Only Vel_Ot and Y_kor affect the output; the other parameters are not read. X moves 2.5
         ' right when the previous segment is shorter than 1.5, so labels at near-coincident points
         ' stay apart. This needs njc - 1 to be a valid index.
-        TempWork1(1) = Верх_Табл + Y_kor + 1 : TempWork1(2) = 0 : TempWork5(0) = TempWork1(0) : TempWork5(1) = TempWork1(1)
-        If SegmentLength(njc - 1) < 1.5 Then TempWork5(0) = TempWork5(0) + 2.5
+        tw1(1) = Верх_Табл + Y_kor + 1 : tw1(2) = 0 : tw5(0) = tw1(0) : tw5(1) = tw1(1)
+        If SegmentLength(njc - 1) < 1.5 Then tw5(0) = tw5(0) + 2.5
         Dim oldColor
         oldColor = ThisDrawing.GetVariable("cecolor")
         Stroka = String.Format("{0:n2}", Vel_Ot) : If Mid(Stroka, 1, 1) = "." Then Stroka = " 0" + Stroka
         ReplaceDecimalPoint()
         ' Rotated by pi/2 so the value reads vertically in its column.
-        Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork5, 2.5) : Text.Rotate(TempWork5, 1.570796326794895)
+        Text = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5) : Text.Rotate(tw5, 1.570796326794895)
         ' Also draws this row's line to the next point, so callers need not draw it again.
         If njc < Konris Then LinePazm(Y_kor)
 
-        Posl_To = TempWork1(0)
+        Posl_To = tw1(0)
 
     End Sub
     ' ====================          Отметки
@@ -1528,21 +1528,21 @@ L1:     If No(njc) <= 20 Then
     ByVal Vel_cka As Double, ByVal Forma_Podprf As Integer)
         ' Writes two values side by side, 1.5 units left and right of the point, with a tick
         ' between them. The left one becomes "--" when the two agree within 0.01.
-        TempWork1(1) = Верх_Табл + Y_kor + 1 : TempWork1(2) = 0 : TempWork5(0) = TempWork1(0) - 1.5 : TempWork5(1) = TempWork1(1)
-        If SegmentLength(njc - 1) < 1.5 Then TempWork5(0) = TempWork5(0) + 2.5
+        tw1(1) = Верх_Табл + Y_kor + 1 : tw1(2) = 0 : tw5(0) = tw1(0) - 1.5 : tw5(1) = tw1(1)
+        If SegmentLength(njc - 1) < 1.5 Then tw5(0) = tw5(0) + 2.5
         Dim oldColor
         oldColor = ThisDrawing.GetVariable("cecolor")
         Stroka = String.Format("{0:n2}", Vel_Ot1) : ReplaceDecimalPoint()
         If Math.Abs(Vel_Ot1 - Vel_Ot2) < 0.01 Then Stroka = "   --"
-        Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork5, 2.5) : Text.Rotate(TempWork5, 1.570796326794895)
-        TempWork2(2) = 0 : TempWork2(0) = TempWork1(0) - 1.5 : TempWork2(1) = TempWork1(1) + 1
-        TempWork3(2) = 0 : TempWork3(0) = TempWork1(0) - 1.5 : TempWork3(1) = TempWork1(1) + 7
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork2, TempWork3) : TempWork5(0) = TempWork1(0) + 1.5
+        Text = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5) : Text.Rotate(tw5, 1.570796326794895)
+        tw2(2) = 0 : tw2(0) = tw1(0) - 1.5 : tw2(1) = tw1(1) + 1
+        tw3(2) = 0 : tw3(0) = tw1(0) - 1.5 : tw3(1) = tw1(1) + 7
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3) : tw5(0) = tw1(0) + 1.5
         Stroka = String.Format("{0:n2}", Vel_Ot2)
-        ReplaceDecimalPoint() : Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork5, 2.5) : Text.Rotate(TempWork5, 1.570796326794895)
-        TempWork5(0) = TempWork1(0) : If njc < Konris Then LinePazm(Y_kor)
+        ReplaceDecimalPoint() : Text = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5) : Text.Rotate(tw5, 1.570796326794895)
+        tw5(0) = tw1(0) : If njc < Konris Then LinePazm(Y_kor)
 
-        Posl_To = TempWork1(0)
+        Posl_To = tw1(0)
     End Sub
 
     ''' <summary>
@@ -1551,17 +1551,17 @@ L1:     If No(njc) <= 20 Then
     ''' </summary>
     Public Sub ZapOtmet1(ByVal Vel_Ot As Double, ByVal Y_kor As Double, ByVal Smech As Double, ByVal Vel_cka As Double, _
     ByVal Forma_Podprf As Integer)
-        TempWork1(1) = Верх_Табл + Y_kor + 1 : TempWork1(2) = 0 : TempWork5(0) = TempWork1(0) : TempWork5(1) = TempWork1(1)
+        tw1(1) = Верх_Табл + Y_kor + 1 : tw1(2) = 0 : tw5(0) = tw1(0) : tw5(1) = tw1(1)
         Stroka = String.Format("{0:n2}", Vel_Ot)
         ReplaceDecimalPoint()
-        qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork5, 2.5)
-        qText.Rotate(TempWork5, 1.570796326794895)
+        qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5)
+        qText.Rotate(tw5, 1.570796326794895)
 
-        Posl_To = TempWork1(0)
+        Posl_To = tw1(0)
     End Sub
     Public Sub ZapOtmet_piket(ByVal Vel_Ot As Double, ByVal Y_kor As Double)
-        TempWork5(0) = TempWork1(0) : TempWork5(1) = Y_kor + 1 : Stroka = String.Format("{0:n2}", Vel_Ot)
-        qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork5, 2.5) : qText.Rotate(TempWork5, 1.570796326794895)
+        tw5(0) = tw1(0) : tw5(1) = Y_kor + 1 : Stroka = String.Format("{0:n2}", Vel_Ot)
+        qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5) : qText.Rotate(tw5, 1.570796326794895)
 
 
     End Sub
@@ -1581,33 +1581,33 @@ L1:     If No(njc) <= 20 Then
 
     '
     Public Sub Koord_pl(ByVal Vel_Ot, ByVal Vel_cka, ByVal Y_kor)
-        TempWork1(1) = Верх_Табл + Y_kor + 10 : TempWork5(0) = TempWork1(0) : TempWork5(1) = TempWork1(1) + 2
+        tw1(1) = Верх_Табл + Y_kor + 10 : tw5(0) = tw1(0) : tw5(1) = tw1(1) + 2
         Stroka = "X=" + String.Format("{0:n2}", Vel_Ot)
         ReplaceDecimalPoint()
-        qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork5, 2.5) : qText.Rotate(TempWork5, 1.570796326794895) : TempWork5(0) = TempWork5(0) + 2.7
+        qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5) : qText.Rotate(tw5, 1.570796326794895) : tw5(0) = tw5(0) + 2.7
         Stroka = "Y=" + String.Format("{0:n2}", Vel_cka)
         ReplaceDecimalPoint()
-        qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork5, 2.5) : qText.Rotate(TempWork5, 1.570796326794895)
+        qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5) : qText.Rotate(tw5, 1.570796326794895)
     End Sub
     '
     ' ====================          Номер точки
     Public Sub ZapNomToch(ByVal Y_kor, ByVal Smech)
-        TempWork1(1) = Верх_Табл + Y_kor + 6 : Stroka = " " : qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork1, 2.8)
+        tw1(1) = Верх_Табл + Y_kor + 6 : Stroka = " " : qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2.8)
     End Sub
     ' ====================          Пикеты
     Public Sub ZapPiket(ByVal Y_kor)
         ' A single space in Pik_et marks a point without a picket.
-        TempWork5(0) = TempWork1(0) : TempWork5(1) = Верх_Табл + Y_kor + 2 : TempWork5(2) = 0
-        If Pik_et(njc) <> " " Then Text = ThisDrawing.ModelSpace.AddText(Pik_et(njc), TempWork5, 1.9)
-        If Pik_et(njc) <> " " Then Text.Rotate(TempWork5, 1.570796326794895)
+        tw5(0) = tw1(0) : tw5(1) = Верх_Табл + Y_kor + 2 : tw5(2) = 0
+        If Pik_et(njc) <> " " Then Text = ThisDrawing.ModelSpace.AddText(Pik_et(njc), tw5, 1.9)
+        If Pik_et(njc) <> " " Then Text.Rotate(tw5, 1.570796326794895)
     End Sub
     ' ====================          Номер участка
     Public Sub ZapRazDelit(ByVal Y_kor)
         ' OrElse keeps Nse(njc - 1) from being evaluated at the first point.
         If njc = 1 OrElse njc = Nz OrElse Nse(njc) <> Nse(njc - 1) Then
-            TempWork1(1) = Верх_Табл + Y_kor
-            TempWork3(1) = Верх_Табл + Y_kor + 15 : TempWork3(0) = TempWork1(0)
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork3)
+            tw1(1) = Верх_Табл + Y_kor
+            tw3(1) = Верх_Табл + Y_kor + 15 : tw3(0) = tw1(0)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw3)
         End If
     End Sub
     ' ====================          Подписи в низу
@@ -1616,18 +1616,18 @@ L1:     If No(njc) <= 20 Then
         Stroka = PodPlan(No(njc)) : Stroka = EckPlan(No(njc))
 
         If Stroka = "Nol" Or Stroka = "" Then GoTo L1
-        TempWork3(2) = 0 : TempWork1(2) = 0 : TempWork3(0) = TempWork1(0)
-        TempWork4(2) = 0 : TempWork4(0) = TempWork1(0)
-        TempWork1(1) = Верх_Табл + Y_kor + 12 : TempWork3(1) = TempWork1(1) + 4 : TempWork4(1) = TempWork3(1) - 1
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
+        tw3(2) = 0 : tw1(2) = 0 : tw3(0) = tw1(0)
+        tw4(2) = 0 : tw4(0) = tw1(0)
+        tw1(1) = Верх_Табл + Y_kor + 12 : tw3(1) = tw1(1) + 4 : tw4(1) = tw3(1) - 1
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
         lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-        TempWork1(1) = Верх_Табл + Y_kor + 8 : TempWork3(1) = TempWork1(1) - 4 : TempWork4(1) = TempWork3(1) - 2.5
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork3, TempWork4)
+        tw1(1) = Верх_Табл + Y_kor + 8 : tw3(1) = tw1(1) - 4 : tw4(1) = tw3(1) - 2.5
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
         lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
         Dim NOMKO As String
         NOMKO = NOMKOL(njc) : If No(njc) < 20 Then Stroka = Stroka + NOMKO
 L1:     Stroka = EckPlan(No(njc)) : If Stroka = "Nol" Or Stroka = "" Then GoTo L3
-        TempWork1(1) = Верх_Табл + Y_kor + 2 : If No(njc) < 40 Then TempWork1(1) = Верх_Табл + Y_kor + 10
+        tw1(1) = Верх_Табл + Y_kor + 2 : If No(njc) < 40 Then tw1(1) = Верх_Табл + Y_kor + 10
         LayerCount = ThisDrawing.Blocks.Count
 
         Dim k As Long
@@ -1637,19 +1637,19 @@ L1:     Stroka = EckPlan(No(njc)) : If Stroka = "Nol" Or Stroka = "" Then GoTo L
             If Stroka = ThisDrawing.Blocks.Item(k).Name Then GoTo L2
         Next k
         GoTo L3
-L2:     NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(TempWork1, Stroka, 0.5, 0.5, 0.5, 1.570796326794895, 1, 1, 1, 1)
+L2:     NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 0.5, 0.5, 0.5, 1.570796326794895, 1, 1, 1, 1)
         Stroka = NOMKOL(njc) : If Stroka = "0" Or Stroka = "" Then GoTo L4
-        TempWork5(0) = TempWork1(0) : TempWork5(1) = TempWork1(1) + 3
-        qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork5, 2.0)
+        tw5(0) = tw1(0) : tw5(1) = tw1(1) + 3
+        qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.0)
         GoTo L4
 L3:     Stroka = PodPlan(No(njc)) : If Stroka = "Nol" Or Stroka = "" Then GoTo L4
-        TempWork1(1) = Верх_Табл + Y_kor : TempWork2(1) = Верх_Табл + Y_kor + 2 : TempWork2(0) = TempWork1(0) : TempWork5(0) = TempWork2(0) + 1 : TempWork5(1) = TempWork2(1)
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2) : qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork5, 2.0)
-        qText.Rotate(TempWork5, 1.570796326794895) : TempWork1(1) = Верх_Табл + Y_kor + 5 : TempWork2(1) = Верх_Табл + Y_kor + 15
-        TempWork5(1) = TempWork2(1) : lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
-        qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork5, 2.0) : qText.Rotate(TempWork5, 1.570796326794895)
-        TempWork1(1) = Верх_Табл + Y_kor + 18 : TempWork2(1) = Верх_Табл + Y_kor + 20
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
+        tw1(1) = Верх_Табл + Y_kor : tw2(1) = Верх_Табл + Y_kor + 2 : tw2(0) = tw1(0) : tw5(0) = tw2(0) + 1 : tw5(1) = tw2(1)
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2) : qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.0)
+        qText.Rotate(tw5, 1.570796326794895) : tw1(1) = Верх_Табл + Y_kor + 5 : tw2(1) = Верх_Табл + Y_kor + 15
+        tw5(1) = tw2(1) : lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
+        qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.0) : qText.Rotate(tw5, 1.570796326794895)
+        tw1(1) = Верх_Табл + Y_kor + 18 : tw2(1) = Верх_Табл + Y_kor + 20
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
 ' No = 160 records where a pit starts, and No = 161 inserts the pit block scaled in X to the
 ' distance from that start. kotlo persists between calls, so a 161 point uses the most recent 160.
 ' While kotlo is 0, no pit block is inserted.
@@ -1716,27 +1716,27 @@ L5:
 
     Public Sub ZapUgol(ByVal Y_kor)
         ' No angle is drawn where either adjacent segment has zero length.
-        TempWork1(1) = Верх_Табл + Y_kor + 10 : If SegmentLength(njc) = 0 Or SegmentLength(njc - 1) = 0 Then Exit Sub
+        tw1(1) = Верх_Табл + Y_kor + 10 : If SegmentLength(njc) = 0 Or SegmentLength(njc - 1) = 0 Then Exit Sub
         CalcLineAngle(njc, njc + 1)
         ' Turns of 0.157 rad (9 degrees) or less are not marked. CalcLineAngle leaves the turn in
         ' Ygol.
         If Math.Abs(Ygol) <= 0.15707963267948952 Then Exit Sub
         ' Stores the interior angle. For example, a turn of 0.5236 rad (30 degrees) stores 150.
         Ygl_to(njc) = 180 - Math.Abs(Ygol * 180 / 3.14159265358979) : DrawAngleArc()
-        TempWork1(1) = Верх_Табл + 10 : Stroka = NOMKOL(njc)
+        tw1(1) = Верх_Табл + 10 : Stroka = NOMKOL(njc)
         If Mid(Names, 1, 1) = "B" Then Stroka = NOMKOL(njc)
 
         ' Negative turns put the label 9 units higher, so it clears the arc.
-        TempWork5(1) = Y_kor + 5 : If Ygol < 0 Then TempWork5(1) = Y_kor + 14
-        TempWork5(0) = TempWork1(0) - 5
-        If NOMKOL(njc) <> " " Then Text = ThisDrawing.ModelSpace.AddText(Stroka, TempWork5, 2.0)
+        tw5(1) = Y_kor + 5 : If Ygol < 0 Then tw5(1) = Y_kor + 14
+        tw5(0) = tw1(0) - 5
+        If NOMKOL(njc) <> " " Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.0)
     End Sub
     '###################         End Table       ####################################
     Public Sub DrawGridLines(ByVal Y_kor)
-        TempWork1(0) = 0 : TempWork2(0) = 0
-        TempWork1(1) = Верх_Табл + Y_kor
-        TempWork2(1) = Верх_Табл + Y_kor + 15
-        lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
+        tw1(0) = 0 : tw2(0) = 0
+        tw1(1) = Верх_Табл + Y_kor
+        tw2(1) = Верх_Табл + Y_kor + 15
+        lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
         lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
         Dim BBB : BBB = 0
         Dim jc As Integer
@@ -1749,17 +1749,17 @@ L5:
                 If Nse(jc - 1) = Nse(jc) Then Continue For
             End If
 
-L0:         TempWork1(0) = BBB : TempWork2(0) = BBB
-            TempWork1(1) = Верх_Табл + Y_kor : TempWork2(1) = Верх_Табл + Y_kor + 15
-            TempWork1(0) = PAB(jc) * 10 : TempWork2(0) = PAB(jc) * 10
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
+L0:         tw1(0) = BBB : tw2(0) = BBB
+            tw1(1) = Верх_Табл + Y_kor : tw2(1) = Верх_Табл + Y_kor + 15
+            tw1(0) = PAB(jc) * 10 : tw2(0) = PAB(jc) * 10
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-            TempWork4(0) = (BBB + (PAB(jc - 1) - BBB) * 0.5) * 10
+            tw4(0) = (BBB + (PAB(jc - 1) - BBB) * 0.5) * 10
             Stroka = Str(Nse(jc - 1)) + "-" + Str(Nse(jc - 1))
-            TempWork4(1) = Верх_Табл + Y_kor + 9
-            qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork4, 3)
+            tw4(1) = Верх_Табл + Y_kor + 9
+            qText = ThisDrawing.ModelSpace.AddText(Stroka, tw4, 3)
 
-            TempWork4(0) = TempWork4(0) - 5
+            tw4(0) = tw4(0) - 5
 
             ' Adding 0.0005 before Int keeps values such as 0.6, stored slightly below, from
             ' printing as 599. The height printed is column 1 plus column 11. Str puts a leading
@@ -1767,30 +1767,30 @@ L0:         TempWork1(0) = BBB : TempWork2(0) = BBB
             Stroka = Str(Int((DLOK(Nse(jc - 1), 2) + 0.0005) * 1000)) + "x" + Str(Int((DLOK(Nse(jc - 1), 1) + DLOK(Nse(jc - 1), 11) + 0.0005) * 1000)) + "h"
             Stroka = CleaTab(Stroka)
 
-            TempWork4(1) = Верх_Табл + Y_kor + 3
-            qText = ThisDrawing.ModelSpace.AddText(Stroka, TempWork4, 3)
+            tw4(1) = Верх_Табл + Y_kor + 3
+            qText = ThisDrawing.ModelSpace.AddText(Stroka, tw4, 3)
 
-            TempWork1(0) = TempWork4(0) : TempWork2(0) = TempWork4(0) + 20 : TempWork1(1) = Верх_Табл + Y_kor + 8 : TempWork2(1) = Верх_Табл + Y_kor + 8
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
+            tw1(0) = tw4(0) : tw2(0) = tw4(0) + 20 : tw1(1) = Верх_Табл + Y_kor + 8 : tw2(1) = Верх_Табл + Y_kor + 8
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
 L1:         BBB = PAB(jc)
         Next jc
     End Sub
     '########################################################
     Public Sub DrawClosingLines(ByVal Y_kor)
-        TempWork1(1) = 0 : TempWork2(1) = Y_kor
+        tw1(1) = 0 : tw2(1) = Y_kor
         Dim jc As Integer
         For jc = NaCris To Konris
-            TempWork1(0) = PAB(jc) * 10 : TempWork2(0) = TempWork1(0)
+            tw1(0) = PAB(jc) * 10 : tw2(0) = tw1(0)
             If jc <> NaCris And jc <> Konris Then
                 If SegmentLength(jc - 1) > 0.01 Then Continue For
 
-                TempWork1(0) = TempWork1(0) - 50 : TempWork2(0) = TempWork1(0)
-                lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
+                tw1(0) = tw1(0) - 50 : tw2(0) = tw1(0)
+                lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
                 lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-                TempWork1(0) = TempWork1(0) + 50 : TempWork2(0) = TempWork1(0)
+                tw1(0) = tw1(0) + 50 : tw2(0) = tw1(0)
             End If
-            lineLi = ThisDrawing.ModelSpace.AddLine(TempWork1, TempWork2)
+            lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
 
         Next jc
@@ -1850,19 +1850,19 @@ L1:     FileClose(nom)
         Dim prmText As AcadDimAngular
         Dim pointB(2) As Double
 
-        pointA(0) = TempWork1(0) : pointA(1) = TempWork1(1) : pointA(2) = TempWork1(2)
+        pointA(0) = tw1(0) : pointA(1) = tw1(1) : pointA(2) = tw1(2)
         ' Dimension legs run 5 units back along -X and 5 units along the turn direction Ygol, so
         ' the arc shows the angle between the incoming and outgoing lines.
-        pointB(0) = TempWork1(0) - 5.0# : pointB(1) = TempWork1(1) : pointB(2) = TempWork1(2)
+        pointB(0) = tw1(0) - 5.0# : pointB(1) = tw1(1) : pointB(2) = tw1(2)
         Dim pointC(2) As Double
-        pointC(0) = TempWork1(0) + 5.0 * Math.Cos(Ygol) : pointC(1) = TempWork1(1) + 5.0 * Math.Sin(Ygol) : pointC(2) = TempWork1(2)
+        pointC(0) = tw1(0) + 5.0 * Math.Cos(Ygol) : pointC(1) = tw1(1) + 5.0 * Math.Sin(Ygol) : pointC(2) = tw1(2)
         Dim pointD(2) As Double
-        pointD(0) = TempWork1(0) - 5.0# : pointD(1) = TempWork1(1) + 5.0 * Math.Sin(Ygol) : pointD(2) = TempWork1(2)
+        pointD(0) = tw1(0) - 5.0# : pointD(1) = tw1(1) + 5.0 * Math.Sin(Ygol) : pointD(2) = tw1(2)
         prmText = ThisDrawing.ModelSpace.AddDimAngular(pointA, pointB, pointC, pointD)
         Dim pointArray(8) As Double
-        pointArray(0) = TempWork1(0) + 10.0 * Math.Cos(Ygol) : pointArray(1) = TempWork1(1) + 10.0 * Math.Sin(Ygol) : pointArray(2) = 0.0#
-        pointArray(3) = TempWork1(0) : pointArray(4) = TempWork1(1) : pointArray(5) = 0.0#
-        pointArray(6) = TempWork1(0) + 10.0 * Math.Cos(Ygol) : pointArray(7) = TempWork1(1) + 10.0 * Math.Sin(Ygol) : pointArray(8) = 0.0#
+        pointArray(0) = tw1(0) + 10.0 * Math.Cos(Ygol) : pointArray(1) = tw1(1) + 10.0 * Math.Sin(Ygol) : pointArray(2) = 0.0#
+        pointArray(3) = tw1(0) : pointArray(4) = tw1(1) : pointArray(5) = 0.0#
+        pointArray(6) = tw1(0) + 10.0 * Math.Cos(Ygol) : pointArray(7) = tw1(1) + 10.0 * Math.Sin(Ygol) : pointArray(8) = 0.0#
         Dim lineType As Integer
         lineType = 1
         ArcA = Nothing

@@ -35,23 +35,23 @@ Partial Module Common5
         Next
         docXml = Nothing
 
-        ' Only the letters B, K, G and T set HeightMax and HeightBase. Any other letter leaves the
+        ' Only the letters B, K, G and T set hgm and hbm. Any other letter leaves the
         ' previous values in place.
         If Mid(Nastr.Names, 1, 1) = "B" Then
-            Massivy.HeightMax = 1.8
-            Massivy.HeightBase = 2.0
+            Massivy.hgm = 1.8
+            Massivy.hbm = 2.0
         End If
         If Mid(Nastr.Names, 1, 1) = "K" Then
-            Massivy.HeightMax = 1.8
-            Massivy.HeightBase = 2.0
+            Massivy.hgm = 1.8
+            Massivy.hbm = 2.0
         End If
         If Mid(Nastr.Names, 1, 1) = "G" Then
-            Massivy.HeightMax = 0.8
-            Massivy.HeightBase = 0.8
+            Massivy.hgm = 0.8
+            Massivy.hbm = 0.8
         End If
         If Mid(Nastr.Names, 1, 1) = "T" Then
-            Massivy.HeightMax = 0.6
-            Massivy.HeightBase = 1.2
+            Massivy.hgm = 0.6
+            Massivy.hbm = 1.2
         End If
         Massivy.AxisX = 0.2
         Massivy.Nz = 0

@@ -33,12 +33,12 @@ Partial Module Common5
             PipeHeight(n) = PipeHeight(n - 1)
             ont(n) = ont(n - 1)
             OKT(n) = OKT(n - 1)
-            Cell(n) = Cell(n - 1)
+            oci(n) = oci(n - 1)
             NodeTypes(n) = n
             Ykl(n) = Ykl(n - 1)
             DDA(n) = DDA(n - 1)
             PAB(n) = PAB(n - 1)
-            PointOne(n) = PointOne(n - 1)
+            p1(n) = p1(n - 1)
             NSE(n) = NSE(n - 1)
             Ho(n) = Ho(n - 1)
             No(n) = No(n - 1)
@@ -105,7 +105,7 @@ Partial Module Common5
             PipeHeight(nac) = PipeHeight(nac - 1) + (PipeHeight(nac + 1) - PipeHeight(nac - 1)) / Length * tochn
             PipeHeight(nac) = PipeHeight(nac - 1) + (PipeHeight(nac + 1) - PipeHeight(nac - 1)) / Length * tochn
             OKT(nac) = OKT(nac - 1) + (OKT(nac + 1) - OKT(nac - 1)) / Length * tochn
-            Cell(nac) = Cell(nac - 1) + (Cell(nac + 1) - Cell(nac - 1)) / Length * tochn
+            oci(nac) = oci(nac - 1) + (oci(nac + 1) - oci(nac - 1)) / Length * tochn
 
             ' Overrides the value copied from the next node above.
             Ykl(nac) = Ykl(nac - 1)

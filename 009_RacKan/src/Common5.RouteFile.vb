@@ -77,8 +77,8 @@ Partial Module Common5
         For i = 1 To 211
             Input(nom, PAB(i))
             ' PAB(1) is read at i = 1, before it is used. E.g. PAB(1)=100, PAB(5)=250 gives
-            ' PointOne(5)=250-95=155.
-            PointOne(i) = PAB(i) - PAB(1) * 0.95
+            ' p1(5)=250-95=155.
+            p1(i) = PAB(i) - PAB(1) * 0.95
         Next i
         For i = 1 To 211
             Input(nom, Nse(i))
@@ -132,22 +132,22 @@ Partial Module Common5
         Next
 
 
-        Input(nom, HeightMax)
-        Input(nom, HeightBase)
+        Input(nom, hgm)
+        Input(nom, hbm)
         ' A zero in the file means no value saved; the default depends on the first letter of
         ' Names.
-        If HeightMax = 0 Then
-            HeightMax = 1.8
-            If Mid(Names, 1, 1) = "G" Then HeightMax = 0.8
-            If Mid(Names, 1, 1) = "T" Then HeightMax = 0.6
+        If hgm = 0 Then
+            hgm = 1.8
+            If Mid(Names, 1, 1) = "G" Then hgm = 0.8
+            If Mid(Names, 1, 1) = "T" Then hgm = 0.6
         End If
-        If HeightBase = 0 Then
-            HeightBase = 2
-            If Mid(Names, 1, 1) = "G" Then HeightBase = 0.8
-            If Mid(Names, 1, 1) = "T" Then HeightBase = 1.2
+        If hbm = 0 Then
+            hbm = 2
+            If Mid(Names, 1, 1) = "G" Then hbm = 0.8
+            If Mid(Names, 1, 1) = "T" Then hbm = 1.2
         End If
         For i = 1 To 211
-            Input(nom, Cell(i))
+            Input(nom, oci(i))
         Next i
         For i = 1 To 211
             Input(nom, KoordXc(i))
@@ -373,9 +373,9 @@ Ohibka:
                 PrintLine(nom, Str(DLOK(iik, j)))
             Next
         Next
-        PrintLine(nom, HeightMax)
-        PrintLine(nom, HeightBase)
-        запR(Cell, 211)
+        PrintLine(nom, hgm)
+        PrintLine(nom, hbm)
+        запR(oci, 211)
         запR(KoordXc, 211)
         запR(KoordYc, 211)
         запR(KoordX, 211)

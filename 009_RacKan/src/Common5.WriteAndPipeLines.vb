@@ -125,8 +125,8 @@ Partial Module Common5
             Next j
         Next i
 
-        PrintLine(nom, HeightMax)
-        PrintLine(nom, HeightBase)
+        PrintLine(nom, hgm)
+        PrintLine(nom, hbm)
 
         ' OKT appears a second time in the layout at this point; dropping either copy shifts every
         ' later value in the file.

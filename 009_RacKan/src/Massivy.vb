@@ -174,14 +174,14 @@ Public npazv, nekr, nzz, nac1, nzz1, nzzR As Integer
 Public NYZA(211) As Integer
 Public ntk As Integer
 Public LO(211), NTTZ(211) As Integer
-Public ZoneHeight(211), DLZ(211), DOGZ(211), DDAZ(211), HOZ(211), OKTZ(211), YKKL(211) As Double
-Public NodeFlags(211), NodeTypeTable(211), CycleCounts(211) As Integer
-Public Cell(211), OHT(211) As Double
+Public hz(211), DLZ(211), DOGZ(211), DDAZ(211), HOZ(211), OKTZ(211), YKKL(211) As Double
+Public NodeFlags(211), ntt(211), CycleCounts(211) As Integer
+Public oci(211), OHT(211) As Double
 Public KoordX(211), KoordY(211), KoordXc(211), KoordYc(211) As Double
 Public Ykl(211), DLYS(211), Dog(211), DDA(211), ADL(211), Ho(211), PAB(211) As Double
-Public HeightMax, HeightBase As Double, AxisX, AxisY, ParamA, B_minProf, ParamAa, ParamBB As Double
+Public hgm, hbm As Double, AxisX, AxisY, ParamA, B_minProf, ParamAa, ParamBB As Double
 Public AddedValues(211) As Double
-Public PointOne(211), zmax, zmin, otn1, otn2, Diam As Double
+Public p1(211), zmax, zmin, otn1, otn2, Diam As Double
 Public Opis As String
 ''' <summary>
 ''' nom is the shared file number; read11 reads from it without opening it, so the caller must open
@@ -480,8 +480,8 @@ Public Podpic_Внимание As Integer
                 Input(nom, DLOK(i, j))
             Next j
         Next i
-        Input(nom, HeightMax)
-        Input(nom, HeightBase)
+        Input(nom, hgm)
+        Input(nom, hbm)
         ' OKT is read a second time; these values replace the earlier ones, whose block only
         ' advances the file position.
         For i = 1 To 211

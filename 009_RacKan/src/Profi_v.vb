@@ -81,7 +81,7 @@ Module Profi_v
             For gh = Nac To Itr
                 ntk = ntk + 1
                 HOZ(ntk) = 0
-                ZoneHeight(ntk) = PipeHeight(gh) - hgmin(gh)
+                hz(ntk) = PipeHeight(gh) - hgmin(gh)
                 zal(ntk) = DDA(gh)
                 DLZ(ntk) = SegmentLength(gh)
                 DOGZ(ntk) = Dog(gh)
@@ -93,15 +93,15 @@ Module Profi_v
                 ' Priority for HOZ: a nonzero Ho, then PipeHeight + Cka_Tryb, then Ho as is.
                 If Abs(Cka_Tryb(gh)) > 0.01 Then HOZ(ntk) = (PipeHeight(gh) + Cka_Tryb(gh))
                 If Abs(Ho(gh)) > 0.01 Then HOZ(ntk) = Ho(gh)
-                OKTZ(ntk) = Cell(gh)
-                NTTZ(ntk) = NodeTypeTable(gh)
+                OKTZ(ntk) = oci(gh)
+                NTTZ(ntk) = ntt(gh)
             Next gh
             Call FYNK1(ntk)
             ntk = 0
             For kjk = Nac To Itr
                 ntk = ntk + 1
-                NodeTypeTable(kjk) = kjk
-                Cell(kjk) = OKTZ(ntk)
+                ntt(kjk) = kjk
+                oci(kjk) = OKTZ(ntk)
                 OKT(kjk) = OKTZ(ntk)
                 Ykl(kjk) = YKKL(ntk)
                 Dim c = kjk + 1
@@ -112,12 +112,12 @@ Module Profi_v
                     ' elevation.
                     If (No(nomzap) >= 11) AndAlso (No(nomzap) <= 40) Then
                         If NOMKOL(nomzap) <> " " AndAlso NOMKOL(nomzap) = NOMKOL(kjk) Then
-                            If NOMPG(nomzap) = NOMPG(kjk) Then Cell(nomzap) = Cell(kjk)
+                            If NOMPG(nomzap) = NOMPG(kjk) Then oci(nomzap) = oci(kjk)
                         End If
                     End If
                     If NOMCB(nomzap) >= 1 Then
                         ' Nodes sharing NOMCB take an elevation half of DLOK below this cell.
-                        If NOMCB(nomzap) = NOMCB(kjk) Then Ho(nomzap) = Cell(kjk) - DLOK(Nse(kjk), 1) * 0.5
+                        If NOMCB(nomzap) = NOMCB(kjk) Then Ho(nomzap) = oci(kjk) - DLOK(Nse(kjk), 1) * 0.5
                     End If
                 Next nomzap
             Next kjk
@@ -128,7 +128,7 @@ Module Profi_v
         For ii = 1 To 211
             If Opora_O(ii) = 0 Then Continue For
             Cka_Tryb(ii) = Opora_O(ii)
-            Cell(ii) = PipeHeight(ii) + Opora_O(ii)
+            oci(ii) = PipeHeight(ii) + Opora_O(ii)
             OKT(ii) = PipeHeight(ii) + Opora_O(ii)
         Next ii
         запись()
@@ -166,12 +166,12 @@ Module Profi_v
         For nom1 = 1 To nt
             If ((LO(nom1) <= 40) AndAlso LO(nom1) >= 1) Then
                 If HOZ(nom1) < 0.1 Then Continue For
-                ZoneHeight(nom1) = HOZ(nom1) + DOGZ(nom1)
+                hz(nom1) = HOZ(nom1) + DOGZ(nom1)
             End If
         Next nom1
         'неизвестные значения
         For i = 1 To nt
-            hp(i) = ZoneHeight(i)
+            hp(i) = hz(i)
             hm(i) = 10000
             po1(i) = -10000
             If LO(i) >= 41 Then
@@ -235,7 +235,7 @@ Module Profi_v
                         End If
                         ' Twice the trapezoid area between the reference height and the pipe over
                         ' this segment, which is the excavation cost being minimised.
-                        po2 = po2 + DLZ(i1 - 1) * (ZoneHeight(i1 - 1) + ZoneHeight(i1) - z - zNext)
+                        po2 = po2 + DLZ(i1 - 1) * (hz(i1 - 1) + hz(i1) - z - zNext)
                         z = zNext
                     Next i1
                     pak = pa(z1) + po2

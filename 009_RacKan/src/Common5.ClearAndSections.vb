@@ -67,10 +67,10 @@ Partial Module Common5
         For iKod = 1 To 211
             Massivy.HHT(iKod) = 0
             Massivy.HAT(iKod) = 0
-            Massivy.PipeHeight(iKod) = 0
+            Massivy.h(iKod) = 0
             Massivy.OHT(iKod) = 0
-            Massivy.SegmentLength(iKod) = 0
-            Massivy.NodeTypes(iKod) = 0
+            Massivy.dl(iKod) = 0
+            Massivy.nt(iKod) = 0
             Massivy.Ykl(iKod) = 0
             Massivy.DLYS(iKod) = 0
             Massivy.Dog(iKod) = 0
@@ -84,7 +84,7 @@ Partial Module Common5
             Massivy.ICTEC(iKod) = 0
             Massivy.NOMKOL(iKod) = 0
             Massivy.NOMPG(iKod) = 0
-            Massivy.GroundLevel(iKod) = 0
+            Massivy.G(iKod) = 0
             Massivy.IG(iKod) = 0
             Massivy.IZAK(iKod) = 0
             Massivy.ILOT(iKod) = 0
@@ -286,10 +286,10 @@ Partial Module Common5
         For iKod As Integer = Massivy.Nz + 1 To 211
             Massivy.HHT(iKod) = 0
             Massivy.HAT(iKod) = 0
-            Massivy.PipeHeight(iKod) = 0
+            Massivy.h(iKod) = 0
             Massivy.OHT(iKod) = 0
-            Massivy.SegmentLength(iKod) = 0
-            Massivy.NodeTypes(iKod) = 0
+            Massivy.dl(iKod) = 0
+            Massivy.nt(iKod) = 0
             Massivy.Ykl(iKod) = 0
             Massivy.DLYS(iKod) = 0
             Massivy.Dog(iKod) = 0
@@ -303,7 +303,7 @@ Partial Module Common5
             Massivy.ICTEC(iKod) = 0
             Massivy.NOMKOL(iKod) = 0
             Massivy.NOMPG(iKod) = 0
-            Massivy.GroundLevel(iKod) = 0
+            Massivy.G(iKod) = 0
             Massivy.IG(iKod) = 0
             Massivy.IZAK(iKod) = 0
             Massivy.ILOT(iKod) = 0

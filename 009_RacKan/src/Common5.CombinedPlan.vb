@@ -143,7 +143,7 @@ Partial Module Common5
 
                     nom1 = 1
                     ' nom1 = 0 marks a segment shorter than 0.001.
-                    If SegmentLength(nt - 1) < 0.001 Then nom1 = 0
+                    If dl(nt - 1) < 0.001 Then nom1 = 0
                     PrintLine(klo, tw1(0), tw1(1), tw2(0), tw2(1), kod, nom1)
                     tw1(0) = tw2(0) : tw1(1) = tw2(1)
                     kod = 0
@@ -151,7 +151,7 @@ Partial Module Common5
                 ' After the loop nt is one past Nz. This line writes from the last kept point
                 ' to the last loaded point.
                 nom1 = 1
-                If SegmentLength(nt - 1) < 0.001 Then nom1 = 0
+                If dl(nt - 1) < 0.001 Then nom1 = 0
                 PrintLine(klo, tw1(0), tw1(1), tw2(0), tw2(1), kod, nom1)
                 FileClose(klo)
                 FileClose(nom)
@@ -181,7 +181,7 @@ Partial Module Common5
                         ' For heating networks a multiline run ends where the segment is 0.01
                         ' or shorter, or where the section changes. The next run starts at the
                         ' following point.
-                        If SegmentLength(nt) > 0.01 And Nse(nt) = Nse(nt - 1) Then Continue For
+                        If dl(nt) > 0.01 And Nse(nt) = Nse(nt - 1) Then Continue For
                         kk32 = nt : risPlanT(KijOtv, kk32) : KijOtv = nt + 1
                     Next nt
                 End If

@@ -30,11 +30,11 @@ Partial Module Common5
             HHT(n) = HHT(n - 1)
             HAT(n) = HAT(n - 1)
 
-            PipeHeight(n) = PipeHeight(n - 1)
+            h(n) = h(n - 1)
             ont(n) = ont(n - 1)
             OKT(n) = OKT(n - 1)
             oci(n) = oci(n - 1)
-            NodeTypes(n) = n
+            nt(n) = n
             Ykl(n) = Ykl(n - 1)
             DDA(n) = DDA(n - 1)
             PAB(n) = PAB(n - 1)
@@ -49,7 +49,7 @@ Partial Module Common5
             Cka_H(n) = Cka_H(n - 1)
             NOMKOL(n) = NOMKOL(n - 1)
             NOMPG(n) = NOMPG(n - 1)
-            GroundLevel(n) = GroundLevel(n - 1)
+            G(n) = G(n - 1)
             IG(n) = IG(n - 1)
             IZAK(n) = IZAK(n - 1)
             ILOT(n) = ILOT(n - 1)
@@ -80,7 +80,7 @@ Partial Module Common5
             Cka_H(n) = Cka_H(n + 1) ''Явно
             NOMKOL(n) = 0 ''Начальные значения - ноль
             NOMPG(n) = 0 ''Начальные значения - ноль
-            GroundLevel(n) = GroundLevel(n + 1) ''Явно
+            G(n) = G(n + 1) ''Явно
             IG(n) = IG(n + 1) ''Явно
             IZAK(n) = IZAK(n + 1) ''Явно
             ILOT(n) = 0 ''Начальные значения - ноль
@@ -98,12 +98,12 @@ Partial Module Common5
             ' advanced after return.
             nac = nac + 1
 
-            PipeHeight(nac) = PipeHeight(nac - 1) + (PipeHeight(nac + 1) - PipeHeight(nac - 1)) / Length * tochn
+            h(nac) = h(nac - 1) + (h(nac + 1) - h(nac - 1)) / Length * tochn
             HHT(nac) = HHT(nac - 1) + (HHT(nac + 1) - HHT(nac - 1)) / Length * tochn
             HAT(nac) = HAT(nac - 1) + (HAT(nac + 1) - HAT(nac - 1)) / Length * tochn
             ont(nac) = ont(nac - 1) + (ont(nac + 1) - ont(nac - 1)) / Length * tochn
-            PipeHeight(nac) = PipeHeight(nac - 1) + (PipeHeight(nac + 1) - PipeHeight(nac - 1)) / Length * tochn
-            PipeHeight(nac) = PipeHeight(nac - 1) + (PipeHeight(nac + 1) - PipeHeight(nac - 1)) / Length * tochn
+            h(nac) = h(nac - 1) + (h(nac + 1) - h(nac - 1)) / Length * tochn
+            h(nac) = h(nac - 1) + (h(nac + 1) - h(nac - 1)) / Length * tochn
             OKT(nac) = OKT(nac - 1) + (OKT(nac + 1) - OKT(nac - 1)) / Length * tochn
             oci(nac) = oci(nac - 1) + (oci(nac + 1) - oci(nac - 1)) / Length * tochn
 

@@ -15,7 +15,7 @@ Partial Module Common5
         For i = 1 To Massivy.Nz
             ' Segments shorter than 0.01, or whose DLOK column 9 value is under 0.01, get no
             ' casing lines.
-            If Massivy.SegmentLength(i - 1) < 0.01 Then
+            If Massivy.dl(i - 1) < 0.01 Then
             Else
                 If Massivy.DLOK(Massivy.Nse(i - 1), 9) < 0.01 Then
                 Else
@@ -63,7 +63,7 @@ Partial Module Common5
             End If
         Next i
         For i = 1 To Massivy.Nz - 1
-            If Massivy.SegmentLength(i - 1) < 0.01 Then
+            If Massivy.dl(i - 1) < 0.01 Then
             Else
                 If Massivy.DLOK(Massivy.Nse(i), 9) < 0.01 Then
                 Else

@@ -45,7 +45,7 @@ Partial Module Common5
             Input(nom, HAT(i))
         Next i
         For i = 1 To 211
-            Input(nom, PipeHeight(i))
+            Input(nom, h(i))
         Next i
         For i = 1 To 211
             Input(nom, ont(i))
@@ -54,10 +54,10 @@ Partial Module Common5
             Input(nom, OKT(i))
         Next i
         For i = 1 To 211
-            Input(nom, SegmentLength(i))
+            Input(nom, dl(i))
         Next i
         For i = 1 To 211
-            Input(nom, NodeTypes(i))
+            Input(nom, nt(i))
         Next i
         For i = 1 To 211
             Input(nom, Ykl(i))
@@ -102,7 +102,7 @@ Partial Module Common5
             Input(nom, NOMPG(i))
         Next i
         For i = 1 To 211
-            Input(nom, GroundLevel(i))
+            Input(nom, G(i))
         Next i
         For i = 1 To 211
             Input(nom, IG(i))
@@ -318,8 +318,8 @@ Ohibka:
 
         ymin = -ymax
         For i = 1 To Nz
-            If ymax < PipeHeight(i) Then ymax = PipeHeight(i)
-            If ymin > PipeHeight(i) Then ymin = PipeHeight(i)
+            If ymax < h(i) Then ymax = h(i)
+            If ymin > h(i) Then ymin = h(i)
             ' Ground levels under 0.1 in size are taken as unset and do not lower ymin.
             If Math.Abs(OHT(i)) < 0.1 Then
             Else
@@ -343,12 +343,12 @@ Ohibka:
 
         запR(HHT, 211)
         запR(HAT, 211)
-        запR(PipeHeight, 211)
+        запR(h, 211)
         запR(ont, 211)
         запR(OKT, 211)
 
-        запR(SegmentLength, 211)
-        запi(NodeTypes, 211)
+        запR(dl, 211)
+        запi(nt, 211)
         запR(Ykl, 211)
         запR(DLYS, 211) : запR(Dog, 211) : запR(DDA, 211) : запR(ADL, 211)
         запR(PAB, 211) : запi(Nse, 211)
@@ -363,7 +363,7 @@ Ohibka:
         If NCEC(1) = 0 Then NCEC(1) = 1
         запi(No, 211) : запi(IDOR, 211) : запi(ICTEC, 211)
         запs(NOMKOL, 211)
-        запi(NOMPG, 211) : запR(GroundLevel, 211) : запi(IG, 211)
+        запi(NOMPG, 211) : запR(G, 211) : запi(IG, 211)
         запi(IZAK, 211) : запi(ILOT, 211) : запi(NOMCB, 211) : запR(hgmin, 211) : запi(NCEC, 211)
         For iik = 1 To 10
             For j = 1 To 16

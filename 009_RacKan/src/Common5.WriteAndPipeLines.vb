@@ -35,7 +35,7 @@ Partial Module Common5
             PrintLine(nom, HAT(i))
         Next i
         For i = 1 To 211
-            PrintLine(nom, PipeHeight(i))
+            PrintLine(nom, h(i))
         Next i
         For i = 1 To 211
             PrintLine(nom, OHT(i))
@@ -45,15 +45,15 @@ Partial Module Common5
         Next i
         ' The last node's segment length is recomputed from its coordinates before saving. For
         ' example, ends (0,0) and (3,4) give 5.
-        SegmentLength(Nz) = Math.Sqrt((KoordXc(Nz) - KoordX(Nz)) ^ 2 + (KoordY(Nz) - KoordYc(Nz)) ^ 2)
+        dl(Nz) = Math.Sqrt((KoordXc(Nz) - KoordX(Nz)) ^ 2 + (KoordY(Nz) - KoordYc(Nz)) ^ 2)
         For i = 1 To 211
-            PrintLine(nom, SegmentLength(i))
+            PrintLine(nom, dl(i))
         Next i
         For i = 1 To 211
             ' Indices up to Nz are renumbered to their own index; entries past Nz are saved
             ' unchanged.
-            If i <= Nz Then NodeTypes(i) = i
-            PrintLine(nom, NodeTypes(i))
+            If i <= Nz Then nt(i) = i
+            PrintLine(nom, nt(i))
         Next i
         For i = 1 To 211
             PrintLine(nom, Ykl(i))
@@ -96,7 +96,7 @@ Partial Module Common5
             PrintLine(nom, NOMPG(i))
         Next i
         For i = 1 To 211
-            PrintLine(nom, GroundLevel(i))
+            PrintLine(nom, G(i))
         Next i
         For i = 1 To 211
             PrintLine(nom, IG(i))
@@ -229,7 +229,7 @@ Partial Module Common5
         'Линия от ГК к центрам колодцев
         For k = 1 To Nz
             ' Segments shorter than 0.01 are skipped.
-            If SegmentLength(k - 1) < 0.01 Then GoTo n3
+            If dl(k - 1) < 0.01 Then GoTo n3
             Dim coordinates(5) As Double
             coordinates(0) = KoordXc(k) : coordinates(1) = KoordYc(k) : coordinates(2) = HHT(k - 1)
             coordinates(3) = KoordX(k) : coordinates(4) = KoordY(k) : coordinates(5) = HHT(k)

@@ -157,12 +157,12 @@ Public P_ординате(211) As Integer
 Public NomCloy(6) As Integer
 Public toc1(2), toc2(2), mas_x, mas_y, mas_x1, mas_y1 As Double
 'Double-массивы
-Public zagl(211), zal(211), Xb(211), HHT(211), HAT(211), PipeHeight(211), GroundLevel(211), ont(211), Xhh(211), OKT(211) As Double
-Public SegmentLength(211), hgmin(211), Dogr(211), KoordXcr(211), KoordYcr(211) As Double
+Public zagl(211), zal(211), Xb(211), HHT(211), HAT(211), h(211), G(211), ont(211), Xhh(211), OKT(211) As Double
+Public dl(211), hgmin(211), Dogr(211), KoordXcr(211), KoordYcr(211) As Double
 Public ONTr(211), KoordXr(211), KoordYr(211), OKTr(211), zaglr(211) As Double
 Public DLOK(10, 16) As Double
 'Integer-массивы
-Public NodeTypes(211), ILOT(211), NCEC(211), NOMCB(211), IG(211), IZAK(211), Nse(211), NOMPG(211), Nor(211) As Integer
+Public nt(211), ILOT(211), NCEC(211), NOMCB(211), IG(211), IZAK(211), Nse(211), NOMPG(211), Nor(211) As Integer
 Public dlsi As Double
 Public Nz, nac, Kpr, Koltp As Integer
 'String-массивы
@@ -175,7 +175,7 @@ Public NYZA(211) As Integer
 Public ntk As Integer
 Public LO(211), NTTZ(211) As Integer
 Public hz(211), DLZ(211), DOGZ(211), DDAZ(211), HOZ(211), OKTZ(211), YKKL(211) As Double
-Public NodeFlags(211), ntt(211), CycleCounts(211) As Integer
+Public NY(211), ntt(211), CycleCounts(211) As Integer
 Public oci(211), OHT(211) As Double
 Public KoordX(211), KoordY(211), KoordXc(211), KoordYc(211) As Double
 Public Ykl(211), DLYS(211), Dog(211), DDA(211), ADL(211), Ho(211), PAB(211) As Double
@@ -399,7 +399,7 @@ Public Podpic_Внимание As Integer
             Input(nom, HAT(i))
         Next i
         For i = 1 To 211
-            Input(nom, PipeHeight(i))
+            Input(nom, h(i))
         Next i
         For i = 1 To 211
             Input(nom, OHT(i))
@@ -408,10 +408,10 @@ Public Podpic_Внимание As Integer
             Input(nom, OKT(i))
         Next i
         For i = 1 To 211
-            Input(nom, SegmentLength(i))
+            Input(nom, dl(i))
         Next i
         For i = 1 To 211
-            Input(nom, NodeTypes(i))
+            Input(nom, nt(i))
         Next i
         For i = 1 To Rec
             Input(nom, Ykl(i))
@@ -453,7 +453,7 @@ Public Podpic_Внимание As Integer
             Input(nom, NOMPG(i))
         Next i
         For i = 1 To 211
-            Input(nom, GroundLevel(i))
+            Input(nom, G(i))
         Next i
         For i = 1 To 211
             Input(nom, IG(i))

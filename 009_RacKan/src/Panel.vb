@@ -437,14 +437,14 @@ Module Panel
                     Massivy.KoordXc(Massivy.nac) = Massivy.KoordX(Massivy.nac - 1)
                     Massivy.KoordYc(Massivy.nac) = Massivy.KoordY(Massivy.nac - 1)
                 End If
-                Klient_Land_Serv(5558, x1(i), x1(i + 1), Massivy.HAT(Massivy.nac), Massivy.PipeHeight(Massivy.nac))
+                Klient_Land_Serv(5558, x1(i), x1(i + 1), Massivy.HAT(Massivy.nac), Massivy.h(Massivy.nac))
 
 
-                Massivy.SegmentLength(Massivy.nac) = Sqrt((Massivy.KoordX(Massivy.nac) - Massivy.KoordXc(Massivy.nac)) ^ 2 + (Massivy.KoordY(Massivy.nac) - Massivy.KoordYc(Massivy.nac)) ^ 2)
+                Massivy.dl(Massivy.nac) = Sqrt((Massivy.KoordX(Massivy.nac) - Massivy.KoordXc(Massivy.nac)) ^ 2 + (Massivy.KoordY(Massivy.nac) - Massivy.KoordYc(Massivy.nac)) ^ 2)
 
                 ' nac advances only past segments longer than 0.01, or after the first point. A
                 ' shorter segment is overwritten by the next point.
-                If Massivy.SegmentLength(Massivy.nac) > 0.01 Then Massivy.nac = Massivy.nac + 1
+                If Massivy.dl(Massivy.nac) > 0.01 Then Massivy.nac = Massivy.nac + 1
                 If i = 0 Then Massivy.nac = Massivy.nac + 1
             Next
 
@@ -546,10 +546,10 @@ Module Panel
 
                     For I_k = 0 To N_max_Iskh Step N_step
                         nac = nac + 1
-                        Klient_Land_Serv(5558, KoordXop(I_k), KoordXop(I_k + 1), HAT(nac), PipeHeight(nac))
-                        Massivy.SegmentLength(Massivy.nac) = Sqrt((Massivy.KoordX(Massivy.nac) - Massivy.KoordXc(Massivy.nac)) ^ 2 + (Massivy.KoordY(Massivy.nac) - Massivy.KoordYc(Massivy.nac)) ^ 2)
+                        Klient_Land_Serv(5558, KoordXop(I_k), KoordXop(I_k + 1), HAT(nac), h(nac))
+                        Massivy.dl(Massivy.nac) = Sqrt((Massivy.KoordX(Massivy.nac) - Massivy.KoordXc(Massivy.nac)) ^ 2 + (Massivy.KoordY(Massivy.nac) - Massivy.KoordYc(Massivy.nac)) ^ 2)
                         ' When no pipe level is set (0), the ground level HAT is used instead.
-                        If Massivy.PipeHeight(Massivy.nac) = 0 Then Massivy.PipeHeight(Massivy.nac) = Massivy.HAT(Massivy.nac)
+                        If Massivy.h(Massivy.nac) = 0 Then Massivy.h(Massivy.nac) = Massivy.HAT(Massivy.nac)
                     Next
                     Massivy.Nz = Massivy.nac
                 End If

@@ -24,8 +24,8 @@ Module PodprofilnyPlan
         ' 95.4 and Верх_Табл 60, s = -95 + 6 = -89, so elevation 98 lands at y 90.
         s = -Int(B_minProf) + Верх_Табл * 0.1
         For i = 1 To Nz
-            If Otm_max < PipeHeight(i) Then Otm_max = PipeHeight(i)
-            If Otm_min > PipeHeight(i) Then Otm_min = PipeHeight(i)
+            If Otm_max < h(i) Then Otm_max = h(i)
+            If Otm_min > h(i) Then Otm_min = h(i)
         Next i
         For i = 1 To Nz
             ' The first letter of Names picks which pipe-bottom array widens the range. If it
@@ -119,7 +119,7 @@ L2:
             ' One caption is drawn per run of segments that share the same Nse.
             If j = NaCris OrElse Nse(j) <> Nse(j - 1) Then
 2:              For j2 = j To Nz
-                    J1 = J1 + SegmentLength(j2)
+                    J1 = J1 + dl(j2)
                     If Nse(j) <> Nse(j2 + 1) Then Exit For
                 Next
 201:            I4 = 1 : tw1(1) = Верх_Табл - Y_so : tw1(0) = PAB(j) * 10 + 2
@@ -146,7 +146,7 @@ L0:
             If DLOK(Nse(j), 11) = 0 Then GoTo 100
             For l1 = j To Konris 'начальное расст от тр до стены
                 If DLOK(Nse(l1), 11) = 0 Then Exit For
-                l = l + SegmentLength(l1)
+                l = l + dl(l1)
             Next
 100:
         Next j

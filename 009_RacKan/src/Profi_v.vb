@@ -74,24 +74,24 @@ Module Profi_v
         For OY = 1 To Nz
             ' A stretch ends at a segment no longer than 0.01 or at the last node; each stretch is
             ' optimised on its own.
-            If OY <> Nz AndAlso SegmentLength(OY) > 0.01 Then Continue For
+            If OY <> Nz AndAlso dl(OY) > 0.01 Then Continue For
             j = 1
             Itr = OY
             ntk = 0
             For gh = Nac To Itr
                 ntk = ntk + 1
                 HOZ(ntk) = 0
-                hz(ntk) = PipeHeight(gh) - hgmin(gh)
+                hz(ntk) = h(gh) - hgmin(gh)
                 zal(ntk) = DDA(gh)
-                DLZ(ntk) = SegmentLength(gh)
+                DLZ(ntk) = dl(gh)
                 DOGZ(ntk) = Dog(gh)
-                NYZA(ntk) = NodeFlags(gh)
+                NYZA(ntk) = NY(gh)
                 DDAZ(ntk) = DDA(gh)
                 LO(ntk) = No(gh)
                 Cka_TrybZ(ntk) = Cka_Tryb(gh)
                 HOZ(ntk) = Ho(gh)
-                ' Priority for HOZ: a nonzero Ho, then PipeHeight + Cka_Tryb, then Ho as is.
-                If Abs(Cka_Tryb(gh)) > 0.01 Then HOZ(ntk) = (PipeHeight(gh) + Cka_Tryb(gh))
+                ' Priority for HOZ: a nonzero Ho, then h + Cka_Tryb, then Ho as is.
+                If Abs(Cka_Tryb(gh)) > 0.01 Then HOZ(ntk) = (h(gh) + Cka_Tryb(gh))
                 If Abs(Ho(gh)) > 0.01 Then HOZ(ntk) = Ho(gh)
                 OKTZ(ntk) = oci(gh)
                 NTTZ(ntk) = ntt(gh)
@@ -128,8 +128,8 @@ Module Profi_v
         For ii = 1 To 211
             If Opora_O(ii) = 0 Then Continue For
             Cka_Tryb(ii) = Opora_O(ii)
-            oci(ii) = PipeHeight(ii) + Opora_O(ii)
-            OKT(ii) = PipeHeight(ii) + Opora_O(ii)
+            oci(ii) = h(ii) + Opora_O(ii)
+            OKT(ii) = h(ii) + Opora_O(ii)
         Next ii
         запись()
     End Sub
@@ -152,7 +152,7 @@ Module Profi_v
         eps = 0.003#
         ' Minimum slope is 0.003, or 0.002 when the first node's elevation lies below its pipe
         ' height.
-        If OKT(i) < PipeHeight(i) Then eps = 0.002#
+        If OKT(i) < h(i) Then eps = 0.002#
         For i = 0 To 211
             For j = 0 To 211
                 kol(i, j) = 0
@@ -284,17 +284,17 @@ NextZ2:
             ' A set Cka_Tryb replaces the start elevation after the slope is taken, so the slope
             ' is not recomputed.
             If Cka_TrybZ(nom1) > 0.01 Then
-                OKTZ(nom1) = Cka_TrybZ(nom1) + PipeHeight(nom1)
+                OKTZ(nom1) = Cka_TrybZ(nom1) + h(nom1)
             End If
             If Cka_TrybZ(nom1) > 0.01 Then
-                OKTZ(nom1) = Cka_TrybZ(nom1) + PipeHeight(nom1)
+                OKTZ(nom1) = Cka_TrybZ(nom1) + h(nom1)
             End If
             For i = nom1 + 1 To nompr - 1
                 YKKL(i) = uklp
                 OKTZ(i) = OKTZ(i - 1) + DLZ(i - 1) * uklp
                 If LO(i) <= 40 Then
                     If Cka_TrybZ(i) > 0.01 Then
-                        OKTZ(i) = Cka_TrybZ(i) + PipeHeight(i)
+                        OKTZ(i) = Cka_TrybZ(i) + h(i)
                     End If
                 End If
             Next i
@@ -411,17 +411,17 @@ NextZ2:
                 S = 0.0#
             End If
         Next z
-        Call ComputeFlowDistribution(Nz, SegmentLength, ADL, DLYS, PAB, NodeTypes)
+        Call ComputeFlowDistribution(Nz, dl, ADL, DLYS, PAB, nt)
         'привязки по оси
         For r = 1 To 211
             PAB(r) = 0.0#
         Next r
         PAB(1) = 0.0#
         For gy = 2 To Nz
-            PAB(gy) = PAB(gy - 1) + SegmentLength(gy - 1)
+            PAB(gy) = PAB(gy - 1) + dl(gy - 1)
             ' Zero-length segments get an extra 5 / AxisX of chainage, so break points keep
             ' distinct positions.
-            If SegmentLength(gy - 1) < 0.01 Then PAB(gy) = PAB(gy) + 5.0# / AxisX
+            If dl(gy - 1) < 0.01 Then PAB(gy) = PAB(gy) + 5.0# / AxisX
         Next gy
     End Sub
     Function Maximum(ByVal rr, ByVal N1, ByVal N2)

@@ -86,7 +86,7 @@ Module Profil
             tw2(1) = (HAT(i) + B_Prof1) * 10
             ' A skipped segment still moves the start point to its end at Continue1, so the next
             ' segment starts from the skipped point.
-            If SegmentLength(i - 1) < 0.01 Then
+            If dl(i - 1) < 0.01 Then
                 GoTo Continue1
             End If
 
@@ -114,12 +114,12 @@ Continue1:
         Next i
         '*****************************************************************
         tw1(0) = PAB(NaCris) * 10
-        tw1(1) = (PipeHeight(NaCris) + B_Prof1) * 10
+        tw1(1) = (h(NaCris) + B_Prof1) * 10
         For i = NaCris + 1 To Konris
             tw2(0) = PAB(i) * 10
-            tw2(1) = (PipeHeight(i) + B_Prof1) * 10
+            tw2(1) = (h(i) + B_Prof1) * 10
             ' The threshold here is 0.001, while the ground line uses 0.01.
-            If SegmentLength(i - 1) < 0.001 Then
+            If dl(i - 1) < 0.001 Then
                 GoTo Continue11
             End If
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
@@ -133,7 +133,7 @@ Continue11:
             For i = NaCris + 1 To Konris
                 If No(i) = 23 Or No(i) = 24 Then
                     tw2(0) = PAB(i) * 10
-                    tw2(1) = (PipeHeight(i) + B_Prof1) * 10
+                    tw2(1) = (h(i) + B_Prof1) * 10
                     tw1(0) = tw2(0)
                     tw1(1) = (OKT(i) - 0.1 + B_Prof1) * 10
                     lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
@@ -153,7 +153,7 @@ Continue11:
 
         tw3(0) = 0 : tw3(1) = 0 : tw3(2) = 0
         tw1(0) = PAB(NaCris) * 10
-        tw1(1) = (PipeHeight(NaCris) + B_Prof1) * 10
+        tw1(1) = (h(NaCris) + B_Prof1) * 10
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
 
         Dim sk
@@ -162,15 +162,15 @@ Continue11:
         For i = NaCris To Konris
             tw1(0) = PAB(i) * 10
             tw2(0) = PAB(i) * 10
-            tw2(1) = (PipeHeight(i) + B_Prof1) * 10
+            tw2(1) = (h(i) + B_Prof1) * 10
 
-            ' The first point and point Nz always take the vertical up to PipeHeight. Other points
-            ' stop at Ho when Dog is at least 0.01 and Ho lies within 10 of PipeHeight.
+            ' The first point and point Nz always take the vertical up to h. Other points
+            ' stop at Ho when Dog is at least 0.01 and Ho lies within 10 of h.
             If i = 1 Or i = Nz Then
             Else
 
                 If Dog(i) < 0.01 Then GoTo Continue3
-                If Abs(PipeHeight(i) - Ho(i)) < 10 Then
+                If Abs(h(i) - Ho(i)) < 10 Then
                     tw2(1) = (Ho(i) + B_Prof1) * 10
                 End If
             End If
@@ -233,7 +233,7 @@ E1:
 Continue7:
             tw1(0) = tw1(0) - 2.5
 
-            ' Prints a depth label for points with No up to 40: |PipeHeight + Ok2 - bottom|, where
+            ' Prints a depth label for points with No up to 40: |h + Ok2 - bottom|, where
             ' Ok2 = 0.2 only for "K" with IDOR = 1. Example: 120.50 over a bottom of 118.30 gives
             ' "2.20". "n2" uses the current culture's separators.
             If Podpic_glyb <> 0 Then
@@ -251,10 +251,10 @@ Continue7:
 
 E7:
 
-                k = Abs(PipeHeight(i) + Ok2 - s)
+                k = Abs(h(i) + Ok2 - s)
                 Stroka5 = Format(k, "n2")
                 tw2(0) = PAB(i) * 10
-                tw2(1) = (PipeHeight(i) + B_Prof1) * 10 + 5
+                tw2(1) = (h(i) + B_Prof1) * 10 + 5
                 qText = ThisDrawing.ModelSpace.AddText(Stroka5, tw2, 2)
                 qText.Height = 2
                 qText.Rotate(tw2, rotationAngle)
@@ -285,7 +285,7 @@ E4:
             If RTrim(Stroka) = "Nol" Or Mid(Stroka, 1, 5) = "Kolod" Then GoTo E3
             If Stroka = "KT" Then
                 tw3(1) = (OKT(i) + B_Prof1) * 10
-                tw4(1) = (PipeHeight(i) + B_Prof1) * 10 - 3
+                tw4(1) = (h(i) + B_Prof1) * 10 - 3
                 tw3(0) = PAB(i) * 10 - 0.5
                 tw4(0) = tw3(0)
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw4, tw3)
@@ -364,8 +364,8 @@ E66:
             If Podpic_Внимание = 0 Then GoTo E8
             tw4(0) = PAB(i) * 10 + 10
             ' Leader ends for successive points are stacked 40, 30, 20, 10 and 0 units above
-            ' PipeHeight as OKS cycles 1..5, so neighbouring labels do not overlap.
-            tw4(1) = (PipeHeight(i) + B_Prof1) * 10 + 50 - 10 * OKS
+            ' h as OKS cycles 1..5, so neighbouring labels do not overlap.
+            tw4(1) = (h(i) + B_Prof1) * 10 + 50 - 10 * OKS
             OKS = OKS + 1
             If OKS > 5 Then OKS = 1
             tw4(2) = 0
@@ -400,17 +400,17 @@ E3:
 
         ' No 160 opens a pit and 161 closes it. sk = 0 also means "no opening seen", so an opening
         ' at station 0 draws nothing. Pit width is the station distance * 10, and height is
-        ' |PipeHeight - OKT + 1| * 10.
+        ' |h - OKT + 1| * 10.
         For i = NaCris To Konris
             If No(i) = 160 Then
                 sk = PAB(i)
                 center(0) = PAB(i) * 10
-                center(1) = (PipeHeight(i) + B_Prof1) * 10
+                center(1) = (h(i) + B_Prof1) * 10
             End If
             If No(i) = 161 Then
                 If sk = 0 Then GoTo E9
                 Stroka = Disk & "\san\BAS\RUS\kotlovan"
-                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(center, "kotlovan", (PAB(i) - sk) * 10, Abs(PipeHeight(i) - OKT(i) + 1) * 10, 1, 0, 1, 1, 1, 1)
+                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(center, "kotlovan", (PAB(i) - sk) * 10, Abs(h(i) - OKT(i) + 1) * 10, 1, 0, 1, 1, 1, 1)
             End If
 E9:
         Next i
@@ -427,7 +427,7 @@ E9:
         Dim it1, it As Integer
 
         '------------------------------------------------
-        tw1(0) = PAB(it1) * 10 : tw1(1) = (PipeHeight(it1) + B_Prof1) * 10 + 1
+        tw1(0) = PAB(it1) * 10 : tw1(1) = (h(it1) + B_Prof1) * 10 + 1
         YY0 = Верх_Табл + 35 : YY1 = YY0 + 1
         For it = NaCris + 1 To Konris
             XX2 = PAB(it) * 10
@@ -455,7 +455,7 @@ E9:
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             ADL(it) = Abs(ADL(it))
-            Stroka = Format(SegmentLength(it - 1), "n2")
+            Stroka = Format(dl(it - 1), "n2")
 
             ' Wide segments get horizontal text 3 units left of the midpoint. Narrow ones get text
             ' rotated 90° just right of it so it fits.
@@ -482,7 +482,7 @@ E9:
         Dim B_Prof1 As Double = Верх_Табл * 0.1 - B_minProf
         '----------------------   трубы   ----------------------------
         For i = NaCris + 1 To Konris
-            If SegmentLength(i - 1) < 0.001 Then
+            If dl(i - 1) < 0.001 Then
                 GoTo E20
             End If
             ' For names starting with "K", OKT is the pipe top, with walls at OKT and OKT - D. For
@@ -496,12 +496,12 @@ E9:
                 tw1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
             End If
             ' The end elevation is the start plus slope times length. Example: OKT = 120.00, Ykl =
-            ' -0.005 and SegmentLength = 40 give 119.80.
-            tw2(1) = (OKT(i - 1) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            ' -0.005 and dl = 40 give 119.80.
+            tw2(1) = (OKT(i - 1) + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+                tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             End If
-            If SegmentLength(i - 1) < 0.001 Then GoTo RP
+            If dl(i - 1) < 0.001 Then GoTo RP
             ' For "K" the thin axis line is not drawn, only the two walls.
             If Mid(names, 1, 1) = "K" Then GoTo TR
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
@@ -513,9 +513,9 @@ TR:
             If Mid(names, 1, 1) = "K" Then
                 tw1(1) = (OKT(i - 1) + B_Prof1) * 10
             End If
-            tw2(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                tw2(1) = (OKT(i - 1) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+                tw2(1) = (OKT(i - 1) + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             End If
 
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
@@ -526,9 +526,9 @@ TR:
             If Mid(names, 1, 1) = "K" Then
                 tw1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) + B_Prof1) * 10
             End If
-            tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+                tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 1) + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             End If
 
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
@@ -545,9 +545,9 @@ RP:
             If Mid(names, 1, 1) = "K" Then
                 tw1(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
             End If
-            tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+                tw2(1) = (OKT(i - 1) - DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             End If
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
@@ -556,9 +556,9 @@ RP:
             If Mid(names, 1, 1) = "K" Then
                 tw1(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + B_Prof1) * 10
             End If
-            tw2(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             If Mid(names, 1, 1) = "K" Then
-                tw2(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+                tw2(1) = (OKT(i - 1) + DLOK(Nse(i - 1), 9) * 0.5 - DLOK(Nse(i - 1), 1) * 0.5 + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             End If
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
@@ -569,14 +569,14 @@ E20:
         '------------------------------------------------
         For i = NaCris To Konris
             tw1(0) = PAB(i) * 10
-            tw1(1) = (PipeHeight(i) + B_Prof1) * 10
-            ' KolodZ blocks run from PipeHeight down to the pipe bottom, with X scale 0.3 * AxisX
+            tw1(1) = (h(i) + B_Prof1) * 10
+            ' KolodZ blocks run from h down to the pipe bottom, with X scale 0.3 * AxisX
             ' * 5.
             If EckProf(No(i)) <> "KolodZ" Then
                 GoTo E10
             End If
             Stroka = Disk & "\san\BAS\блоки\KolodS1.dwg"
-            h_otm = Abs(PipeHeight(i) - НизТрубы(i))
+            h_otm = Abs(h(i) - НизТрубы(i))
             NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 0.3 * AxisX * 5, h_otm, 1, 0, 1, 1, 1, 1)
 E10:
         Next i
@@ -600,54 +600,54 @@ E10:
             Vozvish = DLOK(Nse(i - 1), 6) * 0.5 + DLOK(Nse(i - 1), 8)
             h_otm = OKT(i - 1)          ' ОТМЕТКА ОСИ НИЗА i-1-ой трубы
             tw1(1) = (h_otm + B_Prof1) * 10
-            tw2(1) = (h_otm + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10       ' отметка начала i-ой трубы
+            tw2(1) = (h_otm + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10       ' отметка начала i-ой трубы
 
-            If SegmentLength(i - 1) < 0.001 Then GoTo Canal
+            If dl(i - 1) < 0.001 Then GoTo Canal
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.LinetypeScale = 0.3
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
 
             i_kml = Nse(i - 1)
             tw1(1) = (h_otm - DLOK(i_kml, 6) * 0.5 + B_Prof1) * 10
-            tw2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
-            If SegmentLength(i - 1) < 0.001 Then GoTo Canal
+            tw2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
+            If dl(i - 1) < 0.001 Then GoTo Canal
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt020
             '****************************************
             tw1(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + B_Prof1) * 10
-            tw2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
-            If SegmentLength(i - 1) < 0.001 Then GoTo Canal
+            tw2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
+            If dl(i - 1) < 0.001 Then GoTo Canal
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt020
             '***********************************************************
 
 
             tw1(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) + B_Prof1) * 10
-            tw2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
-            If SegmentLength(i - 1) < 0.001 Then GoTo Canal
+            tw2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
+            If dl(i - 1) < 0.001 Then GoTo Canal
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             '***********************************************************
             tw1(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + B_Prof1) * 10
-            tw2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
-            If SegmentLength(i - 1) < 0.001 Then GoTo Canal
+            tw2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
+            If dl(i - 1) < 0.001 Then GoTo Canal
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             '***********************************************************
             tw1(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) - DLOK(i_kml, 8) + B_Prof1) * 10
-            tw2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) - DLOK(i_kml, 8) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
-            If SegmentLength(i - 1) < 0.001 Then GoTo Canal
+            tw2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(i_kml, 7) - DLOK(i_kml, 8) + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
+            If dl(i - 1) < 0.001 Then GoTo Canal
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
             '***********************************************************
             tw1(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + DLOK(i_kml, 8) + B_Prof1) * 10
-            tw2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + DLOK(i_kml, 8) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
-            If SegmentLength(i - 1) < 0.001 Then GoTo Canal
+            tw2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(i_kml, 7) + DLOK(i_kml, 8) + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
+            If dl(i - 1) < 0.001 Then GoTo Canal
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
             '***********************************************************
             d = 0.8
-            If OKT(i) < PipeHeight(i) Then d = 2
+            If OKT(i) < h(i) Then d = 2
             If DLOK(Nse(i), 1) < 0.25 Then d = 0.8
 
             tw1(1) = 79 - d - Cm_y : tw2(1) = tw1(1)
@@ -656,40 +656,40 @@ E10:
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt040
             tw1(1) = 79 - Cm_y : tw2(1) = tw1(1)
             tw1(1) = (h_otm - DLOK(Nse(i - 1), 5) + B_Prof1) * 10
-            tw2(1) = (h_otm - DLOK(Nse(i - 1), 5) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (h_otm - DLOK(Nse(i - 1), 5) + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
 
-            ' When PipeHeight is below OKT, only the line at DLOK column 5 is drawn, and the
+            ' When h is below OKT, only the line at DLOK column 5 is drawn, and the
             ' remaining inner lines are skipped.
-            If PipeHeight(i) < OKT(i) Then lineLi.LinetypeScale = 1.2
-            If PipeHeight(i) < OKT(i) Then GoTo Canal
+            If h(i) < OKT(i) Then lineLi.LinetypeScale = 1.2
+            If h(i) < OKT(i) Then GoTo Canal
             tw2(0) = PAB(i) * 10
             tw1(1) = (h_otm + DLOK(i_kml, 1) - DLOK(i_kml, 5) + B_Prof1) * 10
-            tw2(1) = (h_otm + DLOK(i_kml, 1) - DLOK(i_kml, 5) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (h_otm + DLOK(i_kml, 1) - DLOK(i_kml, 5) + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             lineLi.LinetypeScale = 0.3
 
             tw2(0) = PAB(i) * 10
             tw1(1) = (h_otm + DLOK(Nse(i - 1), 1) - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 4) + B_Prof1) * 10
-            tw2(1) = (h_otm + DLOK(Nse(i - 1), 1) - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 4) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (h_otm + DLOK(Nse(i - 1), 1) - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 4) + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.LinetypeScale = 0.3
             tw1(1) = (h_otm - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 3) + B_Prof1) * 10
-            tw2(1) = (h_otm - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 3) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (h_otm - DLOK(Nse(i - 1), 5) - DLOK(Nse(i - 1), 3) + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             lineLi.LinetypeScale = 0.3
 
             tw1(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(Nse(i - 1), 7) - DLOK(Nse(i - 1), 8) - DLOK(Nse(i - 1), 11) + B_Prof1) * 10
-            tw2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(Nse(i - 1), 7) - DLOK(Nse(i - 1), 8) + Ykl(i - 1) * SegmentLength(i - 1) - DLOK(Nse(i - 1), 11) + B_Prof1) * 10
+            tw2(1) = (h_otm - DLOK(i_kml, 6) * 0.5 - DLOK(Nse(i - 1), 7) - DLOK(Nse(i - 1), 8) + Ykl(i - 1) * dl(i - 1) - DLOK(Nse(i - 1), 11) + B_Prof1) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             lineLi.LinetypeScale = 0.3
 
             tw1(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(Nse(i - 1), 7) + DLOK(Nse(i - 1), 8) + B_Prof1) * 10
-            tw2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(Nse(i - 1), 7) + DLOK(Nse(i - 1), 8) + Ykl(i - 1) * SegmentLength(i - 1) + B_Prof1) * 10
+            tw2(1) = (h_otm + DLOK(i_kml, 6) * 0.5 + DLOK(Nse(i - 1), 7) + DLOK(Nse(i - 1), 8) + Ykl(i - 1) * dl(i - 1) + B_Prof1) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
             lineLi.LinetypeScale = 0.3
@@ -702,8 +702,8 @@ Canal:
             Stroka = EckProf(No(i))
             x = НизТрубыT(i)
             tw1(0) = PAB(i) * 10
-            tw1(1) = (PipeHeight(i) + B_Prof1) * 10
-            ' Only codes starting with "Opor" qualify. The block is added only when PipeHeight
+            tw1(1) = (h(i) + B_Prof1) * 10
+            ' Only codes starting with "Opor" qualify. The block is added only when h
             ' lies below the T bottom minus 0.1, and it uses НизТрубыT whatever the first letter
             ' of names is.
             If Mid(Stroka, 1, 4) <> "Opor" Then
@@ -711,8 +711,8 @@ Canal:
             End If
             x = НизТрубыT(i) - 0.1
             tw1(1) = (x + B_Prof1) * 10
-            If PipeHeight(i) - x < 0 Then
-                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.12 * AxisX * 5, Abs(PipeHeight(i) - x), 1, 0, 1, 1, 1, 1)
+            If h(i) - x < 0 Then
+                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.12 * AxisX * 5, Abs(h(i) - x), 1, 0, 1, 1, 1, 1)
             End If
 E8:
         Next i
@@ -721,27 +721,27 @@ E8:
             Stroka = EckProf(No(i))
             x = НизТрубыT(i)
             tw1(0) = PAB(i) * 10
-            tw1(1) = (PipeHeight(i) + B_Prof1) * 10
+            tw1(1) = (h(i) + B_Prof1) * 10
             If Stroka <> "KolodZ" Then
                 GoTo E7
             End If
             ' Manhole height is 2.6 or depth plus 0.5, whichever is larger. Example: ground 120.00
             ' over a bottom of 118.80 gives depth 1.2, so d1 = 2.6 and the mark reads "117.40".
             d1 = 2.6
-            If PipeHeight(i) < x Then GoTo E6
-            If Abs(PipeHeight(i) - x) + 0.5 > d1 Then
-                d1 = Abs(PipeHeight(i) - x) + 0.5
+            If h(i) < x Then GoTo E6
+            If Abs(h(i) - x) + 0.5 > d1 Then
+                d1 = Abs(h(i) - x) + 0.5
             End If
             NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.6 * AxisX * 5, d1, 1, 0, 1, 1, 1, 1)
             GoTo E61
-' When PipeHeight is below x, the block is rotated by PI with height x - PipeHeight. d1 becomes
+' When h is below x, the block is rotated by PI with height x - h. d1 becomes
 ' negative, so the mark lands on x and reads x.
 E6:
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.3 * AxisX * 5, x - PipeHeight(i), 1, PI, 1, 1, 1, 1)
-            d1 = -x + PipeHeight(i)
+            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.3 * AxisX * 5, x - h(i), 1, PI, 1, 1, 1, 1)
+            d1 = -x + h(i)
 E61:
             tw1(0) = PAB(i) * 10
-            tw1(1) = (PipeHeight(i) + B_Prof1) * 10 - d1 * 10
+            tw1(1) = (h(i) + B_Prof1) * 10 - d1 * 10
             tw2(0) = tw1(0) + 11
             tw2(1) = tw1(1)
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
@@ -770,7 +770,7 @@ E61:
 
             tw1(1) = tw1(1) + 1
             tw1(0) = tw1(0) + 3
-            Stroka = Format(PipeHeight(i) - d1, "n2")
+            Stroka = Format(h(i) - d1, "n2")
 
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2)
 

@@ -27,16 +27,16 @@ Module ProfileDrawingModule
             tw1(0) = PAB(njc) * 10
             LinePazm(0)
             LinePazm(-5) : Color_GEN.SetRGB(255, 0, 0)
-            If Math.Abs(PipeHeight(njc) - HAT(njc)) > 0.01 Then
-                ZapOtmet(PipeHeight(njc), -20, 20, Cka_H(njc), FlagSlot22) : Text.TrueColor = Color_GEN
+            If Math.Abs(h(njc) - HAT(njc)) > 0.01 Then
+                ZapOtmet(h(njc), -20, 20, Cka_H(njc), FlagSlot22) : Text.TrueColor = Color_GEN
             End If
             LinePazm(-20) : Color_GEN.SetRGB(0, 0, 255)
             ZapOtmet(HAT(njc), -35, 20, Cka_H(njc), FlagSlot22) : Text.TrueColor = Color_GEN
             LinePazm(-35)
-            ZapOtmet(SegmentLength(njc), -45, 20, Cka_H(njc), FlagSlot22)
+            ZapOtmet(dl(njc), -45, 20, Cka_H(njc), FlagSlot22)
             LinePazm(-45)
             LinePazm(-50)
-            If Math.Abs(PipeHeight(njc) - HAT(njc)) > 0.01 Then
+            If Math.Abs(h(njc) - HAT(njc)) > 0.01 Then
                 tw1(2) = 1
                 ZapOtmet(НизТрубыK(njc), -65, 20, Cka_H(njc), FlagSlot22) : Color_GEN.SetRGB(255, 0, 0) : Text.TrueColor = Color_GEN
             End If
@@ -48,7 +48,7 @@ Module ProfileDrawingModule
             If No(njc) >= 2 And No(njc) <= 40 And njc <> Nz Then
                 tw2(0) = tw1(0) : tw2(1) = -93
 
-                Stroka = "L=" + String.Format("{0:n1}", SegmentLength(njc))
+                Stroka = "L=" + String.Format("{0:n1}", dl(njc))
                 qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
 
                 tw2(1) = -96
@@ -88,7 +88,7 @@ Module ProfileDrawingModule
             ZapUgol(-155) : ZapPlan(-155)
 
             ZapNomToch(-165, 20)
-            ZapOtmet(PipeHeight(njc), -30, 20, Cka_H(njc), FlagSlot22)
+            ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
         Next njc
         Подпись_Футляра(-5, -155)
         Подпись_трубы(-5, 117.3)
@@ -103,11 +103,11 @@ Module ProfileDrawingModule
         If No(njc) >= 2 And No(njc) <= 40 And njc <> Nz Then
             tw2(0) = tw1(0) + 20
             Dim ha, v As Object : ha = 1 : v = 1
-            ' GroundLevel(njc) is the flow target passed to RACKA and printed as q. Below 0.001 no
+            ' G(njc) is the flow target passed to RACKA and printed as q. Below 0.001 no
             ' labels are written.
-            If GroundLevel(njc) < 0.001 Then Exit Sub
-            RACKA(DLOK(Nse(njc), 1), Ykl(njc), GroundLevel(njc), ha, v, DLOK(Nse(njc), 1), 1)
-            tw2(1) = Y_lin - 3.0# : Stroka = "q=" + Str(GroundLevel(njc)) : qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
+            If G(njc) < 0.001 Then Exit Sub
+            RACKA(DLOK(Nse(njc), 1), Ykl(njc), G(njc), ha, v, DLOK(Nse(njc), 1), 1)
+            tw2(1) = Y_lin - 3.0# : Stroka = "q=" + Str(G(njc)) : qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
             tw2(1) = Y_lin - 6.5 : Stroka = "H/d=" + String.Format("{0:n2}", ha) : qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
             tw2(1) = Y_lin - 9.5 : Stroka = "V=" + String.Format("{0:n2}", v) : qText = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
         End If
@@ -239,8 +239,8 @@ L1:             v = (QP / m) * 0.001
             If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
             If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
 
-            ZapOtmet(PipeHeight(njc), -30, 20, Cka_H(njc), FlagSlot21)
-            ZapOtmet(PipeHeight(njc), -30, 20, Cka_H(njc), FlagSlot22)
+            ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot21)
+            ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
             LinePazm(-30)
             ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), FlagSlot23)
             If NOMKOL(njc) <> " " Then ZapNomToch(-100, 20)
@@ -280,10 +280,10 @@ L1:             v = (QP / m) * 0.001
             If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
             If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
 
-            ' The PipeHeight row is printed only where it differs from HAT by more than 0.1, so
+            ' The h row is printed only where it differs from HAT by more than 0.1, so
             ' equal elevations are not written twice.
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then
-                ZapOtmet(PipeHeight(njc), -30, 20, Cka_H(njc), FlagSlot22)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then
+                ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
             End If
 
             LinePazm(-30)
@@ -316,7 +316,7 @@ L1:             v = (QP / m) * 0.001
             LinePazm(0)
             If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
             If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -30, 20, Cka_H(njc), FlagSlot22)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
             LinePazm(-30) : ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), FlagSlot23)
             ZapNomToch(-100, 20) : ZapDlina(-80, 10) : ZapRassto(-90, 20) : ZapPiket(-115)
             If njc <> Konris Then
@@ -347,7 +347,7 @@ L1:             v = (QP / m) * 0.001
             LinePazm(0) : tw1(0) = PAB(njc) * 10
             If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
             If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -30, 20, Cka_H(njc), FlagSlot22)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
 
             LinePazm(-30)
             ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), FlagSlot23)
@@ -386,7 +386,7 @@ L1:             v = (QP / m) * 0.001
             If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
             If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
 
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -30, 20, Cka_H(njc), FlagSlot22)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
             LinePazm(-30)
             ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), FlagSlot23)
             ZapNomToch(-100, 20) : ZapDlina(-80, 10) : ZapRassto(-90, 20)
@@ -431,7 +431,7 @@ L1:             v = (QP / m) * 0.001
             If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
             If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
 
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -30, 20, Cka_H(njc), FlagSlot22)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
             LinePazm(-30)
             ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), FlagSlot23)
             ZapNomToch(-100, 20) : ZapDlina(-80, 10) : ZapRassto(-90, 20)
@@ -442,10 +442,10 @@ L1:             v = (QP / m) * 0.001
                 LinePazm(-100) : LinePazm(-120)
                 ' Points with a flow below 0.1 skip the labels but still get their row lines and
                 ' angle.
-                If GroundLevel(njc) < 0.1 Then GoTo L2
+                If G(njc) < 0.1 Then GoTo L2
                 ' Toc and TD receive the filling and velocity through RACKA's ByRef parameters.
-                RACKA(DLOK(Nse(njc), 1), Ykl(njc), GroundLevel(njc), Toc, TD, DLOK(Nse(njc), 1), 1)
-                tw2(1) = -103 : Stroka = "q=" & GroundLevel(njc) : Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
+                RACKA(DLOK(Nse(njc), 1), Ykl(njc), G(njc), Toc, TD, DLOK(Nse(njc), 1), 1)
+                tw2(1) = -103 : Stroka = "q=" & G(njc) : Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
                 tw2(1) = -106.5 : Stroka = "H/d=" + String.Format("{0:n2}", Toc) : Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
                 tw2(1) = -109.5 : Stroka = "V=" + String.Format("{0:n2}", TD) : Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
                 tw2(1) = 0
@@ -496,7 +496,7 @@ L2:             LinePazm(-110)
 ' Linear interpolation between points i-1 and i. The picket X is divided back by 10 into PAB
 ' units. For example, PAB 10 and 20 with the picket at X 150 gives a factor of 0.5, so the label
 ' is the midpoint value.
-L1:             ZapOtmet_piket((PipeHeight(i - 1) + (PipeHeight(i) - PipeHeight(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), LabelYHeight)
+L1:             ZapOtmet_piket((h(i - 1) + (h(i) - h(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), LabelYHeight)
                 ZapOtmet_piket((HAT(i - 1) + (HAT(i) - HAT(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), LabelYHat)
                 ZapOtmet_piket((НизТрубыG(i - 1) + (НизТрубыG(i) - НизТрубыG(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), z_НизТрубыG)
 
@@ -516,7 +516,7 @@ L2:     Next njc
 
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
 
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot52)
@@ -549,7 +549,7 @@ L2:     Next njc
         Подпись_Футляра(-5, -115)
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot52)
             ZapOtmet(НизТрубыG(njc), -45, 20, 0, FlagSlot54)
@@ -602,14 +602,14 @@ L2:     Next njc
             End If
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
 
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot52)
             ZapOtmet(НизТрубыG(njc), -45, 20, 0, FlagSlot54)
             ZapOtmet(ВерхТрубыG(njc), -60, 20, 0, FlagSlot53)
 
             ZapOtmet(HAT(njc) - НизТрубыG(njc), -75, 20, 0, FlagSlot55)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc) - НизТрубыG(njc), -75, 24, 0, FlagSlot55)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc) - НизТрубыG(njc), -75, 24, 0, FlagSlot55)
 
             LinePazm(-75)
 
@@ -680,7 +680,7 @@ L2:     Next njc
             If PAB(njc) - PAB(VINO) > 0.27 Or njc = NaCris Then
                 VINO = njc
 
-                ZapOtmet1(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
+                ZapOtmet1(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
                 ZapOtmet1(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot52)
                 ZapOtmet1(НизТрубыG(njc) - NaimTo * 0.001, -45, 20, 0, FlagSlot54)
                 ZapOtmet1(ВерхТрубыG(njc), -60, 20, 0, FlagSlot53)
@@ -689,7 +689,7 @@ L2:     Next njc
             If PAB(njc) - PAB(ipr) > 0.4 Or njc = NaCris Then
                 ipr = njc
                 ZapOtmet1(HAT(njc) - НизТрубыG(njc) + NaimTo * 0.001, -75, 20, 0, FlagSlot55)
-                If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then
+                If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then
 
                     tw2(0) = tw1(0) : tw2(1) = -74 : tw3(0) = tw1(0) : tw3(1) = -65
                     lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
@@ -698,7 +698,7 @@ L2:     Next njc
                     ' reset at the start of the next point.
                     tw1(0) = tw1(0) + 3
 
-                    ZapOtmet1(PipeHeight(njc) - НизТрубыG(njc), -75, 24, 0, FlagSlot55)
+                    ZapOtmet1(h(njc) - НизТрубыG(njc), -75, 24, 0, FlagSlot55)
                 End If
             End If
 
@@ -757,14 +757,14 @@ L1:
                 End If
             End If
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot52)
             ZapOtmet(НизТрубыG(njc), -45, 20, 0, FlagSlot54)
             ZapOtmet(ВерхТрубыG(njc), -60, 20, 0, FlagSlot53)
-            ' Prints both depths, from PipeHeight and from HAT, adjusted by half DDA less half the
+            ' Prints both depths, from h and from HAT, adjusted by half DDA less half the
             ' section diameter. DbZapOtmet shows "--" when they match.
-            DbZapOtmet(PipeHeight(njc) - НизТрубыG(njc) + Toc + DDA(njc) * 0.5 - DLOK(Nse(njc), 1) * 0.5, HAT(njc) - НизТрубыG(njc) + Toc + DDA(njc) * 0.5 - DLOK(Nse(njc), 1) * 0.5, -75, 20, 0, FlagSlot55)
+            DbZapOtmet(h(njc) - НизТрубыG(njc) + Toc + DDA(njc) * 0.5 - DLOK(Nse(njc), 1) * 0.5, HAT(njc) - НизТрубыG(njc) + Toc + DDA(njc) * 0.5 - DLOK(Nse(njc), 1) * 0.5, -75, 20, 0, FlagSlot55)
             ZapDlina(-110, 10) : ZapPiket(-137) : ZapRassto(-120, 10) : ZapRazDelit(-90) : ZapPlan(-155) : ZapUgol(-155)
             LinePazm(-60) : LinePazm(-75) : LinePazm(-90) : LinePazm(-100) : LinePazm(-110)
             LinePazm(-120) : LinePazm(-135)
@@ -813,7 +813,7 @@ L1:
 
             End If
             tw1(0) = PAB(njc) * 10 + yyy : LinePazm(0)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
             DrawChannelLevels(-45, -60, 0, 0, 0, 0, 0, 0)
@@ -845,7 +845,7 @@ L1:
 
             End If
             tw1(0) = PAB(njc) * 10 + yyy : LinePazm(0)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
             DrawChannelLevels(-45, -60, 0, 0, 0, 0, 0, -75)
@@ -880,9 +880,9 @@ L1:
         ZapOtmet(TopLevel, Pot_ka, 20, 0, FlagSlot43)
         ZapOtmet(BottomLevel, pol_ka, 20, 0, FlagSlot44)
         If Pol_Hat < 0 Then ZapOtmet(HAT(njc) - BottomLevel, Pol_Hat, 20, 0, FlagSlot43)
-        If Pol_H < 0 Then ZapOtmet(PipeHeight(njc) - BottomLevel, Pol_H, 20, 0, FlagSlot43)
+        If Pol_H < 0 Then ZapOtmet(h(njc) - BottomLevel, Pol_H, 20, 0, FlagSlot43)
         If Pot_Hat < 0 Then ZapOtmet(HAT(njc) - TopLevel, Pot_Hat, 20, 0, FlagSlot43)
-        If Pot_H < 0 Then ZapOtmet(PipeHeight(njc) - TopLevel, Pot_H, 20, 0, FlagSlot43)
+        If Pot_H < 0 Then ZapOtmet(h(njc) - TopLevel, Pot_H, 20, 0, FlagSlot43)
         ' Ширина песка
         If pecok_ka = 0 Then
         ElseIf DLOK(Nse(njc), 11) > 0.001 Then
@@ -896,7 +896,7 @@ L1:
         ' are also written at this point, 3 units to the left. They use the same axis elevation,
         ' so both sides of the junction appear. X is restored afterwards.
         If njc <> 1 Then
-            If SegmentLength(njc) < 0.01 Then GoTo L0
+            If dl(njc) < 0.01 Then GoTo L0
             If Nse(njc) <> Nse(njc - 1) Then
                 Ox = OKT(njc)
 
@@ -911,9 +911,9 @@ L1:
                 ZapOtmet(BottomLevel, pol_ka, 20, 0, FlagSlot44)
                 ZapOtmet(TopLevel, Pot_ka, 20, 0, FlagSlot43)
                 If Pol_Hat < 0 Then ZapOtmet(HAT(njc - 1) - BottomLevel, Pol_Hat, 20, 0, FlagSlot43)
-                If Pol_H < 0 Then ZapOtmet(PipeHeight(njc - 1) - BottomLevel, Pol_H, 20, 0, FlagSlot43)
+                If Pol_H < 0 Then ZapOtmet(h(njc - 1) - BottomLevel, Pol_H, 20, 0, FlagSlot43)
                 If Pot_Hat < 0 Then ZapOtmet(HAT(njc - 1) - TopLevel, Pot_Hat, 20, 0, FlagSlot43)
-                If Pot_H < 0 Then ZapOtmet(PipeHeight(njc - 1) - TopLevel, Pot_H, 20, 0, FlagSlot43)
+                If Pot_H < 0 Then ZapOtmet(h(njc - 1) - TopLevel, Pot_H, 20, 0, FlagSlot43)
                 ' Ширина песка
                 If pecok_ka = 0 Then
                 ElseIf DLOK(Nse(njc - 1), 11) > 0.001 Then
@@ -937,7 +937,7 @@ L0:
         Next njc
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
             DrawChannelLevels(-45, -60, 0, 0, 0, 0, 0, 0)
@@ -967,7 +967,7 @@ L0:
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
 
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
             DrawChannelLevels(-45, -60, 0, 0, 0, 0, 0, 0)
@@ -1005,7 +1005,7 @@ L1:
         Next njc
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -25, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -25, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-25)
             ZapOtmet(HAT(njc), -40, 20, Cka_Hat(njc), FlagSlot42)
             Dim POl1 : POl1 = OKT(njc) - DLOK(Nse(njc), 6) * 0.5 - DLOK(Nse(njc), 8)
@@ -1084,7 +1084,7 @@ L1:
 
             End If
             LinePazm(0)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -25, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -25, 20, Cka_H(njc), FlagSlot51)
             LinePazm(-25)
             ZapOtmet(HAT(njc), -40, 20, Cka_Hat(njc), FlagSlot42)
             DrawChannelLevels(-55, -85, -70, -100, -145, -160, -115, -130)
@@ -1149,7 +1149,7 @@ L1:
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
 
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), 2)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), 2)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), 2)
             Dim CS
@@ -1192,7 +1192,7 @@ L1:
         Подпись_Футляра(-5, -115)
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), FlagSlot41)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot41)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
             LinePazm(-15)
             ' The -45 row shows this value less 0.1.
@@ -1228,19 +1228,19 @@ L1:
         Подпись_Футляра(-5, -110)
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), 2)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), 2)
 
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), 2)
             Dim CS : CS = OKT(njc) - DLOK(Nse(njc), 5)
             ZapOtmet(CS, -60, 20, 0, 2)
             ZapOtmet(CS - 0.1, -45, 20, 0, 2)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then
-                ZapOtmet(CS - PipeHeight(njc), -75, 20, 0, 2)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then
+                ZapOtmet(CS - h(njc), -75, 20, 0, 2)
             End If
             ' When a label was printed, ZapOtmet drew the -75 row line itself. This line supplies
             ' it when no label was printed.
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) < 0.1 Then LinePazm(-75)
+            If Math.Abs(HAT(njc) - h(njc)) < 0.1 Then LinePazm(-75)
             ZapOtmet(CS - HAT(njc), -90, 20, 0, 2)
             ZapNomToch(-120, 20)
             ZapDlina(-105, 15)
@@ -1274,17 +1274,17 @@ L1:
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
 
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then ZapOtmet(PipeHeight(njc), -15, 20, Cka_H(njc), 2)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), 2)
 
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), 2)
             Dim CS : CS = OKT(njc) - DLOK(Nse(njc), 5)
             ZapOtmet(CS, -60, 20, 0, 2)
             ZapOtmet(CS - 0.1, -45, 20, 0, 2)
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) > 0.1 Then
-                ZapOtmet(CS - PipeHeight(njc), -75, 20, 0, 2)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then
+                ZapOtmet(CS - h(njc), -75, 20, 0, 2)
             End If
-            If Math.Abs(HAT(njc) - PipeHeight(njc)) < 0.1 Then LinePazm(-75)
+            If Math.Abs(HAT(njc) - h(njc)) < 0.1 Then LinePazm(-75)
             ZapNomToch(-90, 20)
             ZapDlina(-90, 15)
             If njc <> Konris Then
@@ -1319,14 +1319,14 @@ L1:
         tw2(1) = Верх_Табл + Y_kor + Smech
         ' A zero-length previous segment shifts X 50 units left while the cell is drawn. The last
         ' line of this method adds Shag back, so tw1(0) is returned unchanged.
-        Dim Shag : Shag = 0 : If SegmentLength(njc - 1) < 0.01 Then Shag = -50
+        Dim Shag : Shag = 0 : If dl(njc - 1) < 0.01 Then Shag = -50
         tw1(0) = tw1(0) + Shag
         ' The first point only starts the accumulation. Points where the slope stays within 1e-5
         ' of the previous one, or where the previous segment is shorter than 0.1, just add their
         ' length and move on.
         If NaCris <> njc Then
             If Math.Abs(Ykl(njc) - Ykl(njc - 1)) < 0.00001 Then GoTo L1
-            If SegmentLength(njc - 1) < 0.1 Then GoTo L1
+            If dl(njc - 1) < 0.1 Then GoTo L1
             ' tw2(0) is the X where the run began: the accumulated length times AxisX times
             ' 10, measured back from the current point.
             tw2(0) = tw1(0) - Dli_t * AxisX * 10 : tw4(0) = tw1(0)
@@ -1418,7 +1418,7 @@ L0:
 
 ' Runs for every point, including those that jumped to L1. This is how skipped points still count
 ' toward the run length.
-L1:     Dli_t = Dli_t + SegmentLength(njc) : tw1(0) = tw1(0) - Shag
+L1:     Dli_t = Dli_t + dl(njc) : tw1(0) = tw1(0) - Shag
     End Sub
     ''' <summary>
     ''' Writes the distance between consecutive points with No up to 20. Points with higher No only
@@ -1457,7 +1457,7 @@ L1:     If No(njc) <= 20 Then
             LinePazm(Y_kor)
             Pas_t = 0
         End If
-        Pas_t = Pas_t + SegmentLength(njc)
+        Pas_t = Pas_t + dl(njc)
     End Sub
     '
     Public Sub ZapRassto_GG(ByVal Y_kor, ByVal Smech)
@@ -1479,7 +1479,7 @@ L1:     If No(njc) <= 20 Then
             If Math.Abs(Pas_t) > 0.09 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
             Pas_t = 0
         End If
-        Pas_t = Pas_t + SegmentLength(njc)
+        Pas_t = Pas_t + dl(njc)
     End Sub
     ''' <summary>
     ''' Draws the row line at Y_kor from the current point to the next. It draws nothing at the last
@@ -1490,7 +1490,7 @@ L1:     If No(njc) <= 20 Then
             tw2(0) = PAB(njc) * 10 : tw2(1) = Верх_Табл + Y_kor : tw2(2) = 0
             tw3(0) = PAB(njc + 1) * 10 : tw3(1) = Верх_Табл + Y_kor : tw3(2) = 0
 
-            If SegmentLength(njc) > 0.001 Then lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
+            If dl(njc) > 0.001 Then lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
 
         End If
@@ -1510,7 +1510,7 @@ L1:     If No(njc) <= 20 Then
         ' right when the previous segment is shorter than 1.5, so labels at near-coincident points
         ' stay apart. This needs njc - 1 to be a valid index.
         tw1(1) = Верх_Табл + Y_kor + 1 : tw1(2) = 0 : tw5(0) = tw1(0) : tw5(1) = tw1(1)
-        If SegmentLength(njc - 1) < 1.5 Then tw5(0) = tw5(0) + 2.5
+        If dl(njc - 1) < 1.5 Then tw5(0) = tw5(0) + 2.5
         Dim oldColor
         oldColor = ThisDrawing.GetVariable("cecolor")
         Stroka = String.Format("{0:n2}", Vel_Ot) : If Mid(Stroka, 1, 1) = "." Then Stroka = " 0" + Stroka
@@ -1529,7 +1529,7 @@ L1:     If No(njc) <= 20 Then
         ' Writes two values side by side, 1.5 units left and right of the point, with a tick
         ' between them. The left one becomes "--" when the two agree within 0.01.
         tw1(1) = Верх_Табл + Y_kor + 1 : tw1(2) = 0 : tw5(0) = tw1(0) - 1.5 : tw5(1) = tw1(1)
-        If SegmentLength(njc - 1) < 1.5 Then tw5(0) = tw5(0) + 2.5
+        If dl(njc - 1) < 1.5 Then tw5(0) = tw5(0) + 2.5
         Dim oldColor
         oldColor = ThisDrawing.GetVariable("cecolor")
         Stroka = String.Format("{0:n2}", Vel_Ot1) : ReplaceDecimalPoint()
@@ -1664,7 +1664,7 @@ L5:
     Public Sub ZapPlanOTR(ByVal Y_kor)
         ' For T networks the line offset depends on the section type in column 16. Each later
         ' matching test overrides the earlier ones. Other networks always use 0.2.
-        Dim shag : shag = 0.6 : If Mid(Names, 1, 1) = "T" And OKT(njc) < PipeHeight(njc) Then shag = 1.5
+        Dim shag : shag = 0.6 : If Mid(Names, 1, 1) = "T" And OKT(njc) < h(njc) Then shag = 1.5
         If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 1 Then shag = 0.5
         If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 2 Then shag = 0.7
         If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 3 Then shag = 1.5
@@ -1680,7 +1680,7 @@ L5:
             LinePazm(Y_kor + 10 - shag) 'ПодПланом1
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             LinePazm(Y_kor + 10) 'ПодПланом1
-            If njc <> Konris And SegmentLength(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
+            If njc <> Konris And dl(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             ' Further lines are drawn only when column 1 of the section does not exceed column 9.
             If DLOK(Nse(njc), 1) > DLOK(Nse(njc), 9) Then Exit Sub
@@ -1699,7 +1699,7 @@ L5:
             If DLOK(Nse(njc), 1) > DLOK(Nse(njc), 9) Then Exit Sub
 
             LinePazm(Y_kor + 10) 'ПодПланом1
-            If njc <> Konris And SegmentLength(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
+            If njc <> Konris And dl(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             ' Only section type 2 gets the extra pair of lines at plus and minus 3.5.
             If DLOK(Nse(njc), 16) <> 2 Then Exit Sub
@@ -1716,7 +1716,7 @@ L5:
 
     Public Sub ZapUgol(ByVal Y_kor)
         ' No angle is drawn where either adjacent segment has zero length.
-        tw1(1) = Верх_Табл + Y_kor + 10 : If SegmentLength(njc) = 0 Or SegmentLength(njc - 1) = 0 Then Exit Sub
+        tw1(1) = Верх_Табл + Y_kor + 10 : If dl(njc) = 0 Or dl(njc - 1) = 0 Then Exit Sub
         CalcLineAngle(njc, njc + 1)
         ' Turns of 0.157 rad (9 degrees) or less are not marked. CalcLineAngle leaves the turn in
         ' Ygol.
@@ -1744,8 +1744,8 @@ L5:
             If jc <> Nz Then
                 ' A zero-length previous segment only moves the section start BBB; it draws
                 ' nothing.
-                If SegmentLength(jc - 1) < 0.01 Then GoTo L1
-                If SegmentLength(jc) < 0.01 Then GoTo L0
+                If dl(jc - 1) < 0.01 Then GoTo L1
+                If dl(jc) < 0.01 Then GoTo L0
                 If Nse(jc - 1) = Nse(jc) Then Continue For
             End If
 
@@ -1783,7 +1783,7 @@ L1:         BBB = PAB(jc)
         For jc = NaCris To Konris
             tw1(0) = PAB(jc) * 10 : tw2(0) = tw1(0)
             If jc <> NaCris And jc <> Konris Then
-                If SegmentLength(jc - 1) > 0.01 Then Continue For
+                If dl(jc - 1) > 0.01 Then Continue For
 
                 tw1(0) = tw1(0) - 50 : tw2(0) = tw1(0)
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)

@@ -300,7 +300,7 @@ NextZ2:
             Next i
         Next t
     End Sub
-    Public Sub ComputeFlowDistribution(ByVal k4 As Object, ByVal dl As Object, ByVal AD As Object, ByVal PD As Object, ByVal DP As Object, ByVal nt As Object)
+    Public Sub DLA(ByVal k4 As Object, ByVal dl As Object, ByVal AD As Object, ByVal PD As Object, ByVal DP As Object, ByVal nt As Object)
         Dim A1, ss, ss1
         Dim vv As Integer, v1 As Integer, N1 As Integer, II As Integer, D1 As Integer
         Dim i As Integer, v2 As Integer, v3 As Integer
@@ -411,7 +411,7 @@ NextZ2:
                 S = 0.0#
             End If
         Next z
-        Call ComputeFlowDistribution(Nz, dl, ADL, DLYS, PAB, nt)
+        Call DLA(Nz, dl, ADL, DLYS, PAB, nt)
         'привязки по оси
         For r = 1 To 211
             PAB(r) = 0.0#

@@ -53,14 +53,14 @@ Partial Module Common5
             Massivy.hgm = 0.6
             Massivy.hbm = 1.2
         End If
-        Massivy.AxisX = 0.2
+        Massivy.AX = 0.2
         Massivy.Nz = 0
         Massivy.Kpr = 0
         Massivy.Koltp = 0
-        Massivy.ParamA = 0
+        Massivy.A = 0
         Massivy.B_minProf = 0
-        Massivy.ParamAa = 0
-        Massivy.ParamBB = 0
+        Massivy.aa = 0
+        Massivy.BB = 0
 
 
         ' Index 0 is never cleared, here or in CleanFl1_nz.

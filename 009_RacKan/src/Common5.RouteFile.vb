@@ -30,14 +30,14 @@ Partial Module Common5
         Input(nom, Nz)
         ' nac1 is the first free node index after the Nz used nodes.
         nac1 = Nz + 1
-        Input(nom, AxisX)
+        Input(nom, AX)
         Input(nom, Kpr)
         Input(nom, Koltp)
-        Input(nom, ParamA)
+        Input(nom, A)
         Input(nom, B_minProf)
-        Input(nom, ParamAa)
-        Input(nom, ParamBB)
-        If AxisX = 0 Then AxisX = 1
+        Input(nom, aa)
+        Input(nom, BB)
+        If AX = 0 Then AX = 1
         For i = 1 To 211
             Input(nom, HHT(i))
         Next i
@@ -304,14 +304,14 @@ Ohibka:
         запR(zagl, 211)
         If Nz = 0 Then Nz = 0
         PrintLine(nom, Nz)
-        If AxisX = 0 Then AxisX = 0
-        PrintLine(nom, AxisX)
+        If AX = 0 Then AX = 0
+        PrintLine(nom, AX)
         If Kpr = 0 Then Kpr = 0
         PrintLine(nom, Kpr)
         If Koltp = 0 Then Koltp = 0
         PrintLine(nom, Koltp)
-        If ParamA = 0 Then ParamA = 0
-        PrintLine(nom, ParamA)
+        If A = 0 Then A = 0
+        PrintLine(nom, A)
 
         ' Start values of -1e12 and +1e12, so the first node sets both limits.
         ymax = -1000000000000.0
@@ -328,18 +328,18 @@ Ohibka:
 
         Next i
 
-        ' E.g. pipe levels 120–125 and lowest ground 118: ymin=103, B_minProf=109, ParamBB=22.
+        ' E.g. pipe levels 120–125 and lowest ground 118: ymin=103, B_minProf=109, BB=22.
         ' These three are always recomputed here, not taken from what was read.
         ymin = (ymin - 15)
         B_minProf = ymin + 6
-        ParamBB = ymax - ymin
-        ParamAa = PAB(Nz) + 23
+        BB = ymax - ymin
+        aa = PAB(Nz) + 23
         If (B_minProf = 0.0) Then B_minProf = 0.0
         PrintLine(nom, B_minProf)
-        If (ParamAa = 0.0) Then ParamAa = 0.0
-        PrintLine(nom, ParamAa)
-        If (ParamBB = 0.0) Then ParamBB = 0.0
-        PrintLine(nom, ParamBB)
+        If (aa = 0.0) Then aa = 0.0
+        PrintLine(nom, aa)
+        If (BB = 0.0) Then BB = 0.0
+        PrintLine(nom, BB)
 
         запR(HHT, 211)
         запR(HAT, 211)

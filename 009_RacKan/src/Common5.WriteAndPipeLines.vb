@@ -20,13 +20,13 @@ Partial Module Common5
             PrintLine(nom, zagl(i))
         Next i
         PrintLine(nom, Nz)
-        PrintLine(nom, AxisX)
+        PrintLine(nom, AX)
         PrintLine(nom, Kpr)
         PrintLine(nom, Koltp)
-        PrintLine(nom, ParamA)
+        PrintLine(nom, A)
         PrintLine(nom, B_minProf)
-        PrintLine(nom, ParamAa)
-        PrintLine(nom, ParamBB)
+        PrintLine(nom, aa)
+        PrintLine(nom, BB)
 
         For i = 1 To 211
             PrintLine(nom, HHT(i))

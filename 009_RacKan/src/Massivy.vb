@@ -179,7 +179,7 @@ Public NY(211), ntt(211), CycleCounts(211) As Integer
 Public oci(211), OHT(211) As Double
 Public KoordX(211), KoordY(211), KoordXc(211), KoordYc(211) As Double
 Public Ykl(211), DLYS(211), Dog(211), DDA(211), ADL(211), Ho(211), PAB(211) As Double
-Public hgm, hbm As Double, AxisX, AxisY, ParamA, B_minProf, ParamAa, ParamBB As Double
+Public hgm, hbm As Double, AX, ay, A, B_minProf, aa, BB As Double
 Public AddedValues(211) As Double
 Public p1(211), zmax, zmin, otn1, otn2, Diam As Double
 Public Opis As String
@@ -385,13 +385,13 @@ Public Podpic_Внимание As Integer
             Input(nom, zagl(i))
         Next i
         Input(nom, Nz)
-        Input(nom, AxisX)
+        Input(nom, AX)
         Input(nom, Kpr)
         Input(nom, Koltp)
-        Input(nom, ParamA)
+        Input(nom, A)
         Input(nom, B_minProf)
-        Input(nom, ParamAa)
-        Input(nom, ParamBB)
+        Input(nom, aa)
+        Input(nom, BB)
         For i = 1 To 211
             Input(nom, HHT(i))
         Next i

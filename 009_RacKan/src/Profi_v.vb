@@ -306,7 +306,7 @@ NextZ2:
         Dim i As Integer, v2 As Integer, v3 As Integer
         ' The node count always comes from Nz, whatever value k4 carries.
         k4 = Nz
-        ParamAa = 0
+        aa = 0
         DP(1) = 0
         N1 = 1
         II = 2
@@ -316,11 +316,11 @@ NextZ2:
                     If PD(vv) > 0.001 Then Exit For
                 Next vv
                 D1 = vv
-                ParamA = 0
+                A = 0
                 ss = 0
                 ss1 = 0
                 For v1 = II To D1
-                    ParamA = ParamA + PD(v1)
+                    A = A + PD(v1)
                     If AD(v1) > 0 Then
                         ss = ss + AD(v1)
                     Else
@@ -335,8 +335,8 @@ NextZ2:
                         Continue For
                     End If
                     If AD(v1) < -0.01 Then Continue For
-                    ParamAa = ParamAa + PD(v1)
-                    DP(v1) = ParamAa
+                    aa = aa + PD(v1)
+                    DP(v1) = aa
                 Next v1
                 For v3 = II To D1
                     v2 = D1 + II - 1 - v3
@@ -419,9 +419,9 @@ NextZ2:
         PAB(1) = 0.0#
         For gy = 2 To Nz
             PAB(gy) = PAB(gy - 1) + dl(gy - 1)
-            ' Zero-length segments get an extra 5 / AxisX of chainage, so break points keep
+            ' Zero-length segments get an extra 5 / AX of chainage, so break points keep
             ' distinct positions.
-            If dl(gy - 1) < 0.01 Then PAB(gy) = PAB(gy) + 5.0# / AxisX
+            If dl(gy - 1) < 0.01 Then PAB(gy) = PAB(gy) + 5.0# / AX
         Next gy
     End Sub
     Function Maximum(ByVal rr, ByVal N1, ByVal N2)

@@ -325,8 +325,8 @@ E4:
             tw3(0) = PAB(i) * 10
             Stroka = Disk & "\san\BAS\RUS\" & Stroka
 
-            ' One row and one column give a single insert, with X scale AxisX * 5 and Y scale 1.
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, Stroka, 1 * AxisX * 5, 1, 1, 0, 1, 1, 1, 1)
+            ' One row and one column give a single insert, with X scale AX * 5 and Y scale 1.
+            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw3, Stroka, 1 * AX * 5, 1, 1, 0, 1, 1, 1, 1)
 E5:
 
 SKIP111:
@@ -459,7 +459,7 @@ E9:
 
             ' Wide segments get horizontal text 3 units left of the midpoint. Narrow ones get text
             ' rotated 90° just right of it so it fits.
-            If ADL(it) * AxisX > 1 Then
+            If ADL(it) * AX > 1 Then
                 tw1(0) = XX3 - 3 : tw1(1) = YY1
                 qText = ThisDrawing.ModelSpace.AddText(Stroka, tw1, 2)
                 lineLi.Lineweight = ACAD_LWEIGHT.acLnWt000
@@ -570,14 +570,14 @@ E20:
         For i = NaCris To Konris
             tw1(0) = PAB(i) * 10
             tw1(1) = (h(i) + B_Prof1) * 10
-            ' KolodZ blocks run from h down to the pipe bottom, with X scale 0.3 * AxisX
+            ' KolodZ blocks run from h down to the pipe bottom, with X scale 0.3 * AX
             ' * 5.
             If EckProf(No(i)) <> "KolodZ" Then
                 GoTo E10
             End If
             Stroka = Disk & "\san\BAS\блоки\KolodS1.dwg"
             h_otm = Abs(h(i) - НизТрубы(i))
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 0.3 * AxisX * 5, h_otm, 1, 0, 1, 1, 1, 1)
+            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 0.3 * AX * 5, h_otm, 1, 0, 1, 1, 1, 1)
 E10:
         Next i
     End Sub
@@ -712,7 +712,7 @@ Canal:
             x = НизТрубыT(i) - 0.1
             tw1(1) = (x + B_Prof1) * 10
             If h(i) - x < 0 Then
-                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.12 * AxisX * 5, Abs(h(i) - x), 1, 0, 1, 1, 1, 1)
+                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.12 * AX * 5, Abs(h(i) - x), 1, 0, 1, 1, 1, 1)
             End If
 E8:
         Next i
@@ -732,12 +732,12 @@ E8:
             If Abs(h(i) - x) + 0.5 > d1 Then
                 d1 = Abs(h(i) - x) + 0.5
             End If
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.6 * AxisX * 5, d1, 1, 0, 1, 1, 1, 1)
+            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.6 * AX * 5, d1, 1, 0, 1, 1, 1, 1)
             GoTo E61
 ' When h is below x, the block is rotated by PI with height x - h. d1 becomes
 ' negative, so the mark lands on x and reads x.
 E6:
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.3 * AxisX * 5, x - h(i), 1, PI, 1, 1, 1, 1)
+            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.3 * AX * 5, x - h(i), 1, PI, 1, 1, 1, 1)
             d1 = -x + h(i)
 E61:
             tw1(0) = PAB(i) * 10

@@ -1327,9 +1327,9 @@ L1:
         If NaCris <> njc Then
             If Math.Abs(Ykl(njc) - Ykl(njc - 1)) < 0.00001 Then GoTo L1
             If dl(njc - 1) < 0.1 Then GoTo L1
-            ' tw2(0) is the X where the run began: the accumulated length times AxisX times
+            ' tw2(0) is the X where the run began: the accumulated length times AX times
             ' 10, measured back from the current point.
-            tw2(0) = tw1(0) - Dli_t * AxisX * 10 : tw4(0) = tw1(0)
+            tw2(0) = tw1(0) - Dli_t * AX * 10 : tw4(0) = tw1(0)
             Dim XX As Integer
 
             ' A non-positive slope draws the diagonal from the top at the run start to the bottom
@@ -1440,8 +1440,8 @@ L1:     If No(njc) <= 20 Then
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             ' Centres the label half a run back from the current point. For example, Pas_t = 40
-            ' with AxisX = 1 puts it 200 units to the left.
-            tw2(0) = tw1(0) - Pas_t * AxisX * 0.5 * 10 : tw2(1) = Верх_Табл + Y_kor + 5
+            ' with AX = 1 puts it 200 units to the left.
+            tw2(0) = tw1(0) - Pas_t * AX * 0.5 * 10 : tw2(1) = Верх_Табл + Y_kor + 5
 
             Dim XX As Double
 
@@ -1472,7 +1472,7 @@ L1:     If No(njc) <= 20 Then
 L1:     If No(njc) <= 20 Then
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-            tw2(0) = tw1(0) - Pas_t * AxisX * 0.5 * 10 : tw2(1) = Верх_Табл + Y_kor + 2
+            tw2(0) = tw1(0) - Pas_t * AX * 0.5 * 10 : tw2(1) = Верх_Табл + Y_kor + 2
             Stroka = String.Format("{0:n1}", Pas_t)
 
             ReplaceDecimalPoint()

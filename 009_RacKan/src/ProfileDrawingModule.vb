@@ -28,22 +28,22 @@ Module ProfileDrawingModule
             LinePazm(0)
             LinePazm(-5) : Color_GEN.SetRGB(255, 0, 0)
             If Math.Abs(h(njc) - HAT(njc)) > 0.01 Then
-                ZapOtmet(h(njc), -20, 20, Cka_H(njc), FlagSlot22) : Text.TrueColor = Color_GEN
+                ZapOtmet(h(njc), -20, 20, Cka_H(njc), ox22) : Text.TrueColor = Color_GEN
             End If
             LinePazm(-20) : Color_GEN.SetRGB(0, 0, 255)
-            ZapOtmet(HAT(njc), -35, 20, Cka_H(njc), FlagSlot22) : Text.TrueColor = Color_GEN
+            ZapOtmet(HAT(njc), -35, 20, Cka_H(njc), ox22) : Text.TrueColor = Color_GEN
             LinePazm(-35)
-            ZapOtmet(dl(njc), -45, 20, Cka_H(njc), FlagSlot22)
+            ZapOtmet(dl(njc), -45, 20, Cka_H(njc), ox22)
             LinePazm(-45)
             LinePazm(-50)
             If Math.Abs(h(njc) - HAT(njc)) > 0.01 Then
                 tw1(2) = 1
-                ZapOtmet(НизТрубыK(njc), -65, 20, Cka_H(njc), FlagSlot22) : Color_GEN.SetRGB(255, 0, 0) : Text.TrueColor = Color_GEN
+                ZapOtmet(НизТрубыK(njc), -65, 20, Cka_H(njc), ox22) : Color_GEN.SetRGB(255, 0, 0) : Text.TrueColor = Color_GEN
             End If
             tw1(2) = 0 : LinePazm(-65)
-            ZapOtmet(HAT(njc) - НизТрубыK(njc), -75, 20, Cka_H(njc), FlagSlot22) : Color_GEN.SetRGB(0, 0, 255) : Text.TrueColor = Color_GEN
+            ZapOtmet(HAT(njc) - НизТрубыK(njc), -75, 20, Cka_H(njc), ox22) : Color_GEN.SetRGB(0, 0, 255) : Text.TrueColor = Color_GEN
             LinePazm(-75)
-            ZapOtmet(НизТрубыK(njc), -90, 20, Cka_H(njc), FlagSlot22)
+            ZapOtmet(НизТрубыK(njc), -90, 20, Cka_H(njc), ox22)
             LinePazm(-90)
             If No(njc) >= 2 And No(njc) <= 40 And njc <> Nz Then
                 tw2(0) = tw1(0) : tw2(1) = -93
@@ -88,7 +88,7 @@ Module ProfileDrawingModule
             ZapUgol(-155) : ZapPlan(-155)
 
             ZapNomToch(-165, 20)
-            ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
+            ZapOtmet(h(njc), -30, 20, Cka_H(njc), ox22)
         Next njc
         Подпись_Футляра(-5, -155)
         Подпись_трубы(-5, 117.3)
@@ -236,13 +236,13 @@ L1:             v = (QP / m) * 0.001
             LinePazm(0) : tw1(0) = PAB(njc) * 10
 
             ' The first letter of Names selects which pipe-bottom series is printed.
-            If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
-            If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
+            If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, ox21)
+            If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, ox21)
 
-            ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot21)
-            ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
+            ZapOtmet(h(njc), -30, 20, Cka_H(njc), ox21)
+            ZapOtmet(h(njc), -30, 20, Cka_H(njc), ox22)
             LinePazm(-30)
-            ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), FlagSlot23)
+            ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), ox23)
             If NOMKOL(njc) <> " " Then ZapNomToch(-100, 20)
             ZapDlina(-80, 10) : ZapRassto(-90, 20)
             If njc <> Konris Then
@@ -277,17 +277,17 @@ L1:             v = (QP / m) * 0.001
             LinePazm(0) : tw1(0) = PAB(njc) * 10
             LinePazm(0)
 
-            If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
-            If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
+            If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, ox21)
+            If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, ox21)
 
             ' The h row is printed only where it differs from HAT by more than 0.1, so
             ' equal elevations are not written twice.
             If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then
-                ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
+                ZapOtmet(h(njc), -30, 20, Cka_H(njc), ox22)
             End If
 
             LinePazm(-30)
-            ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), FlagSlot23)
+            ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), ox23)
             ZapNomToch(-100, 20)
             ZapDlina(-80, 10) : ZapRassto(-90, 20)
             If njc <> Konris Then
@@ -314,10 +314,10 @@ L1:             v = (QP / m) * 0.001
         For njc = NaCris To Konris
             LinePazm(0) : tw1(0) = PAB(njc) * 10
             LinePazm(0)
-            If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
-            If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
-            LinePazm(-30) : ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), FlagSlot23)
+            If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, ox21)
+            If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, ox21)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -30, 20, Cka_H(njc), ox22)
+            LinePazm(-30) : ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), ox23)
             ZapNomToch(-100, 20) : ZapDlina(-80, 10) : ZapRassto(-90, 20) : ZapPiket(-115)
             If njc <> Konris Then
                 LinePazm(-60) : LinePazm(-70) : LinePazm(-80) : LinePazm(-90) : LinePazm(-100) : LinePazm(-115) : LinePazm(-125)
@@ -345,12 +345,12 @@ L1:             v = (QP / m) * 0.001
 
         For njc = NaCris To Konris
             LinePazm(0) : tw1(0) = PAB(njc) * 10
-            If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
-            If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
+            If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, ox21)
+            If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, ox21)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -30, 20, Cka_H(njc), ox22)
 
             LinePazm(-30)
-            ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), FlagSlot23)
+            ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), ox23)
             If NOMKOL(njc) <> " " Then ZapNomToch(-100, 20)
             ZapDlina(-80, 10) : ZapRassto(-90, 20)
             If njc <> Konris Then
@@ -383,12 +383,12 @@ L1:             v = (QP / m) * 0.001
             LinePazm(0) : tw1(0) = PAB(njc) * 10
             LinePazm(0)
 
-            If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
-            If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
+            If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, ox21)
+            If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, ox21)
 
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -30, 20, Cka_H(njc), ox22)
             LinePazm(-30)
-            ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), FlagSlot23)
+            ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), ox23)
             ZapNomToch(-100, 20) : ZapDlina(-80, 10) : ZapRassto(-90, 20)
             If njc <> Konris Then
                 LinePazm(-60) : LinePazm(-70)
@@ -428,12 +428,12 @@ L1:             v = (QP / m) * 0.001
             LinePazm(0) : tw1(0) = PAB(njc) * 10
             LinePazm(0)
 
-            If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, FlagSlot21)
-            If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, FlagSlot21)
+            If Mid(Names, 1, 1) = "B" Then ZapOtmet(НизТрубыB(njc), -15, 20, 0, ox21)
+            If Mid(Names, 1, 1) = "K" Then ZapOtmet(НизТрубыK(njc), -15, 20, 0, ox21)
 
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -30, 20, Cka_H(njc), FlagSlot22)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -30, 20, Cka_H(njc), ox22)
             LinePazm(-30)
-            ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), FlagSlot23)
+            ZapOtmet(HAT(njc), -45, 20, Cka_Hat(njc), ox23)
             ZapNomToch(-100, 20) : ZapDlina(-80, 10) : ZapRassto(-90, 20)
             If njc <> Konris Then
                 LinePazm(-60) : LinePazm(-70)
@@ -516,11 +516,11 @@ L2:     Next njc
 
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox51)
 
             LinePazm(-15)
-            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot52)
-            ZapOtmet(НизТрубыG(njc), -45, 20, 0, FlagSlot54)
+            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox52)
+            ZapOtmet(НизТрубыG(njc), -45, 20, 0, ox54)
             ZapDlina(-70, 10) : ZapRassto(-80, 20) : ZapPlanOTR(-100)
             Подпись_Футляра(-5, -100)
             ZapPlan(-100) : ZapUgol(-100)
@@ -549,10 +549,10 @@ L2:     Next njc
         Подпись_Футляра(-5, -115)
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox51)
             LinePazm(-15)
-            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot52)
-            ZapOtmet(НизТрубыG(njc), -45, 20, 0, FlagSlot54)
+            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox52)
+            ZapOtmet(НизТрубыG(njc), -45, 20, 0, ox54)
             ZapDlina(-70, 10) : ZapRassto(-80, 20) : ZapPiket(-95)
             ZapPlan(-115) : ZapUgol(-115)
             LinePazm(-60)
@@ -593,23 +593,23 @@ L2:     Next njc
             ' adjustment is half the diameter change; for example, 0.5 to 0.3 adds 0.1.
             If njc <> 1 And njc <> Nz Then
                 If Nse(njc) <> Nse(njc - 1) Then
-                    ZapOtmet(НизТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -45, 20, 0, FlagSlot54)
-                    ZapOtmet(ВерхТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -60, 20, 0, FlagSlot53)
-                    ZapOtmet(HAT(njc) - НизТрубыG(njc) - (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -75, 20, 0, FlagSlot55)
+                    ZapOtmet(НизТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -45, 20, 0, ox54)
+                    ZapOtmet(ВерхТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -60, 20, 0, ox53)
+                    ZapOtmet(HAT(njc) - НизТрубыG(njc) - (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -75, 20, 0, ox55)
 
 
                 End If
             End If
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
 
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox51)
             LinePazm(-15)
-            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot52)
-            ZapOtmet(НизТрубыG(njc), -45, 20, 0, FlagSlot54)
-            ZapOtmet(ВерхТрубыG(njc), -60, 20, 0, FlagSlot53)
+            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox52)
+            ZapOtmet(НизТрубыG(njc), -45, 20, 0, ox54)
+            ZapOtmet(ВерхТрубыG(njc), -60, 20, 0, ox53)
 
-            ZapOtmet(HAT(njc) - НизТрубыG(njc), -75, 20, 0, FlagSlot55)
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc) - НизТрубыG(njc), -75, 24, 0, FlagSlot55)
+            ZapOtmet(HAT(njc) - НизТрубыG(njc), -75, 20, 0, ox55)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc) - НизТрубыG(njc), -75, 24, 0, ox55)
 
             LinePazm(-75)
 
@@ -680,15 +680,15 @@ L2:     Next njc
             If PAB(njc) - PAB(VINO) > 0.27 Or njc = NaCris Then
                 VINO = njc
 
-                ZapOtmet1(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
-                ZapOtmet1(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot52)
-                ZapOtmet1(НизТрубыG(njc) - NaimTo * 0.001, -45, 20, 0, FlagSlot54)
-                ZapOtmet1(ВерхТрубыG(njc), -60, 20, 0, FlagSlot53)
+                ZapOtmet1(h(njc), -15, 20, Cka_H(njc), ox51)
+                ZapOtmet1(HAT(njc), -30, 20, Cka_Hat(njc), ox52)
+                ZapOtmet1(НизТрубыG(njc) - NaimTo * 0.001, -45, 20, 0, ox54)
+                ZapOtmet1(ВерхТрубыG(njc), -60, 20, 0, ox53)
 
             End If
             If PAB(njc) - PAB(ipr) > 0.4 Or njc = NaCris Then
                 ipr = njc
-                ZapOtmet1(HAT(njc) - НизТрубыG(njc) + NaimTo * 0.001, -75, 20, 0, FlagSlot55)
+                ZapOtmet1(HAT(njc) - НизТрубыG(njc) + NaimTo * 0.001, -75, 20, 0, ox55)
                 If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then
 
                     tw2(0) = tw1(0) : tw2(1) = -74 : tw3(0) = tw1(0) : tw3(1) = -65
@@ -698,7 +698,7 @@ L2:     Next njc
                     ' reset at the start of the next point.
                     tw1(0) = tw1(0) + 3
 
-                    ZapOtmet1(h(njc) - НизТрубыG(njc), -75, 24, 0, FlagSlot55)
+                    ZapOtmet1(h(njc) - НизТрубыG(njc), -75, 24, 0, ox55)
                 End If
             End If
 
@@ -752,19 +752,19 @@ L1:
 
             If njc <> 1 And njc <> Nz Then
                 If Nse(njc) <> Nse(njc - 1) Then
-                    ZapOtmet(НизТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -45, 20, 0, FlagSlot54)
-                    ZapOtmet(ВерхТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -60, 20, 0, FlagSlot53)
+                    ZapOtmet(НизТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -45, 20, 0, ox54)
+                    ZapOtmet(ВерхТрубыG(njc) + (DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc), 1)) / 2, -60, 20, 0, ox53)
                 End If
             End If
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox51)
             LinePazm(-15)
-            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot52)
-            ZapOtmet(НизТрубыG(njc), -45, 20, 0, FlagSlot54)
-            ZapOtmet(ВерхТрубыG(njc), -60, 20, 0, FlagSlot53)
+            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox52)
+            ZapOtmet(НизТрубыG(njc), -45, 20, 0, ox54)
+            ZapOtmet(ВерхТрубыG(njc), -60, 20, 0, ox53)
             ' Prints both depths, from h and from HAT, adjusted by half DDA less half the
             ' section diameter. DbZapOtmet shows "--" when they match.
-            DbZapOtmet(h(njc) - НизТрубыG(njc) + Toc + DDA(njc) * 0.5 - DLOK(Nse(njc), 1) * 0.5, HAT(njc) - НизТрубыG(njc) + Toc + DDA(njc) * 0.5 - DLOK(Nse(njc), 1) * 0.5, -75, 20, 0, FlagSlot55)
+            DbZapOtmet(h(njc) - НизТрубыG(njc) + Toc + DDA(njc) * 0.5 - DLOK(Nse(njc), 1) * 0.5, HAT(njc) - НизТрубыG(njc) + Toc + DDA(njc) * 0.5 - DLOK(Nse(njc), 1) * 0.5, -75, 20, 0, ox55)
             ZapDlina(-110, 10) : ZapPiket(-137) : ZapRassto(-120, 10) : ZapRazDelit(-90) : ZapPlan(-155) : ZapUgol(-155)
             LinePazm(-60) : LinePazm(-75) : LinePazm(-90) : LinePazm(-100) : LinePazm(-110)
             LinePazm(-120) : LinePazm(-135)
@@ -813,9 +813,9 @@ L1:
 
             End If
             tw1(0) = PAB(njc) * 10 + yyy : LinePazm(0)
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox51)
             LinePazm(-15)
-            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
+            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox42)
             DrawChannelLevels(-45, -60, 0, 0, 0, 0, 0, 0)
             ZapNomToch(-90, 20) : ZapDlina(-75, 15)
             If njc <> Konris Then
@@ -845,9 +845,9 @@ L1:
 
             End If
             tw1(0) = PAB(njc) * 10 + yyy : LinePazm(0)
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox51)
             LinePazm(-15)
-            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
+            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox42)
             DrawChannelLevels(-45, -60, 0, 0, 0, 0, 0, -75)
             ZapNomToch(-105, 20) : ZapDlina(-90, 15)
             If njc <> Konris Then
@@ -877,12 +877,12 @@ L1:
         TopLevel = Ox + DLOK(Nse(njc), 6) * 0.5 + DLOK(Nse(njc), 7) + DLOK(Nse(njc), 8)
         If DLOK(Nse(njc), 16) = 3 Then TopLevel = Ox + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
         If DLOK(Nse(njc), 16) = 4 Then TopLevel = Ox + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
-        ZapOtmet(TopLevel, Pot_ka, 20, 0, FlagSlot43)
-        ZapOtmet(BottomLevel, pol_ka, 20, 0, FlagSlot44)
-        If Pol_Hat < 0 Then ZapOtmet(HAT(njc) - BottomLevel, Pol_Hat, 20, 0, FlagSlot43)
-        If Pol_H < 0 Then ZapOtmet(h(njc) - BottomLevel, Pol_H, 20, 0, FlagSlot43)
-        If Pot_Hat < 0 Then ZapOtmet(HAT(njc) - TopLevel, Pot_Hat, 20, 0, FlagSlot43)
-        If Pot_H < 0 Then ZapOtmet(h(njc) - TopLevel, Pot_H, 20, 0, FlagSlot43)
+        ZapOtmet(TopLevel, Pot_ka, 20, 0, ox43)
+        ZapOtmet(BottomLevel, pol_ka, 20, 0, ox44)
+        If Pol_Hat < 0 Then ZapOtmet(HAT(njc) - BottomLevel, Pol_Hat, 20, 0, ox43)
+        If Pol_H < 0 Then ZapOtmet(h(njc) - BottomLevel, Pol_H, 20, 0, ox43)
+        If Pot_Hat < 0 Then ZapOtmet(HAT(njc) - TopLevel, Pot_Hat, 20, 0, ox43)
+        If Pot_H < 0 Then ZapOtmet(h(njc) - TopLevel, Pot_H, 20, 0, ox43)
         ' Ширина песка
         If pecok_ka = 0 Then
         ElseIf DLOK(Nse(njc), 11) > 0.001 Then
@@ -891,7 +891,7 @@ L1:
             ZapOtmet(DLOK(Nse(njc), 11) * 1000, pecok_ka, 20, 0, 0)
         End If
         ' Ось кан
-        If Oci_ka < 0 Then ZapOtmet(Ox, Oci_ka, 20, 0, FlagSlot43)
+        If Oci_ka < 0 Then ZapOtmet(Ox, Oci_ka, 20, 0, ox43)
         ' Where the section changes at a non-zero-length segment, the previous section's levels
         ' are also written at this point, 3 units to the left. They use the same axis elevation,
         ' so both sides of the junction appear. X is restored afterwards.
@@ -908,12 +908,12 @@ L1:
                 TopLevel = Ox + DLOK(Nse(njc - 1), 6) * 0.5 + DLOK(Nse(njc - 1), 7) + DLOK(Nse(njc - 1), 8)
                 If DLOK(Nse(njc - 1), 16) = 3 Then TopLevel = Ox + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
                 If DLOK(Nse(njc - 1), 16) = 4 Then TopLevel = Ox + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
-                ZapOtmet(BottomLevel, pol_ka, 20, 0, FlagSlot44)
-                ZapOtmet(TopLevel, Pot_ka, 20, 0, FlagSlot43)
-                If Pol_Hat < 0 Then ZapOtmet(HAT(njc - 1) - BottomLevel, Pol_Hat, 20, 0, FlagSlot43)
-                If Pol_H < 0 Then ZapOtmet(h(njc - 1) - BottomLevel, Pol_H, 20, 0, FlagSlot43)
-                If Pot_Hat < 0 Then ZapOtmet(HAT(njc - 1) - TopLevel, Pot_Hat, 20, 0, FlagSlot43)
-                If Pot_H < 0 Then ZapOtmet(h(njc - 1) - TopLevel, Pot_H, 20, 0, FlagSlot43)
+                ZapOtmet(BottomLevel, pol_ka, 20, 0, ox44)
+                ZapOtmet(TopLevel, Pot_ka, 20, 0, ox43)
+                If Pol_Hat < 0 Then ZapOtmet(HAT(njc - 1) - BottomLevel, Pol_Hat, 20, 0, ox43)
+                If Pol_H < 0 Then ZapOtmet(h(njc - 1) - BottomLevel, Pol_H, 20, 0, ox43)
+                If Pot_Hat < 0 Then ZapOtmet(HAT(njc - 1) - TopLevel, Pot_Hat, 20, 0, ox43)
+                If Pot_H < 0 Then ZapOtmet(h(njc - 1) - TopLevel, Pot_H, 20, 0, ox43)
                 ' Ширина песка
                 If pecok_ka = 0 Then
                 ElseIf DLOK(Nse(njc - 1), 11) > 0.001 Then
@@ -937,9 +937,9 @@ L0:
         Next njc
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox51)
             LinePazm(-15)
-            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
+            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox42)
             DrawChannelLevels(-45, -60, 0, 0, 0, 0, 0, 0)
             ZapNomToch(-90, 20) : ZapDlina(-75, 15)
             If njc <> Konris Then
@@ -967,9 +967,9 @@ L0:
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
 
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox51)
             LinePazm(-15)
-            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
+            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox42)
             DrawChannelLevels(-45, -60, 0, 0, 0, 0, 0, 0)
             ZapNomToch(-90, 20) : ZapDlina(-75, 15)
             If njc <> Konris Then
@@ -1005,17 +1005,17 @@ L1:
         Next njc
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -25, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -25, 20, Cka_H(njc), ox51)
             LinePazm(-25)
-            ZapOtmet(HAT(njc), -40, 20, Cka_Hat(njc), FlagSlot42)
+            ZapOtmet(HAT(njc), -40, 20, Cka_Hat(njc), ox42)
             Dim POl1 : POl1 = OKT(njc) - DLOK(Nse(njc), 6) * 0.5 - DLOK(Nse(njc), 8)
 
             Dim POT1 : POT1 = OKT(njc) + DLOK(Nse(njc), 6) * 0.5 + DLOK(Nse(njc), 8)
-            ZapOtmet(POT1, -55, 20, 0, FlagSlot43)
-            ZapOtmet(OKT(njc), -70, 20, 0, FlagSlot44)                          ' Ось кан
-            ZapOtmet(POl1, -85, 20, 0, FlagSlot44)
-            ZapOtmet(HAT(njc) - POl1, -100, 20, 0, FlagSlot44)
-            ZapOtmet(HAT(njc) - POl1 + DLOK(Nse(njc), 12), -115, 20, 0, FlagSlot44)
+            ZapOtmet(POT1, -55, 20, 0, ox43)
+            ZapOtmet(OKT(njc), -70, 20, 0, ox44)                          ' Ось кан
+            ZapOtmet(POl1, -85, 20, 0, ox44)
+            ZapOtmet(HAT(njc) - POl1, -100, 20, 0, ox44)
+            ZapOtmet(HAT(njc) - POl1 + DLOK(Nse(njc), 12), -115, 20, 0, ox44)
 
             ZapDlina(-160, 15)
             ZapRassto(-170, 20)
@@ -1084,9 +1084,9 @@ L1:
 
             End If
             LinePazm(0)
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -25, 20, Cka_H(njc), FlagSlot51)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -25, 20, Cka_H(njc), ox51)
             LinePazm(-25)
-            ZapOtmet(HAT(njc), -40, 20, Cka_Hat(njc), FlagSlot42)
+            ZapOtmet(HAT(njc), -40, 20, Cka_Hat(njc), ox42)
             DrawChannelLevels(-55, -85, -70, -100, -145, -160, -115, -130)
             ZapDlina(-205, 15)
             ZapRassto(-215, 20)
@@ -1192,13 +1192,13 @@ L1:
         Подпись_Футляра(-5, -115)
         For njc = NaCris To Konris
             tw1(0) = PAB(njc) * 10 : LinePazm(0)
-            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), FlagSlot41)
-            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), FlagSlot42)
+            If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox41)
+            ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox42)
             LinePazm(-15)
             ' The -45 row shows this value less 0.1.
             Dim CS : CS = OKT(njc) - DLOK(Nse(njc), 5)
-            ZapOtmet(CS, -60, 20, 0, FlagSlot44)
-            ZapOtmet(CS - 0.1, -45, 20, 0, FlagSlot44)
+            ZapOtmet(CS, -60, 20, 0, ox44)
+            ZapOtmet(CS - 0.1, -45, 20, 0, ox44)
             ZapNomToch(-90, 20)
             ZapDlina(-75, 15)
             If njc <> Konris Then
@@ -1308,10 +1308,10 @@ L1:
     ''' </summary>
     Public Sub ZapDlina(ByVal Y_kor, ByVal Smech)
         Dim Smeshenie As Integer
-        If Mid(Names, 1, 1) = "B" Then Smeshenie = CInt(Val(FlagSlot29))
-        If Mid(Names, 1, 1) = "K" Then Smeshenie = CInt(Val(FlagSlot29))
-        If Mid(Names, 1, 1) = "T" Then Smeshenie = CInt(Val(FlagSlot49))
-        If Mid(Names, 1, 1) = "G" Then Smeshenie = CInt(Val(FlagSlot59))
+        If Mid(Names, 1, 1) = "B" Then Smeshenie = CInt(Val(ox29))
+        If Mid(Names, 1, 1) = "K" Then Smeshenie = CInt(Val(ox29))
+        If Mid(Names, 1, 1) = "T" Then Smeshenie = CInt(Val(ox49))
+        If Mid(Names, 1, 1) = "G" Then Smeshenie = CInt(Val(ox59))
         ' The per-point flags read above are overridden here, so slopes always print per mille.
         ' For example, a slope of 0.005 prints as "5".
         Smeshenie = 1000
@@ -1348,10 +1348,10 @@ L1:
                 lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
 
                 tw3(1) = tw2(1) - 3
-                If Mid(Names, 1, 1) = "B" Then XX = FlagSlot25
-                If Mid(Names, 1, 1) = "K" Then XX = FlagSlot25
-                If Mid(Names, 1, 1) = "T" Then XX = FlagSlot46
-                If Mid(Names, 1, 1) = "G" Then XX = FlagSlot56
+                If Mid(Names, 1, 1) = "B" Then XX = ox25
+                If Mid(Names, 1, 1) = "K" Then XX = ox25
+                If Mid(Names, 1, 1) = "T" Then XX = ox46
+                If Mid(Names, 1, 1) = "G" Then XX = ox56
                 Smeshenie = 1000
                 Stroka = String.Format("{0:n0}", Math.Abs(Ykl(njc - 1) * Smeshenie))
 
@@ -1364,10 +1364,10 @@ L1:
 
                 tw3(0) = tw2(0) + 0.2
                 tw3(1) = tw1(1) + 1
-                If Mid(Names, 1, 1) = "B" Then XX = FlagSlot26
-                If Mid(Names, 1, 1) = "K" Then XX = FlagSlot26
-                If Mid(Names, 1, 1) = "T" Then XX = FlagSlot47
-                If Mid(Names, 1, 1) = "G" Then XX = FlagSlot57
+                If Mid(Names, 1, 1) = "B" Then XX = ox26
+                If Mid(Names, 1, 1) = "K" Then XX = ox26
+                If Mid(Names, 1, 1) = "T" Then XX = ox47
+                If Mid(Names, 1, 1) = "G" Then XX = ox57
                 Stroka = String.Format("{0:n2}", Dli_t)
 
                 ReplaceDecimalPoint()
@@ -1385,10 +1385,10 @@ L1:
             tw3(1) = tw2(1) + 3
             ' In the rising case the length label is written only for runs of 1 or more.
             If Dli_t >= 1 Then
-                If Mid(Names, 1, 1) = "B" Then XX = FlagSlot26
-                If Mid(Names, 1, 1) = "K" Then XX = FlagSlot26
-                If Mid(Names, 1, 1) = "T" Then XX = FlagSlot47
-                If Mid(Names, 1, 1) = "G" Then XX = FlagSlot57
+                If Mid(Names, 1, 1) = "B" Then XX = ox26
+                If Mid(Names, 1, 1) = "K" Then XX = ox26
+                If Mid(Names, 1, 1) = "T" Then XX = ox47
+                If Mid(Names, 1, 1) = "G" Then XX = ox57
                 Stroka = String.Format("{0:n2}", Dli_t)
                 ReplaceDecimalPoint()
                 Smech = Len(Stroka) * 2
@@ -1400,10 +1400,10 @@ L1:
 
             ' Slopes steeper than 1 get no slope label.
             If Math.Abs(Ykl(njc - 1)) <= 1 Then
-                If Mid(Names, 1, 1) = "B" Then XX = FlagSlot25
-                If Mid(Names, 1, 1) = "K" Then XX = FlagSlot25
-                If Mid(Names, 1, 1) = "T" Then XX = FlagSlot46
-                If Mid(Names, 1, 1) = "G" Then XX = FlagSlot56
+                If Mid(Names, 1, 1) = "B" Then XX = ox25
+                If Mid(Names, 1, 1) = "K" Then XX = ox25
+                If Mid(Names, 1, 1) = "T" Then XX = ox46
+                If Mid(Names, 1, 1) = "G" Then XX = ox56
 
                 Stroka = String.Format("{0:n0}", Math.Abs(Ykl(njc - 1) * Smeshenie))
                 ReplaceDecimalPoint()
@@ -1445,10 +1445,10 @@ L1:     If No(njc) <= 20 Then
 
             Dim XX As Double
 
-            If Mid(Names, 1, 1) = "B" Then XX = FlagSlot27
-            If Mid(Names, 1, 1) = "K" Then XX = FlagSlot27
-            If Mid(Names, 1, 1) = "T" Then XX = FlagSlot48
-            If Mid(Names, 1, 1) = "G" Then XX = FlagSlot58
+            If Mid(Names, 1, 1) = "B" Then XX = ox27
+            If Mid(Names, 1, 1) = "K" Then XX = ox27
+            If Mid(Names, 1, 1) = "T" Then XX = ox48
+            If Mid(Names, 1, 1) = "G" Then XX = ox58
             Stroka = String.Format("{0:n2}", Pas_t)
 
             ReplaceDecimalPoint()
@@ -1824,16 +1824,16 @@ L1:         BBB = PAB(jc)
 
 
         On Error GoTo L0
-        Input(1, FlagSlot21) : Input(1, FlagSlot22) : Input(1, FlagSlot23)
-        Input(1, FlagSlot25) : Input(1, FlagSlot26) : Input(1, FlagSlot27)
-        Input(1, FlagSlot29) : Input(1, FlagSlot31) : Input(1, FlagSlot32)
-        Input(1, FlagSlot33) : Input(1, FlagSlot35) : Input(1, FlagSlot36) : Input(1, FlagSlot37)
-        Input(1, FlagSlot41) : Input(1, FlagSlot42) : Input(1, FlagSlot43)
-        Input(1, FlagSlot44) : Input(1, FlagSlot45) : Input(1, FlagSlot46)
-        Input(1, FlagSlot47) : Input(1, FlagSlot48) : Input(1, FlagSlot49)
-        Input(1, FlagSlot51) : Input(1, FlagSlot52) : Input(1, FlagSlot53)
-        Input(1, FlagSlot54) : Input(1, FlagSlot55) : Input(1, FlagSlot56)
-        Input(1, FlagSlot57) : Input(1, FlagSlot58) : Input(1, FlagSlot59)
+        Input(1, ox21) : Input(1, ox22) : Input(1, ox23)
+        Input(1, ox25) : Input(1, ox26) : Input(1, ox27)
+        Input(1, ox29) : Input(1, ox31) : Input(1, ox32)
+        Input(1, ox33) : Input(1, ox35) : Input(1, ox36) : Input(1, ox37)
+        Input(1, ox41) : Input(1, ox42) : Input(1, ox43)
+        Input(1, ox44) : Input(1, ox45) : Input(1, ox46)
+        Input(1, ox47) : Input(1, ox48) : Input(1, ox49)
+        Input(1, ox51) : Input(1, ox52) : Input(1, ox53)
+        Input(1, ox54) : Input(1, ox55) : Input(1, ox56)
+        Input(1, ox57) : Input(1, ox58) : Input(1, ox59)
         Dim Skipped$ : Podpic_Внимание = 0 : On Error GoTo L0 : Skipped$ = ""
         ' The first two fields here are read and discarded to keep the positional order.
         Input(1, Skipped$) : Input(1, Skipped$) : Input(1, Podpic_glyb) : Input(1, Podpic_poloch)

@@ -147,7 +147,7 @@ Public EckProf(211) As String
 Public Ygol_Plan(211) As String
 Public Ccir As Autodesk.AutoCAD.Interop.Common.AcadCircle
 Public Const deltaXY = 0.000000000001
-Public dt3(2), dt4(2), tw0(2), tw1(2), tw2(2), tw3(2), tw4(2) As Double, Nomm1 As Integer, DeltaA As Double, Nomm2 As Integer, DeltaA2 As Double, Nomm3 As Integer, DeltaA3, Y_klon, AngleDelta1 As Double
+Public dt3(2), dt4(2), tw0(2), tw1(2), tw2(2), tw3(2), tw4(2) As Double, Nomm1 As Integer, dsa As Double, Nomm2 As Integer, dsa2 As Double, Nomm3 As Integer, dsa3, Y_klon, aad1 As Double
 Public qText As Autodesk.AutoCAD.Interop.Common.AcadText
 'Double для текстов на профиле
 Public tw5(2), tw6(2) As Double

@@ -8,23 +8,23 @@ Module Panel
     ''' Module-level state is shared by every panel command and form, so values persist between
     ''' commands until they are overwritten.
     ''' </summary>
-    Public WellCount As Integer
+    Public N_kol_c As Integer
     Public REgim As String
-    Public SymbolCount As Integer
+    Public n_sym As Integer
     Public N_count As Long
     Public N_count_kon As Long
-    Public PendingValue
+    Public P
     Public Rezul As String
-    Public WellName As String
+    Public nom_k As String
     ''' <summary>
     ''' Upper bound 2000 gives 2001 elements, indexes 0 to 2000.
     ''' </summary>
-    Public CoordinateBuffer(2000) As Double
+    Public X_Y_k(2000) As Double
     ''' <summary>
-    ''' Upper bound 20 gives 21 entries; Скелет_2d reads indexes 0 to SymbolCount, so SymbolCount
+    ''' Upper bound 20 gives 21 entries; Скелет_2d reads indexes 0 to n_sym, so n_sym
     ''' must stay at most 20.
     ''' </summary>
-    Public SymbolCodes(20) As Double
+    Public K_sym(20) As Double
     Public ReadOnly Property ThisDrawing() As AcadDocument
         Get
             ' MdiActiveDocument is Nothing when no drawing is open, and the next line then throws.
@@ -529,13 +529,13 @@ Module Panel
                             KoordXc(dl2) = KoordX(dl2 - 1)
                             KoordYc(dl2) = KoordY(dl2 - 1)
                             ' PP is a checksum: the sum of the absolute start and end coordinates
-                            ' of every segment. It is compared against SymbolCodes to detect a
+                            ' of every segment. It is compared against K_sym to detect a
                             ' section that was already recorded.
                             PP = PP + Abs(KoordX(dl2)) + Abs(KoordXc(dl2)) + Abs(KoordY(dl2)) + Abs(KoordYc(dl2))
                         End If
                     Next
-                    For I_1 = 0 To SymbolCount
-                        If SymbolCodes(I_1) = PP Then
+                    For I_1 = 0 To n_sym
+                        If K_sym(I_1) = PP Then
                             ' The jump leaves the whole scan. The regen, the registry save and
                             ' запись() are skipped, and Nz stays at its value from before this
                             ' polyline.

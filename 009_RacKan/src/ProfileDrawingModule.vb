@@ -2,11 +2,11 @@ Imports Autodesk.AutoCAD.Interop
 Imports Autodesk.AutoCAD.Interop.Common
 Module ProfileDrawingModule
     ''' <summary>
-    ''' LabelYHeight, LabelYHat and z_НизТрубыG are the row offsets DrawPicketNumbers writes into.
-    ''' kotlo keeps the PAB of the last pit start. TopLevel and BottomLevel hold the last levels
+    ''' z_h, Z_HAT and z_НизТрубыG are the row offsets DrawPicketNumbers writes into.
+    ''' kotlo keeps the PAB of the last pit start. POT1 and POl1 hold the last levels
     ''' computed by DrawChannelLevels.
     ''' </summary>
-    Public LabelYHeight, LabelYHat, z_НизТрубыG, kotlo, TopLevel, BottomLevel
+    Public z_h, Z_HAT, z_НизТрубыG, kotlo, POT1, POl1
     ''' <summary>
     ''' Looked up on every access, so it always follows whichever drawing is active at the time.
     ''' </summary>
@@ -326,7 +326,7 @@ L1:             v = (QP / m) * 0.001
         Next njc
         Подпись_трубы(-5, 50.3)
         ' These must be set before DrawPicketNumbers, which interpolates into these rows.
-        LabelYHeight = -30 : LabelYHat = -45 : z_НизТрубыG = -15
+        z_h = -30 : Z_HAT = -45 : z_НизТрубыG = -15
         DrawPicketNumbers(-115)
         PoldpicPokrut(-125)
         DrawClosingLines(-80)
@@ -465,7 +465,7 @@ L2:             LinePazm(-110)
     End Sub
     ''' <summary>
     ''' Walks all 101 picket slots and draws only those whose name starts with "П". At each one it
-    ''' writes the elevations interpolated along the profile into the rows LabelYHeight, LabelYHat
+    ''' writes the elevations interpolated along the profile into the rows z_h, Z_HAT
     ''' and z_НизТрубыG. Callers must set those three module values first.
     ''' </summary>
     Public Sub DrawPicketNumbers(ByVal Y_kor)
@@ -496,8 +496,8 @@ L2:             LinePazm(-110)
 ' Linear interpolation between points i-1 and i. The picket X is divided back by 10 into PAB
 ' units. For example, PAB 10 and 20 with the picket at X 150 gives a factor of 0.5, so the label
 ' is the midpoint value.
-L1:             ZapOtmet_piket((h(i - 1) + (h(i) - h(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), LabelYHeight)
-                ZapOtmet_piket((HAT(i - 1) + (HAT(i) - HAT(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), LabelYHat)
+L1:             ZapOtmet_piket((h(i - 1) + (h(i) - h(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), z_h)
+                ZapOtmet_piket((HAT(i - 1) + (HAT(i) - HAT(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), Z_HAT)
                 ZapOtmet_piket((НизТрубыG(i - 1) + (НизТрубыG(i) - НизТрубыG(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), z_НизТрубыG)
 
             End If
@@ -562,8 +562,8 @@ L2:     Next njc
             LinePazm(-115)
 
         Next njc
-        LabelYHeight = -15
-        LabelYHat = -30
+        z_h = -15
+        Z_HAT = -30
         z_НизТрубыG = -45
         DrawPicketNumbers(-95)
         Подпись_трубы(-5, 50)
@@ -626,8 +626,8 @@ L2:     Next njc
 
 
         Next njc
-        LabelYHeight = -15
-        LabelYHat = -30
+        z_h = -15
+        Z_HAT = -30
 
         z_НизТрубыG = -45
         DrawPicketNumbers(-135)
@@ -707,8 +707,8 @@ L2:     Next njc
             LinePazm(-120) : LinePazm(-135)
             LinePazm(-155) : ZapUgol(-155)
         Next njc
-        LabelYHeight = -15
-        LabelYHat = -30
+        z_h = -15
+        Z_HAT = -30
 
         z_НизТрубыG = -45
         DrawPicketNumbers(-135)
@@ -780,8 +780,8 @@ L1:
 
             LinePazm(-165)
         Next njc
-        LabelYHeight = -15
-        LabelYHat = -30
+        z_h = -15
+        Z_HAT = -30
 
         z_НизТрубыG = -45
         DrawPicketNumbers(-135)
@@ -860,7 +860,7 @@ L1:
 
     End Sub
     ''' <summary>
-    ''' Computes TopLevel and BottomLevel of the channel from its axis elevation OKT(njc) and the
+    ''' Computes POT1 and POl1 of the channel from its axis elevation OKT(njc) and the
     ''' dimensions of section Nse(njc), then writes them and the optional rows. A zero Y argument
     ''' suppresses the height-difference rows, and a zero pecok_ka suppresses the sand row.
     ''' </summary>
@@ -869,20 +869,20 @@ L1:
         Dim Ox
         Ox = OKT(njc)
 
-        BottomLevel = Ox - DLOK(Nse(njc), 6) * 0.5 - DLOK(Nse(njc), 7) - DLOK(Nse(njc), 8) - DLOK(Nse(njc), 11)
+        POl1 = Ox - DLOK(Nse(njc), 6) * 0.5 - DLOK(Nse(njc), 7) - DLOK(Nse(njc), 8) - DLOK(Nse(njc), 11)
         ' Section type codes 3 and 4 in column 16 replace both levels with a formula from columns
         ' 1, 3, 4 and 5.
-        If DLOK(Nse(njc), 16) = 3 Then BottomLevel = Ox - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
-        If DLOK(Nse(njc), 16) = 4 Then BottomLevel = Ox - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
-        TopLevel = Ox + DLOK(Nse(njc), 6) * 0.5 + DLOK(Nse(njc), 7) + DLOK(Nse(njc), 8)
-        If DLOK(Nse(njc), 16) = 3 Then TopLevel = Ox + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
-        If DLOK(Nse(njc), 16) = 4 Then TopLevel = Ox + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
-        ZapOtmet(TopLevel, Pot_ka, 20, 0, ox43)
-        ZapOtmet(BottomLevel, pol_ka, 20, 0, ox44)
-        If Pol_Hat < 0 Then ZapOtmet(HAT(njc) - BottomLevel, Pol_Hat, 20, 0, ox43)
-        If Pol_H < 0 Then ZapOtmet(h(njc) - BottomLevel, Pol_H, 20, 0, ox43)
-        If Pot_Hat < 0 Then ZapOtmet(HAT(njc) - TopLevel, Pot_Hat, 20, 0, ox43)
-        If Pot_H < 0 Then ZapOtmet(h(njc) - TopLevel, Pot_H, 20, 0, ox43)
+        If DLOK(Nse(njc), 16) = 3 Then POl1 = Ox - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
+        If DLOK(Nse(njc), 16) = 4 Then POl1 = Ox - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
+        POT1 = Ox + DLOK(Nse(njc), 6) * 0.5 + DLOK(Nse(njc), 7) + DLOK(Nse(njc), 8)
+        If DLOK(Nse(njc), 16) = 3 Then POT1 = Ox + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
+        If DLOK(Nse(njc), 16) = 4 Then POT1 = Ox + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
+        ZapOtmet(POT1, Pot_ka, 20, 0, ox43)
+        ZapOtmet(POl1, pol_ka, 20, 0, ox44)
+        If Pol_Hat < 0 Then ZapOtmet(HAT(njc) - POl1, Pol_Hat, 20, 0, ox43)
+        If Pol_H < 0 Then ZapOtmet(h(njc) - POl1, Pol_H, 20, 0, ox43)
+        If Pot_Hat < 0 Then ZapOtmet(HAT(njc) - POT1, Pot_Hat, 20, 0, ox43)
+        If Pot_H < 0 Then ZapOtmet(h(njc) - POT1, Pot_H, 20, 0, ox43)
         ' Ширина песка
         If pecok_ka = 0 Then
         ElseIf DLOK(Nse(njc), 11) > 0.001 Then
@@ -902,18 +902,18 @@ L1:
 
                 Dim XX
                 XX = tw1(0) : tw1(0) = tw1(0) - 3
-                BottomLevel = Ox - DLOK(Nse(njc - 1), 6) * 0.5 - DLOK(Nse(njc - 1), 7) - DLOK(Nse(njc - 1), 8) - DLOK(Nse(njc - 1), 11)
-                If DLOK(Nse(njc - 1), 16) = 3 Then BottomLevel = Ox - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
-                If DLOK(Nse(njc - 1), 16) = 4 Then BottomLevel = Ox - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
-                TopLevel = Ox + DLOK(Nse(njc - 1), 6) * 0.5 + DLOK(Nse(njc - 1), 7) + DLOK(Nse(njc - 1), 8)
-                If DLOK(Nse(njc - 1), 16) = 3 Then TopLevel = Ox + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
-                If DLOK(Nse(njc - 1), 16) = 4 Then TopLevel = Ox + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
-                ZapOtmet(BottomLevel, pol_ka, 20, 0, ox44)
-                ZapOtmet(TopLevel, Pot_ka, 20, 0, ox43)
-                If Pol_Hat < 0 Then ZapOtmet(HAT(njc - 1) - BottomLevel, Pol_Hat, 20, 0, ox43)
-                If Pol_H < 0 Then ZapOtmet(h(njc - 1) - BottomLevel, Pol_H, 20, 0, ox43)
-                If Pot_Hat < 0 Then ZapOtmet(HAT(njc - 1) - TopLevel, Pot_Hat, 20, 0, ox43)
-                If Pot_H < 0 Then ZapOtmet(h(njc - 1) - TopLevel, Pot_H, 20, 0, ox43)
+                POl1 = Ox - DLOK(Nse(njc - 1), 6) * 0.5 - DLOK(Nse(njc - 1), 7) - DLOK(Nse(njc - 1), 8) - DLOK(Nse(njc - 1), 11)
+                If DLOK(Nse(njc - 1), 16) = 3 Then POl1 = Ox - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
+                If DLOK(Nse(njc - 1), 16) = 4 Then POl1 = Ox - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
+                POT1 = Ox + DLOK(Nse(njc - 1), 6) * 0.5 + DLOK(Nse(njc - 1), 7) + DLOK(Nse(njc - 1), 8)
+                If DLOK(Nse(njc - 1), 16) = 3 Then POT1 = Ox + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
+                If DLOK(Nse(njc - 1), 16) = 4 Then POT1 = Ox + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
+                ZapOtmet(POl1, pol_ka, 20, 0, ox44)
+                ZapOtmet(POT1, Pot_ka, 20, 0, ox43)
+                If Pol_Hat < 0 Then ZapOtmet(HAT(njc - 1) - POl1, Pol_Hat, 20, 0, ox43)
+                If Pol_H < 0 Then ZapOtmet(h(njc - 1) - POl1, Pol_H, 20, 0, ox43)
+                If Pot_Hat < 0 Then ZapOtmet(HAT(njc - 1) - POT1, Pot_Hat, 20, 0, ox43)
+                If Pot_H < 0 Then ZapOtmet(h(njc - 1) - POT1, Pot_H, 20, 0, ox43)
                 ' Ширина песка
                 If pecok_ka = 0 Then
                 ElseIf DLOK(Nse(njc - 1), 11) > 0.001 Then

@@ -35,7 +35,7 @@ Partial Module Common5
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         ThisDrawing.Application.Documents.Open(DirR + "ShtampPrav.dwg")
     End Sub
-    Sub SetRussianLanguage()
+    Sub russ()
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         nom = FreeFile()
         SaveSetting("ZaldaTra", "Startup", "Rus", "rus")
@@ -53,10 +53,10 @@ Partial Module Common5
         FileClose(nom)
     End Sub
 
-    Sub SelectBasePrf()
+    Sub VybPodPRF()
 
     End Sub
-    Sub LoadGeoFile()
+    Sub geo()
         Nastroyka()
         nom = FreeFile()
         ' A missing .fl1 file ends the load silently. Otherwise the file stays open under nom for
@@ -65,14 +65,14 @@ Partial Module Common5
         FileOpen(nom, DirR + Names + ".fl1", OpenMode.Input)
         read11()
     End Sub
-    Sub PrepareMarkup()
+    Sub Razm()
 
         OpenPodDwg()
         Sloi_Active("Разметка")
         layerObj.color = Autodesk.AutoCAD.Interop.Common.AcColor.acYellow
         Razm_SelObj = ThisDrawing.ModelSpace.Count
     End Sub
-    Sub OpenEngDrawing()
+    Sub OpEngDwg()
         Nastroyka()
         VidAcad = GetSetting("ZaldaTra", "Startup", "VidAcad", "")
         ' The working drawing is created from the EngM template only when it does not exist yet.

@@ -2,7 +2,7 @@ Imports Autodesk.AutoCAD.Interop
 Imports Autodesk.AutoCAD.Interop.Common
 Module ProfileDrawingModule
     ''' <summary>
-    ''' z_h, Z_HAT and z_НизТрубыG are the row offsets DrawPicketNumbers writes into.
+    ''' z_h, Z_HAT and z_НизТрубыG are the row offsets NomPik writes into.
     ''' kotlo keeps the PAB of the last pit start. POT1 and POl1 hold the last levels
     ''' computed by DrawChannelLevels.
     ''' </summary>
@@ -222,7 +222,7 @@ L1:             v = (QP / m) * 0.001
     End Function
 
     ' ====================          Table база данных BK-1
-    Public Sub DrawTableBk1(ByVal Razph)
+    Public Sub ZapTabBK_1(ByVal Razph)
         Razph = 100
         ' The template block is inserted at the table origin. Pas_t and Dli_t must be zeroed here,
         ' because ZapRassto and ZapDlina keep adding to them from the previous table.
@@ -325,14 +325,14 @@ L1:             v = (QP / m) * 0.001
             End If
         Next njc
         Подпись_трубы(-5, 50.3)
-        ' These must be set before DrawPicketNumbers, which interpolates into these rows.
+        ' These must be set before NomPik, which interpolates into these rows.
         z_h = -30 : Z_HAT = -45 : z_НизТрубыG = -15
-        DrawPicketNumbers(-115)
+        NomPik(-115)
         PoldpicPokrut(-125)
         DrawClosingLines(-80)
     End Sub
     ' ====================          Table база данных BK-4
-    Public Sub DrawTableBk4(ByVal Razph)
+    Public Sub ZapTabBK_4(ByVal Razph)
         Razph = 150
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
@@ -372,7 +372,7 @@ L1:             v = (QP / m) * 0.001
 
     End Sub
     ' ====================          Table база данных BK-5
-    Public Sub DrawTableBk5(ByVal Razph)
+    Public Sub ZapTabBK_5(ByVal Razph)
         Dim aa As Integer
         Razph = 140
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
@@ -411,7 +411,7 @@ L1:             v = (QP / m) * 0.001
         DrawClosingLines(-80)
     End Sub
     ' ====================          Table база данных BK-6
-    Public Sub DrawTableBk6(ByVal Razph)
+    Public Sub ZapTabBK_6(ByVal Razph)
         Dim Toc As Object : Toc = 0.001
         Dim j As Integer
         Dim TD As Object : TD = 0.001
@@ -468,7 +468,7 @@ L2:             LinePazm(-110)
     ''' writes the elevations interpolated along the profile into the rows z_h, Z_HAT
     ''' and z_НизТрубыG. Callers must set those three module values first.
     ''' </summary>
-    Public Sub DrawPicketNumbers(ByVal Y_kor)
+    Public Sub NomPik(ByVal Y_kor)
         Dim i
         For njc = 0 To 100
             If Pik_et_Priv(njc) = -0.25 Then Pik_et_Priv(njc) = 0
@@ -505,7 +505,7 @@ L2:     Next njc
     End Sub
 
     ' ====================          Table база данных GN-1 газ
-    Public Sub DrawTableGn1(ByVal Razph)
+    Public Sub ZapTabGn_1(ByVal Razph)
         Razph = 100
 
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
@@ -565,7 +565,7 @@ L2:     Next njc
         z_h = -15
         Z_HAT = -30
         z_НизТрубыG = -45
-        DrawPicketNumbers(-95)
+        NomPik(-95)
         Подпись_трубы(-5, 50)
 
     End Sub
@@ -630,7 +630,7 @@ L2:     Next njc
         Z_HAT = -30
 
         z_НизТрубыG = -45
-        DrawPicketNumbers(-135)
+        NomPik(-135)
         Подпись_трубы(-5, 80)
 
 
@@ -711,7 +711,7 @@ L2:     Next njc
         Z_HAT = -30
 
         z_НизТрубыG = -45
-        DrawPicketNumbers(-135)
+        NomPik(-135)
         Подпись_трубы(-5, 80)
 
 
@@ -784,7 +784,7 @@ L1:
         Z_HAT = -30
 
         z_НизТрубыG = -45
-        DrawPicketNumbers(-135)
+        NomPik(-135)
         Подпись_трубы(-5, 80)
 
 
@@ -794,7 +794,7 @@ L1:
     '
     '
     ' ====================          Table база данных T-1
-    Public Sub DrawTableT1(ByVal Razph)
+    Public Sub ZapTabT_1(ByVal Razph)
         Razph = 110
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
@@ -828,7 +828,7 @@ L1:
 
     End Sub
     ' ====================          Table база данных T-5
-    Public Sub DrawTableT5(ByVal Razph)
+    Public Sub ZapTabT_5(ByVal Razph)
         Razph = 110
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
@@ -926,7 +926,7 @@ L1:
 L0:
     End Sub
     ' ====================          Table база данных T-2
-    Public Sub DrawTableT2(ByVal Razph)
+    Public Sub ZapTabT_2(ByVal Razph)
         Razph = 110
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
@@ -952,7 +952,7 @@ L0:
 
     End Sub
     ' ====================          Table база данных T-3
-    Public Sub DrawTableT3(ByVal Razph)
+    Public Sub ZapTabT_3(ByVal Razph)
         Razph = 110
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
@@ -1134,7 +1134,7 @@ L1:
     End Sub
     '
     ' ====================          Table база данных TN-1
-    Public Sub DrawTableTn1(ByVal Razph)
+    Public Sub ZapTabTn_1(ByVal Razph)
         Razph = 110
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
@@ -1178,7 +1178,7 @@ L1:
 
     End Sub
     ' ====================          Table база данных TN-2
-    Public Sub DrawTableTn2(ByVal Razph)
+    Public Sub ZapTabTn_2(ByVal Razph)
         Razph = 110
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
@@ -1215,7 +1215,7 @@ L1:
 
     End Sub
     ' ====================          Table база данных TN-3
-    Public Sub DrawTableTn3(ByVal Razph)
+    Public Sub ZapTabTn_3(ByVal Razph)
         Razph = 140
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
@@ -1258,7 +1258,7 @@ L1:
 
     End Sub
     ' ====================          Table база данных Tn-4
-    Public Sub DrawTableTn4(ByVal Razph)
+    Public Sub ZapTabTn_4(ByVal Razph)
         Razph = 140
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0

@@ -92,7 +92,7 @@ Module ProfileDrawingModule
         Next njc
         Подпись_Футляра(-5, -155)
         Подпись_трубы(-5, 117.3)
-        DrawClosingLines(-145)
+        ZaMyk(-145)
     End Sub
     ''' <summary>
     ''' Writes the q, H/d and V labels for the current point njc. The labels sit 20 units to the
@@ -256,7 +256,7 @@ L1:             v = (QP / m) * 0.001
         Next njc
 
         Подпись_трубы(-5, 50.3)
-        DrawClosingLines(-80)
+        ZaMyk(-80)
 
     End Sub
     ' ====================          Table база данных BK-2
@@ -303,7 +303,7 @@ L1:             v = (QP / m) * 0.001
             CalcFlowLabels(-90)
         Next njc
         Подпись_трубы(-5, 50.3)
-        DrawClosingLines(-80)
+        ZaMyk(-80)
     End Sub
     ' ====================          Table база данных BK-3П
     Public Sub ZapTabBK_3P(ByVal Razph)
@@ -329,7 +329,7 @@ L1:             v = (QP / m) * 0.001
         z_h = -30 : Z_HAT = -45 : z_НизТрубыG = -15
         NomPik(-115)
         PoldpicPokrut(-125)
-        DrawClosingLines(-80)
+        ZaMyk(-80)
     End Sub
     ' ====================          Table база данных BK-4
     Public Sub ZapTabBK_4(ByVal Razph)
@@ -368,7 +368,7 @@ L1:             v = (QP / m) * 0.001
         Next njc
 
         Подпись_трубы(-5, 50.3)
-        DrawClosingLines(-80)
+        ZaMyk(-80)
 
     End Sub
     ' ====================          Table база данных BK-5
@@ -408,7 +408,7 @@ L1:             v = (QP / m) * 0.001
         Next aa
         Подпись_Футляра(-5, -140)
         Подпись_трубы(-5, 50.3)
-        DrawClosingLines(-80)
+        ZaMyk(-80)
     End Sub
     ' ====================          Table база данных BK-6
     Public Sub ZapTabBK_6(ByVal Razph)
@@ -461,7 +461,7 @@ L2:             LinePazm(-110)
         Next aa
         Подпись_Футляра(-5, -140)
         Подпись_трубы(-5, 50.3)
-        DrawClosingLines(-80)
+        ZaMyk(-80)
     End Sub
     ''' <summary>
     ''' Walks all 101 picket slots and draws only those whose name starts with "П". At each one it
@@ -824,7 +824,7 @@ L1:
             End If
             ZapUgol(-110) : ZapPlan(-110)
         Next njc
-        DrawGridLines(-90)
+        ZapEeCH(-90)
 
     End Sub
     ' ====================          Table база данных T-5
@@ -856,7 +856,7 @@ L1:
             End If
             ZapUgol(-125) : ZapPlan(-125)
         Next njc
-        DrawGridLines(-90)
+        ZapEeCH(-90)
 
     End Sub
     ''' <summary>
@@ -948,7 +948,7 @@ L0:
             End If
             ZapUgol(-110) : ZapPlan(-110)
         Next njc
-        DrawGridLines(-90)
+        ZapEeCH(-90)
 
     End Sub
     ' ====================          Table база данных T-3
@@ -978,7 +978,7 @@ L0:
             End If
             ZapUgol(-110) : ZapPlan(-110)
         Next njc
-        DrawGridLines(-90)
+        ZapEeCH(-90)
 
     End Sub
     ' ====================          Table база данных T-4
@@ -1126,10 +1126,10 @@ L1:
             If No(njc) <= 21 Then
                 ЭМ = ЭМ + 1
                 tw1(1) = -5 : tw1(0) = PAB(njc) * 10 - 2 : qText = ThisDrawing.ModelSpace.AddText(Str(ЭМ), tw1, 2.8)
-                DrawGridLines(-175)
+                ZapEeCH(-175)
             End If
         Next njc
-        DrawGridLines(-175)
+        ZapEeCH(-175)
 
     End Sub
     '
@@ -1172,7 +1172,7 @@ L1:
 
             ZapPlanOTR(-110)
         Next njc
-        DrawGridLines(-90)
+        ZapEeCH(-90)
 
 
 
@@ -1211,7 +1211,7 @@ L1:
             ZapUgol(-115) : ZapPlan(-115)
             LinePazm(-115)
         Next njc
-        DrawGridLines(-90)
+        ZapEeCH(-90)
 
     End Sub
     ' ====================          Table база данных TN-3
@@ -1254,7 +1254,7 @@ L1:
             ZapPlan(-140)
             ZapPlanOTR(-140)
         Next njc
-        DrawGridLines(-120)
+        ZapEeCH(-120)
 
     End Sub
     ' ====================          Table база данных Tn-4
@@ -1296,7 +1296,7 @@ L1:
             ZapPlan(-125)
             ZapPlanOTR(-125)
         Next njc
-        DrawGridLines(-105)
+        ZapEeCH(-105)
 
     End Sub
 
@@ -1359,7 +1359,7 @@ L1:
                 ' current point. For "12,50" the offset is 10.
                 Smech = Len(Stroka) * 2
                 tw3(0) = tw1(0) - Smech
-                ReplaceDecimalPoint()
+                Zap_Toc()
                 If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
 
                 tw3(0) = tw2(0) + 0.2
@@ -1370,7 +1370,7 @@ L1:
                 If Mid(Names, 1, 1) = "G" Then XX = ox57
                 Stroka = String.Format("{0:n2}", Dli_t)
 
-                ReplaceDecimalPoint()
+                Zap_Toc()
                 If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
                 GoTo L0
             End If
@@ -1390,7 +1390,7 @@ L1:
                 If Mid(Names, 1, 1) = "T" Then XX = ox47
                 If Mid(Names, 1, 1) = "G" Then XX = ox57
                 Stroka = String.Format("{0:n2}", Dli_t)
-                ReplaceDecimalPoint()
+                Zap_Toc()
                 Smech = Len(Stroka) * 2
                 tw3(0) = tw1(0) - Smech * 0.8
                 If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
@@ -1406,7 +1406,7 @@ L1:
                 If Mid(Names, 1, 1) = "G" Then XX = ox56
 
                 Stroka = String.Format("{0:n0}", Math.Abs(Ykl(njc - 1) * Smeshenie))
-                ReplaceDecimalPoint()
+                Zap_Toc()
                 If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
             End If
 
@@ -1451,7 +1451,7 @@ L1:     If No(njc) <= 20 Then
             If Mid(Names, 1, 1) = "G" Then XX = ox58
             Stroka = String.Format("{0:n2}", Pas_t)
 
-            ReplaceDecimalPoint()
+            Zap_Toc()
             ' Distances of 0.9 or less get a tick but no number.
             If Math.Abs(Pas_t) > 0.9 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
             LinePazm(Y_kor)
@@ -1475,7 +1475,7 @@ L1:     If No(njc) <= 20 Then
             tw2(0) = tw1(0) - Pas_t * AX * 0.5 * 10 : tw2(1) = Верх_Табл + Y_kor + 2
             Stroka = String.Format("{0:n1}", Pas_t)
 
-            ReplaceDecimalPoint()
+            Zap_Toc()
             If Math.Abs(Pas_t) > 0.09 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw2, 2.5)
             Pas_t = 0
         End If
@@ -1514,7 +1514,7 @@ L1:     If No(njc) <= 20 Then
         Dim oldColor
         oldColor = ThisDrawing.GetVariable("cecolor")
         Stroka = String.Format("{0:n2}", Vel_Ot) : If Mid(Stroka, 1, 1) = "." Then Stroka = " 0" + Stroka
-        ReplaceDecimalPoint()
+        Zap_Toc()
         ' Rotated by pi/2 so the value reads vertically in its column.
         Text = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5) : Text.Rotate(tw5, 1.570796326794895)
         ' Also draws this row's line to the next point, so callers need not draw it again.
@@ -1532,14 +1532,14 @@ L1:     If No(njc) <= 20 Then
         If dl(njc - 1) < 1.5 Then tw5(0) = tw5(0) + 2.5
         Dim oldColor
         oldColor = ThisDrawing.GetVariable("cecolor")
-        Stroka = String.Format("{0:n2}", Vel_Ot1) : ReplaceDecimalPoint()
+        Stroka = String.Format("{0:n2}", Vel_Ot1) : Zap_Toc()
         If Math.Abs(Vel_Ot1 - Vel_Ot2) < 0.01 Then Stroka = "   --"
         Text = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5) : Text.Rotate(tw5, 1.570796326794895)
         tw2(2) = 0 : tw2(0) = tw1(0) - 1.5 : tw2(1) = tw1(1) + 1
         tw3(2) = 0 : tw3(0) = tw1(0) - 1.5 : tw3(1) = tw1(1) + 7
         lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3) : tw5(0) = tw1(0) + 1.5
         Stroka = String.Format("{0:n2}", Vel_Ot2)
-        ReplaceDecimalPoint() : Text = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5) : Text.Rotate(tw5, 1.570796326794895)
+        Zap_Toc() : Text = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5) : Text.Rotate(tw5, 1.570796326794895)
         tw5(0) = tw1(0) : If njc < Konris Then LinePazm(Y_kor)
 
         Posl_To = tw1(0)
@@ -1553,7 +1553,7 @@ L1:     If No(njc) <= 20 Then
     ByVal Forma_Podprf As Integer)
         tw1(1) = Верх_Табл + Y_kor + 1 : tw1(2) = 0 : tw5(0) = tw1(0) : tw5(1) = tw1(1)
         Stroka = String.Format("{0:n2}", Vel_Ot)
-        ReplaceDecimalPoint()
+        Zap_Toc()
         qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5)
         qText.Rotate(tw5, 1.570796326794895)
 
@@ -1570,7 +1570,7 @@ L1:     If No(njc) <= 20 Then
     ''' Rewrites the module-level Stroka in place, turning every "." into "," (so "12.50" becomes
     ''' "12,50"). It must run after Stroka is formatted and before AddText.
     ''' </summary>
-    Public Sub ReplaceDecimalPoint()
+    Public Sub Zap_Toc()
         Dim i, Lena : Lena = Len(Stroka) : Dim Strokaa As String : Strokaa = ""
         For i = 1 To Lena
             If Mid(Stroka, i, 1) = "." Then Strokaa = Strokaa + "," Else Strokaa = Strokaa + Mid(Stroka, i, 1)
@@ -1583,10 +1583,10 @@ L1:     If No(njc) <= 20 Then
     Public Sub Koord_pl(ByVal Vel_Ot, ByVal Vel_cka, ByVal Y_kor)
         tw1(1) = Верх_Табл + Y_kor + 10 : tw5(0) = tw1(0) : tw5(1) = tw1(1) + 2
         Stroka = "X=" + String.Format("{0:n2}", Vel_Ot)
-        ReplaceDecimalPoint()
+        Zap_Toc()
         qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5) : qText.Rotate(tw5, 1.570796326794895) : tw5(0) = tw5(0) + 2.7
         Stroka = "Y=" + String.Format("{0:n2}", Vel_cka)
-        ReplaceDecimalPoint()
+        Zap_Toc()
         qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.5) : qText.Rotate(tw5, 1.570796326794895)
     End Sub
     '
@@ -1732,7 +1732,7 @@ L5:
         If NOMKOL(njc) <> " " Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2.0)
     End Sub
     '###################         End Table       ####################################
-    Public Sub DrawGridLines(ByVal Y_kor)
+    Public Sub ZapEeCH(ByVal Y_kor)
         tw1(0) = 0 : tw2(0) = 0
         tw1(1) = Верх_Табл + Y_kor
         tw2(1) = Верх_Табл + Y_kor + 15
@@ -1777,7 +1777,7 @@ L1:         BBB = PAB(jc)
         Next jc
     End Sub
     '########################################################
-    Public Sub DrawClosingLines(ByVal Y_kor)
+    Public Sub ZaMyk(ByVal Y_kor)
         tw1(1) = 0 : tw2(1) = Y_kor
         Dim jc As Integer
         For jc = NaCris To Konris

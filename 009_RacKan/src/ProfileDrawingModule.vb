@@ -4,7 +4,7 @@ Module ProfileDrawingModule
     ''' <summary>
     ''' z_h, Z_HAT and z_НизТрубыG are the row offsets NomPik writes into.
     ''' kotlo keeps the PAB of the last pit start. POT1 and POl1 hold the last levels
-    ''' computed by DrawChannelLevels.
+    ''' computed by TEP_Kan.
     ''' </summary>
     Public z_h, Z_HAT, z_НизТрубыG, kotlo, POT1, POl1
     ''' <summary>
@@ -99,7 +99,7 @@ Module ProfileDrawingModule
     ''' right of the X held in tw1(0). Only intermediate points with No between 2 and 40 get
     ''' labels, and the last point Nz is skipped.
     ''' </summary>
-    Public Sub CalcFlowLabels(ByRef Y_lin As Double)
+    Public Sub Rasxod(ByRef Y_lin As Double)
         If No(njc) >= 2 And No(njc) <= 40 And njc <> Nz Then
             tw2(0) = tw1(0) + 20
             Dim ha, v As Object : ha = 1 : v = 1
@@ -200,7 +200,7 @@ L1:             v = (QP / m) * 0.001
     ''' Evaluates the same flow formula as RACKA at a fixed filling of 0.95, where Ih = -0.9. Here m
     ''' is the hydraulic radius and k the flow area, the reverse of the names used in RACKA.
     ''' </summary>
-    Public Sub CalculateRacFlow(ByVal D, ByVal YY, ByVal QP, ByVal v)
+    Public Sub RAC(ByVal D, ByVal YY, ByVal QP, ByVal v)
         Dim dh, Ih, ha, F, m, k, b
         b = Math.Abs(YY)
         ha = 0.95 : Ih = 1 - ha * 2 : dh = Atan2(Math.Sqrt(1 - Ih * Ih), Ih)
@@ -300,7 +300,7 @@ L1:             v = (QP / m) * 0.001
                 ZapUgol(-120)
             End If
             ZapPlan(-120)
-            CalcFlowLabels(-90)
+            Rasxod(-90)
         Next njc
         Подпись_трубы(-5, 50.3)
         ZaMyk(-80)
@@ -816,7 +816,7 @@ L1:
             If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox42)
-            DrawChannelLevels(-45, -60, 0, 0, 0, 0, 0, 0)
+            TEP_Kan(-45, -60, 0, 0, 0, 0, 0, 0)
             ZapNomToch(-90, 20) : ZapDlina(-75, 15)
             If njc <> Konris Then
                 LinePazm(-60)
@@ -848,7 +848,7 @@ L1:
             If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox42)
-            DrawChannelLevels(-45, -60, 0, 0, 0, 0, 0, -75)
+            TEP_Kan(-45, -60, 0, 0, 0, 0, 0, -75)
             ZapNomToch(-105, 20) : ZapDlina(-90, 15)
             If njc <> Konris Then
                 LinePazm(-60)
@@ -864,7 +864,7 @@ L1:
     ''' dimensions of section Nse(njc), then writes them and the optional rows. A zero Y argument
     ''' suppresses the height-difference rows, and a zero pecok_ka suppresses the sand row.
     ''' </summary>
-    Public Sub DrawChannelLevels(ByVal Pot_ka As Double, ByVal pol_ka As Double, ByVal Oci_ka As Double, ByVal pecok_ka As Double, _
+    Public Sub TEP_Kan(ByVal Pot_ka As Double, ByVal pol_ka As Double, ByVal Oci_ka As Double, ByVal pecok_ka As Double, _
     ByVal Pot_Hat As Double, ByVal Pot_H As Double, ByVal Pol_Hat As Double, ByVal Pol_H As Double)
         Dim Ox
         Ox = OKT(njc)
@@ -940,7 +940,7 @@ L0:
             If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox42)
-            DrawChannelLevels(-45, -60, 0, 0, 0, 0, 0, 0)
+            TEP_Kan(-45, -60, 0, 0, 0, 0, 0, 0)
             ZapNomToch(-90, 20) : ZapDlina(-75, 15)
             If njc <> Konris Then
                 LinePazm(-60)
@@ -970,7 +970,7 @@ L0:
             If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -15, 20, Cka_H(njc), ox51)
             LinePazm(-15)
             ZapOtmet(HAT(njc), -30, 20, Cka_Hat(njc), ox42)
-            DrawChannelLevels(-45, -60, 0, 0, 0, 0, 0, 0)
+            TEP_Kan(-45, -60, 0, 0, 0, 0, 0, 0)
             ZapNomToch(-90, 20) : ZapDlina(-75, 15)
             If njc <> Konris Then
                 LinePazm(-60)
@@ -1087,7 +1087,7 @@ L1:
             If Math.Abs(HAT(njc) - h(njc)) > 0.1 Then ZapOtmet(h(njc), -25, 20, Cka_H(njc), ox51)
             LinePazm(-25)
             ZapOtmet(HAT(njc), -40, 20, Cka_Hat(njc), ox42)
-            DrawChannelLevels(-55, -85, -70, -100, -145, -160, -115, -130)
+            TEP_Kan(-55, -85, -70, -100, -145, -160, -115, -130)
             ZapDlina(-205, 15)
             ZapRassto(-215, 20)
 

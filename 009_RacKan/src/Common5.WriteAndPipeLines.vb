@@ -171,8 +171,8 @@ Partial Module Common5
         Dim Ygolq As Double = Ygol
         ' Angles past pi are turned back by pi and anchored at T2 so labels never read upside
         ' down. For example, 3π/2 becomes π/2, starting from T2.
-        If Ygol > 3.14159265358979 Then
-            Ygolq = Ygol - 3.14159265358979
+        If Ygol > Pi0 Then
+            Ygolq = Ygol - Pi0
             dt3(0) = T2(0) : dt3(1) = T2(1)
         Else
             dt3(0) = T1(0) : dt3(1) = T1(1)

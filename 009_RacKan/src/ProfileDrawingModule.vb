@@ -216,7 +216,7 @@ L1:             v = (QP / m) * 0.001
     ''' </summary>
     Public Function Atan2(ByVal dy, ByVal dx) As Single
         If dx > 0 Then Atan2 = Math.Atan(dy / dx)
-        If dx < 0 Then Atan2 = 3.14159265358979 + Math.Atan(dy / dx)
+        If dx < 0 Then Atan2 = Pi0 + Math.Atan(dy / dx)
         If dx = 0 And dy > 0 Then Atan2 = 1.5707963
         If dx = 0 And dy < 0 Then Atan2 = -1.5707963
     End Function
@@ -1722,7 +1722,7 @@ L5:
         ' Ygol.
         If Math.Abs(Ygol) <= 0.15707963267948952 Then Exit Sub
         ' Stores the interior angle. For example, a turn of 0.5236 rad (30 degrees) stores 150.
-        Ygl_to(njc) = 180 - Math.Abs(Ygol * 180 / 3.14159265358979) : DrawAngleArc()
+        Ygl_to(njc) = 180 - Math.Abs(Ygol * 180 / Pi0) : DrawAngleArc()
         tw1(1) = Верх_Табл + 10 : Stroka = NOMKOL(njc)
         If Mid(Names, 1, 1) = "B" Then Stroka = NOMKOL(njc)
 

@@ -1722,7 +1722,7 @@ L5:
         ' Ygol.
         If Math.Abs(Ygol) <= 0.15707963267948952 Then Exit Sub
         ' Stores the interior angle. For example, a turn of 0.5236 rad (30 degrees) stores 150.
-        Ygl_to(njc) = 180 - Math.Abs(Ygol * 180 / Pi0) : DrawAngleArc()
+        Ygl_to(njc) = 180 - Math.Abs(Ygol * 180 / Pi0) : arcN()
         tw1(1) = Верх_Табл + 10 : Stroka = NOMKOL(njc)
         If Mid(Names, 1, 1) = "B" Then Stroka = NOMKOL(njc)
 
@@ -1844,7 +1844,7 @@ L1:     FileClose(nom)
     End Sub
 
 
-    Public Sub DrawAngleArc()
+    Public Sub arcN()
         Dim pointA(2) As Double
         Dim ArcA As AcadObject
         Dim prmText As AcadDimAngular

@@ -293,7 +293,7 @@ Module Panel
         Nastroyka()
     End Sub
 
-    Sub CollectPolylinePoints()
+    Sub TOT()
         Dim KoordXop()
         Dim DL1_min As Object
         Dim I_max As Long

@@ -60,10 +60,10 @@ Partial Module Common5
             KoordX(n) = KoordX(n - 1)
             KoordYc(n) = KoordYc(n - 1)
             KoordY(n) = KoordY(n - 1)
-            OtmLevels(n) = OtmLevels(n - 1)
+            Otm_O(n) = Otm_O(n - 1)
             Ot_Zemli(n) = Ot_Zemli(n - 1)
             Opora_O(n) = Opora_O(n - 1)
-            ChannelLevels(n) = ChannelLevels(n - 1)
+            Ykl_Cka(n) = Ykl_Cka(n - 1)
         Next
         If metH = 5 Then ''Расчет отметок новой точки
         Else

@@ -3,10 +3,10 @@ Imports Autodesk.AutoCAD.Interop
 Imports Autodesk.AutoCAD.Interop.Common
 
 Module Profil
-    Public OtmLevels(211) As Double
+    Public Otm_O(211) As Double
     Public Ot_Zemli(211) As Double
     Public Opora_O(211) As Double
-    Public ChannelLevels(211) As Double
+    Public Ykl_Cka(211) As Double
     Private Diam
     ''' <summary>
     ''' This is resolved on every access, so each call draws into whichever document is active at
@@ -28,7 +28,7 @@ Module Profil
         If Dir(DirR & names & ".cKa") = "" Then Exit Sub
         FileOpen(nom, DirR & names & ".cKa", OpenMode.Input)
         For a As Integer = 1 To 211
-            Input(nom, OtmLevels(a))
+            Input(nom, Otm_O(a))
         Next
         For a As Integer = 1 To 211
             Input(nom, Ot_Zemli(a))
@@ -37,7 +37,7 @@ Module Profil
             Input(nom, Opora_O(a))
         Next
         For a As Integer = 1 To 211
-            Input(nom, ChannelLevels(a))
+            Input(nom, Ykl_Cka(a))
         Next
         FileClose(nom)
 
@@ -46,10 +46,10 @@ Module Profil
         nom = FreeFile()
         ' Output mode creates the file, or truncates an existing one, before writing.
         FileOpen(nom, DirR & names & ".cKa", OpenMode.Output)
-        запR(OtmLevels, 211)
+        запR(Otm_O, 211)
         запR(Ot_Zemli, 211)
         запR(Opora_O, 211)
-        запR(ChannelLevels, 211)
+        запR(Ykl_Cka, 211)
         FileClose(nom)
     End Sub
 

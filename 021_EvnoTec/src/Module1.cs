@@ -52,19 +52,19 @@ internal partial class Module1
             // Length is counted in 2-byte units and includes the terminator. For "ab", end - name
             // is 4 bytes, shifted to 2 units, plus 1 gives 3 units, which becomes 6 bytes below.
             length = (uint)(int)(((long)end - (long)(void*)name >> 1) + 1);
-            uint num;
+            uint size;
             // Doubling a length above 2^31 - 1 would wrap to a small byte count; saturating to
             // uint.MaxValue makes the allocation fail instead of returning a buffer too short for
             // the copy.
             if (length <= 2147483647u)
             {
-                num = length << 1;
+                size = length << 1;
             }
             else
             {
-                num = uint.MaxValue;
+                size = uint.MaxValue;
             }
-            buffer = pmf(num);
+            buffer = pmf(size);
             *(int*)self = (int)buffer;
             source = name;
             destination = buffer;
@@ -116,16 +116,16 @@ internal partial class Module1
                 while (*(short*)end != default(short));
             }
             length = (uint)(int)(((long)end - (long)(void*)value >> 1) + 1);
-            uint num;
+            uint size;
             if (length <= 2147483647u)
             {
-                num = length << 1;
+                size = length << 1;
             }
             else
             {
-                num = uint.MaxValue;
+                size = uint.MaxValue;
             }
-            buffer = pmf(num);
+            buffer = pmf(size);
             *(int*)((byte*)self + 4) = (int)buffer;
             source = value;
             destination = buffer;
@@ -193,16 +193,16 @@ internal partial class Module1
                 while (*(short*)end != default(short));
             }
             length = (uint)(int)(((long)end - (long)(void*)id >> 1) + 1);
-            uint num;
+            uint size;
             if (length <= 2147483647u)
             {
-                num = length << 1;
+                size = length << 1;
             }
             else
             {
-                num = uint.MaxValue;
+                size = uint.MaxValue;
             }
-            buffer = pmf(num);
+            buffer = pmf(size);
             *(int*)((byte*)self + 16) = (int)buffer;
             source = id;
             destination = buffer;
@@ -816,23 +816,23 @@ internal partial class Module1
     {
         uint grown;
         uint current = (uint)((*(int*)((byte*)self + 8) - *(int*)self) / 36);
-        uint num = current >> 1;
+        uint half = current >> 1;
         // The check is done as max - half < current so the sum itself cannot overflow; past the
         // limit the growth is zero and the requested count wins.
-        if (119304647u - num < current)
+        if (119304647u - half < current)
         {
             grown = 0u;
         }
         else
         {
-            grown = num + current;
+            grown = half + current;
         }
-        uint num2 = grown;
+        uint capacity = grown;
         if (grown < _Count)
         {
-            num2 = _Count;
+            capacity = _Count;
         }
-        return num2;
+        return capacity;
     }
 
     internal static unsafe void jic(jg* self, ZcDMMEPlotProperty* _Ptr, uint __unnamed001)

@@ -902,7 +902,7 @@ internal partial class Module1
             uint num2 = num + 1;
             // The terminator is included in the byte size; a count whose doubling would overflow
             // asks for 0xFFFFFFFF so the allocation fails.
-            uint size = ((uint)(int)num2 <= 2147483647u) ? (num2 << 1) : uint.MaxValue;
+            uint size = (num2 <= 2147483647u) ? (num2 << 1) : uint.MaxValue;
             void* intPtr = pmf(size);
             *(int*)(((sbyte*)self) + 4) = (int)intPtr;
             // The copy covers the characters plus the 2-byte terminator, so the stored string is
@@ -940,7 +940,7 @@ internal partial class Module1
             // The length includes the terminator; for example, "abc" gives 4 characters and 8
             // bytes.
             num = (uint)(int)((((nint)ptr - (nint)name) >> 1) + 1);
-            size = ((uint)(int)num <= 2147483647u) ? (num << 1) : uint.MaxValue;
+            size = (num <= 2147483647u) ? (num << 1) : uint.MaxValue;
             intPtr = pmf(size);
             *(int*)(((sbyte*)self) + 4) = (int)intPtr;
             ptr = name;
@@ -1055,7 +1055,7 @@ internal partial class Module1
             void* intPtr4;
             // The terminator is counted so the copy loop below has room for it.
             num3 = (uint)(int)((((nint)ptr2 - (nint)name) >> 1) + 1);
-            num4 = ((uint)(int)num3 <= 2147483647u) ? (num3 << 1) : uint.MaxValue;
+            num4 = (num3 <= 2147483647u) ? (num3 << 1) : uint.MaxValue;
             intPtr4 = pmf(num4);
             *(int*)self = (int)intPtr4;
             ptr4 = name;
@@ -1087,11 +1087,10 @@ internal partial class Module1
             // The value is sized the same way as the name: characters plus one, doubled into
             // bytes.
             num2 = (uint)(int)((((nint)ptr - (nint)value) >> 1) + 1);
-            uint num6, size;
+            uint size;
             short num7;
             void* intPtr5;
-            num6 = (uint)(int)num2;
-            size = ((uint)(int)num6 <= 2147483647u) ? (num6 << 1) : uint.MaxValue;
+            size = (num2 <= 2147483647u) ? (num2 << 1) : uint.MaxValue;
             intPtr5 = pmf(size);
             *(int*)(((sbyte*)self) + 4) = (int)intPtr5;
             ptr4 = value;

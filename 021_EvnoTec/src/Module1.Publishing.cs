@@ -880,34 +880,34 @@ internal partial class Module1
 
     internal unsafe static void jdb(ZcDMMWideString* self, char* pwsz)
     {
-        uint num;
-        char* ptr;
-        ptr = pwsz;
+        uint length;
+        char* end;
+        end = pwsz;
         if (*(short*)pwsz != 0)
         {
             do
             {
-                ptr = (char*)(((sbyte*)ptr) + 2);
+                end = (char*)(((sbyte*)end) + 2);
             }
-            while (*(short*)ptr != 0);
+            while (*(short*)end != 0);
         }
         // The character count comes from the byte distance halved, without the terminator; for
         // example, "ab" spans 4 bytes and gives 2.
-        num = (uint)(((nint)ptr - (nint)pwsz) >> 1);
+        length = (uint)(((nint)end - (nint)pwsz) >> 1);
         // An empty input leaves the length and buffer untouched, so the object keeps whatever
         // state it held before.
-        if (num > 0)
+        if (length > 0)
         {
-            *(int*)(((sbyte*)self) + 8) = (int)num;
-            uint num2 = num + 1;
+            *(int*)(((sbyte*)self) + 8) = (int)length;
+            uint lengthWithTerminator = length + 1;
             // The terminator is included in the byte size; a count whose doubling would overflow
             // asks for 0xFFFFFFFF so the allocation fails.
-            uint size = (num2 <= 2147483647u) ? (num2 << 1) : uint.MaxValue;
-            void* intPtr = pmf(size);
-            *(int*)(((sbyte*)self) + 4) = (int)intPtr;
+            uint size = (lengthWithTerminator <= 2147483647u) ? (lengthWithTerminator << 1) : uint.MaxValue;
+            void* buffer = pmf(size);
+            *(int*)(((sbyte*)self) + 4) = (int)buffer;
             // The copy covers the characters plus the 2-byte terminator, so the stored string is
             // always null-terminated.
-            memmove(intPtr, pwsz, (num << 1) + 2);
+            memmove(buffer, pwsz, (length << 1) + 2);
         }
     }
 
@@ -924,35 +924,35 @@ internal partial class Module1
         // A null name stores a null pointer, which the accessor and destructor both accept.
         if (name != null)
         {
-            char* ptr;
-            ptr = name;
+            char* end;
+            end = name;
             if (*(short*)name != 0)
             {
                 do
                 {
-                    ptr = (char*)(((sbyte*)ptr) + 2);
+                    end = (char*)(((sbyte*)end) + 2);
                 }
-                while (*(short*)ptr != 0);
+                while (*(short*)end != 0);
             }
-            uint num, size;
-            short num2;
-            void* intPtr;
+            uint length, size;
+            short unit;
+            void* destination;
             // The length includes the terminator; for example, "abc" gives 4 characters and 8
             // bytes.
-            num = (uint)(int)((((nint)ptr - (nint)name) >> 1) + 1);
-            size = (num <= 2147483647u) ? (num << 1) : uint.MaxValue;
-            intPtr = pmf(size);
-            *(int*)(((sbyte*)self) + 4) = (int)intPtr;
-            ptr = name;
+            length = (uint)(int)((((nint)end - (nint)name) >> 1) + 1);
+            size = (length <= 2147483647u) ? (length << 1) : uint.MaxValue;
+            destination = pmf(size);
+            *(int*)(((sbyte*)self) + 4) = (int)destination;
+            char* source = name;
             // This is a do-while loop, so the terminator is copied as the last character.
             do
             {
-                num2 = *(short*)ptr;
-                *(short*)intPtr = num2;
-                ptr = (char*)(((sbyte*)ptr) + 2);
-                intPtr = (char*)(((sbyte*)intPtr) + 2);
+                unit = *(short*)source;
+                *(short*)destination = unit;
+                source = (char*)(((sbyte*)source) + 2);
+                destination = (char*)(((sbyte*)destination) + 2);
             }
-            while (num2 != 0);
+            while (unit != 0);
         }
         else
         {
@@ -1031,43 +1031,43 @@ internal partial class Module1
 
     internal unsafe static ZcNameValuePair* jeg(ZcNameValuePair* self, char* name, char* value)
     {
-        char* ptr;
-        char* ptr2;
-        void* intPtr2;
-        char* ptr4;
-        void* intPtr3;
-        uint num2;
+        char* valueEnd;
+        char* nameEnd;
+        void* nameDestination;
+        char* source;
+        void* valueDestination;
+        uint valueLength;
         // The name and value are each copied into their own allocated buffer; a null input leaves
         // that slot as a null pointer rather than an empty string.
         if (name != null)
         {
-            ptr2 = name;
+            nameEnd = name;
             if (*(short*)name != 0)
             {
                 do
                 {
-                    ptr2 = (char*)(((sbyte*)ptr2) + 2);
+                    nameEnd = (char*)(((sbyte*)nameEnd) + 2);
                 }
-                while (*(short*)ptr2 != 0);
+                while (*(short*)nameEnd != 0);
             }
-            uint num3, num4;
-            short num5;
-            void* intPtr4;
+            uint nameLength, nameSize;
+            short unit;
+            void* nameBuffer;
             // The terminator is counted so the copy loop below has room for it.
-            num3 = (uint)(int)((((nint)ptr2 - (nint)name) >> 1) + 1);
-            num4 = (num3 <= 2147483647u) ? (num3 << 1) : uint.MaxValue;
-            intPtr4 = pmf(num4);
-            *(int*)self = (int)intPtr4;
-            ptr4 = name;
-            intPtr2 = intPtr4;
+            nameLength = (uint)(int)((((nint)nameEnd - (nint)name) >> 1) + 1);
+            nameSize = (nameLength <= 2147483647u) ? (nameLength << 1) : uint.MaxValue;
+            nameBuffer = pmf(nameSize);
+            *(int*)self = (int)nameBuffer;
+            source = name;
+            nameDestination = nameBuffer;
             do
             {
-                num5 = *(short*)ptr4;
-                *(short*)intPtr2 = num5;
-                ptr4 = (char*)(((sbyte*)ptr4) + 2);
-                intPtr2 = (char*)(((sbyte*)intPtr2) + 2);
+                unit = *(short*)source;
+                *(short*)nameDestination = unit;
+                source = (char*)(((sbyte*)source) + 2);
+                nameDestination = (char*)(((sbyte*)nameDestination) + 2);
             }
-            while (num5 != 0);
+            while (unit != 0);
         }
         else
         {
@@ -1075,34 +1075,34 @@ internal partial class Module1
         }
         if (value != null)
         {
-            ptr = value;
+            valueEnd = value;
             if (*(short*)value != 0)
             {
                 do
                 {
-                    ptr = (char*)(((sbyte*)ptr) + 2);
+                    valueEnd = (char*)(((sbyte*)valueEnd) + 2);
                 }
-                while (*(short*)ptr != 0);
+                while (*(short*)valueEnd != 0);
             }
             // The value is sized the same way as the name: characters plus one, doubled into
             // bytes.
-            num2 = (uint)(int)((((nint)ptr - (nint)value) >> 1) + 1);
-            uint size;
-            short num7;
-            void* intPtr5;
-            size = (num2 <= 2147483647u) ? (num2 << 1) : uint.MaxValue;
-            intPtr5 = pmf(size);
-            *(int*)(((sbyte*)self) + 4) = (int)intPtr5;
-            ptr4 = value;
-            intPtr3 = intPtr5;
+            valueLength = (uint)(int)((((nint)valueEnd - (nint)value) >> 1) + 1);
+            uint valueSize;
+            short unit;
+            void* valueBuffer;
+            valueSize = (valueLength <= 2147483647u) ? (valueLength << 1) : uint.MaxValue;
+            valueBuffer = pmf(valueSize);
+            *(int*)(((sbyte*)self) + 4) = (int)valueBuffer;
+            source = value;
+            valueDestination = valueBuffer;
             do
             {
-                num7 = *(short*)ptr4;
-                *(short*)intPtr3 = num7;
-                ptr4 = (char*)(((sbyte*)ptr4) + 2);
-                intPtr3 = (char*)(((sbyte*)intPtr3) + 2);
+                unit = *(short*)source;
+                *(short*)valueDestination = unit;
+                source = (char*)(((sbyte*)source) + 2);
+                valueDestination = (char*)(((sbyte*)valueDestination) + 2);
             }
-            while (num7 != 0);
+            while (unit != 0);
             return self;
         }
         *(int*)(((sbyte*)self) + 4) = 0;

@@ -243,7 +243,6 @@ internal partial class Module1
 
     internal unsafe static void jwa(CSelectionVision* self)
     {
-        uint num;
         // The shared buffer release is skipped when the flag at offset 24 is non-zero.
         if (*(int*)(((sbyte*)self) + 24) == 0)
         {
@@ -251,15 +250,15 @@ internal partial class Module1
         }
         // The two handles at offsets 36 and 40 are released only when they are non-zero, because
         // zero means none was created.
-        uint num2 = (uint)(*(int*)(((sbyte*)self) + 36));
-        if (num2 != 0)
+        uint firstGdiObject = (uint)(*(int*)(((sbyte*)self) + 36));
+        if (firstGdiObject != 0)
         {
-            DeleteObject(num2);
+            DeleteObject(firstGdiObject);
         }
-        num = (uint)(*(int*)(((sbyte*)self) + 40));
-        if (num != 0)
+        uint secondGdiObject = (uint)(*(int*)(((sbyte*)self) + 40));
+        if (secondGdiObject != 0)
         {
-            DeleteObject(num);
+            DeleteObject(secondGdiObject);
         }
     }
 
@@ -273,16 +272,15 @@ internal partial class Module1
 
     internal unsafe static void jwc(CSelectionVision* self)
     {
-        uint num;
-        uint num2 = (uint)(*(int*)(((sbyte*)self) + 36));
-        if (num2 != 0)
+        uint firstGdiObject = (uint)(*(int*)(((sbyte*)self) + 36));
+        if (firstGdiObject != 0)
         {
-            DeleteObject(num2);
+            DeleteObject(firstGdiObject);
         }
-        num = (uint)(*(int*)(((sbyte*)self) + 40));
-        if (num != 0)
+        uint secondGdiObject = (uint)(*(int*)(((sbyte*)self) + 40));
+        if (secondGdiObject != 0)
         {
-            DeleteObject(num);
+            DeleteObject(secondGdiObject);
         }
     }
 
@@ -331,10 +329,10 @@ internal partial class Module1
     internal unsafe static void jza(Resbuf* self)
     {
         // A zero list pointer means nothing was allocated, so the release call is skipped.
-        uint num = (uint)(*(int*)self);
-        if (num != 0)
+        uint list = (uint)(*(int*)self);
+        if (list != 0)
         {
-            EvnoTec.ZaldeLix.Runtime.Interop.CheckAds(zcutRelRb(num));
+            EvnoTec.ZaldeLix.Runtime.Interop.CheckAds(zcutRelRb(list));
         }
     }
 
@@ -553,10 +551,10 @@ internal partial class Module1
 
     internal unsafe static void FreeIntArray(ait* self)
     {
-        uint num2 = (uint)(*(int*)self);
-        if (num2 != 0)
+        uint buffer = (uint)(*(int*)self);
+        if (buffer != 0)
         {
-            pme(num2);
+            pme(buffer);
             *(int*)self = 0;
         }
     }
@@ -604,10 +602,10 @@ internal partial class Module1
 
     internal unsafe static void FreeNavNodeArray(aiu* self)
     {
-        uint num = (uint)(*(int*)self);
-        if (num != 0)
+        uint buffer = (uint)(*(int*)self);
+        if (buffer != 0)
         {
-            pme(num);
+            pme(buffer);
             *(int*)self = 0;
         }
     }
@@ -963,11 +961,10 @@ internal partial class Module1
 
     internal unsafe static void ksb(ZcDMMNode* self)
     {
-        uint num;
-        num = (uint)(*(int*)(((sbyte*)self) + 4));
-        if (0u != num)
+        uint name = (uint)(*(int*)(((sbyte*)self) + 4));
+        if (0u != name)
         {
-            delete(num);
+            delete(name);
         }
     }
 
@@ -1016,16 +1013,15 @@ internal partial class Module1
     /// </summary>
     internal unsafe static void ksf(ZcNameValuePair* self)
     {
-        uint num;
-        uint num2 = (uint)(*(int*)self);
-        if (0u != num2)
+        uint nameBuffer = (uint)(*(int*)self);
+        if (0u != nameBuffer)
         {
-            pme(num2);
+            pme(nameBuffer);
         }
-        num = (uint)(*(int*)(((sbyte*)self) + 4));
-        if (0u != num)
+        uint valueBuffer = (uint)(*(int*)(((sbyte*)self) + 4));
+        if (0u != valueBuffer)
         {
-            pme(num);
+            pme(valueBuffer);
         }
     }
 

@@ -532,17 +532,17 @@ internal partial class Module1
         {
             return self;
         }
-        int num;
-        void* intPtr;
+        int size;
+        void* buffer;
         // Counts above 1073741823 would overflow when multiplied by the 4-byte element size, so
         // the request becomes 0xFFFFFFFF, which makes the allocation fail instead of returning an
         // undersized block.
-        num = ((uint)initPhysicalLength > 1073741823u) ? (-1) : (initPhysicalLength << 2);
-        intPtr = pmf((uint)num);
-        *(int*)self = (int)intPtr;
+        size = ((uint)initPhysicalLength > 1073741823u) ? (-1) : (initPhysicalLength << 2);
+        buffer = pmf((uint)size);
+        *(int*)self = (int)buffer;
         // When allocation fails the capacity is reset to zero so that the logical and physical
         // lengths never claim storage that does not exist.
-        if (intPtr == null)
+        if (buffer == null)
         {
             *(int*)(((sbyte*)self) + 4) = 0;
         }
@@ -587,13 +587,13 @@ internal partial class Module1
         {
             return self;
         }
-        int num;
-        void* intPtr;
+        int size;
+        void* buffer;
         // This guards the element count against overflow in the same way as the integer array.
-        num = ((uint)initPhysicalLength > 1073741823u) ? (-1) : (initPhysicalLength << 2);
-        intPtr = pmf((uint)num);
-        *(int*)self = (int)intPtr;
-        if (intPtr == null)
+        size = ((uint)initPhysicalLength > 1073741823u) ? (-1) : (initPhysicalLength << 2);
+        buffer = pmf((uint)size);
+        *(int*)self = (int)buffer;
+        if (buffer == null)
         {
             *(int*)(((sbyte*)self) + 4) = 0;
         }
@@ -628,34 +628,34 @@ internal partial class Module1
 
     internal unsafe static aiu* RemoveNavNodeAt(aiu* self, int index)
     {
-        Zc3dDwfNavTreeNode** ptr;
-        int num;
-        Zc3dDwfNavTreeNode** ptr2;
-        int num2;
-        num2 = *(int*)(((sbyte*)self) + 8);
+        Zc3dDwfNavTreeNode** slot;
+        int buffer;
+        Zc3dDwfNavTreeNode** next;
+        int count;
+        count = *(int*)(((sbyte*)self) + 8);
         // Removal shifts every later slot down by one; when the last element is removed there is
         // nothing to shift, and only the count drops.
-        if (index < num2 - 1)
+        if (index < count - 1)
         {
-            num = *(int*)self;
-            ptr = (Zc3dDwfNavTreeNode**)(index * 4 + num);
+            buffer = *(int*)self;
+            slot = (Zc3dDwfNavTreeNode**)(index * 4 + buffer);
             // This is the address of the last used slot; the loop stops once that slot has been
             // overwritten by its successor.
-            Zc3dDwfNavTreeNode** ptr3 = (Zc3dDwfNavTreeNode**)(num2 * 4 + num - 4);
+            Zc3dDwfNavTreeNode** last = (Zc3dDwfNavTreeNode**)(count * 4 + buffer - 4);
             do
             {
-                ptr2 = (Zc3dDwfNavTreeNode**)(((sbyte*)ptr) + 4);
-                *(int*)ptr = *(int*)ptr2;
-                ptr = ptr2;
+                next = (Zc3dDwfNavTreeNode**)(((sbyte*)slot) + 4);
+                *(int*)slot = *(int*)next;
+                slot = next;
             }
-            while ((IntPtr)ptr != (IntPtr)ptr3);
+            while ((IntPtr)slot != (IntPtr)last);
         }
-        num = *(int*)(((sbyte*)self) + 8);
+        count = *(int*)(((sbyte*)self) + 8);
         // A count of zero is left as is, so removing from an empty array never makes the length
         // negative.
-        if (num != 0)
+        if (count != 0)
         {
-            *(int*)(((sbyte*)self) + 8) = num - 1;
+            *(int*)(((sbyte*)self) + 8) = count - 1;
         }
         return self;
     }

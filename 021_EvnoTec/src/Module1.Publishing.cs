@@ -1125,40 +1125,40 @@ internal partial class Module1
 
     internal unsafe static void ksk(std.iy* self, ZcDMMEPlotProperty* value)
     {
-        uint num;
-        bool flag;
-        num = (uint)(*(int*)(((sbyte*)self) + 4));
+        uint end;
+        bool valueInside;
+        end = (uint)(*(int*)(((sbyte*)self) + 4));
         // The pushed element may live inside this vector's own storage; growing first would free
         // that storage, so its offset is saved as a multiple of the 36-byte element size and the
         // source address is rebuilt after the grow.
-        if ((nuint)(nint)value >= num || (uint)(*(int*)self) > (nuint)(nint)value)
+        if ((nuint)(nint)value >= end || (uint)(*(int*)self) > (nuint)(nint)value)
         {
-            flag = false;
+            valueInside = false;
         }
         else
         {
-            flag = true;
+            valueInside = true;
         }
-        if (flag)
+        if (valueInside)
         {
-            uint num2;
+            uint offset;
             // Byte offset of the element from the start of storage, rounded down to a whole
             // element; for example, an address 80 bytes in becomes 72, the third element.
-            num2 = (uint)((((nint)value - *(int*)self) / 36) * 36);
+            offset = (uint)((((nint)value - *(int*)self) / 36) * 36);
             // The used end equals the capacity end, so storage grows by one slot before the copy
             // is constructed at the old end.
-            if ((int)num == *(int*)(((sbyte*)self) + 8))
+            if ((int)end == *(int*)(((sbyte*)self) + 8))
             {
                 kta(self, 1u);
             }
             // The source address is recomputed from the saved offset plus the current base,
             // because the grow above may have moved the buffer.
-            kuz((std.jg*)(((sbyte*)self) + 12), *(int*)(((sbyte*)self) + 4), (int)num2 + *(int*)self);
+            kuz((std.jg*)(((sbyte*)self) + 12), *(int*)(((sbyte*)self) + 4), (int)offset + *(int*)self);
             *(int*)(((sbyte*)self) + 4) = *(int*)(((sbyte*)self) + 4) + 36;
         }
         else
         {
-            if ((int)num == *(int*)(((sbyte*)self) + 8))
+            if ((int)end == *(int*)(((sbyte*)self) + 8))
             {
                 kta(self, 1u);
             }
@@ -1171,35 +1171,35 @@ internal partial class Module1
 
     internal unsafe static void ksm(std.gj* self, ZcDMMWideString* value)
     {
-        uint num;
-        bool flag;
-        num = (uint)(*(int*)(((sbyte*)self) + 4));
+        uint end;
+        bool valueInside;
+        end = (uint)(*(int*)(((sbyte*)self) + 4));
         // This is the same aliasing check as the 36-byte push, here for 12-byte wide-string
         // elements; an element inside the vector must be located again by offset after any grow.
-        if ((nuint)(nint)value >= num || (uint)(*(int*)self) > (nuint)(nint)value)
+        if ((nuint)(nint)value >= end || (uint)(*(int*)self) > (nuint)(nint)value)
         {
-            flag = false;
+            valueInside = false;
         }
         else
         {
-            flag = true;
+            valueInside = true;
         }
-        if (flag)
+        if (valueInside)
         {
-            uint num2;
+            uint offset;
             // The offset is rounded down to a whole 12-byte element; for example, 30 bytes in
             // becomes 24, the third element.
-            num2 = (uint)((((nint)value - *(int*)self) / 12) * 12);
-            if ((int)num == *(int*)(((sbyte*)self) + 8))
+            offset = (uint)((((nint)value - *(int*)self) / 12) * 12);
+            if ((int)end == *(int*)(((sbyte*)self) + 8))
             {
                 ktc(self, 1u);
             }
-            jne((std.ji*)(((sbyte*)self) + 12), *(int*)(((sbyte*)self) + 4), (int)num2 + *(int*)self);
+            jne((std.ji*)(((sbyte*)self) + 12), *(int*)(((sbyte*)self) + 4), (int)offset + *(int*)self);
             *(int*)(((sbyte*)self) + 4) = *(int*)(((sbyte*)self) + 4) + 12;
         }
         else
         {
-            if ((int)num == *(int*)(((sbyte*)self) + 8))
+            if ((int)end == *(int*)(((sbyte*)self) + 8))
             {
                 ktc(self, 1u);
             }

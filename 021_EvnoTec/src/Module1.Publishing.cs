@@ -113,25 +113,15 @@ internal partial class Module1
     /// </summary>
     internal unsafe static HowToPlot* jvt(HowToPlot* self, HowToPlot* src)
     {
-        double num;
-        num = *(double*)src;
-        *(double*)self = num;
-        num = *(double*)(((sbyte*)src) + 8);
-        *(double*)(((sbyte*)self) + 8) = num;
-        num = *(double*)(((sbyte*)src) + 16);
-        *(double*)(((sbyte*)self) + 16) = num;
-        num = *(double*)(((sbyte*)src) + 24);
-        *(double*)(((sbyte*)self) + 24) = num;
-        num = *(double*)(((sbyte*)src) + 32);
-        *(double*)(((sbyte*)self) + 32) = num;
-        num = *(double*)(((sbyte*)src) + 40);
-        *(double*)(((sbyte*)self) + 40) = num;
-        num = *(double*)(((sbyte*)src) + 48);
-        *(double*)(((sbyte*)self) + 48) = num;
-        num = *(double*)(((sbyte*)src) + 56);
-        *(double*)(((sbyte*)self) + 56) = num;
-        num = *(double*)(((sbyte*)src) + 64);
-        *(double*)(((sbyte*)self) + 64) = num;
+        *(double*)self = *(double*)src;
+        *(double*)(((sbyte*)self) + 8) = *(double*)(((sbyte*)src) + 8);
+        *(double*)(((sbyte*)self) + 16) = *(double*)(((sbyte*)src) + 16);
+        *(double*)(((sbyte*)self) + 24) = *(double*)(((sbyte*)src) + 24);
+        *(double*)(((sbyte*)self) + 32) = *(double*)(((sbyte*)src) + 32);
+        *(double*)(((sbyte*)self) + 40) = *(double*)(((sbyte*)src) + 40);
+        *(double*)(((sbyte*)self) + 48) = *(double*)(((sbyte*)src) + 48);
+        *(double*)(((sbyte*)self) + 56) = *(double*)(((sbyte*)src) + 56);
+        *(double*)(((sbyte*)self) + 64) = *(double*)(((sbyte*)src) + 64);
         *(int*)(((sbyte*)self) + 72) = *(int*)(((sbyte*)src) + 72);
         *(int*)(((sbyte*)self) + 76) = *(int*)(((sbyte*)src) + 76);
         *(int*)(((sbyte*)self) + 80) = *(int*)(((sbyte*)src) + 80);
@@ -152,15 +142,10 @@ internal partial class Module1
     /// </summary>
     internal unsafe static void jvv(ScaleResults* self, double* values)
     {
-        double num;
-        num = *(double*)values;
-        *(double*)(((sbyte*)self) + 16) = num;
-        num = *(double*)(((sbyte*)values) + 8);
-        *(double*)(((sbyte*)self) + 24) = num;
-        num = *(double*)(((sbyte*)values) + 16);
-        *(double*)(((sbyte*)self) + 32) = num;
-        num = *(double*)(((sbyte*)values) + 24);
-        *(double*)(((sbyte*)self) + 40) = num;
+        *(double*)(((sbyte*)self) + 16) = *(double*)values;
+        *(double*)(((sbyte*)self) + 24) = *(double*)(((sbyte*)values) + 8);
+        *(double*)(((sbyte*)self) + 32) = *(double*)(((sbyte*)values) + 16);
+        *(double*)(((sbyte*)self) + 40) = *(double*)(((sbyte*)values) + 24);
     }
 
     /// <summary>
@@ -168,15 +153,10 @@ internal partial class Module1
     /// </summary>
     internal unsafe static void jvw(ScaleResults* self, double* values)
     {
-        double num;
-        num = *(double*)values;
-        *(double*)(((sbyte*)self) + 48) = num;
-        num = *(double*)(((sbyte*)values) + 8);
-        *(double*)(((sbyte*)self) + 56) = num;
-        num = *(double*)(((sbyte*)values) + 16);
-        *(double*)(((sbyte*)self) + 64) = num;
-        num = *(double*)(((sbyte*)values) + 24);
-        *(double*)(((sbyte*)self) + 72) = num;
+        *(double*)(((sbyte*)self) + 48) = *(double*)values;
+        *(double*)(((sbyte*)self) + 56) = *(double*)(((sbyte*)values) + 8);
+        *(double*)(((sbyte*)self) + 64) = *(double*)(((sbyte*)values) + 16);
+        *(double*)(((sbyte*)self) + 72) = *(double*)(((sbyte*)values) + 24);
     }
 
     /// <summary>
@@ -185,36 +165,21 @@ internal partial class Module1
     /// </summary>
     internal unsafe static ScaleResults* jvx(ScaleResults* self, ScaleResults* src)
     {
-        double num;
-        num = *(double*)src;
-        *(double*)self = num;
-        num = *(double*)(((sbyte*)src) + 8);
-        *(double*)(((sbyte*)self) + 8) = num;
-        num = *(double*)(((sbyte*)src) + 80);
-        *(double*)(((sbyte*)self) + 80) = num;
-        num = *(double*)(((sbyte*)src) + 88);
-        *(double*)(((sbyte*)self) + 88) = num;
+        *(double*)self = *(double*)src;
+        *(double*)(((sbyte*)self) + 8) = *(double*)(((sbyte*)src) + 8);
+        *(double*)(((sbyte*)self) + 80) = *(double*)(((sbyte*)src) + 80);
+        *(double*)(((sbyte*)self) + 88) = *(double*)(((sbyte*)src) + 88);
         *(int*)(((sbyte*)self) + 112) = *(int*)(((sbyte*)src) + 112);
-        num = *(double*)(((sbyte*)src) + 96);
-        *(double*)(((sbyte*)self) + 96) = num;
-        num = *(double*)(((sbyte*)src) + 104);
-        *(double*)(((sbyte*)self) + 104) = num;
-        num = *(double*)(((sbyte*)src) + 16);
-        *(double*)(((sbyte*)self) + 16) = num;
-        num = *(double*)(((sbyte*)src) + 24);
-        *(double*)(((sbyte*)self) + 24) = num;
-        num = *(double*)(((sbyte*)src) + 32);
-        *(double*)(((sbyte*)self) + 32) = num;
-        num = *(double*)(((sbyte*)src) + 40);
-        *(double*)(((sbyte*)self) + 40) = num;
-        num = *(double*)(((sbyte*)src) + 48);
-        *(double*)(((sbyte*)self) + 48) = num;
-        num = *(double*)(((sbyte*)src) + 56);
-        *(double*)(((sbyte*)self) + 56) = num;
-        num = *(double*)(((sbyte*)src) + 64);
-        *(double*)(((sbyte*)self) + 64) = num;
-        num = *(double*)(((sbyte*)src) + 72);
-        *(double*)(((sbyte*)self) + 72) = num;
+        *(double*)(((sbyte*)self) + 96) = *(double*)(((sbyte*)src) + 96);
+        *(double*)(((sbyte*)self) + 104) = *(double*)(((sbyte*)src) + 104);
+        *(double*)(((sbyte*)self) + 16) = *(double*)(((sbyte*)src) + 16);
+        *(double*)(((sbyte*)self) + 24) = *(double*)(((sbyte*)src) + 24);
+        *(double*)(((sbyte*)self) + 32) = *(double*)(((sbyte*)src) + 32);
+        *(double*)(((sbyte*)self) + 40) = *(double*)(((sbyte*)src) + 40);
+        *(double*)(((sbyte*)self) + 48) = *(double*)(((sbyte*)src) + 48);
+        *(double*)(((sbyte*)self) + 56) = *(double*)(((sbyte*)src) + 56);
+        *(double*)(((sbyte*)self) + 64) = *(double*)(((sbyte*)src) + 64);
+        *(double*)(((sbyte*)self) + 72) = *(double*)(((sbyte*)src) + 72);
         return self;
     }
 

@@ -650,9 +650,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       // never added leaves a non-empty list alone.
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptedForAngleEvent, (Delegate)value);
-        m_pPromptedForAngleEvent = (PromptDoubleResultEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptedForAngleEvent, (Delegate)value);
+        m_pPromptedForAngleEvent = (PromptDoubleResultEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(8);
       }
     }
@@ -667,9 +667,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptedForCornerEvent, (Delegate)value);
-        m_pPromptedForCornerEvent = (PromptPointResultEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptedForCornerEvent, (Delegate)value);
+        m_pPromptedForCornerEvent = (PromptPointResultEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(512);
       }
     }
@@ -684,9 +684,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptedForDistanceEvent, (Delegate)value);
-        m_pPromptedForDistanceEvent = (PromptDoubleResultEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptedForDistanceEvent, (Delegate)value);
+        m_pPromptedForDistanceEvent = (PromptDoubleResultEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(32);
       }
     }
@@ -701,9 +701,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptedForDoubleEvent, (Delegate)value);
-        m_pPromptedForDoubleEvent = (PromptDoubleResultEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptedForDoubleEvent, (Delegate)value);
+        m_pPromptedForDoubleEvent = (PromptDoubleResultEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(2097152);
       }
     }
@@ -718,9 +718,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptedForEntityEvent, (Delegate)value);
-        m_pPromptedForEntityEvent = (PromptEntityResultEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptedForEntityEvent, (Delegate)value);
+        m_pPromptedForEntityEvent = (PromptEntityResultEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(8388608);
       }
     }
@@ -735,9 +735,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptedForIntegerEvent, (Delegate)value);
-        m_pPromptedForIntegerEvent = (PromptIntegerResultEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptedForIntegerEvent, (Delegate)value);
+        m_pPromptedForIntegerEvent = (PromptIntegerResultEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(131072);
       }
     }
@@ -752,9 +752,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptedForKeywordEvent, (Delegate)value);
-        m_pPromptedForKeywordEvent = (PromptStringResultEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptedForKeywordEvent, (Delegate)value);
+        m_pPromptedForKeywordEvent = (PromptStringResultEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(32768);
       }
     }
@@ -769,9 +769,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove 
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptedForNestedEntityEvent, (Delegate)value);
-        m_pPromptedForNestedEntityEvent = (PromptNestedEntityResultEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptedForNestedEntityEvent, (Delegate)value);
+        m_pPromptedForNestedEntityEvent = (PromptNestedEntityResultEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(33554432);
       }
     }
@@ -786,9 +786,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptedForPointEvent, (Delegate)value);
-        m_pPromptedForPointEvent = (PromptPointResultEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptedForPointEvent, (Delegate)value);
+        m_pPromptedForPointEvent = (PromptPointResultEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(2);
       }
     }
@@ -803,9 +803,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptedForSelectionEvent, (Delegate)value);
-        m_pPromptedForSelectionEvent = (PromptSelectionResultEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptedForSelectionEvent, (Delegate)value);
+        m_pPromptedForSelectionEvent = (PromptSelectionResultEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(134217728);
       }
     }
@@ -820,9 +820,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptedForStringEvent, (Delegate)value);
-        m_pPromptedForStringEvent = (PromptStringResultEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptedForStringEvent, (Delegate)value);
+        m_pPromptedForStringEvent = (PromptStringResultEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(8192);
       }
     }
@@ -837,9 +837,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptForEntityEndingEvent, (Delegate)value);
-        m_pPromptForEntityEndingEvent = (PromptForEntityEndingEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptForEntityEndingEvent, (Delegate)value);
+        m_pPromptForEntityEndingEvent = (PromptForEntityEndingEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(137438953472);
       }
     }
@@ -854,9 +854,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptForSelectionEndingEvent, (Delegate)value);
-        m_pPromptForSelectionEndingEvent = (PromptForSelectionEndingEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptForSelectionEndingEvent, (Delegate)value);
+        m_pPromptForSelectionEndingEvent = (PromptForSelectionEndingEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(68719476736);
       }
     }
@@ -871,9 +871,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptingForAngleEvent, (Delegate)value);
-        m_pPromptingForAngleEvent = (PromptAngleOptionsEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptingForAngleEvent, (Delegate)value);
+        m_pPromptingForAngleEvent = (PromptAngleOptionsEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(4);
       }
     }
@@ -888,9 +888,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptingForCornerEvent, (Delegate)value);
-        m_pPromptingForCornerEvent = (PromptPointOptionsEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptingForCornerEvent, (Delegate)value);
+        m_pPromptingForCornerEvent = (PromptPointOptionsEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(256);
       }
     }
@@ -905,9 +905,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptingForDistanceEvent, (Delegate)value);
-        m_pPromptingForDistanceEvent = (PromptDistanceOptionsEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptingForDistanceEvent, (Delegate)value);
+        m_pPromptingForDistanceEvent = (PromptDistanceOptionsEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(16);
       }
     }
@@ -922,9 +922,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptingForDoubleEvent, (Delegate)value);
-        m_pPromptingForDoubleEvent = (PromptDoubleOptionsEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptingForDoubleEvent, (Delegate)value);
+        m_pPromptingForDoubleEvent = (PromptDoubleOptionsEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(1048576);
       }
     }
@@ -939,9 +939,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptingForEntityEvent, (Delegate)value);
-        m_pPromptingForEntityEvent = (PromptEntityOptionsEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptingForEntityEvent, (Delegate)value);
+        m_pPromptingForEntityEvent = (PromptEntityOptionsEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(4194304);
       }
     }
@@ -956,9 +956,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptingForIntegerEvent, (Delegate)value);
-        m_pPromptingForIntegerEvent = (PromptIntegerOptionsEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptingForIntegerEvent, (Delegate)value);
+        m_pPromptingForIntegerEvent = (PromptIntegerOptionsEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(65536);
       }
     }
@@ -973,9 +973,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptingForKeywordEvent, (Delegate)value);
-        m_pPromptingForKeywordEvent = (PromptKeywordOptionsEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptingForKeywordEvent, (Delegate)value);
+        m_pPromptingForKeywordEvent = (PromptKeywordOptionsEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(16384);
       }
     }
@@ -990,9 +990,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptingForNestedEntityEvent, (Delegate)value);
-        m_pPromptingForNestedEntityEvent = (PromptNestedEntityOptionsEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptingForNestedEntityEvent, (Delegate)value);
+        m_pPromptingForNestedEntityEvent = (PromptNestedEntityOptionsEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(16777216);
       }
     }
@@ -1007,9 +1007,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptingForPointEvent, (Delegate)value);
-        m_pPromptingForPointEvent = (PromptPointOptionsEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptingForPointEvent, (Delegate)value);
+        m_pPromptingForPointEvent = (PromptPointOptionsEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(1);
       }
     }
@@ -1024,9 +1024,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptingForSelectionEvent, (Delegate)value);
-        m_pPromptingForSelectionEvent = (PromptSelectionOptionsEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptingForSelectionEvent, (Delegate)value);
+        m_pPromptingForSelectionEvent = (PromptSelectionOptionsEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(67108864);
       }
     }
@@ -1041,9 +1041,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pPromptingForStringEvent, (Delegate)value);
-        m_pPromptingForStringEvent = (PromptStringOptionsEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pPromptingForStringEvent, (Delegate)value);
+        m_pPromptingForStringEvent = (PromptStringOptionsEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(4096);
       }
     }
@@ -1058,9 +1058,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pSelectionAddedEvent, (Delegate)value);
-        m_pSelectionAddedEvent = (SelectionAddedEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pSelectionAddedEvent, (Delegate)value);
+        m_pSelectionAddedEvent = (SelectionAddedEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(4294967296);
       }
     }
@@ -1075,9 +1075,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
       }
       remove
       {
-        Delegate delegate1 = Delegate.Remove(m_pSelectionRemovedEvent, (Delegate)value);
-        m_pSelectionRemovedEvent = (SelectionRemovedEventHandler)delegate1;
-        if (delegate1 == null)
+        Delegate remaining = Delegate.Remove(m_pSelectionRemovedEvent, (Delegate)value);
+        m_pSelectionRemovedEvent = (SelectionRemovedEventHandler)remaining;
+        if (remaining == null)
           removeInputContextEvent(8589934592);
       }
     }

@@ -66,14 +66,14 @@ namespace EvnoTec.ZaldeLix.EditorInput
     {
       get
       {
-        InputPointContext local;
-        local = m_context;
+        InputPointContext context;
+        context = m_context;
 
-        if (local == null)
+        if (context == null)
         {
-          local = new InputPointContext(this.m_pInputParams);
+          context = new InputPointContext(this.m_pInputParams);
         }
-        return local;
+        return context;
       }
     }
 
@@ -81,14 +81,14 @@ namespace EvnoTec.ZaldeLix.EditorInput
     {
       get
       {
-        PointFilterResult local;
-        local = m_result;
+        PointFilterResult result;
+        result = m_result;
 
-        if (local == null)
+        if (result == null)
         {
-          local = new PointFilterResult(this.m_pResultParams, this.m_pFilter);
+          result = new PointFilterResult(this.m_pResultParams, this.m_pFilter);
         }
-        return local;
+        return result;
       }
     }
     /// <summary>

@@ -953,22 +953,20 @@ internal partial class Module1
 
     internal unsafe static void kse(ZcDMMResourceInfo* self)
     {
-        uint num;
-        uint num2;
-        uint num3 = (uint)(*(int*)self);
-        if (0u != num3)
+        uint firstBuffer = (uint)(*(int*)self);
+        if (0u != firstBuffer)
         {
-            delete(num3);
+            delete(firstBuffer);
         }
-        num2 = (uint)(*(int*)(((sbyte*)self) + 4));
-        if (0u != num2)
+        uint secondBuffer = (uint)(*(int*)(((sbyte*)self) + 4));
+        if (0u != secondBuffer)
         {
-            delete(num2);
+            delete(secondBuffer);
         }
-        num = (uint)(*(int*)(((sbyte*)self) + 8));
-        if (0u != num)
+        uint thirdBuffer = (uint)(*(int*)(((sbyte*)self) + 8));
+        if (0u != thirdBuffer)
         {
-            delete(num);
+            delete(thirdBuffer);
         }
     }
 

@@ -242,7 +242,7 @@ internal partial class Module1
         // new allocation. The handle value is truncated to 32 bits, which holds only where a
         // native pointer is 4 bytes, as every offset in this file assumes.
         int* slot = (int*)root;
-        IntPtr handle = (IntPtr)GCHandle.Alloc((object)null);
+        IntPtr handle = (IntPtr)GCHandle.Alloc(null);
         *slot = handle.ToInt32();
         return root;
     }
@@ -294,7 +294,7 @@ internal partial class Module1
     internal unsafe static bxl* TypeRootConstruct(bxl* root)
     {
         int* slot = (int*)root;
-        IntPtr handle = (IntPtr)GCHandle.Alloc((object)null);
+        IntPtr handle = (IntPtr)GCHandle.Alloc(null);
         *slot = handle.ToInt32();
         return root;
     }
@@ -688,7 +688,7 @@ internal partial class Module1
     internal unsafe static CControlCreationInfoEx* CreationInfoConstruct(CControlCreationInfoEx* info)
     {
         pou((CControlCreationInfo*)info);
-        IntPtr handle = (IntPtr)GCHandle.Alloc((object)null);
+        IntPtr handle = (IntPtr)GCHandle.Alloc(null);
         *(int*)((nint)info + 4) = (int)handle;
         return info;
     }
@@ -898,7 +898,7 @@ internal partial class Module1
     internal unsafe static clz* ControlRootConstruct(clz* root)
     {
         int* slot = (int*)root;
-        IntPtr handle = (IntPtr)GCHandle.Alloc((object)null);
+        IntPtr handle = (IntPtr)GCHandle.Alloc(null);
         *slot = handle.ToInt32();
         return root;
     }
@@ -936,7 +936,7 @@ internal partial class Module1
     internal unsafe static cma* VisualRootConstruct(cma* root)
     {
         int* slot = (int*)root;
-        IntPtr handle = (IntPtr)GCHandle.Alloc((object)null);
+        IntPtr handle = (IntPtr)GCHandle.Alloc(null);
         *slot = handle.ToInt32();
         return root;
     }
@@ -974,7 +974,7 @@ internal partial class Module1
     internal unsafe static cmb* HwndSourceRootConstruct(cmb* root)
     {
         int* slot = (int*)root;
-        IntPtr handle = (IntPtr)GCHandle.Alloc((object)null);
+        IntPtr handle = (IntPtr)GCHandle.Alloc(null);
         *slot = handle.ToInt32();
         return root;
     }
@@ -1025,7 +1025,7 @@ internal partial class Module1
     internal unsafe static cmf* ObjectRootConstruct(cmf* root)
     {
         int* slot = (int*)root;
-        IntPtr handle = (IntPtr)GCHandle.Alloc((object)null);
+        IntPtr handle = (IntPtr)GCHandle.Alloc(null);
         *slot = handle.ToInt32();
         return root;
     }

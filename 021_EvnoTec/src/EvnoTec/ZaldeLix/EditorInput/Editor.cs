@@ -643,14 +643,14 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptedForAngleEvent == null)
           addInputContextEvent(8);
-        m_pPromptedForAngleEvent = (PromptDoubleResultEventHandler)Delegate.Combine(m_pPromptedForAngleEvent, (Delegate)value);
+        m_pPromptedForAngleEvent = (PromptDoubleResultEventHandler)Delegate.Combine(m_pPromptedForAngleEvent, value);
       }
       // The null test is made on the result of Delegate.Remove, not on the field before removal.
       // Removing the last handler is what triggers unregistration, and removing a handler that was
       // never added leaves a non-empty list alone.
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptedForAngleEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptedForAngleEvent, value);
         m_pPromptedForAngleEvent = (PromptDoubleResultEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(8);
@@ -663,11 +663,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptedForCornerEvent == null)
           addInputContextEvent(512);
-        m_pPromptedForCornerEvent = (PromptPointResultEventHandler)Delegate.Combine(m_pPromptedForCornerEvent, (Delegate)value);
+        m_pPromptedForCornerEvent = (PromptPointResultEventHandler)Delegate.Combine(m_pPromptedForCornerEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptedForCornerEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptedForCornerEvent, value);
         m_pPromptedForCornerEvent = (PromptPointResultEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(512);
@@ -680,11 +680,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptedForDistanceEvent == null)
           addInputContextEvent(32);
-        m_pPromptedForDistanceEvent = (PromptDoubleResultEventHandler)Delegate.Combine(m_pPromptedForDistanceEvent, (Delegate)value);
+        m_pPromptedForDistanceEvent = (PromptDoubleResultEventHandler)Delegate.Combine(m_pPromptedForDistanceEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptedForDistanceEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptedForDistanceEvent, value);
         m_pPromptedForDistanceEvent = (PromptDoubleResultEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(32);
@@ -697,11 +697,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptedForDoubleEvent == null)
           addInputContextEvent(2097152);
-        m_pPromptedForDoubleEvent = (PromptDoubleResultEventHandler)Delegate.Combine(m_pPromptedForDoubleEvent, (Delegate)value);
+        m_pPromptedForDoubleEvent = (PromptDoubleResultEventHandler)Delegate.Combine(m_pPromptedForDoubleEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptedForDoubleEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptedForDoubleEvent, value);
         m_pPromptedForDoubleEvent = (PromptDoubleResultEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(2097152);
@@ -714,11 +714,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptedForEntityEvent == null)
           addInputContextEvent(8388608);
-        m_pPromptedForEntityEvent = (PromptEntityResultEventHandler)Delegate.Combine(m_pPromptedForEntityEvent, (Delegate)value);
+        m_pPromptedForEntityEvent = (PromptEntityResultEventHandler)Delegate.Combine(m_pPromptedForEntityEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptedForEntityEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptedForEntityEvent, value);
         m_pPromptedForEntityEvent = (PromptEntityResultEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(8388608);
@@ -731,11 +731,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptedForIntegerEvent == null)
           addInputContextEvent(131072);
-        m_pPromptedForIntegerEvent = (PromptIntegerResultEventHandler)Delegate.Combine(m_pPromptedForIntegerEvent, (Delegate)value);
+        m_pPromptedForIntegerEvent = (PromptIntegerResultEventHandler)Delegate.Combine(m_pPromptedForIntegerEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptedForIntegerEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptedForIntegerEvent, value);
         m_pPromptedForIntegerEvent = (PromptIntegerResultEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(131072);
@@ -748,11 +748,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptedForKeywordEvent == null)
           addInputContextEvent(32768);
-        m_pPromptedForKeywordEvent = (PromptStringResultEventHandler)Delegate.Combine(m_pPromptedForKeywordEvent, (Delegate)value);
+        m_pPromptedForKeywordEvent = (PromptStringResultEventHandler)Delegate.Combine(m_pPromptedForKeywordEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptedForKeywordEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptedForKeywordEvent, value);
         m_pPromptedForKeywordEvent = (PromptStringResultEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(32768);
@@ -765,11 +765,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptedForNestedEntityEvent == null)
           addInputContextEvent(33554432);
-        m_pPromptedForNestedEntityEvent = (PromptNestedEntityResultEventHandler)Delegate.Combine(m_pPromptedForNestedEntityEvent, (Delegate)value);
+        m_pPromptedForNestedEntityEvent = (PromptNestedEntityResultEventHandler)Delegate.Combine(m_pPromptedForNestedEntityEvent, value);
       }
       remove 
       {
-        Delegate remaining = Delegate.Remove(m_pPromptedForNestedEntityEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptedForNestedEntityEvent, value);
         m_pPromptedForNestedEntityEvent = (PromptNestedEntityResultEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(33554432);
@@ -782,11 +782,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptedForPointEvent == null)
           addInputContextEvent(2);
-        m_pPromptedForPointEvent = (PromptPointResultEventHandler)Delegate.Combine(m_pPromptedForPointEvent, (Delegate)value);
+        m_pPromptedForPointEvent = (PromptPointResultEventHandler)Delegate.Combine(m_pPromptedForPointEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptedForPointEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptedForPointEvent, value);
         m_pPromptedForPointEvent = (PromptPointResultEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(2);
@@ -799,11 +799,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptedForSelectionEvent == null)
           addInputContextEvent(134217728);
-        m_pPromptedForSelectionEvent = (PromptSelectionResultEventHandler)Delegate.Combine(m_pPromptedForSelectionEvent, (Delegate)value);
+        m_pPromptedForSelectionEvent = (PromptSelectionResultEventHandler)Delegate.Combine(m_pPromptedForSelectionEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptedForSelectionEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptedForSelectionEvent, value);
         m_pPromptedForSelectionEvent = (PromptSelectionResultEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(134217728);
@@ -816,11 +816,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptedForStringEvent == null)
           addInputContextEvent(8192);
-        m_pPromptedForStringEvent = (PromptStringResultEventHandler)Delegate.Combine(m_pPromptedForStringEvent, (Delegate)value);
+        m_pPromptedForStringEvent = (PromptStringResultEventHandler)Delegate.Combine(m_pPromptedForStringEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptedForStringEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptedForStringEvent, value);
         m_pPromptedForStringEvent = (PromptStringResultEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(8192);
@@ -833,11 +833,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptForEntityEndingEvent == null)
           addInputContextEvent(137438953472);
-        m_pPromptForEntityEndingEvent = (PromptForEntityEndingEventHandler)Delegate.Combine(m_pPromptForEntityEndingEvent, (Delegate)value);
+        m_pPromptForEntityEndingEvent = (PromptForEntityEndingEventHandler)Delegate.Combine(m_pPromptForEntityEndingEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptForEntityEndingEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptForEntityEndingEvent, value);
         m_pPromptForEntityEndingEvent = (PromptForEntityEndingEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(137438953472);
@@ -850,11 +850,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptForSelectionEndingEvent == null)
           addInputContextEvent(68719476736);
-        m_pPromptForSelectionEndingEvent = (PromptForSelectionEndingEventHandler)Delegate.Combine(m_pPromptForSelectionEndingEvent, (Delegate)value);
+        m_pPromptForSelectionEndingEvent = (PromptForSelectionEndingEventHandler)Delegate.Combine(m_pPromptForSelectionEndingEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptForSelectionEndingEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptForSelectionEndingEvent, value);
         m_pPromptForSelectionEndingEvent = (PromptForSelectionEndingEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(68719476736);
@@ -867,11 +867,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptingForAngleEvent == null)
           addInputContextEvent(4);
-        m_pPromptingForAngleEvent = (PromptAngleOptionsEventHandler)Delegate.Combine(m_pPromptingForAngleEvent, (Delegate)value);
+        m_pPromptingForAngleEvent = (PromptAngleOptionsEventHandler)Delegate.Combine(m_pPromptingForAngleEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptingForAngleEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptingForAngleEvent, value);
         m_pPromptingForAngleEvent = (PromptAngleOptionsEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(4);
@@ -884,11 +884,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptingForCornerEvent == null)
           addInputContextEvent(256);
-        m_pPromptingForCornerEvent = (PromptPointOptionsEventHandler)Delegate.Combine(m_pPromptingForCornerEvent, (Delegate)value);
+        m_pPromptingForCornerEvent = (PromptPointOptionsEventHandler)Delegate.Combine(m_pPromptingForCornerEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptingForCornerEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptingForCornerEvent, value);
         m_pPromptingForCornerEvent = (PromptPointOptionsEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(256);
@@ -901,11 +901,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptingForDistanceEvent == null)
           addInputContextEvent(16);
-        m_pPromptingForDistanceEvent = (PromptDistanceOptionsEventHandler)Delegate.Combine(m_pPromptingForDistanceEvent, (Delegate)value);
+        m_pPromptingForDistanceEvent = (PromptDistanceOptionsEventHandler)Delegate.Combine(m_pPromptingForDistanceEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptingForDistanceEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptingForDistanceEvent, value);
         m_pPromptingForDistanceEvent = (PromptDistanceOptionsEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(16);
@@ -918,11 +918,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptingForDoubleEvent == null)
           addInputContextEvent(1048576);
-        m_pPromptingForDoubleEvent = (PromptDoubleOptionsEventHandler)Delegate.Combine(m_pPromptingForDoubleEvent, (Delegate)value);
+        m_pPromptingForDoubleEvent = (PromptDoubleOptionsEventHandler)Delegate.Combine(m_pPromptingForDoubleEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptingForDoubleEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptingForDoubleEvent, value);
         m_pPromptingForDoubleEvent = (PromptDoubleOptionsEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(1048576);
@@ -935,11 +935,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptingForEntityEvent == null)
           addInputContextEvent(4194304);
-        m_pPromptingForEntityEvent = (PromptEntityOptionsEventHandler)Delegate.Combine(m_pPromptingForEntityEvent, (Delegate)value);
+        m_pPromptingForEntityEvent = (PromptEntityOptionsEventHandler)Delegate.Combine(m_pPromptingForEntityEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptingForEntityEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptingForEntityEvent, value);
         m_pPromptingForEntityEvent = (PromptEntityOptionsEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(4194304);
@@ -952,11 +952,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptingForIntegerEvent == null)
           addInputContextEvent(65536);
-        m_pPromptingForIntegerEvent = (PromptIntegerOptionsEventHandler)Delegate.Combine(m_pPromptingForIntegerEvent, (Delegate)value);
+        m_pPromptingForIntegerEvent = (PromptIntegerOptionsEventHandler)Delegate.Combine(m_pPromptingForIntegerEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptingForIntegerEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptingForIntegerEvent, value);
         m_pPromptingForIntegerEvent = (PromptIntegerOptionsEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(65536);
@@ -969,11 +969,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptingForKeywordEvent == null)
           addInputContextEvent(16384);
-        m_pPromptingForKeywordEvent = (PromptKeywordOptionsEventHandler)Delegate.Combine(m_pPromptingForKeywordEvent, (Delegate)value);
+        m_pPromptingForKeywordEvent = (PromptKeywordOptionsEventHandler)Delegate.Combine(m_pPromptingForKeywordEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptingForKeywordEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptingForKeywordEvent, value);
         m_pPromptingForKeywordEvent = (PromptKeywordOptionsEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(16384);
@@ -986,11 +986,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptingForNestedEntityEvent == null)
           addInputContextEvent(16777216);
-        m_pPromptingForNestedEntityEvent = (PromptNestedEntityOptionsEventHandler)Delegate.Combine(m_pPromptingForNestedEntityEvent, (Delegate)value);
+        m_pPromptingForNestedEntityEvent = (PromptNestedEntityOptionsEventHandler)Delegate.Combine(m_pPromptingForNestedEntityEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptingForNestedEntityEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptingForNestedEntityEvent, value);
         m_pPromptingForNestedEntityEvent = (PromptNestedEntityOptionsEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(16777216);
@@ -1003,11 +1003,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptingForPointEvent == null)
           addInputContextEvent(1);
-        m_pPromptingForPointEvent = (PromptPointOptionsEventHandler)Delegate.Combine(m_pPromptingForPointEvent, (Delegate)value);
+        m_pPromptingForPointEvent = (PromptPointOptionsEventHandler)Delegate.Combine(m_pPromptingForPointEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptingForPointEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptingForPointEvent, value);
         m_pPromptingForPointEvent = (PromptPointOptionsEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(1);
@@ -1020,11 +1020,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptingForSelectionEvent == null)
           addInputContextEvent(67108864);
-        m_pPromptingForSelectionEvent = (PromptSelectionOptionsEventHandler)Delegate.Combine(m_pPromptingForSelectionEvent, (Delegate)value);
+        m_pPromptingForSelectionEvent = (PromptSelectionOptionsEventHandler)Delegate.Combine(m_pPromptingForSelectionEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptingForSelectionEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptingForSelectionEvent, value);
         m_pPromptingForSelectionEvent = (PromptSelectionOptionsEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(67108864);
@@ -1037,11 +1037,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pPromptingForStringEvent == null)
           addInputContextEvent(4096);
-        m_pPromptingForStringEvent = (PromptStringOptionsEventHandler)Delegate.Combine(m_pPromptingForStringEvent, (Delegate)value);
+        m_pPromptingForStringEvent = (PromptStringOptionsEventHandler)Delegate.Combine(m_pPromptingForStringEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pPromptingForStringEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pPromptingForStringEvent, value);
         m_pPromptingForStringEvent = (PromptStringOptionsEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(4096);
@@ -1054,11 +1054,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pSelectionAddedEvent == null)
           addInputContextEvent(4294967296);
-        m_pSelectionAddedEvent = (SelectionAddedEventHandler)Delegate.Combine(m_pSelectionAddedEvent, (Delegate)value);
+        m_pSelectionAddedEvent = (SelectionAddedEventHandler)Delegate.Combine(m_pSelectionAddedEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pSelectionAddedEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pSelectionAddedEvent, value);
         m_pSelectionAddedEvent = (SelectionAddedEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(4294967296);
@@ -1071,11 +1071,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pSelectionRemovedEvent == null)
           addInputContextEvent(8589934592);
-        m_pSelectionRemovedEvent = (SelectionRemovedEventHandler)Delegate.Combine(m_pSelectionRemovedEvent, (Delegate)value);
+        m_pSelectionRemovedEvent = (SelectionRemovedEventHandler)Delegate.Combine(m_pSelectionRemovedEvent, value);
       }
       remove
       {
-        Delegate remaining = Delegate.Remove(m_pSelectionRemovedEvent, (Delegate)value);
+        Delegate remaining = Delegate.Remove(m_pSelectionRemovedEvent, value);
         m_pSelectionRemovedEvent = (SelectionRemovedEventHandler)remaining;
         if (remaining == null)
           removeInputContextEvent(8589934592);
@@ -1088,13 +1088,13 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pDraggingEvent == null)
           addInputContextEvent(268435456);
-        m_pDraggingEvent = (DraggingEventHandler)Delegate.Combine(m_pDraggingEvent, (Delegate)value);
+        m_pDraggingEvent = (DraggingEventHandler)Delegate.Combine(m_pDraggingEvent, value);
       }
       // The result is cast before the null test here. A null delegate casts to null, so the
       // behaviour matches the Delegate-typed checks above.
       remove
       {
-        DraggingEventHandler handler = (DraggingEventHandler)Delegate.Remove(m_pDraggingEvent, (Delegate)value);
+        DraggingEventHandler handler = (DraggingEventHandler)Delegate.Remove(m_pDraggingEvent, value);
         m_pDraggingEvent = handler;
         if (handler == null)
           removeInputContextEvent(268435456);
@@ -1107,11 +1107,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pDraggingEndedEvent == null)
           addInputContextEvent(536870912);
-        m_pDraggingEndedEvent = (DraggingEndedEventHandler)Delegate.Combine(m_pDraggingEndedEvent, (Delegate)value);
+        m_pDraggingEndedEvent = (DraggingEndedEventHandler)Delegate.Combine(m_pDraggingEndedEvent, value);
       }
       remove
       {
-        DraggingEndedEventHandler handler = (DraggingEndedEventHandler)Delegate.Remove(m_pDraggingEndedEvent, (Delegate)value);
+        DraggingEndedEventHandler handler = (DraggingEndedEventHandler)Delegate.Remove(m_pDraggingEndedEvent, value);
         m_pDraggingEndedEvent = handler;
         if (handler == null)
           removeInputContextEvent(536870912);
@@ -1124,11 +1124,11 @@ namespace EvnoTec.ZaldeLix.EditorInput
       {
         if (m_pRolloverEvent == null)
           addInputContextEvent(274877906944);
-        m_pRolloverEvent = (RolloverEventHandler)Delegate.Combine(m_pRolloverEvent, (Delegate)value);
+        m_pRolloverEvent = (RolloverEventHandler)Delegate.Combine(m_pRolloverEvent, value);
       }
       remove
       {
-        RolloverEventHandler handler = (RolloverEventHandler)Delegate.Remove(m_pRolloverEvent, (Delegate)value);
+        RolloverEventHandler handler = (RolloverEventHandler)Delegate.Remove(m_pRolloverEvent, value);
         m_pRolloverEvent = handler;
         if (handler == null)
           removeInputContextEvent(274877906944);

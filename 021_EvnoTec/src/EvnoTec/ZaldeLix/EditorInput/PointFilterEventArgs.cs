@@ -59,7 +59,7 @@ namespace EvnoTec.ZaldeLix.EditorInput
       [return: MarshalAs(UnmanagedType.U1)]
       get { return this.m_callNext; }
       [param: MarshalAs(UnmanagedType.U1)]
-      set { this.m_callNext = (bool) value; }
+      set { this.m_callNext = value; }
     }
 
     public unsafe InputPointContext Context

@@ -30,10 +30,10 @@ internal partial class Module1 {
             // The current value is saved, forced to true for the base call, and restored
             // afterwards, so the base call always sees true but the setting is unchanged on
             // return.
-            bool b = ppl((CZdUiDockControlBar*)a);
+            bool saved = ppl((CZdUiDockControlBar*)a);
             ppk((CZdUiDockControlBar*)a, true);
             pqv((CZdUiDockControlBar*)a);
-            ppk((CZdUiDockControlBar*)a, b);
+            ppk((CZdUiDockControlBar*)a, saved);
 	}
 
 	/// <summary>

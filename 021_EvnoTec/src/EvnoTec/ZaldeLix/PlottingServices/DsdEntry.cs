@@ -130,9 +130,9 @@ namespace EvnoTec.ZaldeLix.PlottingServices
         {
             // The new entry gets its own native object and the native copy fills it, so changes to
             // it do not reach this entry.
-            DsdEntry dsdEntry2 = new DsdEntry();
-            AcPlDSDEntry_Copy(dsdEntry2.GetImpObj(), GetImpObj());
-            return dsdEntry2;
+            DsdEntry copy = new DsdEntry();
+            AcPlDSDEntry_Copy(copy.GetImpObj(), GetImpObj());
+            return copy;
         }
     }
 }

@@ -612,7 +612,7 @@ namespace EvnoTec.ZaldeLix.Windows
             {
                 int autoRollUpImpl = GetAutoRollUp(GetImpObj());
                 // Any nonzero native value becomes true.
-                return (byte)((autoRollUpImpl != 0) ? 1 : 0) != 0;
+                return autoRollUpImpl != 0;
             }
             [param: MarshalAs(UnmanagedType.U1)]
             set
@@ -640,7 +640,7 @@ namespace EvnoTec.ZaldeLix.Windows
                 int dockImpl = IsFloating(GetImpObj());
                 // Native nonzero means floating, which is reported as no sides. A docked set is
                 // reported as 61440, the full side mask, not the actual side.
-                DockSides dockSides = (DockSides)((int)((dockImpl == 0) ? 61440 : 0));
+                DockSides dockSides = (DockSides)((dockImpl == 0) ? 61440 : 0);
                 return dockSides;
             }
         }
@@ -652,7 +652,7 @@ namespace EvnoTec.ZaldeLix.Windows
                 // This reads the enabled-docking flags from a fixed byte offset in the native
                 // object, then keeps only the side bits in 61440.
                 int dockImpl = *(int *)((byte *)this.GetImpObj() + 168);
-                DockSides dockSides = (DockSides)((int)dockImpl & 61440);
+                DockSides dockSides = (DockSides)(dockImpl & 61440);
                 return dockSides;
             }
             set
@@ -672,7 +672,7 @@ namespace EvnoTec.ZaldeLix.Windows
             [return: MarshalAs(UnmanagedType.U1)]
             get
             {
-                return (byte)((m_keepFocus > 0) ? 1 : 0) != 0;
+                return m_keepFocus > 0;
             }
             [param: MarshalAs(UnmanagedType.U1)]
             set
@@ -758,7 +758,7 @@ namespace EvnoTec.ZaldeLix.Windows
             get
             {
                 int rolledUpImpl = IsRolledUp(GetImpObj());
-                return (byte)((rolledUpImpl != 0) ? 1 : 0) != 0;
+                return rolledUpImpl != 0;
             }
             [param: MarshalAs(UnmanagedType.U1)]
             set

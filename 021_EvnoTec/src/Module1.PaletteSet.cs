@@ -651,7 +651,7 @@ internal static unsafe void nav(dkb* a)
 	[return: MarshalAsAttribute(UnmanagedType.U1)]
         internal static unsafe bool nhb(std.dou* a, int* _Left, int* _Right) {
             // Orders keys by signed int comparison, so negative keys sort before positive ones.
-            return (byte)( ( (*(int*)_Left) < (*(int*)_Right) ) ? 1:0)!=0;
+            return (*(int*)_Left) < (*(int*)_Right);
 	}
 
 	internal static unsafe std.dpy* nhc(std.dpv* a){
@@ -660,7 +660,7 @@ internal static unsafe void nav(dkb* a)
 
 	[return: MarshalAsAttribute(UnmanagedType.U1)]
         internal static unsafe bool nhd(std.dot* a, std.dot* _Right)  {
-            return (byte)( ( (*( (int*)a)) == (*( (int*)_Right)) ) ? 1:0)!=0;
+            return (*( (int*)a)) == (*( (int*)_Right));
 	}
 
         internal static unsafe std.dpx._Node* nhe(std.dpz* a) {
@@ -880,7 +880,7 @@ internal static unsafe std.dps* nha(std.dps* a, std.dps* b) {
             }
             finally
             {
-                if ((byte)( ( !constructed) ? 1:0)!=0)
+                if (!constructed)
                 {
                     delete(( (void*)(dest)), ( (void*)(_Pdest)));
                 }
@@ -912,7 +912,7 @@ internal static unsafe std.dps* nha(std.dps* a, std.dps* b) {
             }
             finally
             {
-                if ((byte)( ( !constructed) ? 1:0)!=0)  {
+                if (!constructed)  {
                     delete(( (void*)(dest)), ( (void*)(_Ptr)));
                 }
             }

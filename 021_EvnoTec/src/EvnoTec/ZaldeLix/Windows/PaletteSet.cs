@@ -846,7 +846,7 @@ internal class PaletteEnumerator : IEnumerator
     [return: MarshalAs(UnmanagedType.U1)]
     public virtual bool MoveNext()
     {
-        return (byte)(++m_i < m_col.Count ? 1 : 0) != 0;
+        return ++m_i < m_col.Count;
     }
 
     public virtual void Reset()

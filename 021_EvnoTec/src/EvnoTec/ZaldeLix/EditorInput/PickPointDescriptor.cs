@@ -41,9 +41,9 @@ namespace EvnoTec.ZaldeLix.EditorInput
         [return:MarshalAs(UnmanagedType.U1)]
         public bool IsEqualTo(PickPointDescriptor a, Tolerance tolerance)
         {
-            return ((m_kind == a.m_kind &&
+            return m_kind == a.m_kind &&
                 m_direction.IsEqualTo(a.m_direction, tolerance) &&
-                m_point.IsEqualTo(a.m_point, tolerance)) ? true : false);
+                m_point.IsEqualTo(a.m_point, tolerance);
         }
         
         [return:MarshalAs(UnmanagedType.U1)]
@@ -61,7 +61,7 @@ namespace EvnoTec.ZaldeLix.EditorInput
         public static bool operator !=(PickPointDescriptor a, PickPointDescriptor b)
         {
             Tolerance tol = Tolerance.Global;
-            return (a.IsEqualTo(b, tol) ? false : true);
+            return !a.IsEqualTo(b, tol);
         }
         
         [return:MarshalAs(UnmanagedType.U1)]

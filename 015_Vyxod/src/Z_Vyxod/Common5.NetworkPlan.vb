@@ -64,7 +64,7 @@ Partial Module Common5
         Next j
         Dim Dliniy As Double
         Dim Dln As Double
-        Dim view As ZWCAD.ZcadLine
+        Dim Aline As ZWCAD.ZcadLine
         Dim pline As ZWCAD.ZcadPolyline
         For j = 1 To Nz - 1
             tw1(0) = KoordX(j) : tw2(0) = KoordX(j + 1)
@@ -73,30 +73,30 @@ Partial Module Common5
             If Mid(nt(j), 2, 1) = "K" Then GoTo 3911
             If Mid(nt(j), 3, 1) = "K" Then GoTo 3911
             If Mid(nt(j), 4, 1) = "K" Then GoTo 3911
-            view = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-            If view.Length < 0.01 Then view.Delete() : GoTo 3911
-            If view.Length > 200 Then view.Delete() : GoTo 3911
+            Aline = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
+            If Aline.Length < 0.01 Then Aline.Delete() : GoTo 3911
+            If Aline.Length > 200 Then Aline.Delete() : GoTo 3911
             ' A casing is drawn only when its diameter exceeds the pipe size by more than 0.1.
-            If DLOK(Nse(j), 1) + 0.1 > DLOK(Nse(j), 9) Then view.Delete() : GoTo 3911
+            If DLOK(Nse(j), 1) + 0.1 > DLOK(Nse(j), 9) Then Aline.Delete() : GoTo 3911
             Dliniy = DLOK(Nse(j), 9)     'Диаметр трубы из доски данных заполняется
             ' Each casing edge sits at least 0.6 from the axis, so a 0.4 casing is drawn 1.2 wide.
             If Dliniy < 0.6 Then Dliniy = 0.6
-            view.TrueColor = Color
-            view.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt070
-            view.Offset(Dliniy)
-            view.TrueColor = Color
-            view.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt070
-            view.Offset(-Dliniy)
-            view.Delete()
+            Aline.TrueColor = Color
+            Aline.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt070
+            Aline.Offset(Dliniy)
+            Aline.TrueColor = Color
+            Aline.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt070
+            Aline.Offset(-Dliniy)
+            Aline.Delete()
             '_____Надпись длины футляра и надпись диаметра трубы
             If tw1(0) > tw2(0) Then
-                view = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
+                Aline = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             Else
-                view = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
+                Aline = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             End If
-            Ygol = view.Angle
+            Ygol = Aline.Angle
             Dln = ((tw1(0) - tw2(0)) ^ 2 + (tw1(1) - tw2(1)) ^ 2) ^ 0.5
-            view.Delete()
+            Aline.Delete()
             ' Length goes 1.75 units to one side of the midpoint and the diameter 4 units to the
             ' other, so the two labels do not overlap.
             tw3(0) = (tw1(0) + tw2(0)) / 2 - 1.75 * Sin(Ygol)
@@ -194,14 +194,14 @@ Partial Module Common5
                 tw2(0) = Po_li(j)
                 tw2(1) = Po_li(j + 1)
                 tw2(2) = 0
-                view = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-                Ygol = view.Angle
-                view.Delete()
+                Aline = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
+                Ygol = Aline.Angle
+                Aline.Delete()
                 Dln = ((tw1(0) - tw2(0)) ^ 2 + (tw1(1) - tw2(1)) ^ 2) ^ 0.5
                 If tw1(0) > tw2(0) Then
-                    view = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
-                    Ygol = view.Angle
-                    view.Delete()
+                    Aline = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
+                    Ygol = Aline.Angle
+                    Aline.Delete()
                 End If
                 ' Segments shorter than 1.5 get no labels, but the start point still moves on.
                 If Dln < 1.5 Then GoTo 14

@@ -9,13 +9,13 @@ Partial Module Common5
 
         ' Define the hatch.
         Dim shpname As String
-        Dim pathtype As Boolean
+        Dim isAssociative As Boolean
         Dim hatchObject As Autodesk.AutoCAD.Interop.Common.AcadHatch
         Dim ptaj(0 To 3) As Autodesk.AutoCAD.Interop.Common.AcadEntity
         Dim outerLoop() As Autodesk.AutoCAD.Interop.Common.AcadEntity
         Dim patternType As Long
         patternType = 0 ' The pattern is predefined.
-        pathtype = True ' The pattern is associative.
+        isAssociative = True ' The pattern is associative.
         Dim lineangel As Double
 
         Dim dim1 As Autodesk.AutoCAD.Interop.Common.AcadDimAligned
@@ -153,7 +153,7 @@ Partial Module Common5
 
                 ' Create the hatch object in modelspace.
                 shpname = "Solid"
-                hatchObject = ThisDrawing.ModelSpace.AddHatch(patternType, shpname, pathtype)
+                hatchObject = ThisDrawing.ModelSpace.AddHatch(patternType, shpname, isAssociative)
                 ' The four boundary lines form one closed chain: each starts where the previous
                 ' one ended, and the last returns to the first corner. AppendOuterLoop needs a
                 ' closed loop in this order.
@@ -171,7 +171,7 @@ Partial Module Common5
                 outerLoop(0) = ThisDrawing.ModelSpace.AddCircle(Tw0, Dl_co(i) * 0.485 * 0.001)
                 ' Create the hatch object in modelspace.
                 shpname = "Solid"
-                hatchObject = ThisDrawing.ModelSpace.AddHatch(patternType, shpname, pathtype)
+                hatchObject = ThisDrawing.ModelSpace.AddHatch(patternType, shpname, isAssociative)
                 hatchObject.AppendOuterLoop(outerLoop)
                 hatchObject.TrueColor = Color
             End If

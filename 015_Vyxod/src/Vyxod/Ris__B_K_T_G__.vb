@@ -246,14 +246,14 @@ Namespace Vyxod
             If Met_NGB = 1 Then Exit Sub 'íå ïèøåì ê òàáëèöå ðàñ÷åòíûå ðàññòîÿíèÿ è ïèêåòàæè äëÿ èíâåíò.ãëàâ
 
             Dim cil As Integer
-            Dim Koloorw As Integer
+            Dim slopeScale As Integer
 
-            If Mid(Names, 1, 1) = "B" Then Koloorw = Val(ox29)
-            If Mid(Names, 1, 1) = "K" Then Koloorw = Val(ox29)
-            If Mid(Names, 1, 1) = "T" Then Koloorw = Val(ox49)
-            If Mid(Names, 1, 1) = "G" Then Koloorw = Val(ox59)
+            If Mid(Names, 1, 1) = "B" Then slopeScale = Val(ox29)
+            If Mid(Names, 1, 1) = "K" Then slopeScale = Val(ox29)
+            If Mid(Names, 1, 1) = "T" Then slopeScale = Val(ox49)
+            If Mid(Names, 1, 1) = "G" Then slopeScale = Val(ox59)
 
-            Koloorw = 1000
+            slopeScale = 1000
 
             tw1(1) = Верх_Табл + Y_kor
             tw2(1) = Верх_Табл + Y_kor + Smech
@@ -301,10 +301,10 @@ Namespace Vyxod
             If Mid(Names, 1, 1) = "T" Then cil = ox46
             If Mid(Names, 1, 1) = "G" Then cil = ox56
 
-            Koloorw = 1000
+            slopeScale = 1000
 
             ' The slope is shown multiplied by 1000, so Ykl = 0.0125 gives "12.5".
-            Stroka = String.Format("{0:n1}", Abs(Ykl(njc - 1) * Koloorw))
+            Stroka = String.Format("{0:n1}", Abs(Ykl(njc - 1) * slopeScale))
 
             ' Smech is reused here as the text width, after its role as the row height is done.
             ' Two units per character.
@@ -361,7 +361,7 @@ Namespace Vyxod
             If Mid(Names, 1, 1) = "T" Then cil = ox46
             If Mid(Names, 1, 1) = "G" Then cil = ox56
 
-            Stroka = String.Format("{0:n1}", Abs(Ykl(njc - 1) * Koloorw))
+            Stroka = String.Format("{0:n1}", Abs(Ykl(njc - 1) * slopeScale))
             Zap_Toc()
             If Dli_t > 2 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
 1:          LinePazm(Y_kor)

@@ -12,13 +12,13 @@ Partial Module ris
     ''' works on shared state such as tw1, tw2, njc, dl and Ykl.
     ''' </summary>
     Sub ZapDlina(ByVal Y_kor, ByVal Smech)
-        Dim SharfPlash As Integer
+        Dim slopeScale As Integer
         Dim sh1 As Integer
-        If Mid(Names, 1, 1) = "B" Then SharfPlash = Val(ox29)
-        If Mid(Names, 1, 1) = "K" Then SharfPlash = Val(ox29)
-        If Mid(Names, 1, 1) = "T" Then SharfPlash = Val(ox49)
-        If Mid(Names, 1, 1) = "G" Then SharfPlash = Val(ox59)
-        SharfPlash = 1000
+        If Mid(Names, 1, 1) = "B" Then slopeScale = Val(ox29)
+        If Mid(Names, 1, 1) = "K" Then slopeScale = Val(ox29)
+        If Mid(Names, 1, 1) = "T" Then slopeScale = Val(ox49)
+        If Mid(Names, 1, 1) = "G" Then slopeScale = Val(ox59)
+        slopeScale = 1000
         tw1(1) = Верх_Табл + Y_kor
         tw2(1) = Верх_Табл + Y_kor + Smech
 
@@ -61,9 +61,9 @@ m2:
             If Mid(Names, 1, 1) = "K" Then sh1 = ox25
             If Mid(Names, 1, 1) = "T" Then sh1 = ox46
             If Mid(Names, 1, 1) = "G" Then sh1 = ox56
-            SharfPlash = 1000
+            slopeScale = 1000
             ' The slope is written per mille, so 0.0125 gives "12,5".
-            Stroka = String.Format("{0:n1}", Math.Abs(Ykl(njc - 1) * SharfPlash))
+            Stroka = String.Format("{0:n1}", Math.Abs(Ykl(njc - 1) * slopeScale))
             ' Allows about 2 drawing units per character so the text ends near the cell's right
             ' edge. "12,5" shifts by 8.
             Smech = Len(Stroka) * 2
@@ -110,7 +110,7 @@ p1:
         If Mid(Names, 1, 1) = "T" Then sh1 = ox46
         If Mid(Names, 1, 1) = "G" Then sh1 = ox56
 
-        Stroka = String.Format("{0:n1}", Math.Abs(Ykl(njc - 1) * SharfPlash))
+        Stroka = String.Format("{0:n1}", Math.Abs(Ykl(njc - 1) * slopeScale))
         Call Zap_Toc()
         If Dli_t > 2 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
 m11:

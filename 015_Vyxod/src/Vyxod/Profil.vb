@@ -95,7 +95,7 @@ Module Profil
         ' Вставка на новой линии, намеченной для повторного нивелирования
         ' перелома профиля земли
         Dim HT As Double, HP As Double, HR As Double, HS As Double, HN As Double
-        Dim z As Double, Ntek As Integer
+        Dim dobax As Double, Ntek As Integer
 
         Ntek = NaCris
         Do While Ntek < Konris
@@ -167,9 +167,9 @@ Module Profil
         ' advances PAB by 8.
         PAB(1) = 0
         For i = 2 To Nz
-            z = 0
-            If dl(i - 1) < 0.01 Then z = 5
-            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + z
+            dobax = 0
+            If dl(i - 1) < 0.01 Then dobax = 5
+            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + dobax
         Next i
 
 

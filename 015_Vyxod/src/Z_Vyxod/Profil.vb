@@ -82,7 +82,7 @@ Module Profil
         Dim ii As Integer, i As Integer, n2 As Integer
         Dim dlSeg As Double, X_oz As Double, Y_oz As Double
         Dim bl_z As Double, red_z As Double, t1 As Double, t2 As Double, t3 As Double
-        Dim dJoLom As Double
+        Dim dobax As Double
         ' Konris is read on every pass, so points added by raising it inside the loop are visited
         ' too. After each insertion the loop moves on to the next ii.
         ii = NaCris
@@ -149,9 +149,9 @@ m2:         Profi_v.ОпредПривязок()
         ' PAB(3) = 9.
         PAB(1) = 0
         For ii = 2 To Nz
-            dJoLom = 0.0
-            If dl(ii - 1) < 0.01 Then dJoLom = 5.0
-            PAB(ii) = PAB(ii - 1) + dl(ii - 1) * AX + dJoLom
+            dobax = 0.0
+            If dl(ii - 1) < 0.01 Then dobax = 5.0
+            PAB(ii) = PAB(ii - 1) + dl(ii - 1) * AX + dobax
         Next ii
     End Sub
     Sub Рисование_земли(Cm_x As Double, Cm_y As Double)

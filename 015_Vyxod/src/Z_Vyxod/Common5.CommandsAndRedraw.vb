@@ -161,15 +161,15 @@ L0:
     Sub RisPlan(ByVal nac1 As Object)
         Dim t As String
         Dim kp As Integer
-        Dim i666 As Integer
+        Dim nom1 As Integer
 
         kp = ThisDrawing.Layers.Count
         ' Layers are indexed from 0, and all are unlocked so the new lines and labels can be
         ' added.
-        For i666 = 1 To kp
-            layerObj = ThisDrawing.Layers.Item(i666 - 1)
+        For nom1 = 1 To kp
+            layerObj = ThisDrawing.Layers.Item(nom1 - 1)
             layerObj.Lock = False
-        Next i666
+        Next nom1
         ' The segment to the next point is drawn only when a next point exists.
         If nac1 < Nz Then
 

@@ -426,7 +426,7 @@ Namespace Z_Vyxod
             Stroka = " "
 
             Dim Dimensionit As ZWCAD.ZcadDimAngular
-            Dim i123 As Object = 1
+            Dim it As Object = 1
             ' With two vertices (JJ = 5) there is no interior angle, so the bend check is skipped.
             If JJ = 5 Then GoTo 99
             ' Angles are measured on the picked coordinates, not on the filtered from array.
@@ -441,7 +441,7 @@ Namespace Z_Vyxod
 
                 tw4(0) = (tw1(0) + tw3(0)) * 0.5
                 tw4(1) = (tw1(1) + tw3(1)) * 0.5
-                i123 = i123 + 1
+                it = it + 1
 
                 ' The angular dimension is created only to measure the angle at tw2 between tw1
                 ' and tw3, then deleted. Measurement is in radians and Int truncates it, e.g. 1.5
@@ -458,7 +458,7 @@ Namespace Z_Vyxod
                 ' in Stroka.
                 If Ygolgr < 90 Then
                     'ВСТАВИТЬ КРУГ И ТЕКСТ
-                    Stroka = Stroka + ": Точка-" & Str(i123) & ": угол-" & Str(Ygolgr)
+                    Stroka = Stroka + ": Точка-" & Str(it) & ": угол-" & Str(Ygolgr)
 
                     'нарисовать круг
 
@@ -469,7 +469,7 @@ Namespace Z_Vyxod
                     'создаём
                     tw4(0) = tw2(0) + 0.21
                     tw4(1) = tw2(1) + 0.21
-                    qText = ThisDrawing.ModelSpace.AddText(Str(i123), tw4, 2.0)
+                    qText = ThisDrawing.ModelSpace.AddText(Str(it), tw4, 2.0)
                     'вид
                     qText.TrueColor = Color
                     qText.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt030

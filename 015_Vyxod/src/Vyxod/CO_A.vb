@@ -18,7 +18,7 @@ Module CO_A
         Dim Xc As Single
         Dim Yc As Single
         Dim nf As Integer
-        Dim session As Integer
+        Dim nomct As Integer
         Dim M As Single
         Dim M1 As Single
         Dim UD As Single
@@ -41,7 +41,7 @@ Module CO_A
         Massivy.tw3(1) = 0.0#
         Massivy.tw3(2) = 0.0#
         nf = 2
-        session = 1
+        nomct = 1
         ' File number 2 is closed by the literal FileClose(2), so nf and that call must change
         ' together.
         FileOpen(nf, Nastr.DirR & "Rez_co.fls ", OpenMode.Input)
@@ -52,7 +52,7 @@ Module CO_A
         X = 11
         X1 = 22
         While EOF(nf) = False
-            grafor.shag1(X1, M, UD, M1, session)
+            grafor.shag1(X1, M, UD, M1, nomct)
             M = M - 0.8
 221:
             Stroka = LineInput(nf)
@@ -98,7 +98,7 @@ Module CO_A
                 If Id > 1 Then
                     grafor.symbol(Massivy.tw1(0), Massivy.tw1(1), Hb, Left(Stroka, Id - 1), 6, 0.0#)
                 End If
-                grafor.shag1(X1, M, UD, M1, session)
+                grafor.shag1(X1, M, UD, M1, nomct)
                 Stroka = Mid$(Stroka, Id + 1)
             End While
             ' The page break is checked only after a whole entry, so an entry is never split and
@@ -117,15 +117,15 @@ Module CO_A
             Xc = -60 + 50 * (l - 1)
             Massivy.tw2(0) = 40.5
             Massivy.tw2(1) = 2.4
-            grafor.symbol(Xc + Massivy.tw2(0), Massivy.tw2(1), Hb, Str(session), 6, 0.0#)
+            grafor.symbol(Xc + Massivy.tw2(0), Massivy.tw2(1), Hb, Str(nomct), 6, 0.0#)
             Massivy.tw2(0) = 38.5
             Massivy.tw2(1) = 2.4
             grafor.symbol(Xc + Massivy.tw2(0), Massivy.tw2(1), Hb, "1", 6, 0.0#)
             grafor.Htamp(-600 + 500 * (l - 1), 0.0#, 420, 297, 0) 'формат
-            ' With session = 1, column lines run from 28.2 down 21 to 7.2, just under the break
+            ' With nomct = 1, column lines run from 28.2 down 21 to 7.2, just under the break
             ' threshold of 8.
             m2 = -25
-            If session = 1 Then
+            If nomct = 1 Then
                 m2 = -21
             End If
             grafor.mova2(Xc + 2.5, 28.2 + m2)

@@ -516,9 +516,9 @@ Module Profil
         Color.SetRGB(255, 255, 255)
         Dim Hatc As Autodesk.AutoCAD.Interop.Common.AcadHatch
         Dim Nto
-        Dim hatchtype As String
-        Dim group As Long = 0
-        Dim boundary As Boolean = True
+        Dim patternName As String
+        Dim patternType As Long = 0
+        Dim isAssociative As Boolean = True
         Nto = Nto_c
         Dim Objects(3) As Autodesk.AutoCAD.Interop.Common.AcadEntity
 
@@ -569,8 +569,8 @@ Module Profil
             tw4(0) = tw2(0) + 0.1 : tw4(1) = tw2(1) + 0.1
             Objects(3) = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
 
-            hatchtype = "Solid"
-            Hatc = (ThisDrawing.ModelSpace.AddHatch(group, hatchtype, boundary))
+            patternName = "Solid"
+            Hatc = (ThisDrawing.ModelSpace.AddHatch(patternType, patternName, isAssociative))
             Hatc.AppendOuterLoop(Objects)
             Hatc.TrueColor = Color
 

@@ -433,9 +433,9 @@ m3:
         Dim oLine(3) As ZWCAD.ZcadEntity
         'отрисовка
         Color.SetRGB(255, 255, 255)
-        Dim oNomSh As Object, SFotom As String, iColF As Long, FLagF As Boolean
-        iColF = 0
-        FLagF = True
+        Dim oNomSh As Object, patternName As String, patternType As Long, isAssociative As Boolean
+        patternType = 0
+        isAssociative = True
         ' The record fields are strings read from the file. Arithmetic and array indexing convert
         ' them at run time, so a non-numeric line throws.
         For oNomSh = 0 To Nto_c
@@ -480,9 +480,9 @@ m3:
             tw3(0) = tw1(0) - 0.1 : tw3(1) = tw1(1) + 0.1
             tw4(0) = tw2(0) + 0.1 : tw4(1) = tw2(1) + 0.1
             oLine(3) = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
-            SFotom = "Solid"
+            patternName = "Solid"
             Dim oHatch As ZWCAD.ZcadHatch
-            oHatch = ThisDrawing.ModelSpace.AddHatch(iColF, SFotom, FLagF)
+            oHatch = ThisDrawing.ModelSpace.AddHatch(patternType, patternName, isAssociative)
             oHatch.AppendOuterLoop(oLine)
             oHatch.TrueColor = Color
             ' Above the structure, a 1 m wide by 0.8 m deep outline is drawn down from ground

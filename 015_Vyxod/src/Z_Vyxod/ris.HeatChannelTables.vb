@@ -7,20 +7,20 @@ Partial Module ris
     Sub TEP_Kan(ByVal Pot_ka As Double, ByVal pol_ka As Double, ByVal Oci_ka As Double, ByVal pecok_ka As Double, _
                 ByVal Pot_Hat As Double, ByVal Pot_H As Double, ByVal Pol_Hat As Double, ByVal Pol_H As Double)
 
-        Dim X As Object
-        X = oci(njc)
+        Dim oci0 As Object
+        oci0 = oci(njc)
 
         ' Lower edge is the axis minus half of DLOK 6, DLOK 7, DLOK 8 and DLOK 11. For example,
         ' 100 - 0.5*0.5 - 0.1 - 0.05 - 0.1 gives 99.5. Types 3 and 4 replace this value below.
-        POl1 = X - DLOK(Nse(njc), 6) * 0.5 - DLOK(Nse(njc), 7) - DLOK(Nse(njc), 8) - DLOK(Nse(njc), 11)
+        POl1 = oci0 - DLOK(Nse(njc), 6) * 0.5 - DLOK(Nse(njc), 7) - DLOK(Nse(njc), 8) - DLOK(Nse(njc), 11)
 
-        If DLOK(Nse(njc), 16) = 3 Then POl1 = X - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
-        If DLOK(Nse(njc), 16) = 4 Then POl1 = X - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
+        If DLOK(Nse(njc), 16) = 3 Then POl1 = oci0 - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
+        If DLOK(Nse(njc), 16) = 4 Then POl1 = oci0 - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
 
-        POT1 = X + DLOK(Nse(njc), 6) * 0.5 + DLOK(Nse(njc), 7) + DLOK(Nse(njc), 8)
+        POT1 = oci0 + DLOK(Nse(njc), 6) * 0.5 + DLOK(Nse(njc), 7) + DLOK(Nse(njc), 8)
 
-        If DLOK(Nse(njc), 16) = 3 Then POT1 = X + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
-        If DLOK(Nse(njc), 16) = 4 Then POT1 = X + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
+        If DLOK(Nse(njc), 16) = 3 Then POT1 = oci0 + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
+        If DLOK(Nse(njc), 16) = 4 Then POT1 = oci0 + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
 
         ZapOtmet(POT1, Pot_ka, 20, 0, ox43)
         ZapOtmet(POl1, pol_ka, 20, 0, ox44)
@@ -37,7 +37,7 @@ Partial Module ris
         ' print nothing.
         If DLOK(Nse(njc), 11) > 0.001 Then ZapOtmet(DLOK(Nse(njc), 11) * 1000, pecok_ka, 20, 0, 0)
 
-10:     If Oci_ka < 0 Then ZapOtmet(X, Oci_ka, 20, 0, ox43)
+10:     If Oci_ka < 0 Then ZapOtmet(oci0, Oci_ka, 20, 0, ox43)
 
         ' The second group runs only at a point where the section number changes. It is skipped at
         ' the first point, where njc - 1 would not exist, and where dl is under 0.01.
@@ -48,17 +48,17 @@ Partial Module ris
         ' Saves the column x and shifts the next marks 3 units left, so the previous section's
         ' values stand beside the current ones. The label 11 line restores it because ZapNomToch
         ' and ZapDlina run after this call and use tw1(0).
-        X = OKT(njc) : Dim Q As Object = tw1(0) : tw1(0) = tw1(0) - 3
+        oci0 = OKT(njc) : Dim wtw1 As Object = tw1(0) : tw1(0) = tw1(0) - 3
 
-        POl1 = X - DLOK(Nse(njc - 1), 6) * 0.5 - DLOK(Nse(njc - 1), 7) - DLOK(Nse(njc - 1), 8) - DLOK(Nse(njc - 1), 11)
+        POl1 = oci0 - DLOK(Nse(njc - 1), 6) * 0.5 - DLOK(Nse(njc - 1), 7) - DLOK(Nse(njc - 1), 8) - DLOK(Nse(njc - 1), 11)
 
-        If DLOK(Nse(njc - 1), 16) = 3 Then POl1 = X - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
-        If DLOK(Nse(njc - 1), 16) = 4 Then POl1 = X - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
+        If DLOK(Nse(njc - 1), 16) = 3 Then POl1 = oci0 - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
+        If DLOK(Nse(njc - 1), 16) = 4 Then POl1 = oci0 - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
 
-        POT1 = X + DLOK(Nse(njc - 1), 6) * 0.5 + DLOK(Nse(njc - 1), 7) + DLOK(Nse(njc - 1), 8)
+        POT1 = oci0 + DLOK(Nse(njc - 1), 6) * 0.5 + DLOK(Nse(njc - 1), 7) + DLOK(Nse(njc - 1), 8)
 
-        If DLOK(Nse(njc - 1), 16) = 3 Then POT1 = X + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
-        If DLOK(Nse(njc - 1), 16) = 4 Then POT1 = X + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
+        If DLOK(Nse(njc - 1), 16) = 3 Then POT1 = oci0 + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
+        If DLOK(Nse(njc - 1), 16) = 4 Then POT1 = oci0 + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
 
         ZapOtmet(POl1, pol_ka, 20, 0, ox44)
         ZapOtmet(POT1, Pot_ka, 20, 0, ox43)
@@ -71,9 +71,9 @@ Partial Module ris
         If pecok_ka = 0 Then GoTo 11
         If DLOK(Nse(njc - 1), 11) > 0.001 Then ZapOtmet(DLOK(Nse(njc - 1), 11) * 1000, pecok_ka, 20, 0, 0)
 
-11:     tw1(0) = Q
+11:     tw1(0) = wtw1
 
-        tw1(0) = Q
+        tw1(0) = wtw1
 
     End Sub
     Sub ZapTabT_2(ByVal Razph)

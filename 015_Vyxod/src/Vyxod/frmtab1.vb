@@ -103,7 +103,7 @@ L1:
 
         nom = FreeFile()
         Dim stroka(99) As String
-        Dim TNev1, TNev2 As Single
+        Dim minDist1, minDist2 As Single
 
 
         ' Options 1 and 3 read the same file.
@@ -119,8 +119,8 @@ L1:
         If Iw = 5 Then GoTo 15
         Nomm1 = 1
         ' If no distance falls below 1111111, Nomm1 stays 1 and Nomm2 stays Nz.
-        TNev1 = 1111111
-        TNev2 = 1111111
+        minDist1 = 1111111
+        minDist2 = 1111111
         Nomm2 = Nz
 
         ' The first station starts at 8, or 7 for "G", plus a tenth of Dob_X. For "G", Load sets
@@ -141,24 +141,24 @@ L1:
             PAB(i) = PAB(i - 1) + dl(i - 1) * AX + dobax
         Next i
 
-        Dim Nastr1 As Single
+        Dim dist As Single
 
 
-        Nastr1 = 99999.0#
+        dist = 99999.0#
         For i As Integer = 1 To Nz
             ' Station X in drawing units is PAB(i) * 10 + 40, so PAB 12.5 gives 165. The closest
             ' station to the picked X wins, and a tie keeps the lower index.
-            Nastr1 = Math.Abs(PAB(i) * 10 + 40 - T1(0))
-            If Nastr1 < TNev1 Then
-                TNev1 = Nastr1
+            dist = Math.Abs(PAB(i) * 10 + 40 - T1(0))
+            If dist < minDist1 Then
+                minDist1 = dist
                 Nomm1 = i
             End If
         Next i
         Dim MMM1(3) As Double
         For i As Integer = 1 To Nz
-            Nastr1 = Math.Abs(PAB(i) * 10 + 40 - T2(0))
-            If Nastr1 < TNev2 Then
-                TNev2 = Nastr1
+            dist = Math.Abs(PAB(i) * 10 + 40 - T2(0))
+            If dist < minDist2 Then
+                minDist2 = dist
                 Nomm2 = i
             End If
         Next i

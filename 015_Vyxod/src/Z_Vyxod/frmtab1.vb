@@ -114,8 +114,8 @@ L0:
         If Iw <> 1 AndAlso Iw <> 5 Then
 
             Nomm1 = 1
-            Dim mm1 As Single = 1111111
-            Dim mm2 As Single = 1111111
+            Dim minDist1 As Single = 1111111
+            Dim minDist2 As Single = 1111111
             Nomm2 = Nz
             ' Station 1 starts at 8 + Dob_X * 0.1, which is 8 when Dob_X is 0; "G" uses 7 + (-10)
             ' * 0.1 = 6.
@@ -133,25 +133,25 @@ L0:
                 PAB(i) = PAB(i - 1) + dl(i - 1) * AX + dobax
 
             Next i
-            Dim x As Single
-            x = 99999
+            Dim dist As Single
+            dist = 99999
             For i = 1 To Nz
                 ' Drawing X of station i is PAB(i) * 10 + 40; for example PAB = 8 maps to 120.
-                x = Math.Abs(PAB(i) * 10 + 40 - T1(0))
+                dist = Math.Abs(PAB(i) * 10 + 40 - T1(0))
                 ' A strict less-than means that on a tie the lower station number wins; with Nz
                 ' below 1, Nomm1 stays 1.
-                If x < mm1 Then
-                    mm1 = x
+                If dist < minDist1 Then
+                    minDist1 = dist
                     Nomm1 = i
                 End If
             Next i
             Dim AP2(3) As Double
 
             For i = 1 To Nz
-                x = Math.Abs(PAB(i) * 10 + 40 - T2(0))
+                dist = Math.Abs(PAB(i) * 10 + 40 - T2(0))
 
-                If x < mm2 Then
-                    mm2 = x
+                If dist < minDist2 Then
+                    minDist2 = dist
                     Nomm2 = i
                 End If
             Next i

@@ -4,15 +4,15 @@ Namespace Vyxod
 Partial Module ris
 
     Public Sub ZapEeCH(ByVal Y_kor)
-        Dim ProwS, NomDiam
-        ProwS = 0
+        Dim pod_razryv, NomDiam
+        pod_razryv = 0
         tw1(0) = 0 : tw2(0) = 0
         tw1(1) = Верх_Табл + Y_kor
         tw2(1) = Верх_Табл + Y_kor + 15
         lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt025
         ' A boundary is drawn only where the section number changes, where the next segment is
-        ' empty, or at the last point. Runs of one section share one mark, because ProwS is not
+        ' empty, or at the last point. Runs of one section share one mark, because pod_razryv is not
         ' advanced by Continue For.
         For Ak As Integer = 2 To Nz
             If Ak <> Nz Then
@@ -25,14 +25,14 @@ Partial Module ris
             End If
             '------------------
             NomDiam = DLOK(Nse(Ak - 1), 2) * 1000
-            tw1(0) = ProwS : tw2(0) = ProwS
+            tw1(0) = pod_razryv : tw2(0) = pod_razryv
             tw1(1) = Верх_Табл + Y_kor
             tw2(1) = Верх_Табл + Y_kor + 15
             tw1(0) = PAB(Ak) * 10
             tw2(0) = PAB(Ak) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt025
-            tw4(0) = (ProwS + (PAB(Ak) - ProwS) * 0.5 - 0.5) * 10
+            tw4(0) = (pod_razryv + (PAB(Ak) - pod_razryv) * 0.5 - 0.5) * 10
             Stroka = Str(Nse(Ak - 1)) & "-" & Str(Nse(Ak - 1))
             tw4(1) = Верх_Табл + Y_kor + 9
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw4, 3)
@@ -52,7 +52,7 @@ Partial Module ris
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt025
 Sled:
-            ProwS = PAB(Ak)
+            pod_razryv = PAB(Ak)
         Next Ak
     End Sub
 

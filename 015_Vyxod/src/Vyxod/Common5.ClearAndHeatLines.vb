@@ -180,8 +180,8 @@ lineObj = ThisDrawing.ModelSpace.AddLine(T1, T2)
 Ygol = lineObj.Angle
 Ygol0 = Ygol
 ' Above pi the label starts from T2 and turns by pi, so the text still reads left to right.
-If Ygol > 3.14159265358979 Then
-Ygol0 = Ygol - 3.14159265358979
+If Ygol > Pi0 Then
+Ygol0 = Ygol - Pi0
 dt3(0) = T2(0)
 dt3(1) = T2(1)
 Else
@@ -356,8 +356,8 @@ Ygol = lineObj.Angle
 segLen = lineObj.length
 lineObj.Delete()
 
-Tw3(0) = (Tw1(0) + Tw2(0)) * 0.5 + 10 * Math.Cos(Ygol + 3.14159265358979 / 4)
-Tw3(1) = (Tw1(1) + Tw2(1)) * 0.5 + 10 * Math.Sin(Ygol + 3.14159265358979 / 4)
+Tw3(0) = (Tw1(0) + Tw2(0)) * 0.5 + 10 * Math.Cos(Ygol + Pi0 / 4)
+Tw3(1) = (Tw1(1) + Tw2(1)) * 0.5 + 10 * Math.Sin(Ygol + Pi0 / 4)
    Dim dimObj As Autodesk.AutoCAD.Interop.Common.AcadDimAligned
 dimObj = ThisDrawing.ModelSpace.AddDimAligned(Tw1, Tw2, Tw3)
 dimObj.TextHeight = 2

@@ -329,14 +329,14 @@ Module grafor
         ' The segments are treated as perpendicular when the product of their slopes is close to
         ' -1, because the tangent formula would divide by nearly zero.
         If Math.Abs(bb * k1 + 1) < 0.001 Then
-            Ygol = 3.14159265358979 / 2
+            Ygol = Pi0 / 2
         Else
             Ygol = Math.Atan((k1 - bb) / (1 + bb * k1))
         End If
-        gg = Ygol * 180 / 3.14159265358979
+        gg = Ygol * 180 / Pi0
         GoTo 99
 999:    If Ygol < 0 Then gg = -gg
-        Ygol = gg / 180 * 3.14159265358979
+        Ygol = gg / 180 * Pi0
 99:     Exit Sub
     End Sub
     Function CalcAngle(ByVal i)
@@ -353,13 +353,13 @@ Module grafor
         k1 = (KoordY(ii) - KoordYc(ii)) / deltaX
         b2 = (KoordYc(ii) * KoordX(ii) - KoordXc(ii) * KoordY(ii)) / deltaX
         If Math.Abs(bb * k1 + 1) < 0.001 Then
-            Ygol = 3.14159265358979 / 2
+            Ygol = Pi0 / 2
         Else
             Ygol = Math.Atan((k1 - bb) / (1 + bb * k1))
         End If
         ' This returns the angle in degrees between segment i and segment i + 1. It returns 0 when
         ' an error occurs.
-        CalcAngle = Ygol * 180 / 3.14159265358979
+        CalcAngle = Ygol * 180 / Pi0
 999:
     End Function
     Sub shag1(ByVal nct, ByVal Yn, ByVal ynact, ByVal ynol, ByVal nomct)

@@ -415,7 +415,7 @@ Public Class frmGeo0
             pAngle = AngelGeo(nnGeo(i))
             pScale = ScalGeo(nnGeo(i))
             ' Degrees to radians. For example, 45 gives about 0.785.
-            Hatch.PatternAngle = pAngle * 3.14159265358979 / 180.0
+            Hatch.PatternAngle = pAngle * Pi0 / 180.0
             Hatch.PatternScale = pScale / 5.0
             [iN] = 1
 L1:

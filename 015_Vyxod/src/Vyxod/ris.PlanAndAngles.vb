@@ -259,7 +259,7 @@ Partial Module ris
         Call server.OprYgla(njc, njc + 1)
         ' Pi / 20 is 9 degrees. Ygol = 0.5 rad gives 180 - 28.65 = 151.35.
         If Abs(Ygol) > Pi / 20 Then
-            Ygl_to(njc) = 180 - Abs(Ygol * 180 / 3.14159265358979)
+            Ygl_to(njc) = 180 - Abs(Ygol * 180 / Pi0)
             Call arcN()
             tw1(1) = Верх_Табл + 10
             Stroka = NOMKOL(njc)

@@ -697,15 +697,15 @@ L0:
         ' denominator of the tangent formula nears zero, so the angle is set to pi/2 directly.
         ' Example: slopes 0 and 1 give atan(1) = 45 degrees.
         If Math.Abs(LL1 * LL2 + 1) < 0.001 Then
-            Ygol = 3.14159265358979 / 2
+            Ygol = Pi0 / 2
         Else
             Ygol = Math.Atan((LL2 - LL1) / (1 + LL1 * LL2))
         End If
-        Dim u1 As Object = Ygol * 180 / 3.14159265358979
+        Dim u1 As Object = Ygol * 180 / Pi0
         GoTo L1
 L0:
         If Ygol < 0 Then u1 = -u1
-        Ygol = (u1 / 180) * 3.14159265358979
+        Ygol = (u1 / 180) * Pi0
 L1:
     End Sub
 
@@ -727,11 +727,11 @@ L1:
         LL2 = (KoordY(J) - KoordYc(J)) / deltaX
         BB2 = (KoordYc(J) * KoordX(J) - KoordXc(J) * KoordY(J)) / deltaX
         If Math.Abs(LL1 * LL2 + 1) < 0.001 Then
-            Ygol = 3.14159265358979 / 2
+            Ygol = Pi0 / 2
         Else
             Ygol = Math.Atan((LL2 - LL1) / (1 + LL1 * LL2))
         End If
-        Ygolgr = Ygol * 180 / 3.14159265358979
+        Ygolgr = Ygol * 180 / Pi0
         ' Negative angles are folded into the range 0 to 180 degrees; -30 becomes 150.
         If Ygolgr < 0 Then Ygolgr = 180 + Ygolgr
 
@@ -754,11 +754,11 @@ L1:
         LL2 = (KoordY(j) - KoordYc(j)) / deltaX
         BB2 = (KoordYc(j) * KoordX(j) - KoordXc(j) * KoordY(j)) / deltaX
         If Math.Abs(LL1 * LL2 + 1) < 0.001 Then
-            Ygol = 3.14159265358979 / 2
+            Ygol = Pi0 / 2
         Else
             Ygol = Math.Atan((LL2 - LL1) / (1 + LL1 * LL2))
         End If
-        uu = Ygol * 180 / 3.14159265358979
+        uu = Ygol * 180 / Pi0
 L0:
         OprYg = uu
     End Function

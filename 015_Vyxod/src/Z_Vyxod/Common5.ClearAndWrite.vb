@@ -243,8 +243,8 @@ Kon:
         Angle = Ygol
         ' Angles above pi are turned by pi and the anchor moves to T2, so the labels keep the same
         ' reading direction; an angle of 4.0 becomes about 0.858.
-        If Ygol > 3.14159265358979 Then
-            Angle = Ygol - 3.14159265358979
+        If Ygol > Pi0 Then
+            Angle = Ygol - Pi0
             dt3(0) = T2(0)
             dt3(1) = T2(1)
         Else

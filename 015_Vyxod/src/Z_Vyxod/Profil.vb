@@ -793,7 +793,7 @@ m3:
             Else
                 ' Where the ground lies below the bottom, the block is turned by pi and T4 becomes
                 ' negative, so the mark is placed above the ground.
-                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.3 * AX * 5, ((t2) - (h(nac))), 1, 3.14159265358979, 1, 1, 1, 1)
+                NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "KolodZ", 0.3 * AX * 5, ((t2) - (h(nac))), 1, Pi0, 1, 1, 1, 1)
                 T4 = (-t2) + (h(nac))
             End If
             tw1(0) = PAB(nac) * 10

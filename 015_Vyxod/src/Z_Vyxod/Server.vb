@@ -379,9 +379,9 @@ Module server
         ' если прямые перпендикулярны
         If Math.Abs(Kf1 * Kf2 + 1) < 0.001 Then Ygol = 1.570796326794895 : GoTo 2
         Ygol = Math.Atan((Kf2 - Kf1) / (1 + Kf1 * Kf2))
-2:      tmpdbl = Ygol * 180 / 3.14159265358979 : GoTo 99
+2:      tmpdbl = Ygol * 180 / Pi0 : GoTo 99
 999:    If Ygol < 0 Then tmpdbl = -tmpdbl
-        Ygol = tmpdbl / 180 * 3.14159265358979
+        Ygol = tmpdbl / 180 * Pi0
 99:
     End Sub
 
@@ -401,7 +401,7 @@ Module server
         ' если прямые перпендикулярны
         If Math.Abs(Kf1 * Kf2 + 1) < 0.001 Then Ygol = 1.570796326794895 : GoTo 2
         Ygol = (Math.Atan((Kf2 - Kf1) / (1 + Kf1 * Kf2)))
-2:      Ygolgr = Ygol * 180 / 3.14159265358979
+2:      Ygolgr = Ygol * 180 / Pi0
         If Ygolgr < 0 Then Ygolgr = 180 + Ygolgr
 99:
     End Sub
@@ -424,7 +424,7 @@ Module server
         ' если прямые перпендикулярны
         If Math.Abs(Kf1 * Kf2 + 1) < 0.001 Then Ygol = 1.570796326794895 : GoTo 20
         Ygol = (Math.Atan((Kf2 - Kf1) / (1 + Kf1 * Kf2)))
-20:     OprYg = Ygol * 180 / 3.14159265358979
+20:     OprYg = Ygol * 180 / Pi0
 
 999: End Function
 

@@ -39,7 +39,7 @@ L1:
             Text = ThisDrawing.ModelSpace.AddText(Pik_et(njc), tw5, 1.9)
             ' The picket is turned 90 degrees about its insertion point so it reads
             ' vertically.
-            Text.Rotate(tw5, 3.14159265358979 / 2)
+            Text.Rotate(tw5, Pi0 / 2)
         End If
         Exit Sub
     End Sub
@@ -115,7 +115,7 @@ L1:
 
 24553:      If Bv <> "7" Then
 
-            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 0.5, 0.5, 0.5, 3.14159265358979 / 2, 1, 1, 1, 1)
+            NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, Stroka, 0.5, 0.5, 0.5, Pi0 / 2, 1, 1, 1, 1)
         End If
 
         Stroka = NOMKOL(njc)
@@ -140,13 +140,13 @@ L1:
             tw5(1) = tw2(1)
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2)
-            qText.Rotate(tw5, 3.14159265358979 / 2)
+            qText.Rotate(tw5, Pi0 / 2)
             tw1(1) = Верх_Табл + Y_kor + 5
             tw2(1) = Верх_Табл + Y_kor + 15
             tw5(1) = tw2(1)
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw5, 2)
-            qText.Rotate(tw5, 3.14159265358979 / 2)
+            qText.Rotate(tw5, Pi0 / 2)
             tw1(1) = Верх_Табл + Y_kor + 18
             tw2(1) = Верх_Табл + Y_kor + 20
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
@@ -287,8 +287,8 @@ vir:        vi = 0.6
         OprYgla(njc, njc + 1)
         ' Angles of 9 degrees (pi/20) or less get no mark. Ygl_to stores 180 minus the
         ' absolute turn in degrees, so Ygol = pi/2 gives 90 and Ygol = -pi/6 gives 150.
-        If (Math.Abs(Ygol)) <= (3.14159265358979 / 20) Then GoTo 154
-        Ygl_to(njc) = (180 - System.Math.Abs(Ygol * 180 / 3.14159265358979))
+        If (Math.Abs(Ygol)) <= (Pi0 / 20) Then GoTo 154
+        Ygl_to(njc) = (180 - System.Math.Abs(Ygol * 180 / Pi0))
         Call arcN()
         tw1(1) = Верх_Табл + 10
         Stroka = NOMKOL(njc)

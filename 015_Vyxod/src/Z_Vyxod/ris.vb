@@ -309,9 +309,9 @@ Partial Module ris
     Public Function Atan2(ByVal dy, ByVal dx) As Single
         'таблица  253 страница
         If dx > 0 Then Atan2 = Atan(dy / dx)
-        If dx < 0 Then Atan2 = (3.14159265358979 + Atan(dy / dx))
-        If dx = 0 And dy > 0 Then Atan2 = (3.14159265358979 / 2)
-        If dx = 0 And dy < 0 Then Atan2 = (-3.14159265358979 / 2)
+        If dx < 0 Then Atan2 = (Pi0 + Atan(dy / dx))
+        If dx = 0 And dy > 0 Then Atan2 = (Pi0 / 2)
+        If dx = 0 And dy < 0 Then Atan2 = (-Pi0 / 2)
     End Function
 
     Public Sub ZapTabW_1(ByVal Razph)

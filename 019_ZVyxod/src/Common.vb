@@ -20,7 +20,7 @@ Module Common
     Public Sub RisSuchSet()
         Dim strsu As String = " "
         Dim straza As String = " "
-        Dim bazaD As Double = 0
+        Dim di As Double = 0
 
 
         On Error GoTo метка12
@@ -53,7 +53,7 @@ Module Common
 
             Stroka = LineInput(7)
             straza = Mid(Stroka, 1, 3)
-            bazaD = LineInput(7)
+            di = LineInput(7)
             Stroka = LineInput(7)
             tw1(0) = LineInput(7)
             tw1(1) = LineInput(7)
@@ -78,13 +78,13 @@ Module Common
             lineLi.TrueColor = Color
             ' Diameter bands set the lineweight, e.g. 150 gives 0.30 mm. A diameter of zero or
             ' below keeps the default lineweight.
-            If bazaD > 0 And bazaD <= 41 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt005
-            If bazaD > 41 And bazaD <= 100 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt015
-            If bazaD > 100 And bazaD <= 200 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt030
-            If bazaD > 200 And bazaD <= 300 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt050
-            If bazaD > 300 And bazaD <= 500 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt060
-            If bazaD > 500 And bazaD <= 700 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt070
-            If bazaD > 700 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt100
+            If di > 0 And di <= 41 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt005
+            If di > 41 And di <= 100 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt015
+            If di > 100 And di <= 200 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt030
+            If di > 200 And di <= 300 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt050
+            If di > 300 And di <= 500 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt060
+            If di > 500 And di <= 700 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt070
+            If di > 700 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt100
         End While
 метка12:
         FileClose(7)

@@ -16,7 +16,7 @@ Module Common
     Public Sub RisSuchSet()
         Dim i As Object, j As Integer
         Dim copname As String = " "
-        Dim Linewei As Double = 0
+        Dim di As Double = 0
         ' A failing statement ends the drawing and closes the file.
         On Error GoTo L12
         Del_Seti_Su("Сущ_сети")
@@ -40,7 +40,7 @@ Module Common
                 LineInput(nom)
                 Stroka = LineInput(nom)
                 copname = Mid(Stroka, 1, 3)
-                Linewei = LineInput(nom)
+                di = LineInput(nom)
                 Stroka = LineInput(nom)
                 tw1(0) = LineInput(nom)
                 tw1(1) = LineInput(nom)
@@ -63,13 +63,13 @@ Module Common
                 ЦВЕТ(copname)
                 lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
                 lineLi.TrueColor = Color
-                If Linewei > 0 And Linewei <= 41 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt005
-                If Linewei > 41 And Linewei <= 100 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt015
-                If Linewei > 100 And Linewei <= 200 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt030
-                If Linewei > 200 And Linewei <= 300 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt050
-                If Linewei > 300 And Linewei <= 500 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt060
-                If Linewei > 500 And Linewei <= 700 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt070
-                If Linewei > 700 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt100
+                If di > 0 And di <= 41 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt005
+                If di > 41 And di <= 100 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt015
+                If di > 100 And di <= 200 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt030
+                If di > 200 And di <= 300 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt050
+                If di > 300 And di <= 500 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt060
+                If di > 500 And di <= 700 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt070
+                If di > 700 Then lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt100
                 ' 10:
                 lineLi.Lineweight = ZCAD_LWEIGHT.zcLnWt020
             Loop

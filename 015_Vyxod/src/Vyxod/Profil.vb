@@ -847,46 +847,46 @@ Module Profil
 
         ' Draws the channel around the axis OKT: a centre line, inner walls at ±DLOK6/2, then
         ' DLOK7 and DLOK8 further out on each side.
-        Dim ABS As Object
-        ABS = 0
+        Dim otm_t As Object
+        otm_t = 0
         Dim Nac As Object, Gor As Object
         Dim DD As Object, Tek As Object, Otst As Object
         For k = NaCris + 1 To Konris
             tw1(0) = PAB(k - 1) * 10
             tw2(0) = PAB(k) * 10
             DD = DLOK(Nse(k - 1), 6) * 0.5 + DLOK(Nse(k - 1), 8)
-            ABS = OKT(k - 1)
-            tw1(1) = (ABS + dkah) * 10
-            tw2(1) = (ABS + Ykl(k - 1) * dl(k - 1) + dkah) * 10
+            otm_t = OKT(k - 1)
+            tw1(1) = (otm_t + dkah) * 10
+            tw2(1) = (otm_t + Ykl(k - 1) * dl(k - 1) + dkah) * 10
             If dl(k - 1) < 0.001 Then GoTo 2086
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.LinetypeScale = 0.3
             lineLi.Lineweight = 0
             Tek = Nse(k - 1)
-            tw1(1) = ((ABS - DLOK(Tek, 6) * 0.5) + dkah) * 10
-            tw2(1) = (ABS - DLOK(Tek, 6) * 0.5 + Ykl(k - 1) * dl(k - 1) + dkah) * 10
+            tw1(1) = ((otm_t - DLOK(Tek, 6) * 0.5) + dkah) * 10
+            tw2(1) = (otm_t - DLOK(Tek, 6) * 0.5 + Ykl(k - 1) * dl(k - 1) + dkah) * 10
 
             If dl(k - 1) < 0.001 Then GoTo 2086
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = 20
 
             ' Задаем габарит канала
-            tw1(1) = ((ABS + DLOK(Tek, 6) * 0.5) + dkah) * 10
-            tw2(1) = ((ABS + DLOK(Tek, 6) * 0.5 + Ykl(k - 1) * dl(k - 1)) + dkah) * 10
+            tw1(1) = ((otm_t + DLOK(Tek, 6) * 0.5) + dkah) * 10
+            tw2(1) = ((otm_t + DLOK(Tek, 6) * 0.5 + Ykl(k - 1) * dl(k - 1)) + dkah) * 10
 
             If dl(k - 1) < 0.001 Then GoTo 2086
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = 20
-            tw1(1) = ((ABS - DLOK(Tek, 6) * 0.5 - DLOK(Tek, 7)) + dkah) * 10
-            tw2(1) = ((ABS - DLOK(Tek, 6) * 0.5 - DLOK(Tek, 7) + Ykl(k - 1) * dl(k - 1)) + dkah) * 10
+            tw1(1) = ((otm_t - DLOK(Tek, 6) * 0.5 - DLOK(Tek, 7)) + dkah) * 10
+            tw2(1) = ((otm_t - DLOK(Tek, 6) * 0.5 - DLOK(Tek, 7) + Ykl(k - 1) * dl(k - 1)) + dkah) * 10
 
             If dl(k - 1) < 0.001 Then GoTo 2086
 
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = 0
 
-            tw1(1) = (ABS + DLOK(Tek, 6) * 0.5 + + DLOK(Tek, 7) + dkah) * 10
-            tw2(1) = ((ABS + DLOK(Tek, 6) * 0.5 + DLOK(Tek, 7) + Ykl(k - 1) * dl(k - 1)) + dkah) * 10
+            tw1(1) = (otm_t + DLOK(Tek, 6) * 0.5 + + DLOK(Tek, 7) + dkah) * 10
+            tw2(1) = ((otm_t + DLOK(Tek, 6) * 0.5 + DLOK(Tek, 7) + Ykl(k - 1) * dl(k - 1)) + dkah) * 10
 
             If dl(k - 1) < 0.001 Then GoTo 2086
 
@@ -894,16 +894,16 @@ Module Profil
             lineLi.Lineweight = 0
 
             ' Задаем габарит канала
-            tw1(1) = ((ABS - DLOK(Tek, 6) * 0.5 - DLOK(Tek, 7) - DLOK(Tek, 8)) + dkah) * 10
-            tw2(1) = ((ABS - DLOK(Tek, 6) * 0.5 - DLOK(Tek, 7) - DLOK(Tek, 8) + Ykl(k - 1) * dl(k - 1)) + dkah) * 10
+            tw1(1) = ((otm_t - DLOK(Tek, 6) * 0.5 - DLOK(Tek, 7) - DLOK(Tek, 8)) + dkah) * 10
+            tw2(1) = ((otm_t - DLOK(Tek, 6) * 0.5 - DLOK(Tek, 7) - DLOK(Tek, 8) + Ykl(k - 1) * dl(k - 1)) + dkah) * 10
 
             If dl(k - 1) < 0.001 Then GoTo 2086
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = 40
 
             ' Задаем габарит канала
-            tw1(1) = ((ABS + DLOK(Tek, 6) * 0.5 + DLOK(Tek, 7) + DLOK(Tek, 8)) + dkah) * 10
-            tw2(1) = ((ABS + DLOK(Tek, 6) * 0.5 + DLOK(Tek, 7) + DLOK(Tek, 8) + Ykl(k - 1) * dl(k - 1)) + dkah) * 10
+            tw1(1) = ((otm_t + DLOK(Tek, 6) * 0.5 + DLOK(Tek, 7) + DLOK(Tek, 8)) + dkah) * 10
+            tw2(1) = ((otm_t + DLOK(Tek, 6) * 0.5 + DLOK(Tek, 7) + DLOK(Tek, 8) + Ykl(k - 1) * dl(k - 1)) + dkah) * 10
 
             If dl(k - 1) < 0.001 Then GoTo 2086
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
@@ -921,8 +921,8 @@ Module Profil
             tw1(1) = 79 - Cm_y
             tw2(1) = tw1(1)
 
-            tw1(1) = (ABS - DLOK(Nse(k - 1), 5) + dkah) * 10
-            tw2(1) = (ABS - DLOK(Nse(k - 1), 5) + Ykl(k - 1) * dl(k - 1) + dkah) * 10
+            tw1(1) = (otm_t - DLOK(Nse(k - 1), 5) + dkah) * 10
+            tw2(1) = (otm_t - DLOK(Nse(k - 1), 5) + Ykl(k - 1) * dl(k - 1) + dkah) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = 0
             If h(k) < OKT(k) Then lineLi.LinetypeScale = 1.2
@@ -931,26 +931,26 @@ Module Profil
             If h(k) < OKT(k) Then GoTo 2086
 
             tw2(0) = PAB(k) * 10
-            tw1(1) = (ABS + DLOK(Tek, 1) - DLOK(Tek, 5) + dkah) * 10
-            tw2(1) = (ABS + DLOK(Tek, 1) - DLOK(Tek, 5) + Ykl(k - 1) * dl(k - 1) + dkah) * 10
+            tw1(1) = (otm_t + DLOK(Tek, 1) - DLOK(Tek, 5) + dkah) * 10
+            tw2(1) = (otm_t + DLOK(Tek, 1) - DLOK(Tek, 5) + Ykl(k - 1) * dl(k - 1) + dkah) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = 0
             lineLi.LinetypeScale = 0.3
 
             tw2(0) = PAB(k) * 10
-            tw1(1) = (ABS + DLOK(Nse(k - 1), 1) - DLOK(Nse(k - 1), 5) + DLOK(Nse(k - 1), 4) + dkah) * 10
-            tw2(1) = (ABS + DLOK(Nse(k - 1), 1) - DLOK(Nse(k - 1), 5) + DLOK(Nse(k - 1), 4) + Ykl(k - 1) * dl(k - 1) + dkah) * 10
+            tw1(1) = (otm_t + DLOK(Nse(k - 1), 1) - DLOK(Nse(k - 1), 5) + DLOK(Nse(k - 1), 4) + dkah) * 10
+            tw2(1) = (otm_t + DLOK(Nse(k - 1), 1) - DLOK(Nse(k - 1), 5) + DLOK(Nse(k - 1), 4) + Ykl(k - 1) * dl(k - 1) + dkah) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.LinetypeScale = 0.3
 
-            tw1(1) = (ABS - DLOK(Nse(k - 1), 5) - DLOK(Nse(k - 1), 3) + dkah) * 10
-            tw2(1) = (ABS - DLOK(Nse(k - 1), 5) - DLOK(Nse(k - 1), 3) + Ykl(k - 1) * dl(k - 1) + dkah) * 10
+            tw1(1) = (otm_t - DLOK(Nse(k - 1), 5) - DLOK(Nse(k - 1), 3) + dkah) * 10
+            tw2(1) = (otm_t - DLOK(Nse(k - 1), 5) - DLOK(Nse(k - 1), 3) + Ykl(k - 1) * dl(k - 1) + dkah) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = 0
             lineLi.LinetypeScale = 0.3
 
-            tw1(1) = (ABS - DLOK(Tek, 6) * 0.5 - DLOK(Nse(k - 1), 7) - DLOK(Nse(k - 1), 8) - DLOK(Nse(k - 1), 11) + dkah) * 10
-            tw2(1) = (ABS - DLOK(Tek, 6) * 0.5 - DLOK(Nse(k - 1), 7) - DLOK(Nse(k - 1), 8) + Ykl(k - 1) * dl(k - 1) - DLOK(Nse(k - 1), 11) + dkah) * 10
+            tw1(1) = (otm_t - DLOK(Tek, 6) * 0.5 - DLOK(Nse(k - 1), 7) - DLOK(Nse(k - 1), 8) - DLOK(Nse(k - 1), 11) + dkah) * 10
+            tw2(1) = (otm_t - DLOK(Tek, 6) * 0.5 - DLOK(Nse(k - 1), 7) - DLOK(Nse(k - 1), 8) + Ykl(k - 1) * dl(k - 1) - DLOK(Nse(k - 1), 11) + dkah) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw1)
             lineLi.Lineweight = 0
             lineLi.LinetypeScale = 0.3

@@ -213,7 +213,7 @@ Partial Module Common5
         dt4(0) = KoordX(n_t)
         dt4(1) = KoordY(n_t)
         T4 = dt4
-        Dim Zone5 As AcadMLine
+        Dim MlineObj As AcadMLine
         For k = n_t To ttt
             ar_1((k - n_t + 1) * 3 - 3) = KoordX(k)
             ar_1((k - n_t + 1) * 3 - 2) = KoordY(k)
@@ -221,14 +221,14 @@ Partial Module Common5
         Next k
         ' Any error here ends the sub without raising it.
         On Error GoTo 991
-        Zone5 = ThisDrawing.ModelSpace.AddMLine(ar_1)
-        Zone5.TrueColor = Color_GEN
-        Zone5.MLineScale = DLOK(Nse(n_t), 2)
+        MlineObj = ThisDrawing.ModelSpace.AddMLine(ar_1)
+        MlineObj.TrueColor = Color_GEN
+        MlineObj.MLineScale = DLOK(Nse(n_t), 2)
         ' Koef_mas = 3 sets no lineweight.
-        If Koef_mas = 1 Then Zone5.Lineweight = ACAD_LWEIGHT.acLnWt080
-        If Koef_mas = 2 Then Zone5.Lineweight = ACAD_LWEIGHT.acLnWt158
-        If Koef_mas > 3 Then Zone5.Lineweight = ACAD_LWEIGHT.acLnWt200
-        Zone5.Update()
+        If Koef_mas = 1 Then MlineObj.Lineweight = ACAD_LWEIGHT.acLnWt080
+        If Koef_mas = 2 Then MlineObj.Lineweight = ACAD_LWEIGHT.acLnWt158
+        If Koef_mas > 3 Then MlineObj.Lineweight = ACAD_LWEIGHT.acLnWt200
+        MlineObj.Update()
 991:
     End Sub
     Sub read12()

@@ -17,7 +17,7 @@ Partial Module Common5
         Dim i, k, L As Integer, DiN, DiK As Double
         Dim j, m, jj, Par As Object
         Dim Aline As AcadLine
-        Dim ReZ As AcadPolyline
+        Dim pline As AcadPolyline
         Dim Aobject As AcadObject
         Dim Amodelspace As AcadModelSpace
         Amodelspace = ThisDrawing.ModelSpace
@@ -178,21 +178,21 @@ Partial Module Common5
             Po_li(i - 2) = KoordX(nnt(jj))
             Po_li(i - 1) = KoordY(nnt(jj))
             Po_li(i) = 0
-            ReZ = ThisDrawing.ModelSpace.AddPolyline(Po_li)
-            ReZ.Lineweight = ACAD_LWEIGHT.acLnWt020
-            ReZ.TrueColor = Color
+            pline = ThisDrawing.ModelSpace.AddPolyline(Po_li)
+            pline.Lineweight = ACAD_LWEIGHT.acLnWt020
+            pline.TrueColor = Color
             ' The half-width is taken from this run's end well, as its diameter caption is.
             DiN = DLOK(Nse(nnt(jj)), 1) * 0.5
             ' A half-width of 0.3 stays 0.3, while 0.15 becomes 0.1.
             If DiN < 0.2 Then DiN = 0.1
-            ReZ = ThisDrawing.ModelSpace.AddPolyline(Po_li)
-            ReZ.TrueColor = Color
-            ReZ.Lineweight = ACAD_LWEIGHT.acLnWt090
-            ReZ.Offset(DiN)
-            ReZ = ThisDrawing.ModelSpace.AddPolyline(Po_li)
-            ReZ.TrueColor = Color
-            ReZ.Lineweight = ACAD_LWEIGHT.acLnWt090
-            ReZ.Offset(-DiN)
+            pline = ThisDrawing.ModelSpace.AddPolyline(Po_li)
+            pline.TrueColor = Color
+            pline.Lineweight = ACAD_LWEIGHT.acLnWt090
+            pline.Offset(DiN)
+            pline = ThisDrawing.ModelSpace.AddPolyline(Po_li)
+            pline.TrueColor = Color
+            pline.Lineweight = ACAD_LWEIGHT.acLnWt090
+            pline.Offset(-DiN)
 4099:
 2011:
             ' The next run starts one well after this run's end well.

@@ -199,24 +199,24 @@ Partial Module ris
 
     Sub ZapPlanOTR(ByVal Y_kor)
         ' Условия Если замеров нет - окантовка, полосы, овал
-        Dim row As Object
-        row = 0.6
+        Dim halfWidth As Object
+        halfWidth = 0.6
         ' Later lines win, so any shape code 1 to 6 overrides the 1.5 set here.
-        If Mid(Nastr.Names, 1, 1) = "T" And OKT(njc) < h(njc) Then row = 1.5 'если нет замеров
-        If Mid(Nastr.Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 1 Then row = 0.5  'Овал
-        If Mid(Nastr.Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 2 Then row = 0.7  'Круглаяя
-        If Mid(Nastr.Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 3 Then row = 1.5  'Квадрат 0.75*0.75
-        If Mid(Nastr.Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 4 Then row = 1.5  'Квадрат 0,8-0,8 шов
-        If Mid(Nastr.Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 5 Then row = 0.5  'Шестигр
-        If Mid(Nastr.Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 6 Then row = 0.5  'Прямоуг 0.16*0.75
+        If Mid(Nastr.Names, 1, 1) = "T" And OKT(njc) < h(njc) Then halfWidth = 1.5 'если нет замеров
+        If Mid(Nastr.Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 1 Then halfWidth = 0.5  'Овал
+        If Mid(Nastr.Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 2 Then halfWidth = 0.7  'Круглаяя
+        If Mid(Nastr.Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 3 Then halfWidth = 1.5  'Квадрат 0.75*0.75
+        If Mid(Nastr.Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 4 Then halfWidth = 1.5  'Квадрат 0,8-0,8 шов
+        If Mid(Nastr.Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 5 Then halfWidth = 0.5  'Шестигр
+        If Mid(Nastr.Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 6 Then halfWidth = 0.5  'Прямоуг 0.16*0.75
 
         If Mid(Nastr.Names, 1, 1) = "T" Then GoTo 30
-        row = 0.2 'для остальных
+        halfWidth = 0.2 'для остальных
         ' Each Lineweight or scale setting that follows acts on lineLi, so lineLi must refer to
         ' the line LinePazm just drew.
-        LinePazm(Y_kor + 10 + row)
+        LinePazm(Y_kor + 10 + halfWidth)
         lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
-        LinePazm(Y_kor + 10 - row)
+        LinePazm(Y_kor + 10 - halfWidth)
         lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
         LinePazm(Y_kor + 10)
         If njc <> Konris And dl(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
@@ -224,30 +224,30 @@ Partial Module ris
 
         ' When DLOK column 1 exceeds column 9, only the three lines above are drawn.
         If DLOK(Nse(njc), 1) > DLOK(Nse(njc), 9) Then Exit Sub
-        row = 0.9 ' Только прямоугольники - Линии v
-        LinePazm(Y_kor + 10 + row)
+        halfWidth = 0.9 ' Только прямоугольники - Линии v
+        LinePazm(Y_kor + 10 + halfWidth)
         lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
-        LinePazm(Y_kor + 10 - row)
+        LinePazm(Y_kor + 10 - halfWidth)
         lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
         Exit Sub
 
-30:     LinePazm(Y_kor + 10 + row)
+30:     LinePazm(Y_kor + 10 + halfWidth)
         lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
-        LinePazm(Y_kor + 10 - row)
+        LinePazm(Y_kor + 10 - halfWidth)
         lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
         If Not (DLOK(Nse(njc), 1) > DLOK(Nse(njc), 9)) Then
             LinePazm(Y_kor + 10)
             If njc <> Konris And dl(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
             lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
             If DLOK(Nse(njc), 16) = 2 Then
-                row = 3
+                halfWidth = 3
                 LinePazm(Y_kor + 10 - 3.5)
                 lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
                 LinePazm(Y_kor + 10 + 3.5)
                 lineLi.Lineweight = adsk.Interop.Common.ACAD_LWEIGHT.acLnWt025
             End If
         End If
-        If Mid(Nastr.Names, 1, 1) <> "T" Then row = 0.1
+        If Mid(Nastr.Names, 1, 1) <> "T" Then halfWidth = 0.1
 
         Exit Sub
     End Sub

@@ -229,38 +229,38 @@ L3:
 
     End Sub
     Sub ZapPlanOTR(ByVal Y_kor)
-        Dim vi
+        Dim halfWidth
 
-vir:        vi = 0.6
-        If (Mid(Names, 1, 1) = "T") And (OKT(njc) < h(njc)) Then vi = 1.5
-        If (Mid(Names, 1, 1) = "T") And (DLOK(Nse(njc), 16) = 1) Then vi = 0.5
-        If (Mid(Names, 1, 1) = "T") And (DLOK(Nse(njc), 16) = 2) Then vi = 0.7
-        If (Mid(Names, 1, 1) = "T") And (DLOK(Nse(njc), 16) = 3) Then vi = 1.5
-        If (Mid(Names, 1, 1) = "T") And (DLOK(Nse(njc), 16) = 4) Then vi = 1.5
-        If (Mid(Names, 1, 1) = "T") And (DLOK(Nse(njc), 16) = 5) Then vi = 0.5
-        If (Mid(Names, 1, 1) = "T") And (DLOK(Nse(njc), 16) = 6) Then vi = 0.5
+vir:        halfWidth = 0.6
+        If (Mid(Names, 1, 1) = "T") And (OKT(njc) < h(njc)) Then halfWidth = 1.5
+        If (Mid(Names, 1, 1) = "T") And (DLOK(Nse(njc), 16) = 1) Then halfWidth = 0.5
+        If (Mid(Names, 1, 1) = "T") And (DLOK(Nse(njc), 16) = 2) Then halfWidth = 0.7
+        If (Mid(Names, 1, 1) = "T") And (DLOK(Nse(njc), 16) = 3) Then halfWidth = 1.5
+        If (Mid(Names, 1, 1) = "T") And (DLOK(Nse(njc), 16) = 4) Then halfWidth = 1.5
+        If (Mid(Names, 1, 1) = "T") And (DLOK(Nse(njc), 16) = 5) Then halfWidth = 0.5
+        If (Mid(Names, 1, 1) = "T") And (DLOK(Nse(njc), 16) = 6) Then halfWidth = 0.5
         If (Mid(Names, 1, 1) <> "T") Then GoTo 11
-        vi = 0.2
-        LinePazm(Y_kor + 10 + vi)
+        halfWidth = 0.2
+        LinePazm(Y_kor + 10 + halfWidth)
         ' Each weight is applied to lineLi right after a LinePazm call, so lineLi must hold
         ' the line just drawn.
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
-        LinePazm(Y_kor + 10 - vi)
+        LinePazm(Y_kor + 10 - halfWidth)
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
         LinePazm(Y_kor + 10)
 12:         If njc <> Konris And dl(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
         ' Extra lines at 0.9 are drawn only when DLOK column 1 does not exceed column 9.
         If (DLOK(Nse(njc), 1) > DLOK(Nse(njc), 9)) Then GoTo 13
-        vi = 0.9
-        LinePazm(Y_kor + 10 + vi)
+        halfWidth = 0.9
+        LinePazm(Y_kor + 10 + halfWidth)
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
-        LinePazm(Y_kor + 10 - vi)
+        LinePazm(Y_kor + 10 - halfWidth)
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
 13:         Exit Sub
-11:         LinePazm(Y_kor + 10 + vi)
+11:         LinePazm(Y_kor + 10 + halfWidth)
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
-        LinePazm(Y_kor + 10 - vi)
+        LinePazm(Y_kor + 10 - halfWidth)
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
         ' For sheets not starting with T, the dashed centre line needs DLOK column 1 to be no
         ' greater than column 9. The outer pair at 3.5 also needs column 16 to equal 2.
@@ -269,12 +269,12 @@ vir:        vi = 0.6
         If njc <> Konris And dl(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
         If (DLOK(Nse(njc), 16) <> 2) Then GoTo 14
-        vi = 3
+        halfWidth = 3
         LinePazm(Y_kor + 10 - 3.5)
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
         LinePazm(Y_kor + 10 + 3.5)
         lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt025
-14:         If (Mid(Names, 1, 1) <> "T") Then vi = 0.1
+14:         If (Mid(Names, 1, 1) <> "T") Then halfWidth = 0.1
         Exit Sub
 
     End Sub

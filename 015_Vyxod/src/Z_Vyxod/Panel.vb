@@ -384,8 +384,8 @@ Namespace Z_Vyxod
         Sub Скелет(N_l As Integer)
 
 
-            ' from is sized to the picked line, so every vertex fits.
-            Dim from() As Double, I
+            ' Baz is sized to the picked line, so every vertex fits.
+            Dim Baz() As Double, I
             Dim O_MAX As Long
             Dim Z As Long
 
@@ -405,20 +405,20 @@ Namespace Z_Vyxod
 1:
             Dim Coord() As Double = Otr.Coordinates
             Dim JJ As Long = UBound(Coord)
-            ReDim from(JJ)
-            ' Z is the index of the last slot filled in from. The first vertex always sits in
+            ReDim Baz(JJ)
+            ' Z is the index of the last slot filled in Baz. The first vertex always sits in
             ' slots 0..2, and a later vertex is kept only if it lies more than 0.1 in XY from the
             ' vertex before it in the picked line.
             Z = 2
-            from(0) = Coord(0)
-            from(1) = Coord(1)
-            from(2) = Coord(2)
+            Baz(0) = Coord(0)
+            Baz(1) = Coord(1)
+            Baz(2) = Coord(2)
             For I = 3 To JJ Step 3
                 'размер от точки до следующей
                 If Math.Sqrt((Coord(I) - Coord(I - 3)) ^ 2 + (Coord(I + 1) - Coord(I - 2)) ^ 2) > 0.1 Then
-                    from(Z + 1) = Coord(I)
-                    from(Z + 2) = Coord(I + 1)
-                    from(Z + 3) = Coord(I + 2)
+                    Baz(Z + 1) = Coord(I)
+                    Baz(Z + 2) = Coord(I + 1)
+                    Baz(Z + 3) = Coord(I + 2)
                     Z = Z + 3
                 End If
             Next
@@ -429,7 +429,7 @@ Namespace Z_Vyxod
             Dim it As Object = 1
             ' With two vertices (JJ = 5) there is no interior angle, so the bend check is skipped.
             If JJ = 5 Then GoTo 99
-            ' Angles are measured on the picked coordinates, not on the filtered from array.
+            ' Angles are measured on the picked coordinates, not on the filtered Baz array.
             For I = 3 To JJ - 3 Step 3
 
                 tw1(0) = Coord(I - 3)
@@ -527,8 +527,8 @@ Namespace Z_Vyxod
                 If N_l = 0 Then NOMKOL(nac) = " "
                 If N_l = 0 Then No(nac) = 1
 
-                KoordX(nac) = from(I)
-                KoordY(nac) = from(I + 1)
+                KoordX(nac) = Baz(I)
+                KoordY(nac) = Baz(I + 1)
 
                 ' The first node's previous point is itself, so its segment has zero length.
                 If I = 0 Then
@@ -539,7 +539,7 @@ Namespace Z_Vyxod
                     KoordYc(nac) = KoordY(nac - 1)
                 End If
 
-                Call Klient_Land_Serv(5558, from(I), from(I + 1), HAT(nac), h(nac))
+                Call Klient_Land_Serv(5558, Baz(I), Baz(I + 1), HAT(nac), h(nac))
 
                 If I > 0 Then
                     ' The length of the segment ending at this node is stored at the previous
@@ -556,7 +556,7 @@ Namespace Z_Vyxod
 
             Dim Coord_new(Z) As Double
             For I = 0 To Z Step 1
-                Coord_new(I) = from(I)
+                Coord_new(I) = Baz(I)
             Next
             Color.SetRGB(255, 0, 0)
             Dim Polilin1 As ZWCAD.Zcad3DPolyline = ThisDrawing.ModelSpace.Add3DPoly(Coord_new)

@@ -312,35 +312,35 @@ Err_Open_F1:
             tw1(0) = tw1_0
             tw1(1) = tw1_1
 
-            Dim Q0, Q1
-            Dim Q11 As Object = 0
-            Q1 = 999999
-            ' Q11 is the route point nearest to the station. With Nz below 1 it stays 0 and index
+            Dim dd, dmin
+            Dim iii1 As Object = 0
+            dmin = 999999
+            ' iii1 is the route point nearest to the station. With Nz below 1 it stays 0 and index
             ' 0 is used.
             For i = 1 To Nz
-                Q0 = Sqrt((KoordX(i) - tw1(0)) ^ 2 + (KoordY(i) - tw1(1)) ^ 2)
-                If Q0 < Q1 Then
-                    Q1 = Q0
-                    Q11 = i
+                dd = Sqrt((KoordX(i) - tw1(0)) ^ 2 + (KoordY(i) - tw1(1)) ^ 2)
+                If dd < dmin Then
+                    dmin = dd
+                    iii1 = i
                 End If
             Next i
 
 
             ' T1 always takes the endpoint with the smaller X, so the segment runs toward
             ' increasing X and the marker and label face left to right.
-            If KoordXc(Q11) <= KoordX(Q11) Then
-                T2(0) = KoordX(Q11)
-                T2(1) = KoordY(Q11)
-                T1(0) = KoordXc(Q11)
-                T1(1) = KoordYc(Q11)
+            If KoordXc(iii1) <= KoordX(iii1) Then
+                T2(0) = KoordX(iii1)
+                T2(1) = KoordY(iii1)
+                T1(0) = KoordXc(iii1)
+                T1(1) = KoordYc(iii1)
             Else
 GoTo 564
             End If
 GoTo 565
-564:                    T1(0) = KoordX(Q11)
-            T1(1) = KoordY(Q11)
-            T2(0) = KoordXc(Q11)
-            T2(1) = KoordYc(Q11)
+564:                    T1(0) = KoordX(iii1)
+            T1(1) = KoordY(iii1)
+            T2(0) = KoordXc(iii1)
+            T2(1) = KoordYc(iii1)
 565:                    lineLi = ThisDrawing.ModelSpace.AddLine(T1, T2)
             Ygol = lineLi.Angle : lineLi.Delete()
 

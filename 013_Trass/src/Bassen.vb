@@ -242,12 +242,12 @@ L0:
         Dim curPatternScale As Double
         Dim curPatternAngle As Double
         Dim outerLoopObjects(0) As Autodesk.AutoCAD.Interop.Common.AcadEntity
-        Dim varLoopType As Long = 1 ' acHatchPatternTypePreDefined: ANSI31 is a predefined pattern
-        Dim varStyle As Boolean = True
-        Dim pattern_Name As String = "ANSI31"
+        Dim patternType As Long = 1 ' acHatchPatternTypePreDefined: ANSI31 is a predefined pattern
+        Dim associative As Boolean = True
+        Dim patternName As String = "ANSI31"
 
 
-        newHatch = ThisDrawing.ModelSpace.AddHatch(varLoopType, pattern_Name, varStyle)
+        newHatch = ThisDrawing.ModelSpace.AddHatch(patternType, patternName, associative)
 
         curPatternAngle = 0.0
         curPatternScale = 1.0

@@ -176,11 +176,11 @@ L0:
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim ents(0) As ZWCAD.ZcadEntity
-        Dim HVerst As Long = 1 ' zcHatchPatternTypePreDefined: ANSI31 is a predefined pattern
+        Dim patternType As Long = 1 ' zcHatchPatternTypePreDefined: ANSI31 is a predefined pattern
         Dim HatchObj As ZWCAD.ZcadHatch
-        Dim AssocValue As Boolean = True
-        Dim HatchStyleValue As String = "ANSI31"
-        HatchObj = ThisDrawing.ModelSpace.AddHatch(HVerst, HatchStyleValue, AssocValue)
+        Dim associative As Boolean = True
+        Dim patternName As String = "ANSI31"
+        HatchObj = ThisDrawing.ModelSpace.AddHatch(patternType, patternName, associative)
         Dim HatchAngleValue As Double = 0
         Dim HatchScaleValue As Double = 1
         HatchObj.PatternAngle = HatchAngleValue

@@ -3,7 +3,7 @@ Option Compare Text
 Partial Module Common5
     Sub Нарисовать_сечения(ByVal Nom_Zad_s As Integer, ByVal angel_s As Double)
         Dim itw As Integer = 0
-        Dim jLay As Long
+        Dim patternType As Long
 
         FileOpen(2, Nastr.DirR + "PriV.sec", OpenMode.Output)
         Dim p As Boolean = True
@@ -155,7 +155,7 @@ m5:
                 ' The hatch is created empty and gets its boundaries later. The outer loop is the
                 ' clear opening; the inner loop is that rectangle widened by the walls (col 5),
                 ' the bottom (col 6) and the top (col 7). Only the band between them is hatched.
-                h = ThisDrawing.ModelSpace.AddHatch(jLay, str_h, p)
+                h = ThisDrawing.ModelSpace.AddHatch(patternType, str_h, p)
                 h.PatternScale = 25.0#
                 tw2(0) = tw1(0) + Val(Cto_iz(j, 1))
                 tw2(1) = tw1(1)

@@ -46,14 +46,14 @@ Partial Module Profil
     Public Sub сооружения()
 
         Dim i, n_t
-        Dim index As Long
+        Dim patternType As Long
         сооружения_ввод()
         Massivy.Color.SetRGB(255, 255, 255)
-        Dim boundaryExists As Boolean
+        Dim associative As Boolean
         Dim oHatchs As ZWCAD.ZcadHatch
         Dim hatchT As String
-        index = 0
-        boundaryExists = True
+        patternType = 0
+        associative = True
         Dim ent(3) As ZWCAD.ZcadEntity
         For i = 0 To Nto_c
             n_t = nt_co(i)
@@ -119,7 +119,7 @@ Partial Module Profil
 
             hatchT = "Solid"
 
-            oHatchs = ThisDrawing.ModelSpace.AddHatch(index, hatchT, boundaryExists)
+            oHatchs = ThisDrawing.ModelSpace.AddHatch(patternType, hatchT, associative)
             oHatchs.AppendOuterLoop(ent)
             oHatchs.TrueColor = Massivy.Color
 

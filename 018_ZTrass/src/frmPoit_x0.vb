@@ -176,12 +176,12 @@ Public Class frmPoit_x0
             Cir.TrueColor = Color
 
 
-            Dim Layer As String = "solid"
+            Dim patternName As String = "solid"
             Dim XObjects(0) As ZcadEntity
-            Dim HT As Long
+            Dim patternType As Long
 
-            Dim Button As Boolean = True
-            Dim x As ZWCAD.ZcadHatch = ThisDrawing.ModelSpace.AddHatch(HT, Layer, Button)
+            Dim associative As Boolean = True
+            Dim x As ZWCAD.ZcadHatch = ThisDrawing.ModelSpace.AddHatch(patternType, patternName, associative)
             ' The hatch boundary needs its own circle entity, separate from the outline circle
             ' above.
             XObjects(0) = ThisDrawing.ModelSpace.AddCircle(tw1, Rad_Cir)
@@ -419,12 +419,12 @@ Public Class frmPoit_x0
             qText.TrueColor = Color
 
 
-            Dim Layer As String = "solid"
+            Dim patternName As String = "solid"
             Dim XObjects(0) As ZcadEntity
-            Dim HT As Long
+            Dim patternType As Long
 
-            Dim Button As Boolean = True
-            Dim x As ZWCAD.ZcadHatch = ThisDrawing.ModelSpace.AddHatch(HT, Layer, Button)
+            Dim associative As Boolean = True
+            Dim x As ZWCAD.ZcadHatch = ThisDrawing.ModelSpace.AddHatch(patternType, patternName, associative)
             XObjects(0) = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
             x.AppendOuterLoop(XObjects)
             If i = nac Then
@@ -500,12 +500,12 @@ Public Class frmPoit_x0
             qText.TrueColor = Color
 
 
-            Dim Layer As String = "solid"
+            Dim patternName As String = "solid"
             Dim XObjects(0) As ZcadEntity
-            Dim HT As Long
+            Dim patternType As Long
 
-            Dim Button As Boolean = True
-            Dim x As ZWCAD.ZcadHatch = ThisDrawing.ModelSpace.AddHatch(HT, Layer, Button)
+            Dim associative As Boolean = True
+            Dim x As ZWCAD.ZcadHatch = ThisDrawing.ModelSpace.AddHatch(patternType, patternName, associative)
             XObjects(0) = ThisDrawing.ModelSpace.AddCircle(tw1, 0.4)
             x.AppendOuterLoop(XObjects)
             Color_GEN.SetRGB(255, 0, 0)
@@ -650,12 +650,12 @@ Public Class frmPoit_x0
             Cir.TrueColor = Color
 
 
-            Dim Layer As String = "solid"
+            Dim patternName As String = "solid"
             Dim XObjects(0) As ZcadEntity
-            Dim HT As Long
+            Dim patternType As Long
 
-            Dim Button As Boolean = True
-            Dim x As ZWCAD.ZcadHatch = ThisDrawing.ModelSpace.AddHatch(HT, Layer, Button)
+            Dim associative As Boolean = True
+            Dim x As ZWCAD.ZcadHatch = ThisDrawing.ModelSpace.AddHatch(patternType, patternName, associative)
             XObjects(0) = ThisDrawing.ModelSpace.AddCircle(tw1, Rad_Cir)
             x.AppendOuterLoop(XObjects)
             Color_GEN.SetRGB(255, 0, 0)

@@ -87,7 +87,7 @@ m1:
         tw4(0) = x
         tw4(1) = y0 - kolstr * 5 + 3
         lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
-        lineLi.TrueColor = [Color]
+        lineLi.TrueColor = Color
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
 
 
@@ -155,7 +155,7 @@ m1:
             If i < 7 Then tw4(1) = y0 - (kolstr - 1) * 5 + 3
             MText.Rotate(tw1, rotationAngle)
             lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
-            lineLi.TrueColor = [Color]
+            lineLi.TrueColor = Color
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
 2011:
         Next
@@ -170,7 +170,7 @@ m1:
 
         tw2(1) = tw1(1)
         lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-        lineLi.TrueColor = [Color]
+        lineLi.TrueColor = Color
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
         tw1(1) = 0 + y
 
@@ -178,7 +178,7 @@ m1:
         tw2(1) = tw1(1)
 
         lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-        lineLi.TrueColor = [Color]
+        lineLi.TrueColor = Color
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
 
 
@@ -187,7 +187,7 @@ m1:
             tw2(1) = y0 - 2
             tw1(1) = tw2(1)
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-            lineLi.TrueColor = [Color]
+            lineLi.TrueColor = Color
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
 
 
@@ -249,7 +249,7 @@ m1:
             tw1(0) = x
             tw1(1) = tw2(1)
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-            lineLi.TrueColor = [Color]
+            lineLi.TrueColor = Color
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
         Next
 
@@ -314,7 +314,7 @@ m1:
         tw1(0) = x
         tw1(1) = tw2(1)
         lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-        lineLi.TrueColor = [Color]
+        lineLi.TrueColor = Color
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
 
         ThisDrawing.Application.ZoomAll()
@@ -415,7 +415,7 @@ m1:
         ' 473.
         tw4(1) = x1 - kolstr * 5 + 3
         lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
-        lineLi.TrueColor = [Color]
+        lineLi.TrueColor = Color
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
         tw1(1) = 509
 
@@ -441,7 +441,7 @@ m1:
 
             tw4(0) = tw3(0)
             lineLi = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
-            lineLi.TrueColor = [Color]
+            lineLi.TrueColor = Color
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
         Next
 
@@ -454,14 +454,14 @@ m1:
 
         tw2(1) = tw1(1)
         lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-        lineLi.TrueColor = [Color]
+        lineLi.TrueColor = Color
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
         tw1(1) = 500
 
         tw2(1) = tw1(1)
 
         lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-        lineLi.TrueColor = [Color]
+        lineLi.TrueColor = Color
         lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
 
         For i = 0 To kolstr - 2
@@ -469,7 +469,7 @@ m1:
             tw2(1) = x1 - 2
             tw1(1) = tw2(1)
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
-            lineLi.TrueColor = [Color]
+            lineLi.TrueColor = Color
             lineLi.Lineweight = ACAD_LWEIGHT.acLnWt030
 
 

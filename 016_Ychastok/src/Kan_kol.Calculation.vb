@@ -16,7 +16,7 @@ Partial Public Class Kan_kol
     ''' final ИТОГО row sums cells 9 to 38.
     ''' </summary>
     Private Sub Perech()
-        Dim i, j, k, v, l, num, stroka As Integer, [me] As Double, r, s As Integer, hp As Integer
+        Dim i, j, k, v, l, num, stroka As Integer, H_gol As Double, r, s As Integer, hp As Integer
         Dim ln_nomer As Object
         meT_nom = meT_nom + 1
         ' This block runs only on the call that brings meT_nom from -1 to 0. n_Kan_ctorok here
@@ -84,7 +84,7 @@ Partial Public Class Kan_kol
 2001:
             ' Method B always uses an 1800 ring height, whatever the depth.
             If Met_rac = "B" Then ln_nomer = 1800
-            [me] = DataGridView4.Rows(k).Cells(3).Value - ln_nomer
+            H_gol = DataGridView4.Rows(k).Cells(3).Value - ln_nomer
             DataGridView3.Rows(stroka).Cells(0).Value = DataGridView4.Rows(k).Cells(0).Value
             For j = 0 To n_D1_ctorok
                 If DataGridView1.Rows(j).Cells(1).Value = "0" Then Continue For
@@ -170,7 +170,7 @@ Partial Public Class Kan_kol
                     If ln_nomer = 1800 Then DataGridView3.Rows(stroka).Cells(19).Value = 2
                     If ln_nomer = 2100 Then DataGridView3.Rows(stroka).Cells(18).Value = 2 : DataGridView3.Rows(stroka).Cells(19).Value = 1
                 End If
-                [me] = DataGridView3.Rows(stroka).Cells(8).Value
+                H_gol = DataGridView3.Rows(stroka).Cells(8).Value
                 If RadioButton2.Checked Then
                     DataGridView3.Rows(stroka).Cells(7).Value = DataGridView3.Rows(stroka).Cells(7).Value - DataGridView3.Rows(stroka).Cells(5).Value
                     ' For D = 1000 the factor is π/4 × 2200 / 1000 × 0.2 ≈ 0.3456, multiplied by
@@ -179,20 +179,20 @@ Partial Public Class Kan_kol
                 End If
                 If RadioButton1.Checked Then
                     DataGridView3.Rows(stroka).Cells(7).Value = DataGridView3.Rows(stroka).Cells(7).Value - DataGridView3.Rows(stroka).Cells(5).Value
-                    [me] = [me] + DataGridView3.Rows(stroka).Cells(5).Value
+                    H_gol = H_gol + DataGridView3.Rows(stroka).Cells(5).Value
                 End If
-                [me] = DataGridView3.Rows(stroka).Cells(8).Value
+                H_gol = DataGridView3.Rows(stroka).Cells(8).Value
                 ' The message shows the zero-based output row index.
-                If [me] < 250 Then MsgBox(" Высота горловины меньше допустимой колодец " & Str(stroka) & " возвышается над землей")
+                If H_gol < 250 Then MsgBox(" Высота горловины меньше допустимой колодец " & Str(stroka) & " возвышается над землей")
                 DataGridView3.Rows(stroka).Cells(33).Value = 1
                 ' Cell 33 is 1 only when the neck is at least 350.
-                If [me] < 350 Then DataGridView3.Rows(stroka).Cells(33).Value = 0
+                If H_gol < 350 Then DataGridView3.Rows(stroka).Cells(33).Value = 0
                 ' 370 is taken off the neck, and the rest is split into 300 units. Cell 32 gets
                 ' groups of three units, cell 31 the leftover units, and cell 34 the remaining
                 ' height in 75 steps. For example, a neck of 1300 gives r = 930, s = 3, cell 32 =
                 ' 1, cell 31 = 0, cell 34 = 0. When r is under 300, cell 34 counts 70 steps
                 ' instead. For example, a neck of 500 gives r = 130, which is 1.
-                r = [me] - 150 - 100 - 120
+                r = H_gol - 150 - 100 - 120
                 s = Int(r / 300)
                 If s < 1 Then
                     DataGridView3.Rows(stroka).Cells(34).Value = Int(r / 70)

@@ -26,7 +26,7 @@ Partial Public Class frmKanal
         Dim zam As Double, tmrd As Object
 
 
-        FileSystem.FileOpen(1, Nastr.DirR & "PriV.sec", OpenMode.Output)
+        FileOpen(1, Nastr.DirR & "PriV.sec", OpenMode.Output)
         '   фиксируем гст - сохраняем в масив по порядку расчетные горизонтали приведенного в секционных точках сечения
         '   в массив Vys_ot по порядку загоняем отметки расчетного уровня
         '   в соответствующий элемент массива OTM_arr тип объекта

@@ -6,7 +6,7 @@ Partial Public Class frmKanal
 
 Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
 
-        Dim i, j, js, k, m, w1, w2, c As Integer
+        Dim i, j, k, w1, w2, c As Integer
         Dim n As Double
         Dim m1 As Object
         Dim Pust2, Pust1 As ZcadEntity()
@@ -113,11 +113,9 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
 
             ' This exchange sort orders entries ascending by position. MU2 is swapped with Mu, so
             ' each tag stays with its position.
-            m = j - 1
-            For i = 0 To m
-                js = i + 1
+            For i = 0 To j - 1
 
-                For k = js To j
+                For k = i + 1 To j
                     If Mu(i) > Mu(k) Then
                         n = Mu(i)
                         Mu(i) = Mu(k)
@@ -211,8 +209,7 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
             If j = 0 Then GoTo 99
 
             For i = 0 To j - 1
-                js = i + 1
-                For k = js To j
+                For k = i + 1 To j
                     If Mu(i) > Mu(k) Then
                         n = Mu(i)
                         Mu(i) = Mu(k)

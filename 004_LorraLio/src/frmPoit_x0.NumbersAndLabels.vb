@@ -86,13 +86,13 @@ Partial Public Class frmPoit_x0
             qText.TrueColor = Color
             'печать точки
             Dim patternName As System.String = "solid"
-            Dim acHatchAssociativity As System.Boolean = True
+            Dim associative As System.Boolean = True
             Dim acHatch As ZcadHatch
 
             acHatch =
                 ThisDrawing.ModelSpace.AddHatch(patternType,
                                                 patternName,
-                                                acHatchAssociativity)
+                                                associative)
 
             Dim arr = New ZcadEntity(0) {}
             ' The hatch gets its own boundary circle, so each point ends up with two circles at
@@ -235,7 +235,7 @@ Partial Public Class frmPoit_x0
             Cir.TrueColor = Color
 
             Dim patternName As System.String = "solid"
-            Dim acHatchAssociativity As System.Boolean = True
+            Dim associative As System.Boolean = True
 
 
             Dim acHatch As ZcadHatch
@@ -243,7 +243,7 @@ Partial Public Class frmPoit_x0
             acHatch =
                 ThisDrawing.ModelSpace.AddHatch(patternType,
                                                 patternName,
-                                                acHatchAssociativity)
+                                                associative)
 
             Dim arr = New ZcadEntity(0) {}
             arr(0) = ThisDrawing.ModelSpace.AddCircle(tw1, Rad)

@@ -264,7 +264,7 @@ Partial Public Class Kan_kol
     ''' </summary>
     Private Sub asaa() '  расчет колодцев 
         Dim n2, i_l As Integer
-        Dim idx, _bet, Diam_
+        Dim a1, b1, c1
         Dim plita As Integer
         Dim H_gol, kol_gorl, kol_por
         Dim i_k As Integer
@@ -316,27 +316,27 @@ Partial Public Class Kan_kol
                 End If
             End If
         End If
-        ' Greedy split into 900, 600 and 300 parts. For example, 2100 gives idx 2, _bet 0 and
-        ' Diam_ 1, while 2000 gives idx 2 and leaves 200 uncovered.
-        idx = Int(DataGridView3.Rows(m_me).Cells(7).Value / 900)
-        _bet = Int((DataGridView3.Rows(m_me).Cells(7).Value - idx * 900) / 600)
-        Diam_ = Int((DataGridView3.Rows(m_me).Cells(7).Value - idx * 900 - _bet * 600) / 300)
+        ' Greedy split into 900, 600 and 300 parts. For example, 2100 gives a1 2, b1 0 and
+        ' c1 1, while 2000 gives a1 2 and leaves 200 uncovered.
+        a1 = Int(DataGridView3.Rows(m_me).Cells(7).Value / 900)
+        b1 = Int((DataGridView3.Rows(m_me).Cells(7).Value - a1 * 900) / 600)
+        c1 = Int((DataGridView3.Rows(m_me).Cells(7).Value - a1 * 900 - b1 * 600) / 300)
 
         ' The diameter is stored back rounded down to what the parts cover, so 2000 becomes 1800.
-        DataGridView3.Rows(m_me).Cells(7).Value = idx * 900 + _bet * 600 + Diam_ * 300
-        ' Only type 1000 records the 300 count Diam_, in cell 14.
+        DataGridView3.Rows(m_me).Cells(7).Value = a1 * 900 + b1 * 600 + c1 * 300
+        ' Only type 1000 records the 300 count c1, in cell 14.
         If DataGridView3.Rows(m_me).Cells(4).Value = 1000 Then
-            DataGridView3.Rows(m_me).Cells(16).Value = idx
-            DataGridView3.Rows(m_me).Cells(15).Value = _bet
-            DataGridView3.Rows(m_me).Cells(14).Value = Diam_
+            DataGridView3.Rows(m_me).Cells(16).Value = a1
+            DataGridView3.Rows(m_me).Cells(15).Value = b1
+            DataGridView3.Rows(m_me).Cells(14).Value = c1
         End If
         If DataGridView3.Rows(m_me).Cells(4).Value = 1500 Then
-            DataGridView3.Rows(m_me).Cells(18).Value = idx
-            DataGridView3.Rows(m_me).Cells(17).Value = _bet
+            DataGridView3.Rows(m_me).Cells(18).Value = a1
+            DataGridView3.Rows(m_me).Cells(17).Value = b1
         End If
         If DataGridView3.Rows(m_me).Cells(4).Value = 2000 Then
-            DataGridView3.Rows(m_me).Cells(20).Value = idx
-            DataGridView3.Rows(m_me).Cells(19).Value = _bet
+            DataGridView3.Rows(m_me).Cells(20).Value = a1
+            DataGridView3.Rows(m_me).Cells(19).Value = b1
         End If
 
         ''''''''''''''''''''''''''''''''' Кольца, опорная плита '''''''''''''''''''''''''''''''

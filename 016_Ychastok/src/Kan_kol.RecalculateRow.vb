@@ -383,10 +383,10 @@ Partial Public Class Kan_kol
         ' n_Kan_ctorok is not recomputed here and keeps the value from the last Button8_Click.
         ' Columns 9 to 39 are summed.
         n2 = DataGridView3.Rows.Count - 2
-        For _code = 9 To 39
-            DataGridView3.Rows(n2).Cells(_code).Value = 0
+        For i_col = 9 To 39
+            DataGridView3.Rows(n2).Cells(i_col).Value = 0
             For i_k = 0 To n_Kan_ctorok
-                DataGridView3.Rows(n2).Cells(_code).Value += DataGridView3.Rows(i_k).Cells(_code).Value
+                DataGridView3.Rows(n2).Cells(i_col).Value += DataGridView3.Rows(i_k).Cells(i_col).Value
             Next
         Next
         DataGridView3.Rows(n2).Cells(0).Value = "ИТОГО"

@@ -63,11 +63,11 @@ Partial Public Class frmGeoPodocnova
         Sloi_Active("KrasnyeOtmetki")
         layerObj.color = ZcColor.zcMagenta
         layerObj.Lineweight = ZCAD_LWEIGHT.zcLnWt040
-        Dim ErrorPL : ErrorPL = ""
+        Dim pts : pts = ""
         Me.Hide()
         El = ThisDrawing
         Try
-            ThisDrawing.Utility.GetEntity(El, ErrorPL, " Укажите красную горизонталь")
+            ThisDrawing.Utility.GetEntity(El, pts, " Укажите красную горизонталь")
         Catch
             Me.Show()
             Exit Sub

@@ -233,14 +233,14 @@ klo_77:
                 tGr(j * 3 - 2 - nac * 3) = KoordY(j)
                 tGr(j * 3 - 1 - nac * 3) = 0
             Next
-            Dim kjkj3 As ZWCAD.Zcad3DPolyline
+            Dim Pol3dObj As ZWCAD.Zcad3DPolyline
 
 
-            kjkj3 = ThisDrawing.ModelSpace.Add3DPoly(tGr)
+            Pol3dObj = ThisDrawing.ModelSpace.Add3DPoly(tGr)
 
-            kjkj3.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt060
+            Pol3dObj.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt060
 
-            kjkj3.TrueColor = Color
+            Pol3dObj.TrueColor = Color
             nac = i2
 klo_7:
         Next

@@ -16,8 +16,8 @@ Partial Public Class frmGeoPodocnova
     Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button17.Click
         Dim account, account1, idx, F, h, i
         Opacity = 0.5
-        Dim doc As ZWCAD.ZcadModelSpace
-        doc = ThisDrawing.ModelSpace
+        Dim mspace As ZWCAD.ZcadModelSpace
+        mspace = ThisDrawing.ModelSpace
         Dim obj
         Dim aa
         aa = 0
@@ -26,7 +26,7 @@ Partial Public Class frmGeoPodocnova
 
         ' Определяем координаты кругов и линий на слое KrasnyeOtmetki
         aa = 0
-        For Each obj In doc
+        For Each obj In mspace
             On Error Resume Next
             If obj.Layer <> "KrasnyeOtmetki" Then GoTo 1
             If IsNothing(obj.Layer) = False Then
@@ -171,12 +171,12 @@ Partial Public Class frmGeoPodocnova
 
     Private Sub Button25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button23.Click
         Dim obj, aa
-        Dim doc As ZWCAD.ZcadModelSpace
-        doc = ThisDrawing.ModelSpace
-        For Each obj In doc
+        Dim mspace As ZWCAD.ZcadModelSpace
+        mspace = ThisDrawing.ModelSpace
+        For Each obj In mspace
             If obj.Layer = "trian" Then obj.Delete()
         Next
-        For Each obj In doc
+        For Each obj In mspace
             If obj.Layer = "trian_Red" Then obj.Delete()
         Next
         For aa = 1 To ThisDrawing.Layers.Count
@@ -189,13 +189,13 @@ Partial Public Class frmGeoPodocnova
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
-        Dim doc As ZWCAD.ZcadModelSpace
+        Dim mspace As ZWCAD.ZcadModelSpace
         Dim obj
-        doc = ThisDrawing.ModelSpace
-        For Each obj In doc
+        mspace = ThisDrawing.ModelSpace
+        For Each obj In mspace
             If obj.Layer = "trian" Then obj.Delete()
         Next
-        For Each obj In doc
+        For Each obj In mspace
             If obj.Layer = "trian_Red" Then obj.Delete()
         Next
         MyBase.Finalize()

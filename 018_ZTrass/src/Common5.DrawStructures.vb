@@ -11,7 +11,7 @@ Partial Module Common5
         Dim Hatch1 As ZWCAD.ZcadHatch
         Dim HatchType As String
 
-        Dim Shtrih As ZWCAD.ZcadDimAligned
+        Dim dimension As ZWCAD.ZcadDimAligned
         Dim j
 
         Dim d1 = Profil.Nto_c
@@ -48,16 +48,16 @@ Partial Module Common5
                 tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 10 * Math.Sin(angel_s + Pi0 / 4)
                 Dim angle As Double = lineLi.Angle
 
-                Shtrih = ThisDrawing.ModelSpace.AddDimAligned(tw1, tw2, tw3)
-                Shtrih.TextHeight = 0.5
-                Shtrih.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt020
-                Shtrih.Arrowhead1Type = ZWCAD.ZcDimArrowheadType.zcArrowArchTick
-                Shtrih.Arrowhead2Type = ZWCAD.ZcDimArrowheadType.zcArrowArchTick
-                Shtrih.UnitsFormat = ZWCAD.ZcDimLUnits.zcDimLFractional
+                dimension = ThisDrawing.ModelSpace.AddDimAligned(tw1, tw2, tw3)
+                dimension.TextHeight = 0.5
+                dimension.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt020
+                dimension.Arrowhead1Type = ZWCAD.ZcDimArrowheadType.zcArrowArchTick
+                dimension.Arrowhead2Type = ZWCAD.ZcDimArrowheadType.zcArrowArchTick
+                dimension.UnitsFormat = ZWCAD.ZcDimLUnits.zcDimLFractional
                 ' A side 1.2 drawing units long is labelled 1200.
-                Shtrih.LinearScaleFactor = 1000
-                Shtrih.TextRotation = angle
-                Shtrih.TrueColor = Color_GEN
+                dimension.LinearScaleFactor = 1000
+                dimension.TextRotation = angle
+                dimension.TrueColor = Color_GEN
                 '--------------------------------------------------------------------------
                 tw1(0) = tw2(0)
                 tw1(1) = tw2(1)
@@ -73,17 +73,17 @@ Partial Module Common5
                 tw3(0) = (tw1(0) + tw2(0)) * 0.5 + 10 * Math.Cos(angel_s + Pi0 / 4)
                 tw3(1) = (tw1(1) + tw2(1)) * 0.5 + 10 * Math.Sin(angel_s + Pi0 / 4)
 
-                Shtrih = ThisDrawing.ModelSpace.AddDimAligned(tw1, tw2, tw3)
-                Shtrih.TextHeight = 0.5
-                Shtrih.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt020
-                Shtrih.Arrowhead1Type = ZWCAD.ZcDimArrowheadType.zcArrowArchTick
-                Shtrih.Arrowhead2Type = ZWCAD.ZcDimArrowheadType.zcArrowArchTick
-                Shtrih.UnitsFormat = ZWCAD.ZcDimLUnits.zcDimLFractional
-                Shtrih.LinearScaleFactor = 1000
+                dimension = ThisDrawing.ModelSpace.AddDimAligned(tw1, tw2, tw3)
+                dimension.TextHeight = 0.5
+                dimension.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt020
+                dimension.Arrowhead1Type = ZWCAD.ZcDimArrowheadType.zcArrowArchTick
+                dimension.Arrowhead2Type = ZWCAD.ZcDimArrowheadType.zcArrowArchTick
+                dimension.UnitsFormat = ZWCAD.ZcDimLUnits.zcDimLFractional
+                dimension.LinearScaleFactor = 1000
 
                 angle = lineLi.Angle
-                Shtrih.TextRotation = angle
-                Shtrih.TrueColor = Color_GEN
+                dimension.TextRotation = angle
+                dimension.TrueColor = Color_GEN
                 '------------------------------------------------------------------------
                 tw1(0) = tw2(0)
                 tw1(1) = tw2(1)

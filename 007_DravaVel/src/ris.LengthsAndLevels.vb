@@ -6,12 +6,12 @@ Partial Module ris
     Sub ZapDlina(ByVal Y_kor, ByVal Smech)
         Dim Smyk
         Dim cecolor As Integer
-        Dim AX As Integer
-        If Mid(Nastr.Names, 1, 1) = "B" Then AX = Val(Massivy.ox29)
-        If Mid(Nastr.Names, 1, 1) = "K" Then AX = Val(Massivy.ox29)
-        If Mid(Nastr.Names, 1, 1) = "T" Then AX = Val(Massivy.ox49)
-        If Mid(Nastr.Names, 1, 1) = "G" Then AX = Val(Massivy.ox59)
-        AX = 1000
+        Dim slopeScale As Integer
+        If Mid(Nastr.Names, 1, 1) = "B" Then slopeScale = Val(Massivy.ox29)
+        If Mid(Nastr.Names, 1, 1) = "K" Then slopeScale = Val(Massivy.ox29)
+        If Mid(Nastr.Names, 1, 1) = "T" Then slopeScale = Val(Massivy.ox49)
+        If Mid(Nastr.Names, 1, 1) = "G" Then slopeScale = Val(Massivy.ox59)
+        slopeScale = 1000
 
         Massivy.tw1(1) = Верх_Табл + Y_kor
         Massivy.tw2(1) = Верх_Табл + Y_kor + Smech
@@ -70,9 +70,9 @@ Partial Module ris
             cecolor = Massivy.ox56
         End If
         ' Short
-        AX = 1000
+        slopeScale = 1000
         ' The slope is shown per thousand with one decimal, e.g. Ykl = -0.0035 gives "3.5".
-        Massivy.Stroka = Format(Math.Abs(Massivy.Ykl(Massivy.njc - 1) * AX), "n1")
+        Massivy.Stroka = Format(Math.Abs(Massivy.Ykl(Massivy.njc - 1) * slopeScale), "n1")
         ' Smech is reused as a rough text width of 2 units per character, so "3.5" starts 6 units
         ' left of tw1(0).
         Smech = Len(Massivy.Stroka) * 2
@@ -169,7 +169,7 @@ Partial Module ris
             cecolor = Massivy.ox56
         End If
         ' Short
-        Massivy.Stroka = Format(Math.Abs(Massivy.Ykl(Massivy.njc - 1) * AX), "n1")
+        Massivy.Stroka = Format(Math.Abs(Massivy.Ykl(Massivy.njc - 1) * slopeScale), "n1")
         Call Zap_Toc()
 
         If Massivy.Dli_t > 2 Then

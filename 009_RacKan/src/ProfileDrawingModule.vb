@@ -1307,14 +1307,14 @@ L1:
     ''' and Dli_t is then reset. Callers must zero Dli_t before the first point of a table.
     ''' </summary>
     Public Sub ZapDlina(ByVal Y_kor, ByVal Smech)
-        Dim Smeshenie As Integer
-        If Mid(Names, 1, 1) = "B" Then Smeshenie = CInt(Val(ox29))
-        If Mid(Names, 1, 1) = "K" Then Smeshenie = CInt(Val(ox29))
-        If Mid(Names, 1, 1) = "T" Then Smeshenie = CInt(Val(ox49))
-        If Mid(Names, 1, 1) = "G" Then Smeshenie = CInt(Val(ox59))
+        Dim slopeScale As Integer
+        If Mid(Names, 1, 1) = "B" Then slopeScale = CInt(Val(ox29))
+        If Mid(Names, 1, 1) = "K" Then slopeScale = CInt(Val(ox29))
+        If Mid(Names, 1, 1) = "T" Then slopeScale = CInt(Val(ox49))
+        If Mid(Names, 1, 1) = "G" Then slopeScale = CInt(Val(ox59))
         ' The per-point flags read above are overridden here, so slopes always print per mille.
         ' For example, a slope of 0.005 prints as "5".
-        Smeshenie = 1000
+        slopeScale = 1000
         tw1(1) = Верх_Табл + Y_kor
         tw2(1) = Верх_Табл + Y_kor + Smech
         ' A zero-length previous segment shifts X 50 units left while the cell is drawn. The last
@@ -1352,8 +1352,8 @@ L1:
                 If Mid(Names, 1, 1) = "K" Then XX = ox25
                 If Mid(Names, 1, 1) = "T" Then XX = ox46
                 If Mid(Names, 1, 1) = "G" Then XX = ox56
-                Smeshenie = 1000
-                Stroka = String.Format("{0:n0}", Math.Abs(Ykl(njc - 1) * Smeshenie))
+                slopeScale = 1000
+                Stroka = String.Format("{0:n0}", Math.Abs(Ykl(njc - 1) * slopeScale))
 
                 ' Text width is estimated as 2 units per character, so the label ends near the
                 ' current point. For "12,50" the offset is 10.
@@ -1405,7 +1405,7 @@ L1:
                 If Mid(Names, 1, 1) = "T" Then XX = ox46
                 If Mid(Names, 1, 1) = "G" Then XX = ox56
 
-                Stroka = String.Format("{0:n0}", Math.Abs(Ykl(njc - 1) * Smeshenie))
+                Stroka = String.Format("{0:n0}", Math.Abs(Ykl(njc - 1) * slopeScale))
                 Zap_Toc()
                 If Dli_t <> 0 Then Text = ThisDrawing.ModelSpace.AddText(Stroka, tw3, 2.5)
             End If

@@ -1664,37 +1664,37 @@ L5:
     Public Sub ZapPlanOTR(ByVal Y_kor)
         ' For T networks the line offset depends on the section type in column 16. Each later
         ' matching test overrides the earlier ones. Other networks always use 0.2.
-        Dim shag : shag = 0.6 : If Mid(Names, 1, 1) = "T" And OKT(njc) < h(njc) Then shag = 1.5
-        If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 1 Then shag = 0.5
-        If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 2 Then shag = 0.7
-        If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 3 Then shag = 1.5
-        If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 4 Then shag = 1.5
-        If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 5 Then shag = 0.5
-        If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 6 Then shag = 0.5
+        Dim halfWidth : halfWidth = 0.6 : If Mid(Names, 1, 1) = "T" And OKT(njc) < h(njc) Then halfWidth = 1.5
+        If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 1 Then halfWidth = 0.5
+        If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 2 Then halfWidth = 0.7
+        If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 3 Then halfWidth = 1.5
+        If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 4 Then halfWidth = 1.5
+        If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 5 Then halfWidth = 0.5
+        If Mid(Names, 1, 1) = "T" And DLOK(Nse(njc), 16) = 6 Then halfWidth = 0.5
 
         If Mid(Names, 1, 1) <> "T" Then
-            shag = 0.2
+            halfWidth = 0.2
 
-            LinePazm(Y_kor + 10 + shag) 'ПодПланом1
+            LinePazm(Y_kor + 10 + halfWidth) 'ПодПланом1
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-            LinePazm(Y_kor + 10 - shag) 'ПодПланом1
+            LinePazm(Y_kor + 10 - halfWidth) 'ПодПланом1
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             LinePazm(Y_kor + 10) 'ПодПланом1
             If njc <> Konris And dl(njc) > 0.001 Then lineLi.LinetypeScale = 0.3
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             ' Further lines are drawn only when column 1 of the section does not exceed column 9.
             If DLOK(Nse(njc), 1) > DLOK(Nse(njc), 9) Then Exit Sub
-            shag = 0.9
-            LinePazm(Y_kor + 10 + shag) 'ПодПланом1
+            halfWidth = 0.9
+            LinePazm(Y_kor + 10 + halfWidth) 'ПодПланом1
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-            LinePazm(Y_kor + 10 - shag) 'ПодПланом1
+            LinePazm(Y_kor + 10 - halfWidth) 'ПодПланом1
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
         Else
 
-            LinePazm(Y_kor + 10 + shag) 'ПодПланом1
+            LinePazm(Y_kor + 10 + halfWidth) 'ПодПланом1
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
 
-            LinePazm(Y_kor + 10 - shag) 'ПодПланом1
+            LinePazm(Y_kor + 10 - halfWidth) 'ПодПланом1
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             If DLOK(Nse(njc), 1) > DLOK(Nse(njc), 9) Then Exit Sub
 
@@ -1703,7 +1703,7 @@ L5:
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             ' Only section type 2 gets the extra pair of lines at plus and minus 3.5.
             If DLOK(Nse(njc), 16) <> 2 Then Exit Sub
-            shag = 3
+            halfWidth = 3
             LinePazm(Y_kor + 10 - 3.5)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
             LinePazm(Y_kor + 10 + 3.5)

@@ -127,9 +127,9 @@ L1:
 
         If Iw = 5 Then GoTo 333
         Nomm1 = 1
-        Dim T, T5, Tc As Single
-        T = 1111111.0
-        T5 = 1111111.0
+        Dim minDist1, minDist2, dist As Single
+        minDist1 = 1111111.0
+        minDist2 = 1111111.0
         Nomm2 = Nz
         ' The first column sits at 8 units, or 7 for "G", plus a tenth of Dob_X. With "G" and
         ' Dob_X = -10 that gives 6, so X = 6*10+40 = 100.
@@ -146,12 +146,12 @@ L1:
             ' 3, PAB(2) = 14.
             PAB(i) = PAB(i - 1) + dl(i - 1) * AX + dobax
         Next
-        Tc = 99999
+        dist = 99999
         For l = 1 To Nz
             ' Keeps the column whose drawing X, PAB*10+40, lies nearest the picked X.
-            Tc = [Math].Abs(PAB(l) * 10 + 40 - T1(0))
-            If Tc < T Then
-                T = Tc
+            dist = [Math].Abs(PAB(l) * 10 + 40 - T1(0))
+            If dist < minDist1 Then
+                minDist1 = dist
                 Nomm1 = l
             End If
         Next l
@@ -159,9 +159,9 @@ L1:
 
 
         For l = 1 To Nz
-            Tc = [Math].Abs(PAB(l) * 10 + 40 - T2(0))
-            If Tc < T5 Then
-                T5 = Tc
+            dist = [Math].Abs(PAB(l) * 10 + 40 - T2(0))
+            If dist < minDist2 Then
+                minDist2 = dist
                 Nomm2 = l
             End If
         Next

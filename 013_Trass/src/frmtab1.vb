@@ -107,11 +107,11 @@ Err_IP:
         If Iw = 5 Then GoTo 1001
 
         Nomm1 = 1
-        Dim pl, pn, we As Single
+        Dim minDist1, minDist2, dist As Single
         ' The start values exceed any real distance, so the first station always wins the first
         ' comparison.
-        pl = 1111111
-        pn = 1111111
+        minDist1 = 1111111
+        minDist2 = 1111111
         Nomm2 = Nz
         ' For B/K/T names with Dob_X = 0, PAB(1) = 8; for G names, Dob_X = -10 gives 7 - 1 = 6.
         If Mid(Nastr.Names, 1, 1) = "B" Then PAB(1) = 8 + Dob_X * 0.1
@@ -125,21 +125,21 @@ Err_IP:
             PAB(i) = PAB(i - 1) + dl(i - 1) * AX + dobax
         Next i
 
-        we = 99999
+        dist = 99999
         For i As Integer = 1 To Nz
 
             ' A station's drawing x is PAB * 10 + 40, so PAB 8 lies at x = 120. A strict < keeps
             ' the lower index on ties.
-            we = Math.Abs(PAB(i) * 10 + 40 - T1(0))
-            If we < pl Then pl = we : Nomm1 = i
+            dist = Math.Abs(PAB(i) * 10 + 40 - T1(0))
+            If dist < minDist1 Then minDist1 = dist : Nomm1 = i
 
         Next i
         Dim tt22(0 To 3) As Double
 
         For i As Integer = 1 To Nz
-            we = Math.Abs(PAB(i) * 10 + 40 - T2(0))
+            dist = Math.Abs(PAB(i) * 10 + 40 - T2(0))
 
-            If we < pn Then pn = we : Nomm2 = i
+            If dist < minDist2 Then minDist2 = dist : Nomm2 = i
 
         Next i
         tt22(3) = 0

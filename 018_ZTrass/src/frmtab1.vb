@@ -118,11 +118,11 @@ L0:
         If Iw = 1 Then GoTo lapo_0
         If Iw = 5 Then GoTo lapo_0
         Nomm1 = 1
-        Dim r1, r2 As Single
+        Dim minDist1, minDist2 As Single
         Dim t3Local() As Double
 
-        r1 = 1111111
-        r2 = 1111111
+        minDist1 = 1111111
+        minDist2 = 1111111
         Nomm2 = Nz
         ' -------------
         If Mid(Names, 1, 1) = "B" Then PAB(1) = 8 + Dob_X * 0.1
@@ -139,13 +139,13 @@ L0:
             PAB(k) = PAB(k - 1) + dl(k - 1) * AX + dobax
 
         Next k
-        Dim d As Single = 99999
+        Dim dist As Single = 99999
         ' This finds the station whose drawing x, PAB*10+40, is nearest the picked x; PAB=8 maps
         ' to x=120. If Nz<1, Nomm1 stays 1.
         For k = 1 To Nz
-            d = Math.Abs(PAB(k) * 10 + 40 - T1(0))
-            If d < r1 Then
-                r1 = d
+            dist = Math.Abs(PAB(k) * 10 + 40 - T1(0))
+            If dist < minDist1 Then
+                minDist1 = dist
                 Nomm1 = k
             End If
         Next k
@@ -159,9 +159,9 @@ L0:
         
        
         For k = 1 To Nz
-            d = Math.Abs(PAB(k) * 10 + 40 - T2(0))
-            If d < r2 Then
-                r2 = d
+            dist = Math.Abs(PAB(k) * 10 + 40 - T2(0))
+            If dist < minDist2 Then
+                minDist2 = dist
                 Nomm2 = k
 
             End If

@@ -11,11 +11,11 @@ Partial Module Common5
     Public Sub Нарисовать_СООРУЖЕНИЯ(ByVal angel_s As Double, ByVal inn As Integer)
 
 
-        Dim Krit As Boolean, Shraf As Object, Dim1 As Object
+        Dim isAssociative As Boolean, Shraf As Object, Dim1 As Object
         Dim mas(3) As Object, Ss As String, mas22() As Object
-        Dim Otstyp0 As Long, Rotate_Text As Double
-        Otstyp0 = 0
-        Krit = True 'True ' True - зал.штриховка False - зал.невидимая
+        Dim patternType As Long, Rotate_Text As Double
+        patternType = 0
+        isAssociative = True 'True ' True - зал.штриховка False - зал.невидимая
 
         For i = 0 To Nto_c
             If nt_co(i) <> inn Then GoTo metka1
@@ -122,7 +122,7 @@ Partial Module Common5
                 mas(3) = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
                 ' *********************************************************************
                 Ss = "Solid"
-                Shraf = ThisDrawing.ModelSpace.AddHatch(Otstyp0, Ss, Krit) 'True - зал.штриховка False - зал.невидимая!!!!!! нет!!!!!!
+                Shraf = ThisDrawing.ModelSpace.AddHatch(patternType, Ss, isAssociative) 'True - зал.штриховка False - зал.невидимая!!!!!! нет!!!!!!
                 Shraf.AppendOuterLoop(mas)
                 Shraf.Color = Color
             Else 'круг колона
@@ -136,7 +136,7 @@ Partial Module Common5
                 mas22(0) = ThisDrawing.ModelSpace.AddCircle(tw0, Dl_co(i) * 0.485 * 0.001)
 
                 Ss = "Solid"
-                Shraf = ThisDrawing.ModelSpace.AddHatch(Otstyp0, Ss, Krit) 'True - зал.штриховка False - зал.невидимая!!!!!! нет!!!!!!
+                Shraf = ThisDrawing.ModelSpace.AddHatch(patternType, Ss, isAssociative) 'True - зал.штриховка False - зал.невидимая!!!!!! нет!!!!!!
                 Shraf.AppendOuterLoop(mas22)
                 Shraf.Color = Color
             End If

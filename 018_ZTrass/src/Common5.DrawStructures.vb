@@ -7,7 +7,7 @@ Partial Module Common5
         Color.SetRGB(105, 105, 105)
 
         Dim patternType As Long = 0
-        Dim kriv As Boolean = True
+        Dim isAssociative As Boolean = True
         Dim Hatch1 As ZWCAD.ZcadHatch
         Dim HatchType As String
 
@@ -150,7 +150,7 @@ Partial Module Common5
                 io(3) = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
 
                 HatchType = "Solid"
-                Hatch1 = ThisDrawing.ModelSpace.AddHatch(patternType, HatchType, kriv)
+                Hatch1 = ThisDrawing.ModelSpace.AddHatch(patternType, HatchType, isAssociative)
                 Hatch1.AppendOuterLoop(io)
                 Hatch1.TrueColor = Color
 
@@ -168,7 +168,7 @@ Partial Module Common5
                 oi(0) = ThisDrawing.ModelSpace.AddCircle(tw0, Profil.Dl_co(j) * 0.485 * 0.001)
 
                 HatchType = "Solid"
-                Hatch1 = ThisDrawing.ModelSpace.AddHatch(patternType, HatchType, kriv)
+                Hatch1 = ThisDrawing.ModelSpace.AddHatch(patternType, HatchType, isAssociative)
                 Hatch1.AppendOuterLoop(oi)
                 Hatch1.TrueColor = Color
 

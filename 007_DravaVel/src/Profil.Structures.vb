@@ -52,9 +52,9 @@ Partial Module Profil
 	'dl - длина участка
 		Call сооружения_ввод()
 		Dim nt, Hb3, Nk, K, d() As Object
-		Dim i As Long, Pl_v As Boolean
-		i = 0
-		Pl_v = True
+		Dim patternType As Long, isAssociative As Boolean
+		patternType = 0
+		isAssociative = True
 	
 		Nk = Nto_c
 		ReDim d(3)
@@ -109,7 +109,7 @@ Partial Module Profil
 			tw4(0) = Tw2(0) + 0.1
 			tw4(1) = Tw2(1) + 0.1
 			d(3) = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
-			Hb3 = ThisDrawing.ModelSpace.AddHatch(i, "Solid", Pl_v)
+			Hb3 = ThisDrawing.ModelSpace.AddHatch(patternType, "Solid", isAssociative)
 			Hb3.AppendOuterLoop(d)
 			Hb3.Color = Color
 			' The cover spans half an AX on each side of the station, from h down to h-0.8, which

@@ -49,11 +49,11 @@ Partial Module Profil
         Dim patternType As Long
         сооружения_ввод()
         Massivy.Color.SetRGB(255, 255, 255)
-        Dim associative As Boolean
+        Dim isAssociative As Boolean
         Dim oHatchs As ZWCAD.ZcadHatch
-        Dim hatchT As String
+        Dim patternName As String
         patternType = 0
-        associative = True
+        isAssociative = True
         Dim ent(3) As ZWCAD.ZcadEntity
         For i = 0 To Nto_c
             n_t = nt_co(i)
@@ -117,9 +117,9 @@ Partial Module Profil
 
             ent(3) = ThisDrawing.ModelSpace.AddLine(tw3, tw4)
 
-            hatchT = "Solid"
+            patternName = "Solid"
 
-            oHatchs = ThisDrawing.ModelSpace.AddHatch(patternType, hatchT, associative)
+            oHatchs = ThisDrawing.ModelSpace.AddHatch(patternType, patternName, isAssociative)
             oHatchs.AppendOuterLoop(ent)
             oHatchs.TrueColor = Massivy.Color
 

@@ -11,7 +11,7 @@ Partial Module Common5
     '@ ============ Нарисовать_сечения
     Public Sub Нарисовать_сечения(ByVal Nom_Zad_s As Integer, ByVal angel_s As Double)
         Dim ost As Object
-        Dim Nom_ost As Integer, Nom_Sech As Integer, m As Integer, NomLine As Long
+        Dim Nom_ost As Integer, Nom_Sech As Integer, m As Integer, patternType As Long
         Dim blnClosed As Boolean = True
 
         Dim an_tol(0 To 100) As Double
@@ -168,7 +168,7 @@ l3:
             Next
 
             osP1 = "ANSI31"
-            NomLine = 1
+            patternType = 1
 
             ' штриховка - ответная клетка
             For ix = 0 To Nom_ost
@@ -179,7 +179,7 @@ l3:
                 If Val(Cto_iz(ix, 4)) * Val(Cto_iz(ix, 3)) < 1 Then GoTo L2
 
 
-                oHatch = ThisDrawing.ModelSpace.AddHatch(NomLine, osP1, blnClosed)
+                oHatch = ThisDrawing.ModelSpace.AddHatch(patternType, osP1, blnClosed)
                 oHatch.PatternScale = 25
 
                 Massivy.tw2(0) = Massivy.tw1(0) + Val(Cto_iz(ix, 1))

@@ -144,10 +144,10 @@ Public Class Bassen
         Dim object1(0) As Object
         Dim strPattern As String
         'Create BOUNDARY_HATCH
-        Dim colors As Long = 0
-        Dim istatus As Boolean = True
+        Dim patternType As Long = 0
+        Dim associative As Boolean = True
         strPattern = "ANSI31"
-        Dim objhatch = ThisDrawing.ModelSpace.AddHatch(colors, strPattern, istatus)
+        Dim objhatch = ThisDrawing.ModelSpace.AddHatch(patternType, strPattern, associative)
         Dim dist As Double = 0.0
         objhatch.PatternAngle = 0
         objhatch.PatternScale = 1.0

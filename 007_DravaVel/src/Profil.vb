@@ -46,7 +46,7 @@ Partial Module Profil
     '==================== Вставка_перелома_земли =====
     Public Sub Вставка_перелома_земли()
         Dim i, n, m As Integer
-        Dim l, k, x1c, y1c, Xc, Yc, y0, y1, y2 As Double
+        Dim l, dobax, x1c, y1c, Xc, Yc, y0, y1, y2 As Double
         i = NaCris
         Do While i < Konris
             i = i + 1
@@ -109,10 +109,10 @@ Partial Module Profil
         Loop
         PAB(1) = 0
         For i = 2 To Nz
-            k = 0
+            dobax = 0
             ' Segments under 0.01 long still advance the chainage by 5.
-            If dl(i - 1) < 0.01 Then k = 5
-            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + k
+            If dl(i - 1) < 0.01 Then dobax = 5
+            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + dobax
         Next i
     End Sub
 End Module

@@ -69,7 +69,7 @@ Module Profil
 
         Dim shag As Double, x1 As Double, y1 As Double, z1 As Double
         Dim x2 As Double, y2 As Double, z2 As Double, z_L1 As Double
-        Dim shag1 As Double, x3 As Double, y3 As Double, z3 As Double, z_L2 As Double, z_L3 As Double, izm As Integer, YY As Double, prash As Double
+        Dim shag1 As Double, x3 As Double, y3 As Double, z3 As Double, z_L2 As Double, z_L3 As Double, izm As Integer, YY As Double, dobax As Double
         Dim k1 As Integer
 
         For k As Integer = NaCris + 1 To Konris
@@ -136,10 +136,10 @@ Module Profil
         '************Пересчет пикетажа криых**************
         PAB(1) = 0.0#
         For kk As Integer = 2 To Nz
-            prash = 0.0#
+            dobax = 0.0#
             ' A near-zero length still advances chainage by 5; dl = 0.005 with AX = 1 adds 5.005.
-            If dl(kk - 1) < 0.01 Then prash = 5.0#
-            PAB(kk) = PAB(kk - 1) + dl(kk - 1) * AX + prash
+            If dl(kk - 1) < 0.01 Then dobax = 5.0#
+            PAB(kk) = PAB(kk - 1) + dl(kk - 1) * AX + dobax
         Next kk
     End Sub
 

@@ -17,11 +17,11 @@ Module Common
 
     Public Sub RisSuchSet()
         Dim i As Integer
-        Dim akod1 As Double
+        Dim di As Double
         Dim im_n As String
         Dim s1 As String
         Dim s_tip As String
-        im_n = " " : s_tip = " " : akod1 = 0
+        im_n = " " : s_tip = " " : di = 0
         On Error Resume Next
 
         ' This clears the target layer and makes it active, so the lines added below land on it
@@ -46,7 +46,7 @@ Module Common
             s1 = LineInput(Nom)  'Номер участка
             Stroka = LineInput(Nom)  'Тип участка
             im_n = Mid(Stroka, 1, 3)
-            akod1 = LineInput(Nom)  'Диаметр
+            di = LineInput(Nom)  'Диаметр
             Stroka = LineInput(Nom)  'Координаты
             tw1(0) = LineInput(Nom)
             tw1(1) = LineInput(Nom) : tw1(2) = LineInput(Nom)
@@ -69,13 +69,13 @@ Module Common
             lineLi.Color = Color
             ' Weights are in hundredths of a millimetre. A diameter of 150 gives 30. Zero or a
             ' negative diameter leaves the weight unset.
-            If akod1 > 0 And akod1 <= 41 Then lineLi.Lineweight = 5
-            If akod1 > 41 And akod1 <= 100 Then lineLi.Lineweight = 15
-            If akod1 > 100 And akod1 <= 200 Then lineLi.Lineweight = 30
-            If akod1 > 200 And akod1 <= 300 Then lineLi.Lineweight = 50
-            If akod1 > 300 And akod1 <= 500 Then lineLi.Lineweight = 60
-            If akod1 > 500 And akod1 <= 700 Then lineLi.Lineweight = 70
-            If akod1 > 700 Then lineLi.Lineweight = 100
+            If di > 0 And di <= 41 Then lineLi.Lineweight = 5
+            If di > 41 And di <= 100 Then lineLi.Lineweight = 15
+            If di > 100 And di <= 200 Then lineLi.Lineweight = 30
+            If di > 200 And di <= 300 Then lineLi.Lineweight = 50
+            If di > 300 And di <= 500 Then lineLi.Lineweight = 60
+            If di > 500 And di <= 700 Then lineLi.Lineweight = 70
+            If di > 700 Then lineLi.Lineweight = 100
 10:
 20:
         Loop

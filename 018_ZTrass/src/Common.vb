@@ -23,13 +23,13 @@ Module Common
         ' Any failing read or conversion is skipped and the next statement runs, so a short or
         ' malformed file leaves fields holding their previous values.
         On Error Resume Next
-        Dim Dlina As Double
+        Dim di As Double
         Dim Ii As Object
         Dim n As Integer
         Dim name_linii, name_linii0 As String
         name_linii = " "
         name_linii0 = " "
-        Dlina = 0
+        di = 0
 
         'стираем данные из сущс. сети
         Del_Seti_Su("Сущ_сети")
@@ -55,7 +55,7 @@ Module Common
                 name_linii = LineInput(Nom)
                 Stroka = LineInput(Nom)
                 name_linii0 = Mid$(Stroka, 1, 3)
-                Dlina = LineInput(Nom)
+                di = LineInput(Nom)
 
                 Stroka = LineInput(Nom)
                 ' A segment is six coordinate lines (start X Y Z, end X Y Z) plus two more lines;
@@ -75,13 +75,13 @@ Module Common
 
                         ' Bands include their upper bound: 150 gives zcLnWt030 and 200 also does,
                         ' while a diameter of 0 or less keeps the default weight.
-                        If Dlina > 0 And Dlina <= 41 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt005
-                        If Dlina > 41 And Dlina <= 100 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt015
-                        If Dlina > 100 And Dlina <= 200 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt030
-                        If Dlina > 200 And Dlina <= 300 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt050
-                        If Dlina > 300 And Dlina <= 500 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt060
-                        If Dlina > 500 And Dlina <= 700 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt070
-                        If Dlina > 700 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt100
+                        If di > 0 And di <= 41 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt005
+                        If di > 41 And di <= 100 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt015
+                        If di > 100 And di <= 200 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt030
+                        If di > 200 And di <= 300 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt050
+                        If di > 300 And di <= 500 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt060
+                        If di > 500 And di <= 700 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt070
+                        If di > 700 Then lineLi.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt100
 
                     Stroka = LineInput(Nom)
                 Loop

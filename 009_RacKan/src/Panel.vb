@@ -373,8 +373,8 @@ Module Panel
     '________________________________________________________
     Sub Скелет(ByVal N_l As Integer)
         Dim Koordb() As Double
-        ' x1 is sized to hold every value of the picked line.
-        Dim x1() As Double
+        ' Baz is sized to hold every value of the picked line.
+        Dim Baz() As Double
         Dim def
         Dim I_l
         Dim Koordx1() As Double
@@ -392,21 +392,21 @@ Module Panel
         If I_l.ObjectName = "AcDb3dPolyline" Then
             Koordb = I_l.Coordinates
             N_max_Iskh = UBound(Koordb)
-            ReDim x1(N_max_Iskh)
+            ReDim Baz(N_max_Iskh)
 
             N_max_Iskh1 = 2
-            x1(0) = Koordb(0)
-            x1(1) = Koordb(1)
-            x1(2) = Koordb(2)
+            Baz(0) = Koordb(0)
+            Baz(1) = Koordb(1)
+            Baz(2) = Koordb(2)
 
             For i = 3 To N_max_Iskh Step 3
                 ' A vertex is dropped when it lies within 0.1 in XY of the preceding vertex of the
                 ' picked line. The comparison is against that vertex, not the last vertex kept.
                 PP = Sqrt((Koordb(i) - Koordb(i - 3)) ^ 2 + (Koordb(i + 1) - Koordb(i - 2)) ^ 2)
                 If PP > 0.1 Then
-                    x1(N_max_Iskh1 + 1) = Koordb(i)
-                    x1(N_max_Iskh1 + 2) = Koordb(i + 1)
-                    x1(N_max_Iskh1 + 3) = Koordb(i + 2)
+                    Baz(N_max_Iskh1 + 1) = Koordb(i)
+                    Baz(N_max_Iskh1 + 2) = Koordb(i + 1)
+                    Baz(N_max_Iskh1 + 3) = Koordb(i + 2)
                     N_max_Iskh1 = N_max_Iskh1 + 3
                 End If
             Next
@@ -428,8 +428,8 @@ Module Panel
             For i = 0 To N_max_Iskh1 Step 3
                 If N_l = 0 Then NOMKOL(Massivy.nac) = " "
                 If N_l = 0 Then No(Massivy.nac) = 1
-                Massivy.KoordX(Massivy.nac) = x1(i)
-                Massivy.KoordY(Massivy.nac) = x1(i + 1)
+                Massivy.KoordX(Massivy.nac) = Baz(i)
+                Massivy.KoordY(Massivy.nac) = Baz(i + 1)
                 If i = 0 Then
                     Massivy.KoordXc(Massivy.nac) = Massivy.KoordX(Massivy.nac)
                     Massivy.KoordYc(Massivy.nac) = Massivy.KoordY(Massivy.nac)
@@ -437,7 +437,7 @@ Module Panel
                     Massivy.KoordXc(Massivy.nac) = Massivy.KoordX(Massivy.nac - 1)
                     Massivy.KoordYc(Massivy.nac) = Massivy.KoordY(Massivy.nac - 1)
                 End If
-                Klient_Land_Serv(5558, x1(i), x1(i + 1), Massivy.HAT(Massivy.nac), Massivy.h(Massivy.nac))
+                Klient_Land_Serv(5558, Baz(i), Baz(i + 1), Massivy.HAT(Massivy.nac), Massivy.h(Massivy.nac))
 
 
                 Massivy.dl(Massivy.nac) = Sqrt((Massivy.KoordX(Massivy.nac) - Massivy.KoordXc(Massivy.nac)) ^ 2 + (Massivy.KoordY(Massivy.nac) - Massivy.KoordYc(Massivy.nac)) ^ 2)
@@ -450,7 +450,7 @@ Module Panel
 
             ReDim Koordx1(N_max_Iskh1)
             For I_k = 0 To N_max_Iskh1
-                Koordx1(I_k) = x1(I_k)
+                Koordx1(I_k) = Baz(I_k)
             Next
             Pline_u = ThisDrawing.ModelSpace.Add3DPoly(Koordx1)
             ' The picked line is deleted only once its replacement is drawn.

@@ -263,7 +263,7 @@ Module Panel
         Dim k As Integer
 
         ' Resized below to hold every vertex of the line, three values each.
-        Dim dx(700) As Double
+        Dim Baz(700) As Double
         k = 0
         On Error GoTo 999
         Dim El As Object = ThisDrawing
@@ -271,21 +271,21 @@ Module Panel
         If El.ObjectName <> "AcDb3dPolyline" Then GoTo 999
 1:      dd = El.Coordinates 'массив координат вершин 3D полилинии
         Dim UB As Long = UBound(dd)
-        ReDim dx(UB)
+        ReDim Baz(UB)
         ' j always points at the Z of the last kept vertex, so (j + 1) \ 3 is the kept vertex
         ' count.
         Dim j As Long = 2
-        dx(0) = dd(0)
-        dx(1) = dd(1)
-        dx(2) = dd(2)
-        ' A vertex within 0.1 in plan of the vertex before it is dropped from dx. The angle check
+        Baz(0) = dd(0)
+        Baz(1) = dd(1)
+        Baz(2) = dd(2)
+        ' A vertex within 0.1 in plan of the vertex before it is dropped from Baz. The angle check
         ' below still walks dd, including those vertices.
         For i = 3 To UB Step 3
             D2 = Sqrt((dd(i) - dd(i - 3)) ^ 2 + (dd(i + 1) - dd(i - 2)) ^ 2) 'расстояния между вершинами 3D полилинии
             If D2 > 0.1 Then
-                dx(j + 1) = dd(i)
-                dx(j + 2) = dd(i + 1)
-                dx(j + 3) = dd(i + 2)
+                Baz(j + 1) = dd(i)
+                Baz(j + 2) = dd(i + 1)
+                Baz(j + 3) = dd(i + 2)
                 j += 3
             End If
         Next
@@ -341,8 +341,8 @@ Module Panel
         For i = 0 To j Step 3
             If N_l = 0 Then NOMKOL(nac) = " "
             If N_l = 0 Then No(nac) = 1
-            KoordX(nac) = dx(i)
-            KoordY(nac) = dx(i + 1)
+            KoordX(nac) = Baz(i)
+            KoordY(nac) = Baz(i + 1)
             ' The first point of a section is its own segment start, so its segment has zero
             ' length.
             If i = 0 Then
@@ -352,7 +352,7 @@ Module Panel
                 KoordXc(nac) = KoordX(nac - 1)
                 KoordYc(nac) = KoordY(nac - 1)
             End If
-            Klient_Land_Serv(5558, dx(i), dx(i + 1), HAT(nac), h(nac))
+            Klient_Land_Serv(5558, Baz(i), Baz(i + 1), HAT(nac), h(nac))
             'если фрагменты трубопроводов не в полном объеме - пропускаем
             If i > 0 Then
                 ' The length of the segment ending at nac is stored at the index of its start
@@ -365,7 +365,7 @@ Module Panel
         Next
         ReDim tp(j)  'массив для вычерчивания 3д полилинии
         For im = 0 To j
-            tp(im) = dx(im)     'координаты 3д полилинии
+            tp(im) = Baz(im)     'координаты 3д полилинии
         Next
         Color.SetRGB(255, 0, 0)
         El_Lin = ThisDrawing.ModelSpace.Add3DPoly(tp)

@@ -164,7 +164,7 @@ metka:
     End Sub
 
     Public Sub Piket()
-        Dim DDP, Min, SSK As Object
+        Dim dd, dmin, iii1 As Object
         Dim NewLine As Object
         Dim I As Integer
         On Error GoTo metka
@@ -185,19 +185,19 @@ metka:
             Input(nom, Ty)
             tw1(0) = p1
             tw1(1) = p2
-            SSK = 0
-            Min = 999999
-            ' Points at 999999 or more from the station, or Nz below 1, leave SSK at 0.
+            iii1 = 0
+            dmin = 999999
+            ' Points at 999999 or more from the station, or Nz below 1, leave iii1 at 0.
             For I = 1 To Nz
-                DDP = Math.Sqrt((KoordX(I) - tw1(0)) ^ 2 + (KoordY(I) - tw1(1)) ^ 2)
-                If DDP < Min Then Min = DDP : SSK = I
+                dd = Math.Sqrt((KoordX(I) - tw1(0)) ^ 2 + (KoordY(I) - tw1(1)) ^ 2)
+                If dd < dmin Then dmin = dd : iii1 = I
             Next
             ' The temporary line always runs toward non-decreasing X, so Ygol comes from a
             ' left-to-right direction.
-            If KoordXc(SSK) > KoordX(SSK) Then
-            Else : T2(0) = KoordX(SSK) : T2(1) = KoordY(SSK) : T1(0) = KoordXc(SSK) : T1(1) = KoordYc(SSK) : GoTo 565
+            If KoordXc(iii1) > KoordX(iii1) Then
+            Else : T2(0) = KoordX(iii1) : T2(1) = KoordY(iii1) : T1(0) = KoordXc(iii1) : T1(1) = KoordYc(iii1) : GoTo 565
             End If
-564:        T1(0) = KoordX(SSK) : T1(1) = KoordY(SSK) : T2(0) = KoordXc(SSK) : T2(1) = KoordYc(SSK)
+564:        T1(0) = KoordX(iii1) : T1(1) = KoordY(iii1) : T2(0) = KoordXc(iii1) : T2(1) = KoordYc(iii1)
 565:        NewLine = ThisDrawing.ModelSpace.AddLine(T1, T2)
             Ygol = NewLine.Angle
             ' A text with a comma third from the end and a fraction other than ",00" gets no
@@ -209,14 +209,14 @@ metka:
 
 898:        NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "1piket", 0.125 * Koef_mas, 0.125 * Koef_mas, 0.5, Ygol, 1, 1, 1, 1)
             T1(0) = tw1(0) : T1(1) = tw1(1)
-            DDP = 5
+            dd = 5
             ' tw4(0) = -999 means no earlier marker. A marker within 10 units of the previous one
             ' gets a 7-unit tick instead of 5, so the labels are staggered.
             If tw4(0) = -999 Then GoTo 543
-            If Math.Sqrt(((T1(0)) - tw4(0)) ^ 2 + ((T1(1)) - tw4(1)) ^ 2) < (10) Then DDP = 7
+            If Math.Sqrt(((T1(0)) - tw4(0)) ^ 2 + ((T1(1)) - tw4(1)) ^ 2) < (10) Then dd = 7
 
 543:        tw4(0) = T1(0) : tw4(1) = T1(1)
-            tw1(0) = p1 - (DDP) * Math.Sin(Ygol) : tw1(1) = p2 + (DDP) * Math.Cos(Ygol)
+            tw1(0) = p1 - (dd) * Math.Sin(Ygol) : tw1(1) = p2 + (dd) * Math.Cos(Ygol)
             T2(0) = tw1(0) : T2(1) = tw1(1)
             NewLine = ThisDrawing.ModelSpace.AddLine(T1, T2)
             T1(0) = T2(0) - 5 : T1(1) = T2(1)

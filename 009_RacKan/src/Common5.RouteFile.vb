@@ -192,9 +192,9 @@ Final:
         y = 0
         s = ""
         FileOpen(nom, DirR & Names & ".pik", OpenMode.Input)
-        Dim A As Object
-        Dim b As Object
-        Dim v As Integer
+        Dim dd As Object
+        Dim dmin As Object
+        Dim iii1 As Integer
         Dim k As Integer
         ' Each record is X, Y and label text; the mark goes to the node (1..Nz) nearest that
         ' point.
@@ -204,28 +204,28 @@ Final:
             Input(nom, s)
             tw1(0) = x
             tw1(1) = y
-            v = 0
-            b = 999999
+            iii1 = 0
+            dmin = 999999
             For k = 1 To Nz
-                A = Math.Sqrt(Math.Pow((KoordX(k) - tw1(0)), 2) + Math.Pow((KoordY(k) - tw1(1)), 2))
-                If A < b Then
-                    b = A
-                    v = k
+                dd = Math.Sqrt(Math.Pow((KoordX(k) - tw1(0)), 2) + Math.Pow((KoordY(k) - tw1(1)), 2))
+                If dd < dmin Then
+                    dmin = dd
+                    iii1 = k
                 End If
             Next
             ' T1 always gets the end with the smaller X, so the line angle stays within 0–90° or
             ' 270–360° and blocks and labels are never upside down.
-            If KoordXc(v) <= KoordX(v) Then
-                T2(0) = KoordX(v)
-                T2(1) = KoordY(v)
-                T1(0) = KoordXc(v)
-                T1(1) = KoordYc(v)
+            If KoordXc(iii1) <= KoordX(iii1) Then
+                T2(0) = KoordX(iii1)
+                T2(1) = KoordY(iii1)
+                T1(0) = KoordXc(iii1)
+                T1(1) = KoordYc(iii1)
             Else
 564:
-                T1(0) = KoordX(v)
-                T1(1) = KoordY(v)
-                T2(0) = KoordXc(v)
-                T2(1) = KoordYc(v)
+                T1(0) = KoordX(iii1)
+                T1(1) = KoordY(iii1)
+                T2(0) = KoordXc(iii1)
+                T2(1) = KoordYc(iii1)
             End If
 565:
             Dim l1 As Acet.Common.AcadLine
@@ -245,20 +245,20 @@ Final:
             NewMBlock = ThisDrawing.ModelSpace.AddMInsertBlock(tw1, "1piket", Koef_mas * 0.125, Koef_mas * 0.125, 0.5, Ygol, 1, 1, 1, 1)
             T1(0) = tw1(0)
             T1(1) = tw1(1)
-            A = 5
+            dd = 5
             ' tw4 keeps the previous leader start; -999 means there is none. A mark within
             ' 10 units of the previous one gets a 7-unit leader instead of 5, so the labels do not
             ' overlap.
             If tw4(0) <> -999 Then 'селектор - если -999 то не обрабатываем
-                If Math.Sqrt(((T1(0) - tw4(0)) ^ 2) + ((T1(1) - tw4(1)) ^ 2)) < 10 Then A = 7
+                If Math.Sqrt(((T1(0) - tw4(0)) ^ 2) + ((T1(1) - tw4(1)) ^ 2)) < 10 Then dd = 7
             End If
 543:
             tw4(0) = T1(0)
             tw4(1) = T1(1)
-            ' Leader end is the point shifted by A along (sin, cos) of the line angle; a 5-unit
+            ' Leader end is the point shifted by dd along (sin, cos) of the line angle; a 5-unit
             ' shelf then runs left, and the text starts at its left end.
-            tw1(0) = x + A * Math.Sin(Ygol)
-            tw1(1) = y + A * Math.Cos(Ygol)
+            tw1(0) = x + dd * Math.Sin(Ygol)
+            tw1(1) = y + dd * Math.Cos(Ygol)
             T2(0) = tw1(0)
             T2(1) = tw1(1)
             l1 = ThisDrawing.ModelSpace.AddLine(T1, T2)

@@ -199,7 +199,7 @@ Partial Module Common5
         ThisDrawing.ActiveLayer = layerObj
         Dim v1 As Object = 0, v2 As Object = 0
         Dim dist1 As Object
-        Dim N1 As Object, N2 As Object
+        Dim dmin As Object, iii1 As Object
         Dim Stroka1 As Object = ""
         Dim i As Integer
         Dim t1t As Object
@@ -212,34 +212,34 @@ Partial Module Common5
 
             tw1(0) = v1
             tw1(1) = v2
-            N2 = 0
-            N1 = 999999
-            ' If Nz < 1, N2 stays 0 and index 0 is used.
+            iii1 = 0
+            dmin = 999999
+            ' If Nz < 1, iii1 stays 0 and index 0 is used.
             For i = 1 To Nz
                 dist1 = Sqrt((KoordX(i) - tw1(0)) ^ 2 + (KoordY(i) - tw1(1)) ^ 2)
-                If dist1 < N1 Then
-                    N1 = dist1
-                    N2 = i
+                If dist1 < dmin Then
+                    dmin = dist1
+                    iii1 = i
                 End If
             Next
             ' T1 always gets the point with the smaller X, so the angle is measured from left to
             ' right.
-            If KoordXc(N2) > KoordX(N2) Then
+            If KoordXc(iii1) > KoordX(iii1) Then
                 GoTo 564
             Else
-                T2(0) = KoordX(N2)
-                T2(1) = KoordY(N2)
-                T1(0) = KoordXc(N2)
-                T1(1) = KoordYc(N2)
+                T2(0) = KoordX(iii1)
+                T2(1) = KoordY(iii1)
+                T1(0) = KoordXc(iii1)
+                T1(1) = KoordYc(iii1)
 
                 GoTo 565
             End If
 564:
 
-            T1(0) = KoordX(N2)
-            T1(1) = KoordY(N2)
-            T2(0) = KoordXc(N2)
-            T2(1) = KoordYc(N2)
+            T1(0) = KoordX(iii1)
+            T1(1) = KoordY(iii1)
+            T2(0) = KoordXc(iii1)
+            T2(1) = KoordYc(iii1)
  
 565:
             objLine = ThisDrawing.ModelSpace.AddLine(T1, T2)

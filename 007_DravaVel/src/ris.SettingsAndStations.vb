@@ -1,9 +1,9 @@
 Partial Module ris
     Sub ZapEeCH(ByVal Y_kor)
 
-        Dim Eе_Ram As Object
+        Dim pod_razryv As Object
 
-        Eе_Ram = 0
+        pod_razryv = 0
         tw1(0) = 0 : tw2(0) = 0
         tw1(1) = Верх_Табл + Y_kor : tw2(1) = Верх_Табл + Y_kor + 15
         lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
@@ -14,15 +14,15 @@ Partial Module ris
             If j = Nz Then GoTo 5
             If dl(j - 1) < 0.01 Then GoTo 4
             If dl(j) < 0.01 Then GoTo 5
-            ' Equal section numbers merge into one cell, so the cell start (Eе_Ram) is not
+            ' Equal section numbers merge into one cell, so the cell start (pod_razryv) is not
             ' advanced.
             If Nse(j - 1) = Nse(j) Then GoTo 3
-5:          tw1(0) = Eе_Ram : tw2(0) = Eе_Ram
+5:          tw1(0) = pod_razryv : tw2(0) = pod_razryv
             tw1(1) = Верх_Табл + Y_kor : tw2(1) = Верх_Табл + Y_kor + 15
             tw1(0) = PAB(j) * 10 : tw2(0) = PAB(j) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = 25
-            tw4(0) = (Eе_Ram + (PAB(j) - Eе_Ram) * 0.5) * 10
+            tw4(0) = (pod_razryv + (PAB(j) - pod_razryv) * 0.5) * 10
             Stroka = Str(Nse(j - 1)) & "-" & Str(Nse(j - 1))
             tw4(1) = Верх_Табл + Y_kor + 9
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw4, 3)
@@ -38,7 +38,7 @@ Partial Module ris
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = 25
 
-4:          Eе_Ram = PAB(j)
+4:          pod_razryv = PAB(j)
 
 3:      Next j
 

@@ -1738,23 +1738,23 @@ L5:
         tw2(1) = Верх_Табл + Y_kor + 15
         lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
         lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-        Dim BBB : BBB = 0
+        Dim pod_razryv : pod_razryv = 0
         Dim jc As Integer
         For jc = 2 To Nz
             If jc <> Nz Then
-                ' A zero-length previous segment only moves the section start BBB; it draws
+                ' A zero-length previous segment only moves the section start pod_razryv; it draws
                 ' nothing.
                 If dl(jc - 1) < 0.01 Then GoTo L1
                 If dl(jc) < 0.01 Then GoTo L0
                 If Nse(jc - 1) = Nse(jc) Then Continue For
             End If
 
-L0:         tw1(0) = BBB : tw2(0) = BBB
+L0:         tw1(0) = pod_razryv : tw2(0) = pod_razryv
             tw1(1) = Верх_Табл + Y_kor : tw2(1) = Верх_Табл + Y_kor + 15
             tw1(0) = PAB(jc) * 10 : tw2(0) = PAB(jc) * 10
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-            tw4(0) = (BBB + (PAB(jc - 1) - BBB) * 0.5) * 10
+            tw4(0) = (pod_razryv + (PAB(jc - 1) - pod_razryv) * 0.5) * 10
             Stroka = Str(Nse(jc - 1)) + "-" + Str(Nse(jc - 1))
             tw4(1) = Верх_Табл + Y_kor + 9
             qText = ThisDrawing.ModelSpace.AddText(Stroka, tw4, 3)
@@ -1773,7 +1773,7 @@ L0:         tw1(0) = BBB : tw2(0) = BBB
             tw1(0) = tw4(0) : tw2(0) = tw4(0) + 20 : tw1(1) = Верх_Табл + Y_kor + 8 : tw2(1) = Верх_Табл + Y_kor + 8
             lineLi = ThisDrawing.ModelSpace.AddLine(tw1, tw2)
             lineLi.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt030
-L1:         BBB = PAB(jc)
+L1:         pod_razryv = PAB(jc)
         Next jc
     End Sub
     '########################################################

@@ -13,25 +13,25 @@ Partial Module ris
     ''' point, its values are also drawn 3 units to the left.
     ''' </summary>
     Sub TEP_Kan(Pot_ka As Double, pol_ka As Double, Oci_ka As Double, pecok_ka As Double, Pot_Hat As Double, Pot_H As Double, Pol_Hat As Double, Pol_H As Double)
-        Dim Vib, pp As Object
+        Dim oci0, wtw1 As Object
         '--------------------построение трубопровода в профиле--------------
-        Vib = oci(njc)
+        oci0 = oci(njc)
 
-        ' Example: Vib 100, col 6 0.5, col 7 0.01, col 8 0.02 and col 11 0.1 give 100 - 0.25 -
+        ' Example: oci0 100, col 6 0.5, col 7 0.01, col 8 0.02 and col 11 0.1 give 100 - 0.25 -
         ' 0.01 - 0.02 - 0.1 = 99.62.
-        POl1 = Vib - DLOK(Nse(njc), 6) * 0.5 - DLOK(Nse(njc), 7) - DLOK(Nse(njc), 8) - DLOK(Nse(njc), 11)
+        POl1 = oci0 - DLOK(Nse(njc), 6) * 0.5 - DLOK(Nse(njc), 7) - DLOK(Nse(njc), 8) - DLOK(Nse(njc), 11)
 
         '-----1 труба
-        If DLOK(Nse(njc), 16) = 3 Then POl1 = Vib - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
+        If DLOK(Nse(njc), 16) = 3 Then POl1 = oci0 - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
         '-----2 труба
-        If DLOK(Nse(njc), 16) = 4 Then POl1 = Vib - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
+        If DLOK(Nse(njc), 16) = 4 Then POl1 = oci0 - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
 
-        POT1 = Vib + DLOK(Nse(njc), 6) * 0.5 + DLOK(Nse(njc), 7) + DLOK(Nse(njc), 8)
+        POT1 = oci0 + DLOK(Nse(njc), 6) * 0.5 + DLOK(Nse(njc), 7) + DLOK(Nse(njc), 8)
 
         '-----1 труба
-        If DLOK(Nse(njc), 16) = 3 Then POT1 = Vib + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
+        If DLOK(Nse(njc), 16) = 3 Then POT1 = oci0 + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
         '-----2 труба
-        If DLOK(Nse(njc), 16) = 4 Then POT1 = Vib + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
+        If DLOK(Nse(njc), 16) = 4 Then POT1 = oci0 + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
 
         ' POT1 and POl1 are module-level, so the last values computed here stay visible to other
         ' code after the call.
@@ -48,7 +48,7 @@ Partial Module ris
             ' not written.
             If DLOK(Nse(njc), 11) > 0.001 Then ZapOtmet(DLOK(Nse(njc), 11) * 1000, pecok_ka, 20, 0, 0)
         End If
-        If Oci_ka < 0 Then ZapOtmet(Vib, Oci_ka, 20, 0, ox43)
+        If Oci_ka < 0 Then ZapOtmet(oci0, Oci_ka, 20, 0, ox43)
 
         ' The first point has no previous section to draw.
         If njc = 1 Then Exit Sub
@@ -59,22 +59,22 @@ Partial Module ris
         '-------------рисуем колодец предыд-го участка в начале тек-го и
         '--------->>>труба предыд-го колодца, если нарисована отметка земли
 
-        Vib = OKT(njc)
+        oci0 = OKT(njc)
         ' Shifts x left by 3 so the previous section's marks do not overlap the current ones. The
         ' old x is restored before exit, and every later early exit happens before this shift.
-        pp = tw1(0)
+        wtw1 = tw1(0)
         tw1(0) = tw1(0) - 3
-        POl1 = Vib - DLOK(Nse(njc - 1), 6) * 0.5 - DLOK(Nse(njc - 1), 7) - DLOK(Nse(njc - 1), 8) - DLOK(Nse(njc - 1), 11)
+        POl1 = oci0 - DLOK(Nse(njc - 1), 6) * 0.5 - DLOK(Nse(njc - 1), 7) - DLOK(Nse(njc - 1), 8) - DLOK(Nse(njc - 1), 11)
         '-----1 труба
-        If DLOK(Nse(njc - 1), 16) = 3 Then POl1 = Vib - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
+        If DLOK(Nse(njc - 1), 16) = 3 Then POl1 = oci0 - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
         '-----2 труба
-        If DLOK(Nse(njc - 1), 16) = 4 Then POl1 = Vib - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
+        If DLOK(Nse(njc - 1), 16) = 4 Then POl1 = oci0 - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
 
-        POT1 = Vib + DLOK(Nse(njc - 1), 6) * 0.5 + DLOK(Nse(njc - 1), 7) + DLOK(Nse(njc - 1), 8)
+        POT1 = oci0 + DLOK(Nse(njc - 1), 6) * 0.5 + DLOK(Nse(njc - 1), 7) + DLOK(Nse(njc - 1), 8)
         '-----1 труба
-        If DLOK(Nse(njc - 1), 16) = 3 Then POT1 = Vib + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
+        If DLOK(Nse(njc - 1), 16) = 3 Then POT1 = oci0 + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
         '-----2 труба
-        If DLOK(Nse(njc - 1), 16) = 4 Then POT1 = Vib + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
+        If DLOK(Nse(njc - 1), 16) = 4 Then POT1 = oci0 + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
 
         ZapOtmet(POl1, pol_ka, 20, 0, ox44)
         '-----труба отметка "П"
@@ -90,8 +90,8 @@ Partial Module ris
             If DLOK(Nse(njc - 1), 11) > 0.001 Then ZapOtmet(DLOK(Nse(njc - 1), 11) * 1000, pecok_ka, 20, 0, 0)
         End If
 
-        tw1(0) = pp
-        tw1(0) = pp
+        tw1(0) = wtw1
+        tw1(0) = wtw1
     End Sub
 
     '---------------------------------------------------------------------------------------

@@ -866,17 +866,17 @@ L1:
     ''' </summary>
     Public Sub TEP_Kan(ByVal Pot_ka As Double, ByVal pol_ka As Double, ByVal Oci_ka As Double, ByVal pecok_ka As Double, _
     ByVal Pot_Hat As Double, ByVal Pot_H As Double, ByVal Pol_Hat As Double, ByVal Pol_H As Double)
-        Dim Ox
-        Ox = OKT(njc)
+        Dim oci0
+        oci0 = OKT(njc)
 
-        POl1 = Ox - DLOK(Nse(njc), 6) * 0.5 - DLOK(Nse(njc), 7) - DLOK(Nse(njc), 8) - DLOK(Nse(njc), 11)
+        POl1 = oci0 - DLOK(Nse(njc), 6) * 0.5 - DLOK(Nse(njc), 7) - DLOK(Nse(njc), 8) - DLOK(Nse(njc), 11)
         ' Section type codes 3 and 4 in column 16 replace both levels with a formula from columns
         ' 1, 3, 4 and 5.
-        If DLOK(Nse(njc), 16) = 3 Then POl1 = Ox - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
-        If DLOK(Nse(njc), 16) = 4 Then POl1 = Ox - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
-        POT1 = Ox + DLOK(Nse(njc), 6) * 0.5 + DLOK(Nse(njc), 7) + DLOK(Nse(njc), 8)
-        If DLOK(Nse(njc), 16) = 3 Then POT1 = Ox + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
-        If DLOK(Nse(njc), 16) = 4 Then POT1 = Ox + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
+        If DLOK(Nse(njc), 16) = 3 Then POl1 = oci0 - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
+        If DLOK(Nse(njc), 16) = 4 Then POl1 = oci0 - DLOK(Nse(njc), 3) - DLOK(Nse(njc), 5)
+        POT1 = oci0 + DLOK(Nse(njc), 6) * 0.5 + DLOK(Nse(njc), 7) + DLOK(Nse(njc), 8)
+        If DLOK(Nse(njc), 16) = 3 Then POT1 = oci0 + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
+        If DLOK(Nse(njc), 16) = 4 Then POT1 = oci0 + DLOK(Nse(njc), 1) - DLOK(Nse(njc), 5) + DLOK(Nse(njc), 4)
         ZapOtmet(POT1, Pot_ka, 20, 0, ox43)
         ZapOtmet(POl1, pol_ka, 20, 0, ox44)
         If Pol_Hat < 0 Then ZapOtmet(HAT(njc) - POl1, Pol_Hat, 20, 0, ox43)
@@ -891,23 +891,23 @@ L1:
             ZapOtmet(DLOK(Nse(njc), 11) * 1000, pecok_ka, 20, 0, 0)
         End If
         ' Ось кан
-        If Oci_ka < 0 Then ZapOtmet(Ox, Oci_ka, 20, 0, ox43)
+        If Oci_ka < 0 Then ZapOtmet(oci0, Oci_ka, 20, 0, ox43)
         ' Where the section changes at a non-zero-length segment, the previous section's levels
         ' are also written at this point, 3 units to the left. They use the same axis elevation,
         ' so both sides of the junction appear. X is restored afterwards.
         If njc <> 1 Then
             If dl(njc) < 0.01 Then GoTo L0
             If Nse(njc) <> Nse(njc - 1) Then
-                Ox = OKT(njc)
+                oci0 = OKT(njc)
 
-                Dim XX
-                XX = tw1(0) : tw1(0) = tw1(0) - 3
-                POl1 = Ox - DLOK(Nse(njc - 1), 6) * 0.5 - DLOK(Nse(njc - 1), 7) - DLOK(Nse(njc - 1), 8) - DLOK(Nse(njc - 1), 11)
-                If DLOK(Nse(njc - 1), 16) = 3 Then POl1 = Ox - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
-                If DLOK(Nse(njc - 1), 16) = 4 Then POl1 = Ox - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
-                POT1 = Ox + DLOK(Nse(njc - 1), 6) * 0.5 + DLOK(Nse(njc - 1), 7) + DLOK(Nse(njc - 1), 8)
-                If DLOK(Nse(njc - 1), 16) = 3 Then POT1 = Ox + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
-                If DLOK(Nse(njc - 1), 16) = 4 Then POT1 = Ox + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
+                Dim wtw1
+                wtw1 = tw1(0) : tw1(0) = tw1(0) - 3
+                POl1 = oci0 - DLOK(Nse(njc - 1), 6) * 0.5 - DLOK(Nse(njc - 1), 7) - DLOK(Nse(njc - 1), 8) - DLOK(Nse(njc - 1), 11)
+                If DLOK(Nse(njc - 1), 16) = 3 Then POl1 = oci0 - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
+                If DLOK(Nse(njc - 1), 16) = 4 Then POl1 = oci0 - DLOK(Nse(njc - 1), 5) - DLOK(Nse(njc - 1), 3)
+                POT1 = oci0 + DLOK(Nse(njc - 1), 6) * 0.5 + DLOK(Nse(njc - 1), 7) + DLOK(Nse(njc - 1), 8)
+                If DLOK(Nse(njc - 1), 16) = 3 Then POT1 = oci0 + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
+                If DLOK(Nse(njc - 1), 16) = 4 Then POT1 = oci0 + DLOK(Nse(njc - 1), 1) - DLOK(Nse(njc - 1), 5) + DLOK(Nse(njc - 1), 4)
                 ZapOtmet(POl1, pol_ka, 20, 0, ox44)
                 ZapOtmet(POT1, Pot_ka, 20, 0, ox43)
                 If Pol_Hat < 0 Then ZapOtmet(HAT(njc - 1) - POl1, Pol_Hat, 20, 0, ox43)
@@ -919,7 +919,7 @@ L1:
                 ElseIf DLOK(Nse(njc - 1), 11) > 0.001 Then
                     ZapOtmet(DLOK(Nse(njc - 1), 11) * 1000, pecok_ka, 20, 0, 0)
                 End If
-                tw1(0) = XX : tw1(0) = XX
+                tw1(0) = wtw1 : tw1(0) = wtw1
             End If
 
         End If

@@ -231,15 +231,15 @@ metka2:
         ' Any error while adding or styling the multiline ends the sub with no message.
         On Error GoTo j5
 
-        Dim wp As Object = ThisDrawing.ModelSpace.AddMLine(Wpoint)
-        wp.Color = Color_gen
-        wp.MLineScale = DLOK(Nse(n_t), 2)
-        If Koef_mas = 1 Then wp.Lineweight = 80
-        If Koef_mas = 2 Then wp.Lineweight = 158
+        Dim MlineObj As Object = ThisDrawing.ModelSpace.AddMLine(Wpoint)
+        MlineObj.Color = Color_gen
+        MlineObj.MLineScale = DLOK(Nse(n_t), 2)
+        If Koef_mas = 1 Then MlineObj.Lineweight = 80
+        If Koef_mas = 2 Then MlineObj.Lineweight = 158
         ' Koef_mas of 3 leaves the default lineweight.
-        If Koef_mas > 3 Then wp.Lineweight = 200
+        If Koef_mas > 3 Then MlineObj.Lineweight = 200
 
-        wp.Update()
+        MlineObj.Update()
 j5:
     End Sub
 

@@ -252,7 +252,7 @@ Partial Module Common5
     Public Sub risPlanT(ByVal n_t As Integer, ByVal ttt As Integer)
         ' Three doubles per point with Z = 0. For example, n_t = 5 and ttt = 7 give 9 values,
         ' and point 6 fills indices 3 to 5. This needs ttt >= n_t.
-        Dim i As Integer, pl As Autodesk.AutoCAD.Interop.Common.AcadMLine, mas(0 To (ttt - n_t + 1) * 3 - 1) As Double
+        Dim i As Integer, MlineObj As Autodesk.AutoCAD.Interop.Common.AcadMLine, mas(0 To (ttt - n_t + 1) * 3 - 1) As Double
         dt4(0) = KoordX(n_t) : dt4(1) = KoordY(n_t) : T4 = dt4
         For i = n_t To ttt
             mas((i - n_t + 1) * 3 - 3) = KoordX(i)
@@ -261,14 +261,14 @@ Partial Module Common5
         Next i
         ' Any error from here on skips the rest of the multiline quietly.
         On Error GoTo 991
-        pl = ThisDrawing.ModelSpace.AddMLine(mas)
-        pl.TrueColor = Color_GEN
-        pl.MLineScale = DLOK(Nse(n_t), 2)
+        MlineObj = ThisDrawing.ModelSpace.AddMLine(mas)
+        MlineObj.TrueColor = Color_GEN
+        MlineObj.MLineScale = DLOK(Nse(n_t), 2)
         ' A Koef_mas of 3, or below 1, leaves the lineweight unchanged.
-        If Koef_mas = 1 Then pl.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt080
-        If Koef_mas = 2 Then pl.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt158
-        If Koef_mas > 3 Then pl.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt200
-        pl.Update()
+        If Koef_mas = 1 Then MlineObj.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt080
+        If Koef_mas = 2 Then MlineObj.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt158
+        If Koef_mas > 3 Then MlineObj.Lineweight = Autodesk.AutoCAD.Interop.Common.ACAD_LWEIGHT.acLnWt200
+        MlineObj.Update()
         Exit Sub
 991:
     End Sub

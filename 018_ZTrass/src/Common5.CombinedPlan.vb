@@ -384,7 +384,7 @@ Proshe:
 
     Sub risPlanT(ByVal n_t As Integer, ByVal ttt As Integer)
 
-        Dim oPline As ZcadMLine
+        Dim MlineObj As ZcadMLine
         Dim dDataPoints(Nz - 1) As Double
 
         Dim i As Integer
@@ -407,19 +407,19 @@ Proshe:
 
         ' Any failure while adding or styling the multiline ends the routine silently.
         On Error GoTo tqq
-        oPline = ThisDrawing.ModelSpace.AddMLine(dDataPoints)
-        oPline.TrueColor = Color_GEN
+        MlineObj = ThisDrawing.ModelSpace.AddMLine(dDataPoints)
+        MlineObj.TrueColor = Color_GEN
 
-        CObj(oPline).MLineScale = DLOK(Nse(n_t), 2)
+        CObj(MlineObj).MLineScale = DLOK(Nse(n_t), 2)
 
         ' Koef_mas 3 matches none of these and sets no lineweight.
-        If Koef_mas = 1 Then oPline.Lineweight = ZCAD_LWEIGHT.zcLnWt080
+        If Koef_mas = 1 Then MlineObj.Lineweight = ZCAD_LWEIGHT.zcLnWt080
 
-        If Koef_mas = 2 Then oPline.Lineweight = ZCAD_LWEIGHT.zcLnWt158
+        If Koef_mas = 2 Then MlineObj.Lineweight = ZCAD_LWEIGHT.zcLnWt158
 
-        If Koef_mas > 3 Then oPline.Lineweight = ZCAD_LWEIGHT.zcLnWt200
+        If Koef_mas > 3 Then MlineObj.Lineweight = ZCAD_LWEIGHT.zcLnWt200
 
-        oPline.Update()
+        MlineObj.Update()
 
 tqq:
 

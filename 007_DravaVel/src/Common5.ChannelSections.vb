@@ -12,13 +12,13 @@ Partial Module Common5
     Public Sub Нарисовать_сечения(ByVal Nom_Zad_s As Integer, ByVal angel_s As Double)
         Dim ost As Object
         Dim Nom_ost As Integer, Nom_Sech As Integer, m As Integer, patternType As Long
-        Dim blnClosed As Boolean = True
+        Dim isAssociative As Boolean = True
 
         Dim an_tol(0 To 100) As Double
         Dim al_ltol(0 To 100) As Object
         Dim ix As Integer, iy As Integer, Nom_An_Tol As Integer
 
-        Dim osP1 As String
+        Dim patternName As String
         Dim oHatch As Object
         Dim aLines(3) As Object
 
@@ -167,7 +167,7 @@ l3:
                 Next
             Next
 
-            osP1 = "ANSI31"
+            patternName = "ANSI31"
             patternType = 1
 
             ' штриховка - ответная клетка
@@ -179,7 +179,7 @@ l3:
                 If Val(Cto_iz(ix, 4)) * Val(Cto_iz(ix, 3)) < 1 Then GoTo L2
 
 
-                oHatch = ThisDrawing.ModelSpace.AddHatch(patternType, osP1, blnClosed)
+                oHatch = ThisDrawing.ModelSpace.AddHatch(patternType, patternName, isAssociative)
                 oHatch.PatternScale = 25
 
                 Massivy.tw2(0) = Massivy.tw1(0) + Val(Cto_iz(ix, 1))

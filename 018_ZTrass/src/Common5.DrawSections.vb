@@ -6,13 +6,13 @@ Partial Module Common5
         Dim patternType As Long
 
         FileOpen(2, Nastr.DirR + "PriV.sec", OpenMode.Output)
-        Dim p As Boolean = True
+        Dim isAssociative As Boolean = True
         Dim h As ZWCAD.ZcadHatch
         Dim Hat(3) As ZWCAD.ZcadEntity
         Dim Iyk As Integer = 0 ' счетчик уровней воды в колодце
         Dim ii As Integer = 0
         Dim i As Integer
-        Dim str_h As String
+        Dim patternName As String
         Dim Uroven(100) As Double  ' массив уровней воды в колодце
         Dim ktip(100) As Object ' тип обозначения уровня воды в колодце ("c")
         Dim t As Object
@@ -144,7 +144,7 @@ m5:
                     End If
                 Next
             Next
-            str_h = "ANSI31"
+            patternName = "ANSI31"
 
             For j = 0 To nPPL
                 If Val(Cto_iz(j, 0)) <> itw Then GoTo 8299
@@ -155,7 +155,7 @@ m5:
                 ' The hatch is created empty and gets its boundaries later. The outer loop is the
                 ' clear opening; the inner loop is that rectangle widened by the walls (col 5),
                 ' the bottom (col 6) and the top (col 7). Only the band between them is hatched.
-                h = ThisDrawing.ModelSpace.AddHatch(patternType, str_h, p)
+                h = ThisDrawing.ModelSpace.AddHatch(patternType, patternName, isAssociative)
                 h.PatternScale = 25.0#
                 tw2(0) = tw1(0) + Val(Cto_iz(j, 1))
                 tw2(1) = tw1(1)

@@ -19,8 +19,8 @@ Partial Module Common5
             w As Double,
             pw As Object,
             hatch As AcadHatch,
-            osh As Boolean = True,
-            sloy As String,
+            isAssociative As Boolean = True,
+            patternName As String,
             myarray(3) As AcadEntity,
             xa(100) As Double,
             param(100) As Object
@@ -112,14 +112,14 @@ Partial Module Common5
                     End If
                 Next k3
             Next k1
-            sloy = "ANSI31"
+            patternName = "ANSI31"
 
             For k1 = 0 To kol
                 If Val(Cto_iz(k1, 0)) = i Then
                     If Val(Cto_iz(k1, 3)) < 1 Then GoTo 8299
                     If Val(Cto_iz(k1, 4)) < 1 Then GoTo 8299
                     If Val(Cto_iz(k1, 4)) * Val(Cto_iz(k1, 3)) < 1 Then GoTo 299
-                    hatch = ThisDrawing.ModelSpace.AddHatch(1, sloy, osh)
+                    hatch = ThisDrawing.ModelSpace.AddHatch(1, patternName, isAssociative)
                     hatch.PatternScale = 25
                     tw2(0) = tw1(0) + Val(Cto_iz(k1, 1))
                     tw2(1) = tw1(1)

@@ -28,7 +28,7 @@ Partial Module Common5
         Dim Sek, tw_kol As Integer
         Dim kCto As Integer                                           'число колонок в массиве
         Dim PatternName As String
-        Dim Associativity As Boolean = True
+        Dim isAssociative As Boolean = True
         Dim outerLoop(3) As ZcadEntity
         ' Holds up to 101 chain points per section: four per row plus one per pipe.
         Dim Razm(100) As Double
@@ -158,7 +158,7 @@ Partial Module Common5
                         ' Rectangle from x = col1, width col4, height col3. Every edge is added
                         ' twice: the weighted line is the visible one, the unweighted copy becomes
                         ' the hatch boundary.
-                        Dim hatchObj As ZcadHatch = ThisDrawing.ModelSpace.AddHatch(1, PatternName, Associativity)
+                        Dim hatchObj As ZcadHatch = ThisDrawing.ModelSpace.AddHatch(1, PatternName, isAssociative)
                         hatchObj.PatternScale = 25
                         tw2(0) = tw1(0) + Val(Cto_iz(jj, 1))
                         tw2(1) = tw1(1)

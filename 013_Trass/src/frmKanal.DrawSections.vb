@@ -15,7 +15,7 @@ Partial Public Class frmKanal
         Dim PatternType As Long
 
         Dim I, J, KOL As Integer
-        Dim OPAK As Boolean
+        Dim isAssociative As Boolean
 
         Dim hat1 As AcadHatch
         Dim bb() As AcadEntity
@@ -34,7 +34,7 @@ Partial Public Class frmKanal
         '   затем весь массив сортируется, и выводится в файл с расширением .sec
 
         Dim N_Fact_str1, N_Fact_str2, Stroka As Integer
-        OPAK = True ' для штриховки контуров
+        isAssociative = True ' для штриховки контуров
         Dim obj(3) As AcadEntity
 
         N_Fact_str1 = DataGridView4.Rows.Count - 1 ' количество строкопиратий фактических сечений
@@ -174,7 +174,7 @@ Partial Public Class frmKanal
                 If Val(Cto_iz(I, 4)) < 1 Then GoTo 299 'проверка нет ли нулевых размеров сечения
                     If Val(Cto_iz(I, 4)) * Val(Cto_iz(I, 3)) < 1 Then GoTo 299
 
-                    hat1 = ThisDrawing.ModelSpace.AddHatch(1, "ANSI31", OPAK)
+                    hat1 = ThisDrawing.ModelSpace.AddHatch(1, "ANSI31", isAssociative)
                     hat1.PatternScale = 25
                     Tw2(0) = Tw1(0) + Val(Cto_iz(I, 1)) : Tw2(1) = Tw1(1)
                     Tw3(0) = Tw2(0) + Val(Cto_iz(I, 4)) : Tw3(1) = Tw2(1)

@@ -15,8 +15,8 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
 
         FileOpen(1, (Nastr.DirR + "PriV.sec"), OpenMode.Output)
 
-        Dim st As Boolean
-        st = True
+        Dim isAssociative As Boolean
+        isAssociative = True
         Dim Hatch2 As ZcadHatch
         Dim tp As Double
         Dim zg As ZcadArc
@@ -234,7 +234,7 @@ Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Clic
 
                     ' The hatch is created empty and gets its boundaries as loops below. The outer
                     ' loop has to be appended before any inner loop.
-                    Hatch2 = ThisDrawing.ModelSpace.AddHatch(1, HatchName, st)
+                    Hatch2 = ThisDrawing.ModelSpace.AddHatch(1, HatchName, isAssociative)
                     Hatch2.PatternScale = 25.0#
 
                     Massivy.tw2(0) = Massivy.tw1(0) + Val(Common5.Cto_iz(i, 1))

@@ -631,7 +631,7 @@ Module Profi_v
     Public Sub Рисование_Ограничений()
         Dim ust As Double
         Dim RASM As Double
-        Dim WW As Object
+        Dim dobax As Object
 
         Call cloi("Разм")
 
@@ -643,9 +643,9 @@ Module Profi_v
         Call readFl1()
         PAB(1) = 0
         For i = 2 To Nz
-            WW = 0
-            If dl(i - 1) < 0.01 Then WW = 5
-            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + WW
+            dobax = 0
+            If dl(i - 1) < 0.01 Then dobax = 5
+            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + dobax
         Next i
         Верх_Табл = 0
         RASM = 0

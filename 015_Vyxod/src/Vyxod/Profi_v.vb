@@ -519,7 +519,7 @@ Module Profi_v
 
     Public Sub Рисование_Ограничений()
         Dim spps, Per_Cord, Velich1 As Double
-        Dim x
+        Dim dobax
         cloi("Разм")
         Sloi_Active("Разм")
         Чтение_OGraw()
@@ -528,9 +528,9 @@ Module Profi_v
         'Профиль
         PAB(1) = 0
         For i = 2 To Nz
-            x = 0
-            If dl(i - 1) < 0.01 Then x = 5
-            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + x
+            dobax = 0
+            If dl(i - 1) < 0.01 Then dobax = 5
+            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + dobax
         Next i
         Верх_Табл = 0
         spps = 0

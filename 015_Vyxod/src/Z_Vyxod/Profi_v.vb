@@ -385,7 +385,7 @@ met11:  Next j
         Next
     End Sub
     Public Sub Рисование_Ограничений()
-        Dim dgn, DN2N
+        Dim dobax, DN2N
         ' Marks go on layer "Разм"; the profile layer is made active again at the end.
         cloi("Разм") : Sloi_Active("Разм")
         Чтение_OGraw() 'Чтение ОГРАНИЧЕНИЙ
@@ -394,8 +394,8 @@ met11:  Next j
 
         PAB(1) = 0
         For j = 2 To Nz
-            dgn = 0 : If dl(j - 1) < 0.01 Then dgn = 5
-            PAB(j) = PAB(j - 1) + dl(j - 1) * AX + dgn
+            dobax = 0 : If dl(j - 1) < 0.01 Then dobax = 5
+            PAB(j) = PAB(j - 1) + dl(j - 1) * AX + dobax
         Next j
         Верх_Табл = 00
         Cm_y = 0

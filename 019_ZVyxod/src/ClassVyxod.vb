@@ -97,7 +97,7 @@ End Sub
 	<CommandMethod("Вычислить")> _
 Public Sub Вычислить_r() 		
 	   Dim NameType As System.Guid = New System.Guid("B983D5A6-5D77-41C1-B9C1-02B8ACCEABE4") 
-       Dim ze As Object
+       Dim dobax As Object
        Dim Ksh, Nt As Integer
        Dim vvod(), sign() As Double
      
@@ -156,11 +156,11 @@ Next
             If No(i) < 1000 Then No(i) = 2001
             If Nse(i) = 0 Then Nse(i) = 1
 
-            ze = 0
+            dobax = 0
             ' A segment shorter than 0.01 adds a fixed gap of 5 instead of its scaled length. For
             ' example, with AX = 2 and dl = 20, 0 the offsets run 0, 40, 45.
-            If dl(i - 1) < 0.01 Then ze = 5
-            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + ze
+            If dl(i - 1) < 0.01 Then dobax = 5
+            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + dobax
         Next
         Ksh = 1
         Nt = 0

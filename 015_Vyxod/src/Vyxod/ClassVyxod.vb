@@ -125,7 +125,7 @@ Public Class ClassVyxod
                 End If
                 FileOpen(nom, DirR + Names + ".fl1", OpenMode.Input)
                 read11()
-                Dim ИТ
+                Dim dobax
                 Dim nn0 As Integer
                 Dim nn1 As Integer
                 For i = 1 To Nz 'цикл от 1 до количества точек
@@ -150,9 +150,9 @@ Public Class ClassVyxod
                 For i = 2 To Nz ' Расчет Пути от начала тоннеля
                     If No(i) < 1000 Then No(i) = 2001
                     If Nse(i) = 0 Then Nse(i) = 1
-                    ИТ = 0
-                    If dl(i - 1) < 0.01 Then ИТ = 5
-                    PAB(i) = PAB(i - 1) + dl(i - 1) * AX + ИТ
+                    dobax = 0
+                    If dl(i - 1) < 0.01 Then dobax = 5
+                    PAB(i) = PAB(i - 1) + dl(i - 1) * AX + dobax
                 Next
                 nn0 = 1
                 nn1 = 0

@@ -116,16 +116,16 @@ L1:
         For i = 2 To Nz
             If No(i) < 1000 Then No(i) = 2001
             If Nse(i) = 0 Then Nse(i) = 1
-            Dim AR
-            AR = 0
+            Dim dobax
+            dobax = 0
             '-----------------------------------------
             If dl(i - 1) < 0.01 Then
-                AR = 5
+                dobax = 5
             End If
             ' This is the running distance along the profile. With AX = 1 and dl(1) = 20, PAB(2) =
             ' 20. A segment shorter than 0.01 adds a fixed 5, so two coinciding points still get
             ' separate positions.
-            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + AR
+            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + dobax
         Next i
 
 

@@ -1,14 +1,14 @@
 Public Class frmpicet0
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim i, j As Object
+        Dim i, dobax As Object
         PAB(1) = 0
         For i = 2 To Nz
-            j = 0
+            dobax = 0
             ' A segment shorter than 0.01 adds 5 to the running position, so neighbouring PAB
             ' values differ by at least 5 there, and the interpolation below divides by that
             ' difference.
-            If dl(i - 1) < 0.01 Then j = 5
-            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + j ' Действительная ПК точки
+            If dl(i - 1) < 0.01 Then dobax = 5
+            PAB(i) = PAB(i - 1) + dl(i - 1) * AX + dobax ' Действительная ПК точки
         Next
         Dim XX As Object = -1.5
         Dim NP As Object = 0

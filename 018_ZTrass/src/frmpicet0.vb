@@ -3,14 +3,14 @@ Public Class frmpicet0
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
 
         Dim ii As Object
-        Dim s, d5, nn, nn3, nn4, nn5, nn6, ns, ns9, ns10, ca, Naprav, hyp01, hyp1, hyp2, hyp3, hyp4, vNach, i
+        Dim dobax, d5, nn, nn3, nn4, nn5, nn6, ns, ns9, ns10, ca, Naprav, hyp01, hyp1, hyp2, hyp3, hyp4, vNach, i
         PAB(1) = 0.0#
         For ii = 2 To Nz
-            s = 0
-            If dl(ii - 1) < 0.01 Then s = 5
+            dobax = 0
+            If dl(ii - 1) < 0.01 Then dobax = 5
             ' A segment shorter than 0.01 adds 5, so the interpolation divisor below is never
             ' zero. For example, dl = 10, 0, 20 with Ax = 1 gives PAB = 0, 10, 15, 35.
-            PAB(ii) = PAB(ii - 1) + dl(ii - 1) * Ax + s
+            PAB(ii) = PAB(ii - 1) + dl(ii - 1) * Ax + dobax
         Next ii
 
         d5 = -1.5

@@ -7,8 +7,8 @@ Module Profi_v
             Return CType(Autodesk.AutoCAD.ApplicationServices.DocumentExtension.GetAcadDocument(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument), AcadDocument)
         End Get
     End Property
-    Public AxisOffsetX, ScaleA, ScaleB, ScaleAA, ScaleBB, MinHeight, MaxHeight As Double
-    Public PointCount As Integer, ChainCount As Integer, Koltpr As Integer
+    Public AXr, Ar, Br, AAr, BBr, hgmr, hbmr As Double
+    Public Nzr As Integer, Kprr As Integer, Koltpr As Integer
     Public XOffsets(211), XHeights(211), Headers(211), HeadTemps(211) As Double
     Public HeadAts(211), Heights(211), OnTemps(211), OkTemps(211), Lengths(211) As Double
     Public YieldLoads(211), LengthSums(211), Dogr(211), DeltaA(211) As Double
@@ -23,9 +23,9 @@ Module Profi_v
 
     Sub Удаление_точкиR()
         Dim j As Integer
-        ' PointCount is decremented first, so the loop pulls entries down from the old last index.
-        PointCount = PointCount - 1
-        For j = Nac To PointCount
+        ' Nzr is decremented first, so the loop pulls entries down from the old last index.
+        Nzr = Nzr - 1
+        For j = Nac To Nzr
             Headers(j) = Headers(j + 1)
             HeadTemps(j) = HeadTemps(j + 1)
             HeadAts(j) = HeadAts(j + 1)
@@ -58,10 +58,10 @@ Module Profi_v
             KoordYcr(j) = KoordYcr(j + 1)
         Next j
         ' Clear the freed last slot.
-        KoordXr(PointCount + 1) = 0.0#
-        KoordXcr(PointCount + 1) = 0.0#
-        KoordYr(PointCount + 1) = 0.0#
-        KoordYcr(PointCount + 1) = 0.0#
+        KoordXr(Nzr + 1) = 0.0#
+        KoordXcr(Nzr + 1) = 0.0#
+        KoordYr(Nzr + 1) = 0.0#
+        KoordYcr(Nzr + 1) = 0.0#
         ' The point now at Nac takes its centre from the preceding point.
         KoordXcr(Nac) = KoordXr(Nac - 1)
         KoordYcr(Nac) = KoordYr(Nac - 1)

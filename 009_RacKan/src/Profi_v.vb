@@ -9,11 +9,11 @@ Module Profi_v
     End Property
     Public AXr, Ar, Br, AAr, BBr, hgmr, hbmr As Double
     Public Nzr As Integer, Kprr As Integer, Koltpr As Integer
-    Public XOffsets(211), XHeights(211), Headers(211), HeadTemps(211) As Double
-    Public HeadAts(211), Heights(211), OnTemps(211), OkTemps(211), Lengths(211) As Double
-    Public YieldLoads(211), LengthSums(211), Dogr(211), DeltaA(211) As Double
-    Public AxialLengths(211), PathAccum(211), HeightOffsets(211), Gradients(211), MinHeights(211) As Double
-    Public LengthTable(10, 16) As Double, Cka_Trybr(211), KoordXr(211), KoordYr(211) As Double
+    Public Xbr(211), Xhhr(211), Headers(211), HHTr(211) As Double
+    Public HATr(211), Hr(211), OnTemps(211), OkTemps(211), DLr(211) As Double
+    Public YKLr(211), DLYSr(211), Dogr(211), DDAr(211) As Double
+    Public ADLr(211), PABr(211), Hor(211), Gr(211), hgminr(211) As Double
+    Public DLOKr(10, 16) As Double, Cka_Trybr(211), KoordXr(211), KoordYr(211) As Double
     Public KoordXcr(211), KoordYcr(211) As Double, haimr(211) As String
     Private Cka_TrybZ(211) As Double
 
@@ -27,31 +27,31 @@ Module Profi_v
         Nzr = Nzr - 1
         For j = Nac To Nzr
             Headers(j) = Headers(j + 1)
-            HeadTemps(j) = HeadTemps(j + 1)
-            HeadAts(j) = HeadAts(j + 1)
-            Heights(j) = Heights(j + 1)
+            HHTr(j) = HHTr(j + 1)
+            HATr(j) = HATr(j + 1)
+            Hr(j) = Hr(j + 1)
             OnTemps(j) = OnTemps(j + 1)
             OkTemps(j) = OkTemps(j + 1)
-            HeadTemps(j) = HeadTemps(j + 1)
+            HHTr(j) = HHTr(j + 1)
             ' Node numbers are reassigned to the new positions.
             NodeIds(j) = j
-            YieldLoads(j) = YieldLoads(j + 1)
-            DeltaA(j) = DeltaA(j + 1)
+            YKLr(j) = YKLr(j + 1)
+            DDAr(j) = DDAr(j + 1)
             Dogr(j) = Dogr(j + 1)
             Nser(j) = Nser(j + 1)
-            HeightOffsets(j) = HeightOffsets(j + 1)
+            Hor(j) = Hor(j + 1)
             NodeOrders(j) = NodeOrders(j + 1)
             ObjectIds(j) = ObjectIds(j + 1)
             ContourIds(j) = ContourIds(j + 1)
             ColumnNumbers(j) = ColumnNumbers(j + 1)
             PageNumbers(j) = PageNumbers(j + 1)
-            Gradients(j) = Gradients(j + 1)
+            Gr(j) = Gr(j + 1)
             Cka_Trybr(j) = Cka_Trybr(j + 1)
             GroupIds(j) = GroupIds(j + 1)
             OrderIds(j) = OrderIds(j + 1)
             LotIds(j) = LotIds(j + 1)
             ValveNumbers(j) = ValveNumbers(j + 1)
-            MinHeights(j) = MinHeights(j + 1)
+            hgminr(j) = hgminr(j + 1)
             KoordXr(j) = KoordXr(j + 1)
             KoordXcr(j) = KoordXcr(j + 1)
             KoordYr(j) = KoordYr(j + 1)
@@ -65,7 +65,7 @@ Module Profi_v
         ' The point now at Nac takes its centre from the preceding point.
         KoordXcr(Nac) = KoordXr(Nac - 1)
         KoordYcr(Nac) = KoordYr(Nac - 1)
-        YieldLoads(Nac) = 0
+        YKLr(Nac) = 0
     End Sub
     Sub PRWOD()
         Dim Itr, gh, j, kjk

@@ -17,9 +17,9 @@ Module Profi_v
     Public KoordXcr(211), KoordYcr(211) As Double, haimr(211) As String
     Private Cka_TrybZ(211) As Double
 
-    Public NodeIds(211) As Integer, Nser(211) As Integer, NodeOrders(211) As Integer, ObjectIds(211) As Integer
-    Public ContourIds(211) As Integer, ColumnNumbers(211) As Integer, PageNumbers(211) As Integer, GroupIds(211) As Integer
-    Public OrderIds(211) As Integer, LotIds(211) As Integer, ValveNumbers(211) As Integer, CellNumbers(211) As Integer
+    Public Ntr(211) As Integer, Nser(211) As Integer, NodeOrders(211) As Integer, IDORr(211) As Integer
+    Public ICTECr(211) As Integer, NOMKOLr(211) As Integer, NOMPGr(211) As Integer, IGr(211) As Integer
+    Public IZAKr(211) As Integer, ILOTr(211) As Integer, NOMCBr(211) As Integer, NCECr(211) As Integer
 
     Sub Удаление_точкиR()
         Dim j As Integer
@@ -34,23 +34,23 @@ Module Profi_v
             OkTemps(j) = OkTemps(j + 1)
             HHTr(j) = HHTr(j + 1)
             ' Node numbers are reassigned to the new positions.
-            NodeIds(j) = j
+            Ntr(j) = j
             YKLr(j) = YKLr(j + 1)
             DDAr(j) = DDAr(j + 1)
             Dogr(j) = Dogr(j + 1)
             Nser(j) = Nser(j + 1)
             Hor(j) = Hor(j + 1)
             NodeOrders(j) = NodeOrders(j + 1)
-            ObjectIds(j) = ObjectIds(j + 1)
-            ContourIds(j) = ContourIds(j + 1)
-            ColumnNumbers(j) = ColumnNumbers(j + 1)
-            PageNumbers(j) = PageNumbers(j + 1)
+            IDORr(j) = IDORr(j + 1)
+            ICTECr(j) = ICTECr(j + 1)
+            NOMKOLr(j) = NOMKOLr(j + 1)
+            NOMPGr(j) = NOMPGr(j + 1)
             Gr(j) = Gr(j + 1)
             Cka_Trybr(j) = Cka_Trybr(j + 1)
-            GroupIds(j) = GroupIds(j + 1)
-            OrderIds(j) = OrderIds(j + 1)
-            LotIds(j) = LotIds(j + 1)
-            ValveNumbers(j) = ValveNumbers(j + 1)
+            IGr(j) = IGr(j + 1)
+            IZAKr(j) = IZAKr(j + 1)
+            ILOTr(j) = ILOTr(j + 1)
+            NOMCBr(j) = NOMCBr(j + 1)
             hgminr(j) = hgminr(j + 1)
             KoordXr(j) = KoordXr(j + 1)
             KoordXcr(j) = KoordXcr(j + 1)

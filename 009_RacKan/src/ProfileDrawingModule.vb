@@ -260,7 +260,7 @@ L1:             v = (QP / m) * 0.001
 
     End Sub
     ' ====================          Table база данных BK-2
-    Public Sub DrawTableBk2(ByVal Razph)
+    Public Sub ZapTabBK_2(ByVal Razph)
         Razph = 120
         tw1(0) = -5 : tw1(1) = Верх_Табл : tw1(2) = 0
         Pas_t = 0 : Dli_t = 0
@@ -1057,7 +1057,7 @@ L1:
             End If
         Next njc
     End Sub
-    Public Sub DrawTableT4(ByVal Razph)
+    Public Sub ZapTabT_4(ByVal Razph)
         Dim iVid
         Dim iY As Integer
         Dim ЭМ As Integer

@@ -175,12 +175,12 @@ Public NYZA(211) As Integer
 Public ntk As Integer
 Public LO(211), NTTZ(211) As Integer
 Public hz(211), DLZ(211), DOGZ(211), DDAZ(211), HOZ(211), OKTZ(211), YKKL(211) As Double
-Public NY(211), ntt(211), CycleCounts(211) As Integer
+Public NY(211), ntt(211), nycy(211) As Integer
 Public oci(211), OHT(211) As Double
 Public KoordX(211), KoordY(211), KoordXc(211), KoordYc(211) As Double
 Public Ykl(211), DLYS(211), Dog(211), DDA(211), ADL(211), Ho(211), PAB(211) As Double
 Public hgm, hbm As Double, AX, ay, A, B_minProf, aa, BB As Double
-Public AddedValues(211) As Double
+Public dob(211) As Double
 Public p1(211), zmax, zmin, otn1, otn2, Diam As Double
 Public Opis As String
 ''' <summary>

@@ -72,7 +72,7 @@ Public Nlin(10) As String, Text As Autodesk.AutoCAD.Interop.Common.AcadText, MTe
 Public rasterObj As Autodesk.AutoCAD.Interop.Common.AcadRasterImage
 Public ssetObj As Autodesk.AutoCAD.Interop.AcadSelectionSet
 Public points11(14) As Double, Tt(35), Tsbor(100, 15) As Object, hyy(4), dol(7) As Double
-Public StartX, StartY, ZValue, ZValueAlt As Double
+Public x1, y1, Z, ZValueAlt As Double
 Public layerObj As Autodesk.AutoCAD.Interop.Common.AcadLayer
 Public PrSeti As Integer
 Public Nomera(50) As Integer

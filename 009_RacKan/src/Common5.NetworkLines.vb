@@ -264,19 +264,19 @@ Partial Module Common5
         kPoli = 0
         For i = 1 To Massivy.Nz - 1
             ' Each step adds one x,y,z triple. A run from i=1 to i=3 gives StartPoli=11 and lTp=5,
-            ' so points 1 to 4 fill PolyCoords(0) to PolyCoords(11).
+            ' so points 1 to 4 fill Po_li(0) to Po_li(11).
             StartPoli = StartPoli + 3
             lTp = lTp + 1
             ' A run ends where the segment number changes or at the last segment. Each run becomes
             ' one polyline.
             If Massivy.Nse(i) <> Massivy.Nse(i + 1) Or i = Massivy.Nz - 1 Then
-                ReDim PolyCoords(StartPoli)
+                ReDim Po_li(StartPoli)
                 For j = pTp To lTp - 1
-                    PolyCoords(j * 3 - 3) = Massivy.KoordX(kPoli + j)
-                    PolyCoords(j * 3 - 2) = Massivy.KoordY(kPoli + j)
-                    PolyCoords(j * 3 - 1) = Massivy.HHT(kPoli + j)
+                    Po_li(j * 3 - 3) = Massivy.KoordX(kPoli + j)
+                    Po_li(j * 3 - 2) = Massivy.KoordY(kPoli + j)
+                    Po_li(j * 3 - 1) = Massivy.HHT(kPoli + j)
                 Next j
-                LineP = ThisDrawing.ModelSpace.AddPolyline(PolyCoords)
+                LineP = ThisDrawing.ModelSpace.AddPolyline(Po_li)
                 LineP.Lineweight = ACAD_LWEIGHT.acLnWt040
                 LineP.TrueColor = Massivy.Color
 

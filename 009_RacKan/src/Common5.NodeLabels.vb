@@ -65,9 +65,9 @@ m3:
 
     Public Sub Чистка_PlanCeti()
         Dim i As Long
-        LayerCount = ThisDrawing.Layers.Count
+        Kol_L = ThisDrawing.Layers.Count
         ' The Layers collection is zero-based, hence Item(i - 1).
-        For i = 1 To LayerCount
+        For i = 1 To Kol_L
             layerObj = ThisDrawing.Layers.Item(i - 1)
             layerObj.Lock = False
             Stroka = ThisDrawing.Layers.Item(i - 1).Name
@@ -79,7 +79,7 @@ m1:
         Next
 
         ' This second pass unlocks every layer, including those locked just above.
-        For i = 1 To LayerCount
+        For i = 1 To Kol_L
             layerObj = ThisDrawing.Layers.Item(i - 1)
             layerObj.Lock = False
         Next

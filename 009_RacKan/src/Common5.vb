@@ -4,13 +4,13 @@ Imports Autodesk.AutoCAD.Interop
 Imports Autodesk.AutoCAD.Interop.Common
 Imports System.Math
 Partial Module Common5
-    Public MasterBlockRef, frmTraspol, frmPoit_x, frmYzel, frmTab, FrmGeoCloi, frmTran, GroundForm As Object
+    Public Mas_yzla, frmTraspol, frmPoit_x, frmYzel, frmTab, FrmGeoCloi, frmTran, frmzem As Object
     Public PrizPlan As String
-    Public PolyCoords() As Double
-    Public LayerCount As Long
+    Public Po_li() As Double
+    Public Kol_L As Long
     Public Name_Plan_cet, Name_Plan_cet_vun, Stroka1 As String
     Public Ярус_X(10), Ярус_Y(10) As Integer
-    Public Risovat, StepTypeCode As Integer
+    Public Risovat, Met_Xap_toc As Integer
     Public ReadOnly Property ThisDrawing() As Autodesk.AutoCAD.Interop.AcadDocument
         Get
             Return Autodesk.AutoCAD.ApplicationServices.DocumentExtension.GetAcadDocument(Autodesk.AutoCAD.ApplicationServices.Core.Application.DocumentManager.MdiActiveDocument)

@@ -1628,12 +1628,12 @@ L1:     If No(njc) <= 20 Then
         NOMKO = NOMKOL(njc) : If No(njc) < 20 Then Stroka = Stroka + NOMKO
 L1:     Stroka = EckPlan(No(njc)) : If Stroka = "Nol" Or Stroka = "" Then GoTo L3
         tw1(1) = Верх_Табл + Y_kor + 2 : If No(njc) < 40 Then tw1(1) = Верх_Табл + Y_kor + 10
-        LayerCount = ThisDrawing.Blocks.Count
+        Kol_L = ThisDrawing.Blocks.Count
 
         Dim k As Long
         ' A block is inserted only if a definition with that name already exists in the drawing.
         ' Otherwise the PodPlan text caption is used.
-        For k = 0 To LayerCount - 1
+        For k = 0 To Kol_L - 1
             If Stroka = ThisDrawing.Blocks.Item(k).Name Then GoTo L2
         Next k
         GoTo L3

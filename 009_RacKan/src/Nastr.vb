@@ -1,11 +1,11 @@
 Module Nastr
     Public Const Pi0 As Double = 3.14159265358979
     Public DirR, Names As String
-    Public cmd, SecondaryConnectionString, CoConnectionString, sql, SecondarySqlText, CoSqlText As String
-    Public MainConnection, SecondaryConnection, CoConnection, ThirdConnection, FourthConnection, FifthConnection As ADODB.Connection
-    Public MainRecordset, SecondaryRecordset As ADODB.Recordset
+    Public cmd, cmd1, cmd2, sql, sql1, sql2 As String
+    Public MainConnection, cn1, cn2, cn3, cn4, cn5 As ADODB.Connection
+    Public MainRecordset, Rs1 As ADODB.Recordset
     Public obekt_pro_kol As Integer
-    Public CoRecordset As ADODB.Recordset
+    Public Rs2 As ADODB.Recordset
     Public Disk, FolderWork As String
     Public Rzdlt As Integer
 
@@ -86,114 +86,114 @@ Module Nastr
     End Sub
     '---------------------База  Мониторинг  сапр---------------------------------------------
     Sub OpenHCI_Кадастр()
-        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "Кадастр.mdb "
+        cmd1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "Кадастр.mdb "
         'Creates a connection with the database
-        SecondaryConnection = New ADODB.Connection()
+        cn1 = New ADODB.Connection()
 
         'Open the connection
 
-        With SecondaryConnection
-            .ConnectionString = SecondaryConnectionString
+        With cn1
+            .ConnectionString = cmd1
             ' The empty argument makes ADO use the ConnectionString property set above.
             .Open(ConnectionString:="")
         End With
 
         'Создание объекта recordset
-        SecondaryRecordset = New ADODB.Recordset()
+        Rs1 = New ADODB.Recordset()
     End Sub
     Sub OpenHCI_El()
         'Управляющий файл базы Oper_El из папки obe рукописи  устанавливаем путь к файлу базы данных
-        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "Oper_El.mdb"
+        cmd1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "Oper_El.mdb"
         'Creates a connection with the database
-        SecondaryConnection = New ADODB.Connection()
+        cn1 = New ADODB.Connection()
 
         'Open the connection
 
-        With SecondaryConnection
-            .ConnectionString = SecondaryConnectionString
+        With cn1
+            .ConnectionString = cmd1
             .Open(ConnectionString:="")
         End With
 
         'Создание объекта recordset
-        SecondaryRecordset = New ADODB.Recordset()
+        Rs1 = New ADODB.Recordset()
     End Sub
     Sub OpenHCI_ID_CO()
         ' DirR is read again from settings here, with the same C:\ fallback as in Nastroyka.
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         If Dir(DirR) = "" Then DirR = "C:\"
-        CoConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL_CO.mdb"
+        cmd2 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL_CO.mdb"
         'Creates a connection with the database
-        CoConnection = New ADODB.Connection()
+        cn2 = New ADODB.Connection()
 
         'Open the connection
 
-        With CoConnection
-            .ConnectionString = CoConnectionString
+        With cn2
+            .ConnectionString = cmd2
             .Open(ConnectionString:="")
         End With
 
         'Создание объекта recordset
-        CoRecordset = New ADODB.Recordset()
+        Rs2 = New ADODB.Recordset()
     End Sub
 
     Sub OpenHCI_ID()
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         If Dir(DirR) = "" Then DirR = "C:\"
-        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL.mdb"
+        cmd1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL.mdb"
         'Creates a connection with the database
-        SecondaryConnection = New ADODB.Connection()
+        cn1 = New ADODB.Connection()
 
         'Open the connection
 
-        With SecondaryConnection
-            .ConnectionString = SecondaryConnectionString
+        With cn1
+            .ConnectionString = cmd1
             .Open(ConnectionString:="")
         End With
 
         'Создание объекта recordset
-        SecondaryRecordset = New ADODB.Recordset()
+        Rs1 = New ADODB.Recordset()
     End Sub
     Sub OpenHCI_Z()
         DirR = GetSetting("ZaldaTra", "Startup", "DirR", "")
         If Dir(DirR) = "" Then DirR = "C:\"
-        CoConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL.mdb"
+        cmd2 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDFL.mdb"
         'Creates a connection with the database
-        CoConnection = New ADODB.Connection()
+        cn2 = New ADODB.Connection()
 
         'Open the connection
 
-        With CoConnection
-            .ConnectionString = CoConnectionString
+        With cn2
+            .ConnectionString = cmd2
             .Open(ConnectionString:="")
         End With
 
         'Создание объекта recordset
-        CoRecordset = New ADODB.Recordset()
+        Rs2 = New ADODB.Recordset()
     End Sub
     Sub OpenHCI_El_BAS()
-        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDEl.mdb"
+        cmd1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DirR & "IDEl.mdb"
         'Creates a connection with the database
-        SecondaryConnection = New ADODB.Connection()
+        cn1 = New ADODB.Connection()
 
         'Open the connection
 
-        With SecondaryConnection
-            .ConnectionString = SecondaryConnectionString
+        With cn1
+            .ConnectionString = cmd1
             .Open(ConnectionString:="")
         End With
 
         'Создание объекта recordset
-        SecondaryRecordset = New ADODB.Recordset()
+        Rs1 = New ADODB.Recordset()
     End Sub
     Sub OpenHCI_stan()
-        SecondaryConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Disk & "\san\bas\ИнжкадСтандарт.mdb"
+        cmd1 = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Disk & "\san\bas\ИнжкадСтандарт.mdb"
         'Creates a connection with the database
-        SecondaryConnection = New ADODB.Connection()
+        cn1 = New ADODB.Connection()
 
         'Open the connection
 
-        With SecondaryConnection
-            .ConnectionString = SecondaryConnectionString
+        With cn1
+            .ConnectionString = cmd1
             .Open(ConnectionString:="")
         End With
 

@@ -162,7 +162,7 @@ ppp:
 
             Ccir.Lineweight = ACAD_LWEIGHT.acLnWt030
             Ccir.color = ACAD_COLOR.acRed
-            DrawPerpendicular(ij11, 0.6, 1)
+            LinPer(ij11, 0.6, 1)
 
             ' The node number is placed at the node itself.
             qText = ThisDrawing.ModelSpace.AddText(ij11, T2, 0.5)

@@ -180,7 +180,7 @@ Partial Public Class frmDralatoOBOR
             ' The temporary line exists only to read its Angle in radians in the XY plane, then it
             ' is deleted. For example, 1.5708 rad shows as 90.
             lineLi = ThisDrawing.ModelSpace.AddLine(T1, T2)
-            TextBox26.Text = lineLi.Angle * 180 / 3.14159265358979
+            TextBox26.Text = lineLi.Angle * 180 / Pi0
             LineAngle = lineLi.Angle
             lineLi.Delete()
         End If

@@ -307,7 +307,7 @@ Public Class FrmAVTPOIT
         DataGridView6.Rows(n).Cells(3).Value = "0"
         DataGridView6.Rows(n).Cells(4).Value = "0"
         DataGridView6.Rows(n).Cells(5).Value = "1"
-        DataGridView6.Rows(n).Cells(6).Value = "8000"
+        DataGridView6.Rows(n).Cells(6).Value = "9000"
         DataGridView6.Rows(n).Cells(7).Value = "ЛинХарУчастков"
         DataGridView6.Rows(n).Cells(8).Value = "Дорога"
         n = n + 1
@@ -323,7 +323,7 @@ Public Class FrmAVTPOIT
         DataGridView6.Rows(n).Cells(3).Value = "0"
         DataGridView6.Rows(n).Cells(4).Value = "0"
         DataGridView6.Rows(n).Cells(5).Value = "1"
-        DataGridView6.Rows(n).Cells(6).Value = "9000"
+        DataGridView6.Rows(n).Cells(6).Value = "8000"
         DataGridView6.Rows(n).Cells(7).Value = "ЛинХарУчастков"
         DataGridView6.Rows(n).Cells(8).Value = "Условия"
         n = n + 1

@@ -135,6 +135,22 @@ Public Class FormCommandTests
     End Sub
 
     <Fact>
+    Public Sub run_AVTPOITGivesTheTemplatesRoadAndConditionsRowsTheGroupsOfTheirTypes()
+        NewFolder("avtpoit_groups")
+        CommandTests.RunOn("", "run_AVTPOIT")
+        Dim form = OpenForm(Of FrmAVTPOIT)()
+        Console.SetIn(New StringReader("100,50"))
+        form.Button1.PerformClick()
+        Dim road = CStr(form.DataGridView6.Rows(2).Cells(6).Value), conditions = CStr(form.DataGridView6.Rows(3).Cells(6).Value)
+        ' A type picked in the list puts its group into the current row, row 0.
+        form.ListBox1.SelectedIndex = form.ListBox1.Items.IndexOf("Дорожная нагрузка")
+        Assert.Equal(CStr(form.DataGridView6.Rows(0).Cells(6).Value), road)
+        form.ListBox1.SelectedIndex = form.ListBox1.Items.IndexOf("Условия")
+        Assert.Equal(CStr(form.DataGridView6.Rows(0).Cells(6).Value), conditions)
+        CloseAll()
+    End Sub
+
+    <Fact>
     Public Sub sech_tWritesTheChannelSectionsAndReadsThemBack()
         Dim dir = NewFolder("secht")
         RunCommand(ZTrass, "sech_t")

@@ -507,6 +507,7 @@ m1:
     Private Sub DataGridView3_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView3.CellContentClick
         ' The clicked row index is kept in m_me. The row's number, column 3 and columns 4, 7 and 8
         ' are shown in the labels and combo boxes.
+        If e.RowIndex < 0 Then Exit Sub
         m_me = e.RowIndex
         Label2.Text = DataGridView3.Rows(m_me).Cells(0).Value
         Label7.Text = DataGridView3.Rows(m_me).Cells(3).Value

@@ -193,6 +193,19 @@ Public Class Kan_kolTests
     End Sub
 
     <Fact>
+    Public Sub AClickOnAColumnHeaderOfTheSpecificationKeepsTheChosenWell()
+        Dim f = Specified()
+        f.TabControl1.SelectedTab = f.TabPage2
+        ' The event as Windows raises it for a row and for a header's text (Mono's grid would index row -1 first).
+        Dim click = GetType(Kan_kol).GetMethod("DataGridView3_CellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        click.Invoke(f, {f.DataGridView3, New DataGridViewCellEventArgs(0, 1)})
+        click.Invoke(f, {f.DataGridView3, New DataGridViewCellEventArgs(0, -1)})
+        Assert.Equal("3", f.Label2.Text)
+        Assert.Equal("1200", f.ComboBox2.Text)
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub TheDiameterVariantTakesTheWellSizeFromThePipes()
         Dim f = Open(0, 2.5, 1.9, 1, 4.8, 0.8, 0.6, 2.5)
         f.Button10.PerformClick()

@@ -351,12 +351,12 @@ Public Class FrmAVTPOIT
 
     Private Sub DataGridView6_CellContentDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView6.CellContentDoubleClick
         ' m_me is the row last clicked. The ListBox handlers write into that row.
-        m_me = e.RowIndex
+        If e.RowIndex >= 0 Then m_me = e.RowIndex
 
     End Sub
 
     Private Sub DataGridView6_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView6.CellDoubleClick
-        m_me = e.RowIndex
+        If e.RowIndex >= 0 Then m_me = e.RowIndex
         
     End Sub
 
@@ -364,7 +364,7 @@ Public Class FrmAVTPOIT
     
 
     Private Sub DataGridView6_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView6.CellClick
-        m_me = e.RowIndex
+        If e.RowIndex >= 0 Then m_me = e.RowIndex
     End Sub
 
     ''' <summary>

@@ -151,6 +151,22 @@ Public Class FormCommandTests
     End Sub
 
     <Fact>
+    Public Sub run_AVTPOITKeepsTheClickedRuleRowWhenAColumnHeaderIsClicked()
+        NewFolder("avtpoit_header")
+        CommandTests.RunOn("", "run_AVTPOIT")
+        Dim form = OpenForm(Of FrmAVTPOIT)()
+        Console.SetIn(New StringReader("100,50"))
+        form.Button1.PerformClick()
+        ' The events as Windows raises them for a row and for a column header (row -1).
+        Dim click = GetType(FrmAVTPOIT).GetMethod("DataGridView6_CellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        click.Invoke(form, {form.DataGridView6, New DataGridViewCellEventArgs(0, 1)})
+        click.Invoke(form, {form.DataGridView6, New DataGridViewCellEventArgs(0, -1)})
+        form.ListBox1.SelectedIndex = form.ListBox1.Items.IndexOf("Условия")
+        Assert.Equal("8000", CStr(form.DataGridView6.Rows(1).Cells(6).Value))
+        CloseAll()
+    End Sub
+
+    <Fact>
     Public Sub sech_tWritesTheChannelSectionsAndReadsThemBack()
         Dim dir = NewFolder("secht")
         RunCommand(ZTrass, "sech_t")

@@ -11,6 +11,12 @@ Partial Public Class Kan_kol
         Dim Diam
         Dim l As Double
         Dim m As Integer = m_me
+        ' w is the well's input row: Perech gives no row to an input row without a number or of
+        ' type 5, so the rows after one of those sit lower in DataGridView4 than in DataGridView3.
+        Dim w As Integer = -1
+        For k = 0 To m
+            Do : w += 1 : Loop While w < DataGridView4.Rows.Count - 1 AndAlso (DataGridView4.Rows(w).Cells(0).Value = "" Or DataGridView4.Rows(w).Cells(7).Value = 5)
+        Next
 
         For j = 9 To 38
             ' Cell 10 is kept, and the rest of 9 to 38 starts at zero so counts from an earlier
@@ -27,8 +33,8 @@ Partial Public Class Kan_kol
 
             DataGridView3.Rows(m).Cells(11).Value = 1
 
-            If DataGridView4.Rows(m).Cells(2).Value = 0 Then DataGridView3.Rows(m).Cells(20).Value = 1
-            If DataGridView4.Rows(m).Cells(2).Value <> 0 Then DataGridView3.Rows(m).Cells(21).Value = 1
+            If DataGridView4.Rows(w).Cells(2).Value = 0 Then DataGridView3.Rows(m).Cells(20).Value = 1
+            If DataGridView4.Rows(w).Cells(2).Value <> 0 Then DataGridView3.Rows(m).Cells(21).Value = 1
             ' The diameter is made of 600 pieces (cell 14) and 900 pieces (cell 15), e.g. 2100 =
             ' 2×600 + 1×900. A diameter not listed leaves both at zero.
             If Diam = 900 Then DataGridView3.Rows(m).Cells(15).Value = 1
@@ -74,12 +80,12 @@ Partial Public Class Kan_kol
         End If
         If DataGridView3.Rows(m).Cells(4).Value = 1500 Then
 
-            If DataGridView4.Rows(m).Cells(2).Value = 0 Then DataGridView3.Rows(m).Cells(22).Value = 1
-            If DataGridView4.Rows(m).Cells(2).Value <> 0 Then DataGridView3.Rows(m).Cells(23).Value = 1
+            If DataGridView4.Rows(w).Cells(2).Value = 0 Then DataGridView3.Rows(m).Cells(22).Value = 1
+            If DataGridView4.Rows(w).Cells(2).Value <> 0 Then DataGridView3.Rows(m).Cells(23).Value = 1
             If Met_rac = "B" Then
                 ' For method "B" with a nonzero DataGridView4 cell 7, the flag just set moves to
                 ' its alternative cell, so only one stays set.
-                If DataGridView4.Rows(m).Cells(7).Value <> 0 Then
+                If DataGridView4.Rows(w).Cells(7).Value <> 0 Then
                     If DataGridView3.Rows(m).Cells(22).Value = 1 Then
                         DataGridView3.Rows(m).Cells(22).Value = 0
                         DataGridView3.Rows(m).Cells(24).Value = 1
@@ -140,11 +146,11 @@ Partial Public Class Kan_kol
         End If
         If DataGridView3.Rows(m).Cells(4).Value = 2000 Then
 
-            If DataGridView4.Rows(m).Cells(2).Value = 0 Then DataGridView3.Rows(m).Cells(26).Value = 1
-            If DataGridView4.Rows(m).Cells(2).Value <> 0 Then DataGridView3.Rows(m).Cells(27).Value = 1
+            If DataGridView4.Rows(w).Cells(2).Value = 0 Then DataGridView3.Rows(m).Cells(26).Value = 1
+            If DataGridView4.Rows(w).Cells(2).Value <> 0 Then DataGridView3.Rows(m).Cells(27).Value = 1
             DataGridView3.Rows(m).Cells(13).Value = 1
             If Met_rac = "B" Then
-                If DataGridView4.Rows(m).Cells(7).Value <> 0 Then
+                If DataGridView4.Rows(w).Cells(7).Value <> 0 Then
                     If DataGridView3.Rows(m).Cells(26).Value = 1 Then
                         DataGridView3.Rows(m).Cells(26).Value = 0
                         DataGridView3.Rows(m).Cells(28).Value = 1
@@ -224,8 +230,8 @@ Partial Public Class Kan_kol
         Else : If Hner >= 1 Then DataGridView3.Rows(m).Cells(34).Value = Int(Hner / 70)
         End If
         ''''''''''''''''''''''''''''''''' Кольца, опорная плита '''''''''''''''''''''''''''''''
-        If DataGridView4.Rows(m).Cells(2).Value = 0 Then DataGridView3.Rows(m).Cells(35).Value = 1
-        If DataGridView4.Rows(m).Cells(2).Value <> 0 Then DataGridView3.Rows(m).Cells(36).Value = 1
+        If DataGridView4.Rows(w).Cells(2).Value = 0 Then DataGridView3.Rows(m).Cells(35).Value = 1
+        If DataGridView4.Rows(w).Cells(2).Value <> 0 Then DataGridView3.Rows(m).Cells(36).Value = 1
 
         ''''''''''''''''''''''''''''''' Основание '''''''''''''''''''''''''''''''''''''''
         DataGridView3.Rows(m).Cells(37).Value = 0

@@ -192,6 +192,24 @@ Public Class Kan_kolTests
         f.Close()
     End Sub
 
+    ''' <summary>
+    ''' Well 5 follows the storm inlet 4, which has no specification row: the recomputed row 2 takes
+    ''' well 5's road (none), not the inlet's (the road of well 3, handed down the list).
+    ''' </summary>
+    <Fact>
+    Public Sub AWellRecomputedAfterTheStormInletTakesItsOwnRoad()
+        Dim f = Specified()
+        f.TabControl1.SelectedTab = f.TabPage2
+        f.DataGridView4.Rows(3).Cells(2).Value = 0
+        GetType(Kan_kol).GetMethod("DataGridView3_CellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(f, {f.DataGridView3, New DataGridViewCellEventArgs(0, 2)})
+        Assert.Equal("5", f.Label2.Text)
+        f.ComboBox1.Text = "1500"
+        Assert.Empty(Answering(Sub() f.Button8.PerformClick()))
+        Assert.Equal({"1", "0", "1", "0"}, Row(f.DataGridView3, 2, 22, 23, 35, 36))
+        f.Close()
+    End Sub
+
     <Fact>
     Public Sub AClickOnAColumnHeaderOfTheSpecificationKeepsTheChosenWell()
         Dim f = Specified()

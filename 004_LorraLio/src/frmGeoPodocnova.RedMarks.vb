@@ -169,7 +169,7 @@ Partial Public Class frmGeoPodocnova
         ThisDrawing.Regen(ZWCAD.ZcRegenType.zcActiveViewport)
     End Sub
 
-    Private Sub Button25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button23.Click
+    Private Sub Button25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim obj, aa
         Dim mspace As ZWCAD.ZcadModelSpace
         mspace = ThisDrawing.ModelSpace

@@ -161,7 +161,7 @@ Partial Public Class frmGeoPodocnova
         Me.Opacity = 1
     End Sub
 
-    Private Sub Button25_Click(sender As System.Object, e As System.EventArgs) Handles Button23.Click
+    Private Sub Button25_Click(sender As System.Object, e As System.EventArgs)
         Dim i
         Server.ModSP = ThisDrawing.ModelSpace
         For Each dwgObj In Server.ModSP

@@ -989,7 +989,7 @@ as3:
 
     End Sub
 
-    Private Sub Button25_Click(sender As Object, e As EventArgs) Handles Button23.Click
+    Private Sub Button25_Click(sender As Object, e As EventArgs)
         ' удаление треугольников
         Dim i
         Dim mspace As ZWCAD.ZcadModelSpace

@@ -167,9 +167,9 @@ NoPoint:
 
 
     ''' <summary>
-    ''' This runs on Button23 clicks, alongside Button23_Click.
+    ''' Deletes both triangulations and switches the red marks layer off, as Button28_Click does.
     ''' </summary>
-    Private Sub Button25_Click(sender As Object, e As EventArgs) Handles Button23.Click
+    Private Sub Button25_Click(sender As Object, e As EventArgs)
         Dim CurrentSpace As AcadModelSpace = ThisDrawing.ModelSpace
         Dim thisobject As Object
 

@@ -181,7 +181,7 @@ Partial Public Class frmGeoPodocnov
     End Sub
 #End Region
 
-    Private Sub Button25_Click(sender As System.Object, e As System.EventArgs) Handles Button23.Click
+    Private Sub Button25_Click(sender As System.Object, e As System.EventArgs)
         Dim Obj As Object
         Dim acblk As ZcadModelSpace
         acblk = thisdrawing.ModelSpace

@@ -111,6 +111,21 @@ Public Class GroundModelTests
     End Sub
 
     <Fact>
+    Public Sub RaisingTheHeightByHalfAMetreKeepsTheTrianglesAndTheRedMarks()
+        Dim dir = "", disk = ""
+        Dim form = Podgot(dir, disk)
+        Dim ms = Drawing.Current.ModelSpace
+        ms.Add3DFace(New Double() {0, 0, 100}, New Double() {10, 0, 110}, New Double() {0, 10, 120}, New Double() {0, 0, 100}).Layer = "trian"
+        ms.Add3DFace(New Double() {0, 0, 101}, New Double() {10, 0, 111}, New Double() {0, 10, 121}, New Double() {0, 0, 101}).Layer = "trian_Red"
+        Drawing.Current.Layers.Add("KrasnyeOtmetki")
+        form.TextBox2.Text = "100"
+        Press(form.Button23)
+        Assert.Equal("100.5", form.TextBox2.Text)
+        Assert.Equal(2, Drawn("AcDbFace").Count)
+        Assert.True(Drawing.Current.Layers.Item("KrasnyeOtmetki").LayerOn)
+    End Sub
+
+    <Fact>
     Public Sub EveryVertexOfThePickedBlackContourIsMarked()
         Dim dir = "", disk = ""
         Dim form = Podgot(dir, disk)

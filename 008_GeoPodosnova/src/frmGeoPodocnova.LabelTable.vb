@@ -14,12 +14,13 @@ Partial Public Class frmGeoPodocnova
     ''' <summary>
     ''' For each text or multiline text object in model space, finds the first grid row whose layer
     ''' (column 7) matches and whose pattern fits. It writes text, X, Y and the three category
-    ''' values into rows counted from 0, then saves them to Koord_nad.txt.
+    ''' values into rows added after the pattern rows, then saves them to Koord_nad.txt.
     ''' </summary>
     Private Sub Button36_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button36.Click
         Dim YI, I As Integer, X, elem, aa1
         Me.Hide()
-        dim й as integer = 0
+        Dim FirstResultRow As Integer = DataGridView6.RowCount - 1
+        dim й as integer = FirstResultRow
         For Each elem In ThisDrawing.ModelSpace
             ' The last grid row is the empty new-row line, so it is excluded.
             For i = 0 To DataGridView6.RowCount - 2
@@ -122,8 +123,8 @@ Partial Public Class frmGeoPodocnova
 
                 End If
 801:
-                ' Results go into rows 0, 1, 2, …, replacing columns 0 to 5 of the pattern rows.
-                ' Rows.Add only keeps the grid growing by one row per match.
+                ' Results go into the rows that Rows.Add puts after the pattern rows, one per match,
+                ' so the pattern rows stay as they are for the objects that follow.
                 DataGridView6.Rows.Add()
                 DataGridView6.Rows(й).Cells(0).Value = aa1
                 DataGridView6.Rows(й).Cells(1).Value = InsertionPoint(0)
@@ -142,10 +143,10 @@ Partial Public Class frmGeoPodocnova
         Next
         FileOpen(1, Nastr.DirR + "Koord_nad.txt", OpenMode.Output)
 
-        ' The first line holds Rows.Count - 2, which is one less than the number of rows written
-        ' below. Each row then takes six lines.
-        PrintLine(1, (DataGridView6.Rows.Count - 2))
-        For X = 0 To (DataGridView6.Rows.Count - 2)
+        ' The first line holds the number of result rows less one, the last index of the rows
+        ' written below. Each row then takes six lines.
+        PrintLine(1, (DataGridView6.Rows.Count - 2 - FirstResultRow))
+        For X = FirstResultRow To (DataGridView6.Rows.Count - 2)
             For YI = 0 To 5
                 PrintLine(1, DataGridView6.Rows(X).Cells(YI).Value)
             Next

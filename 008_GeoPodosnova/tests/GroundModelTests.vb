@@ -212,6 +212,26 @@ Public Class GroundModelTests
     End Sub
 
     <Fact>
+    Public Sub ALabelOfTheNetworkAfterTheCatalogueIsSavedToo()
+        Dim dir = "", disk = ""
+        Dim form = Podgot(dir, disk)
+        Drawing.Current.ModelSpace.AddText("К12-3", New Double() {50, 60, 0}, 1).Layer = "Колодцы"
+        Picking(Sub() Press(form.Button38), "0,0")
+        Drawing.Current.ModelSpace.AddText("К15-1", New Double() {70, 80, 0}, 1).Layer = "Колодцы"
+        Picking(Sub() Press(form.Button35), CType(Drawn("AcDbText", "Колодцы")(0), Entity).Handle)
+        form.DataGridView6.Rows(4).Cells(1).Value = "12"
+        form.DataGridView6.Rows(4).Cells(2).Value = "12"
+        Press(form.Button39)
+
+        Press(form.Button36)
+        Dim koord = Lines(dir & "Koord_nad.txt")
+        Assert.Equal(1 + 18 * 6, koord.Length)
+        Assert.Equal("17", koord(0))
+        Assert.Equal({"15", "70", "80", "1", "1000"}, koord.Skip(1 + 17 * 6).Take(5))
+        Assert.Equal({"К12-3", "12", "12", "1", "2", "1", "1000", "Колодцы"}, Enumerable.Range(0, 8).Select(Function(c) CStr(form.DataGridView6.Rows(4).Cells(c).Value)))
+    End Sub
+
+    <Fact>
     Public Sub TheLabelCatalogueFindsTheLabelsOfTheNetworkAndSavesTheirPlaces()
         Dim dir = "", disk = ""
         Dim form = Podgot(dir, disk)

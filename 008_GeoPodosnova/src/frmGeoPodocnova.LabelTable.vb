@@ -7,7 +7,7 @@ Partial Public Class frmGeoPodocnova
 
     Dim ItemPosition As Integer
     Dim InsertionPoint
-    Dim CodeNumbers() As String
+    Dim CodeNumbers(1000) As String
     Dim N_dop_ogr As String
     Dim SelectedRowIndex As Integer
     Public CodeCount As Integer

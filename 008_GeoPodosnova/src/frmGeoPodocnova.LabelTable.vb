@@ -158,7 +158,7 @@ Partial Public Class frmGeoPodocnova
         Me.BackColor = Color.Green
     End Sub
     Private Sub DataGridView6_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView6.CellContentClick
-        SelectedRowIndex = e.RowIndex
+        If e.RowIndex >= 0 Then SelectedRowIndex = e.RowIndex
     End Sub
 
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -315,11 +315,11 @@ Partial Public Class frmGeoPodocnova
     End Sub
 
     Private Sub DataGridView6_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView6.CellDoubleClick
-        SelectedRowIndex = e.RowIndex
+        If e.RowIndex >= 0 Then SelectedRowIndex = e.RowIndex
     End Sub
 
     Private Sub DataGridView6_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView6.CellClick
-        SelectedRowIndex = e.RowIndex
+        If e.RowIndex >= 0 Then SelectedRowIndex = e.RowIndex
     End Sub
 
     Private Sub Button39_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button39.Click

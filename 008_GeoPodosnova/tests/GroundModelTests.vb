@@ -228,6 +228,25 @@ Public Class GroundModelTests
     End Sub
 
     <Fact>
+    Public Sub AClickOnAColumnHeaderKeepsTheChosenLabelRow()
+        Dim dir = "", disk = ""
+        Dim form = Podgot(dir, disk)
+        Picking(Sub() Press(form.Button38), "0,0")
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(System.Windows.Forms.DataGridView).GetMethod("OnCellClick", flags).Invoke(form.DataGridView6, {New System.Windows.Forms.DataGridViewCellEventArgs(0, 1)})
+        ' A click on a header's text raises both events with row -1 (the form's handlers, as the host's grid calls them).
+        For Each handler In {"DataGridView6_CellClick", "DataGridView6_CellContentClick"}
+            GetType(frmGeoPodocnova).GetMethod(handler, flags).Invoke(form, {form.DataGridView6, New System.Windows.Forms.DataGridViewCellEventArgs(0, -1)})
+        Next
+        Directory.CreateDirectory(disk & "/san/BAS/Rus/NormativTxt")
+        For Each f In Directory.GetFiles(RepoDisk & "/san/BAS/Rus/NormativTxt", "OGRAWK*")
+            File.Copy(f, disk & "/san/BAS/Rus/NormativTxt/" & Path.GetFileName(f))
+        Next
+        form.ListBox1.SelectedItem = "Грунт"
+        Assert.Equal("7000", CStr(form.DataGridView6.Rows(1).Cells(6).Value))
+    End Sub
+
+    <Fact>
     Public Sub ALabelOfTheNetworkAfterTheCatalogueIsSavedToo()
         Dim dir = "", disk = ""
         Dim form = Podgot(dir, disk)

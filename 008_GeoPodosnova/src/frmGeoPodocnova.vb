@@ -109,13 +109,13 @@ Partial Public Class frmGeoPodocnova
 11:
         If Dir(DirR & "Name_nad.txt") = "" Then GoTo 12
 
-        ' Name_nad.txt holds a row count on its first line, then 9 lines per row, one for each
-        ' grid column.
+        ' Name_nad.txt holds the last row's index on its first line, then 9 lines per row, one for
+        ' each grid column.
         FileOpen(1, DirR & "Name_nad.txt", OpenMode.Input)
 
         Dim m As Integer
         m = LineInput(1)
-        For r As Integer = 0 To m - 1
+        For r As Integer = 0 To m
             DataGridView6.Rows.Add()
             For k As Integer = 0 To 8
                 DataGridView6.Rows(r).Cells(k).Value = LineInput(1)

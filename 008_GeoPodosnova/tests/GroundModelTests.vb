@@ -247,6 +247,24 @@ Public Class GroundModelTests
     End Sub
 
     <Fact>
+    Public Sub TheSavedLabelCatalogueComesBackWholeInTheNextWindow()
+        Dim dir = "", disk = ""
+        Dim form = Podgot(dir, disk)
+        Drawing.Current.ModelSpace.AddText("К12-3", New Double() {50, 60, 0}, 1).Layer = "Колодцы"
+        Picking(Sub() Press(form.Button38), "0,0")
+        Picking(Sub() Press(form.Button35), CType(Drawn("AcDbText", "Колодцы")(0), Entity).Handle)
+        form.DataGridView6.Rows(4).Cells(1).Value = "12"
+        Press(form.Button39)
+        form.Close()
+
+        Dim again As New frmGeoPodocnova()
+        again.Show()
+        Assert.Equal(5, again.DataGridView6.RowCount - 1)
+        Assert.Equal("К12-3", CStr(again.DataGridView6.Rows(4).Cells(0).Value))
+        Assert.Equal("Колодцы", CStr(again.DataGridView6.Rows(4).Cells(7).Value))
+    End Sub
+
+    <Fact>
     Public Sub ALabelOfTheNetworkAfterTheCatalogueIsSavedToo()
         Dim dir = "", disk = ""
         Dim form = Podgot(dir, disk)

@@ -63,7 +63,7 @@ Partial Public Class frmPodprof
         If (CheckBox7.Checked) Then
             Koef_mas = 5000
         End If
-        l_line = 0
+        If (CheckBox8.Checked = False) Then l_line = 0
         ' Val reads only the leading number and returns 0 for empty or non-numeric text, so a
         ' blank box is stored as 0.
         Raz_ruv = Val(TextBox45.Text)

@@ -302,13 +302,13 @@ NNN:                Mt = ""
                     If Z <= CDbl(TextBox9.Text) Or Z > CDbl(TextBox10.Text) Then GoTo ex
                     xx = El.insertionPoint
 
-                    ' KolT is raised before writing, so the first label lands in slots 4 to 7.
-                    KolT = KolT + 1
+                    ' KolT is raised after writing, so the first label lands in slots 0 to 3.
 
                     allpoints(KolT * 4) = xx(0)
                     allpoints(KolT * 4 + 1) = xx(1)
                     allpoints(KolT * 4 + 2) = Z
                     allpoints(KolT * 4 + 3) = Z
+                    KolT = KolT + 1
                 End If
 ex:
                 ' The error is cleared for every layer checked, so a failure on one entity does

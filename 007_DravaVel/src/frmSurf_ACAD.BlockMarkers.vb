@@ -11,7 +11,7 @@ Partial Public Class frmSurf_ACAD
         Dim mind
         Dim ui
         D = 999999.0 : NumAcoz = 0
-        For ui = 1 To KolT
+        For ui = 0 To KolT - 1
             ' Squared distance is compared and the root is taken once after the loop; the 999999
             ' start value means only points within about 1000 units of xx can be chosen.
             mind = (xx(0) - allpoints(ui * 4)) ^ 2 + (xx(1) - allpoints(ui * 4 + 1)) ^ 2
@@ -28,7 +28,7 @@ Partial Public Class frmSurf_ACAD
         If CheckBox1.Checked = False Then Exit Sub
         i = NumAcoz
         D = 999999.0
-        For ui = 1 To KolT
+        For ui = 0 To KolT - 1
             ' Skips the point just snapped, so this finds the second nearest.
             If i = ui Then GoTo ZZ1
             mind = (xx(0) - allpoints(ui * 4)) ^ 2 + (xx(1) - allpoints(ui * 4 + 1)) ^ 2

@@ -145,7 +145,7 @@ Partial Public Class frmPodprof
         ' The file is closed before the copy so that all written lines are flushed to disk.
         FileClose(nom)
         ' This copies the saved file into the program's base folder on Nastr.Disk.
-        FileCopy(Nastr.DirR & "Podprf.pro ", Nastr.Disk & "\san\BAS\Podprf.pro ")
+        FileCopy(Nastr.DirR & "Podprf.pro", Nastr.Disk & "\san\BAS\Podprf.pro ")
 
 
     End Sub

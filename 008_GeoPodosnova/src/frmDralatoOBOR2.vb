@@ -73,7 +73,7 @@ Partial Public Class frmDralatoOBOR
             DataGridView13.Rows(I_ctr).Cells(6).Value = TextBox11.Text - _scale * Ox * DirectionY
             DataGridView13.Rows(I_ctr).Cells(7).Value = TextBox12.Text - _scale * Ox * DirectionZ
             DataGridView13.Rows(I_ctr).Cells(8).Value = ComboBox10.Text
-            DataGridView13.Rows(I_ctr).Cells(9).Value = LineAngle
+            DataGridView13.Rows(I_ctr).Cells(9).Value = LineAngle * 180 / Pi
             DataGridView13.Rows(I_ctr).Cells(10).Value = Val(TextBox15.Text)
 
             ' Unit vector from T1 to T2. For T1 = (0,0,0) and T2 = (3,4,0) the length is 5 and the
@@ -131,7 +131,7 @@ Partial Public Class frmDralatoOBOR
             DataGridView13.Rows(I_ctr).Cells(5).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(15).Value
             DataGridView13.Rows(I_ctr).Cells(6).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(16).Value
             DataGridView13.Rows(I_ctr).Cells(7).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(17).Value
-            DataGridView13.Rows(I_ctr).Cells(9).Value = LineAngle
+            DataGridView13.Rows(I_ctr).Cells(9).Value = LineAngle * 180 / Pi
             DataGridView13.Rows(I_ctr).Cells(10).Value = Val(TextBox19.Text)
         End If
 
@@ -536,8 +536,8 @@ Partial Public Class frmDralatoOBOR
         angleEnd = (Val(DataGridView13.Rows(n_CtR_Tryb).Cells(9).Value) + Val(ComboBox12.Text)) * Pi / 180
         angleEndNormal = (Val(DataGridView13.Rows(n_CtR_Tryb).Cells(9).Value) + Val(ComboBox12.Text) - 90) * Pi / 180
         DataGridView13.Rows(I_ctr).Cells(8).Value = "Отвод_" + ComboBox11.Text + "_1_" + ComboBox12.Text
-        ' Cell 9 here holds a number (LineAngle or a Val result), so + with the combo text adds
-        ' numerically. A string in that cell would make + concatenate instead.
+        ' Cell 9 here holds a number (LineAngle in degrees or a Val result), so + with the combo
+        ' text adds numerically. A string in that cell would make + concatenate instead.
         DataGridView13.Rows(I_ctr).Cells(9).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(9).Value + ComboBox12.Text
         If Val(TextBox26.Text) <> 0 Then DataGridView13.Rows(I_ctr).Cells(9).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(9).Value - ComboBox12.Text
         DataGridView13.Rows(I_ctr).Cells(10).Value = DataGridView13.Rows(n_CtR_Tryb).Cells(10).Value

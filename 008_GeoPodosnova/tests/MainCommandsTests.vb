@@ -174,6 +174,24 @@ Public Class MainCommandsTests
     End Sub
 
     <Fact>
+    Public Sub DralatoOTurnsTheBendFromTheDirectionOfThePipeInDegrees()
+        ObjectFolder("geo_dralato_angle")
+        RunCommand(Plugin, "DralatoO")
+        Dim form = OpenForm(Of frmDralatoOBOR)()
+        form.Button5.PerformClick()
+        form.ComboBox10.SelectedItem = "Отвод"
+        Picking(Sub() form.Button1.PerformClick(), "0,0,0")
+        Picking(Sub() form.Button2.PerformClick(), "-10,0,0")
+        form.Button31.PerformClick()
+
+        Dim rows = form.DataGridView13.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).ToList()
+        Assert.Equal(180, CDbl(rows(0).Cells(9).Value), 6)
+        ' the pipe runs along -X from its start (-0.15, 0); the angle box (180) mirrors the bend of radius 150
+        Assert.Equal(-150.15, CDbl(rows(1).Cells(11).Value), 6)
+        Assert.Equal(150, CDbl(rows(1).Cells(12).Value), 6)
+    End Sub
+
+    <Fact>
     Public Sub RunPodgotOutsideCivilStopsAtTheKeyCheck()
         ObjectFolder("geo_podgot")
         Assert.Equal({"Проблемы с ключом"}, Answering(Sub() RunCommand(Plugin, "run_Podgot")))

@@ -121,7 +121,9 @@ Partial Public Class frmDralatoOBOR
 
     Private Sub DataGridView13_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView13.CellContentClick
 
-        ' -1 elsewhere means no catalogue row is chosen.
+        ' A header click gives RowIndex -1 and is ignored; -1 elsewhere means no catalogue row is
+        ' chosen.
+        If e.RowIndex < 0 Then Exit Sub
         n_CtR_Tryb = e.RowIndex
         Button31.Enabled = True
         Button31.Text = "Нажмите кнопку и закрепите элемент"

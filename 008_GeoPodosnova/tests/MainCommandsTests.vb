@@ -192,6 +192,21 @@ Public Class MainCommandsTests
     End Sub
 
     <Fact>
+    Public Sub DralatoOIgnoresAClickOnTheHeaderOfThePlacedRows()
+        ObjectFolder("geo_dralato_header")
+        RunCommand(Plugin, "DralatoO")
+        Dim form = OpenForm(Of frmDralatoOBOR)()
+        form.ComboBox10.SelectedItem = "Отвод"
+        Picking(Sub() form.Button1.PerformClick(), "0,0,0")
+        Picking(Sub() form.Button2.PerformClick(), "10,0,0")
+        form.Button31.PerformClick()
+        ' the click on a header's text that the grid reports with row -1 (Mono's grid does not report it)
+        Dim click = GetType(frmDralatoOBOR).GetMethod("DataGridView13_CellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        click.Invoke(form, {form.DataGridView13, New DataGridViewCellEventArgs(0, -1)})
+        Assert.Equal(0, form.n_CtR_Tryb)
+    End Sub
+
+    <Fact>
     Public Sub RunPodgotOutsideCivilStopsAtTheKeyCheck()
         ObjectFolder("geo_podgot")
         Assert.Equal({"Проблемы с ключом"}, Answering(Sub() RunCommand(Plugin, "run_Podgot")))

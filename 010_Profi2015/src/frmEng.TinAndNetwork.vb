@@ -19,7 +19,7 @@ Partial Public Class frmEng
             Server.X_Y = LineInput(1)
             For i = 0 To Server.N_Слои - 1
                 If DataGridView4.Rows(i).Cells(2).Value <> Server.X_Y Then
-                    GoTo 4
+                    Continue For
                 End If
                 ' 0.001 means no start vertex has been read yet. A real start coordinate of
                 ' exactly 0.001 would be mistaken for this mark.
@@ -93,7 +93,7 @@ Partial Public Class frmEng
             Server.X_Y = LineInput(1)
             For i = 0 To Server.N_Слои - 1
                 If DataGridView4.Rows(i).Cells(2).Value <> Server.X_Y Then
-                    GoTo 5
+                    Continue For
                 End If
                 x_p = 0.001
                 y_p = 0.001

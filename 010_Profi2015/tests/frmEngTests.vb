@@ -187,6 +187,19 @@ Public Class frmEngTests
     End Sub
 
     <Fact>
+    Public Sub PolylinesOfEachLayerRowAreReadFromTheDxfSegmentBySegment()
+        Dim f = Start("profi_dxf")
+        f.ComboBox1.Text = "G1" : f.TextBox1.Text = "Газ" : f.Button2.PerformClick()
+        f.ComboBox1.Text = "K1" : f.TextBox1.Text = "Канал" : f.Button2.PerformClick()
+        f.TabControl1.SelectedTab = f.TabPage3 : f.Button4.PerformClick()
+        File.WriteAllLines(DirR & "Подоснова.dxf", {"  8", "Канал", "100", "AcDbPolyline", " 10", "50", " 20", "0", " 10", "50", " 20", "100", " 10", "150", " 20", "100", "  0", "EOF"})
+        GetType(frmEng).GetMethod("Полилиния_отрезок", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
+        Assert.Equal(3, f.DataGridView2.Rows.Count)
+        Assert.Equal({"K1", "50", "0", "50", "100"}, Row(f.DataGridView2, 0, 1, 2, 3, 8, 9))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub TheProfileIsDrawnIntoZaldatraAndSavedUnderTheNetworkCode()
         Dim f = Network("profi_draw")
         File.WriteAllText(DirR & "Zaldatra.dwg", "")

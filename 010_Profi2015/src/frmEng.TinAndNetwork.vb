@@ -72,7 +72,7 @@ Partial Public Class frmEng
                 ' One line is read after each vertex pair. Anything other than " 10" ends the
                 ' polyline, so the mark is reset and the search returns to the outer line loop.
                 Server.stroka = LineInput(1)
-                If Server.stroka = " 10" Then GoTo 2
+                If Server.stroka = " 10" Then x_p = x_k : y_p = y_k : GoTo 2
                 x_p = 0.001
                 y_p = 0.001
                 GoTo 4
@@ -131,7 +131,7 @@ Partial Public Class frmEng
                 DataGridView2.Rows(Server.n_Str).Cells(11).Value = N_p
 3:
                 Server.stroka = LineInput(1)
-                If Server.stroka = " 10" Then GoTo 2
+                If Server.stroka = " 10" Then x_p = x_k : y_p = y_k : GoTo 2
                 x_p = 0.001
                 y_p = 0.001
                 GoTo 5

@@ -196,6 +196,7 @@ Public Class frmEngTests
         GetType(frmEng).GetMethod("Полилиния_отрезок", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
         Assert.Equal(3, f.DataGridView2.Rows.Count)
         Assert.Equal({"K1", "50", "0", "50", "100"}, Row(f.DataGridView2, 0, 1, 2, 3, 8, 9))
+        Assert.Equal({"K1", "50", "100", "150", "100"}, Row(f.DataGridView2, 1, 1, 2, 3, 8, 9))
         f.Close()
     End Sub
 

@@ -38,10 +38,10 @@ Partial Public Class frmEng
                     ' DXF group codes are right-aligned, so the X code is " 10" with a leading
                     ' space. The line after the X value is the " 20" code and is dropped before Y
                     ' is read.
-                    x_p = LineInput(1) : LineInput(1) : y_p = LineInput(1)
+                    x_p = Val(LineInput(1)) : LineInput(1) : y_p = Val(LineInput(1))
                 Loop
 2:
-                x_k = LineInput(1) : LineInput(1) : y_k = LineInput(1)
+                x_k = Val(LineInput(1)) : LineInput(1) : y_k = Val(LineInput(1))
                 ' A segment is listed only when both ends lie inside the window set by TextBox2 to
                 ' TextBox4 and TextBox3 to TextBox5.
                 If x_p < TextBox2.Text Then GoTo 3
@@ -103,10 +103,10 @@ Partial Public Class frmEng
                     Server.stroka = LineInput(1)
                     If Server.stroka <> " 10" Then Continue Do
                     If x_p <> 0.001 Then Exit Do
-                    x_p = LineInput(1) : LineInput(1) : y_p = LineInput(1)
+                    x_p = Val(LineInput(1)) : LineInput(1) : y_p = Val(LineInput(1))
                 Loop
 2:
-                x_k = LineInput(1) : LineInput(1) : y_k = LineInput(1)
+                x_k = Val(LineInput(1)) : LineInput(1) : y_k = Val(LineInput(1))
                 If x_p < TextBox2.Text Then GoTo 3
                 If x_p > TextBox4.Text Then GoTo 3
                 If x_k < TextBox2.Text Then GoTo 3

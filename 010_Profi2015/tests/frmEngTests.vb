@@ -191,6 +191,7 @@ Public Class frmEngTests
         Dim f = Start("profi_dxf")
         f.ComboBox1.Text = "G1" : f.TextBox1.Text = "Газ" : f.Button2.PerformClick()
         f.ComboBox1.Text = "K1" : f.TextBox1.Text = "Канал" : f.Button2.PerformClick()
+        f.TextBox4.Text = "200"
         f.TabControl1.SelectedTab = f.TabPage3 : f.Button4.PerformClick()
         File.WriteAllLines(DirR & "Подоснова.dxf", {"  8", "Канал", "100", "AcDbPolyline", " 10", "50", " 20", "0", " 10", "50", " 20", "100", " 10", "150", " 20", "100", "  0", "EOF"})
         GetType(frmEng).GetMethod("Полилиния_отрезок", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)

@@ -27,8 +27,9 @@ Partial Public Class frmEng
                 y_p = 0.001
 1:
                 ' The DXF is read as plain text, one line at a time. Lines are skipped until the
-                ' AcDbPolyline subclass marker, so the following vertices belong to that polyline.
-                Server.stroka = LineInput(1) : If Server.stroka <> "AcDbPolyline" Then GoTo 1
+                ' AcDbPolyline subclass marker, so the following vertices belong to that polyline. An
+                ' entity start ("  0") before it means the name was not a polyline's layer.
+                Server.stroka = LineInput(1) : If Server.stroka = "  0" Then GoTo 4 Else If Server.stroka <> "AcDbPolyline" Then GoTo 1
                 Do
                     Server.stroka = LineInput(1)
                     If Server.stroka <> " 10" Then Continue Do
@@ -98,7 +99,7 @@ Partial Public Class frmEng
                 x_p = 0.001
                 y_p = 0.001
 1:
-                Server.stroka = LineInput(1) : If Server.stroka <> "AcDbPolyline" Then GoTo 1
+                Server.stroka = LineInput(1) : If Server.stroka = "  0" Then GoTo 5 Else If Server.stroka <> "AcDbPolyline" Then GoTo 1
                 Do
                     Server.stroka = LineInput(1)
                     If Server.stroka <> " 10" Then Continue Do

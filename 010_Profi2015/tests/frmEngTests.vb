@@ -193,7 +193,7 @@ Public Class frmEngTests
         f.ComboBox1.Text = "K1" : f.TextBox1.Text = "Канал" : f.Button2.PerformClick()
         f.TextBox4.Text = "200"
         f.TabControl1.SelectedTab = f.TabPage3 : f.Button4.PerformClick()
-        File.WriteAllLines(DirR & "Подоснова.dxf", {"  8", "Канал", "100", "AcDbPolyline", " 10", "50", " 20", "0", " 10", "50", " 20", "100", " 10", "150", " 20", "100", "  0", "EOF"})
+        File.WriteAllLines(DirR & "Подоснова.dxf", {"  0", "LAYER", "  2", "Газ", " 70", "     0", "  0", "ENDTAB", "  0", "LWPOLYLINE", "  8", "Канал", "100", "AcDbPolyline", " 10", "50", " 20", "0", " 10", "50", " 20", "100", " 10", "150", " 20", "100", "  0", "EOF"})
         GetType(frmEng).GetMethod("Полилиния_отрезок", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
         Assert.Equal(3, f.DataGridView2.Rows.Count)
         Assert.Equal({"K1", "50", "0", "50", "100"}, Row(f.DataGridView2, 0, 1, 2, 3, 8, 9))

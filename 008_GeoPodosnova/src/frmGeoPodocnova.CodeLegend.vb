@@ -100,7 +100,7 @@ Partial Public Class frmGeoPodocnova
         DataGridView6.Rows(irow).Cells(3).Value = "0"
         DataGridView6.Rows(irow).Cells(4).Value = "0"
         DataGridView6.Rows(irow).Cells(5).Value = "1"
-        DataGridView6.Rows(irow).Cells(6).Value = "8000"
+        DataGridView6.Rows(irow).Cells(6).Value = "9000"
         DataGridView6.Rows(irow).Cells(7).Value = "ЛинХарУчастков"
         DataGridView6.Rows(irow).Cells(8).Value = "Дорога"
         irow = irow + 1
@@ -117,7 +117,7 @@ Partial Public Class frmGeoPodocnova
         DataGridView6.Rows(irow).Cells(3).Value = "0"
         DataGridView6.Rows(irow).Cells(4).Value = "0"
         DataGridView6.Rows(irow).Cells(5).Value = "1"
-        DataGridView6.Rows(irow).Cells(6).Value = "9000"
+        DataGridView6.Rows(irow).Cells(6).Value = "8000"
         DataGridView6.Rows(irow).Cells(7).Value = "ЛинХарУчастков"
         DataGridView6.Rows(irow).Cells(8).Value = "Условия"
 

@@ -300,6 +300,8 @@ Public Class GroundModelTests
         Press(form.Button39)
         Dim nad = Lines(dir & "Name_nad.txt")
         Assert.Equal({"4", "К12-3", "12", "12", "1", "2", "1", "1000", "Колодцы"}, nad.Take(1).Concat(nad.Skip(37).Take(8)))
+        ' The road row (2) and the conditions row (3) carry the groups that the kind list gives them.
+        Assert.Equal({"9000", "8000"}, {nad(25), nad(34)})
 
         Press(form.Button36)
         Dim koord = Lines(dir & "Koord_nad.txt")

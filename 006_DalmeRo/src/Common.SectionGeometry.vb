@@ -210,10 +210,10 @@ metkaZL:
         ' Each strip adds its cross slope times its width to the previous point. Both terms are
         ' scaled by (1 - Sech_Dl), so Sech_Dl = 1 leaves only the vertical steps. Example: Z_Osi =
         ' 100, Dor_Uklon_P(1) = -0.02, Ugol_P(1) = 0, PrivyazkiP(1) = 3.5, Dl_P(1) = 0 and Sech_Dl
-        ' = 0 give Z_P(1) = 99.93.
-        Z_P(1) = Z_Osi + ((Dor_Uklon_P(1) + (Ugol_P(1) * (1 - Sech_Dl))) * (PrivyazkiP(1) + Dl_P(1)) * (1 - Sech_Dl))
+        ' = 0 give Z_P(1) = 99.93. Dl is per metre past N_pic1, as PiketTrassy widens the strips.
+        Z_P(1) = Z_Osi + ((Dor_Uklon_P(1) + (Ugol_P(1) * (1 - Sech_Dl))) * (PrivyazkiP(1) + Dl_P(1) * (Sech_Np - N_pic1)) * (1 - Sech_Dl))
         For I7 = 2 To K_Polos_P
-            Z_P(I7) = Z_P(I7 - 1) + Dor_VertRazm_P(I7 - 1) + ((Dor_Uklon_P(I7) + (Ugol_P(I7) * (1 - Sech_Dl))) * (PrivyazkiP(I7) + Dl_P(I7)) * (1 - Sech_Dl))
+            Z_P(I7) = Z_P(I7 - 1) + Dor_VertRazm_P(I7 - 1) + ((Dor_Uklon_P(I7) + (Ugol_P(I7) * (1 - Sech_Dl))) * (PrivyazkiP(I7) + Dl_P(I7) * (Sech_Np - N_pic1)) * (1 - Sech_Dl))
         Next I7
         I7 = K_Polos_P
         ' An outer strip named "Откос" is recomputed without the turn and Sech_Dl terms. It falls
@@ -230,9 +230,9 @@ metkaZL:
         'Левая сторона -------------------------------------------
         'Начисление склонов ----------------------------------------
         '
-        Z_L(1) = Z_Osi + ((Dor_Uklon_L(1) + (Ugol_L(1) * (1 - Sech_Dl))) * (PrivyazkiL(1) + Dl_P(1)) * (1 - Sech_Dl))
+        Z_L(1) = Z_Osi + ((Dor_Uklon_L(1) + (Ugol_L(1) * (1 - Sech_Dl))) * (PrivyazkiL(1) + Dl_L(1) * (Sech_Np - N_pic1)) * (1 - Sech_Dl))
         For I7 = 2 To K_Polos_l
-            Z_L(I7) = Z_L(I7 - 1) + ((Dor_Uklon_L(I7) + (Ugol_L(I7) * (1 - Sech_Dl))) * (PrivyazkiL(I7) + Dl_P(I7)) * (1 - Sech_Dl)) + Dor_VertRazm_L(I7 - 1)
+            Z_L(I7) = Z_L(I7 - 1) + ((Dor_Uklon_L(I7) + (Ugol_L(I7) * (1 - Sech_Dl))) * (PrivyazkiL(I7) + Dl_L(I7) * (Sech_Np - N_pic1)) * (1 - Sech_Dl)) + Dor_VertRazm_L(I7 - 1)
         Next I7
         I7 = K_Polos_l
         If Dor_Haim_L(I7) = "Откос" Then

@@ -178,6 +178,28 @@ Public Class PoperechnikTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The heights follow the same transition, each side by its own widening: with a Тип2 whose
+    ''' right lane is 4 m, at 500 the right lane edge lies 3.75 m out at -20‰ (0.075 below the axis)
+    ''' and the left one 3.25 m (0.065 below).
+    ''' </summary>
+    <Fact>
+    Public Sub BetweenTwoSectionTypesEachSideTakesItsOwnWidening()
+        Dim dir = NewFolderD2("transitionlr")
+        Dim lane = "<NэлементаСечения>1</NэлементаСечения>" & vbLf & "<НаимЭлемента>Полоса</НаимЭлемента>" & vbLf & "<ДлинаЭлемента>3<"
+        File.WriteAllText(dir & "Sechen_Dor_elm.xml", File.ReadAllText(dir & "Sechen_Dor_elm.xml").Replace(lane, lane.Replace(">3<", ">4<")))
+        Dim form = Open(Of frmPoperechnik)("Poperechnik")
+        Try
+            form.Button4.PerformClick()
+            Dim l = File.ReadAllLines(dir & "D2_ToчкиДорогиRelyef.mpl"), at = 0
+            For s = 1 To 500 : at += 3 + CInt(l(at + 1)) + CInt(l(at + 2 + CInt(l(at + 1)))) : Next
+            Dim dz = Function(k As Integer) Math.Round(Double.Parse(l(at + k).Split(","c)(2), Globalization.CultureInfo.InvariantCulture) - Double.Parse(l(at).Split(","c)(2), Globalization.CultureInfo.InvariantCulture), 3)
+            Assert.Equal({-0.065, -0.075}, {dz(2), dz(3 + CInt(l(at + 1)))})
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub WithoutTheSectionExportsTheDatabaseIsCopiedInAndTheUserIsToldToFillIt()
         Dim dir = NewFolder("nobase", "НаименованияСеченийПоперечников.xml", "Sechen_Dor_elm.xml")

@@ -287,7 +287,7 @@ Public Class frmPoperechnik
         Dim K As Object
         If Sech_Name(1) = "" Then
             K = MsgBox("Для сечения не задано имя поперечника из базы поперечников", MsgBoxStyle.Critical, "ИНЖКАД.Дороги")
-            Exit Sub
+            FileClose(NomR) : Exit Sub
         End If
         For sech_k = 1 To Sech_kol - 1
 
@@ -304,7 +304,7 @@ Public Class frmPoperechnik
 
             If Sech_Name(sech_k) = "" Then
                 K = MsgBox("Для сечения не задано имя поперечника из базы поперечников", MsgBoxStyle.Critical, "ИНЖКАД.Дороги")
-                Exit Sub
+                FileClose(NomR) : Exit Sub
             End If
             If Sech_Name(sech_k) <> Sech_Name(sech_k - 1) Then
                 ReadBazyPoperechnikov(sech_k)
@@ -315,7 +315,7 @@ Public Class frmPoperechnik
 
             If K_Polos_P + K_Polos_L = 0 Then
                 MsgBox("Не заполнена база сечений поперечников")
-                Exit Sub
+                FileClose(NomR) : Exit Sub
             End If
 
             N_pic1 = Sech_Npic(sech_k)

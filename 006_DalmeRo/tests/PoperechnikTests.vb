@@ -100,6 +100,28 @@ Public Class PoperechnikTests
     End Sub
 
     ''' <summary>
+    ''' A station of a type that the section base lacks stops the surface with a message; given a
+    ''' type the base holds, the surface is built.
+    ''' </summary>
+    <Fact>
+    Public Sub ASurfaceStoppedByAnUnknownSectionTypeIsBuiltOnceTheTypeIsKnown()
+        Dim dir = NewFolder("unknowntype")
+        Dim dli = File.ReadAllText(dir & "D1_SechenPoperecnnikov.dli")
+        File.WriteAllText(dir & "D1_SechenPoperecnnikov.dli", "0 0.00" & vbCrLf & """Тип9""" & dli.Substring(dli.IndexOf(","c)))
+        Dim form = Open(Of frmPoperechnik)("Poperechnik")
+        Try
+            Assert.Equal({"Не заполнена база сечений поперечников"}, Click(form.Button4))
+            form.ListBox1.SelectedIndex = 0
+            form.ComboBox2.Text = "Тип1"
+            form.Button2.PerformClick()
+            form.Button4.PerformClick()
+            Assert.Equal(714 * 9, File.ReadAllLines(dir & "D1_ToчкиДорогиRelyef.mpl").Length)
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Every 100 m on road D2: Тип1 up to ПК4, then Тип2 from its own start at ПК6 on; at ПК8 the
     ''' red line 106.63 stands over the ground 105.69 and the 3 m lanes and 1:2 slopes give 6.94 m²
     ''' of fill.

@@ -872,6 +872,10 @@ Public Class frmPoperechnik
         ' Sentinel name one past the last station, so the comparison with k + 1 always differs at
         ' the last station and that station is still processed.
         Sech_Name(Sech_kol + 1) = "SSSSS"
+        ' The sheet has no transitions: the increments that the surface left are cleared.
+        For i = 1 To 50
+            Dl_L(i) = 0 : Ugol_L(i) = 0 : Dl_P(i) = 0 : Ugol_P(i) = 0
+        Next
 
         ReadBazyPoperechnikov(1)
         N_pic1 = 0

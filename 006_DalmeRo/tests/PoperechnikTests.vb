@@ -141,6 +141,30 @@ Public Class PoperechnikTests
     End Sub
 
     ''' <summary>
+    ''' With the last station of road D2 of Тип1, the surface widens Тип2 towards it from 600 on;
+    ''' the sheet drawn after the surface is the same as before it.
+    ''' </summary>
+    <Fact>
+    Public Sub TheSheetDrawnAfterTheSurfaceTakesNoWideningFromIt()
+        Dim dir = NewFolderD2("sheetafter")
+        Dim dli = File.ReadAllText(dir & "D2_SechenPoperecnnikov.dli")
+        File.WriteAllText(dir & "D2_SechenPoperecnnikov.dli", dli.Substring(0, dli.LastIndexOf("Тип2")) & "Тип1"",")
+        Dim form = Open(Of frmPoperechnik)("Poperechnik")
+        Try
+            form.TextBox7.Text = "100"
+            TestKit.Kit.Pump(1000)
+            Click(form.Button3)
+            Dim before = Texts()
+            form.Button4.PerformClick()
+            TestKit.Kit.Pump(1000)
+            Click(form.Button3)
+            Assert.Equal(before, Texts())
+        Finally
+            form.Close() : CadHost.Drawing.Current.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The surface of road D2 goes on past the change of type to its last whole metre, 1048 (0.71
     ''' before the end (1770,850)): the axis on the red line 107.5 - 1.6·548/548.71 = 105.902, the
     ''' edge of the Тип2 lane 3 m to its left at -20‰.

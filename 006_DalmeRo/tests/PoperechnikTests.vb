@@ -206,11 +206,15 @@ Public Class PoperechnikTests
     ''' <summary>
     ''' Between Тип1 at ПК4 and Тип2 at ПК6 of road D2 the surface goes over from the one to the
     ''' other: at 500 the left lane edge lies 3.25 m out (3.5 to 3 m, half way) and the shoulder
-    ''' edge 4.75 m (2 m shoulder to the 1 m of the slope's start).
+    ''' edge 4.75 m (2 m shoulder to the 1 m of the slope's start). The heights follow, each side by
+    ''' its own widening: with a Тип2 whose right lane is 4 m, the right lane edge lies 3.75 m out at
+    ''' -20‰ (0.075 below the axis) and the left one 3.25 m (0.065 below).
     ''' </summary>
     <Fact>
     Public Sub BetweenTwoSectionTypesTheSurfaceGoesFromTheOneToTheOther()
         Dim dir = NewFolderD2("transition")
+        Dim lane = "<NэлементаСечения>1</NэлементаСечения>" & vbLf & "<НаимЭлемента>Полоса</НаимЭлемента>" & vbLf & "<ДлинаЭлемента>3<"
+        File.WriteAllText(dir & "Sechen_Dor_elm.xml", File.ReadAllText(dir & "Sechen_Dor_elm.xml").Replace(lane, lane.Replace(">3<", ">4<")))
         Dim form = Open(Of frmPoperechnik)("Poperechnik")
         Try
             form.Button4.PerformClick()
@@ -219,26 +223,6 @@ Public Class PoperechnikTests
             Dim xy = Function(k As Integer) l(at + k).Split(","c).Take(2).Select(Function(v) Double.Parse(v, Globalization.CultureInfo.InvariantCulture)).ToArray()
             Dim out = Function(k As Integer) Math.Round(Math.Sqrt((xy(k)(0) - xy(0)(0)) ^ 2 + (xy(k)(1) - xy(0)(1)) ^ 2), 2)
             Assert.Equal({3.25, 4.75}, {out(2), out(3)})
-        Finally
-            form.Close()
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' The heights follow the same transition, each side by its own widening: with a Тип2 whose
-    ''' right lane is 4 m, at 500 the right lane edge lies 3.75 m out at -20‰ (0.075 below the axis)
-    ''' and the left one 3.25 m (0.065 below).
-    ''' </summary>
-    <Fact>
-    Public Sub BetweenTwoSectionTypesEachSideTakesItsOwnWidening()
-        Dim dir = NewFolderD2("transitionlr")
-        Dim lane = "<NэлементаСечения>1</NэлементаСечения>" & vbLf & "<НаимЭлемента>Полоса</НаимЭлемента>" & vbLf & "<ДлинаЭлемента>3<"
-        File.WriteAllText(dir & "Sechen_Dor_elm.xml", File.ReadAllText(dir & "Sechen_Dor_elm.xml").Replace(lane, lane.Replace(">3<", ">4<")))
-        Dim form = Open(Of frmPoperechnik)("Poperechnik")
-        Try
-            form.Button4.PerformClick()
-            Dim l = File.ReadAllLines(dir & "D2_ToчкиДорогиRelyef.mpl"), at = 0
-            For s = 1 To 500 : at += 3 + CInt(l(at + 1)) + CInt(l(at + 2 + CInt(l(at + 1)))) : Next
             Dim dz = Function(k As Integer) Math.Round(Double.Parse(l(at + k).Split(","c)(2), Globalization.CultureInfo.InvariantCulture) - Double.Parse(l(at).Split(","c)(2), Globalization.CultureInfo.InvariantCulture), 3)
             Assert.Equal({-0.065, -0.075}, {dz(2), dz(3 + CInt(l(at + 1)))})
         Finally

@@ -212,22 +212,6 @@ Public Class GroundModelTests
     End Sub
 
     <Fact>
-    Public Sub ChoosingTheKindOfALabelRowListsItsCodesAndStoresItsGroup()
-        Dim dir = "", disk = ""
-        Dim form = Podgot(dir, disk)
-        Directory.CreateDirectory(disk & "/san/BAS/Rus/NormativTxt")
-        For Each f In Directory.GetFiles(RepoDisk & "/san/BAS/Rus/NormativTxt", "OGRAWK*")
-            File.Copy(f, disk & "/san/BAS/Rus/NormativTxt/" & Path.GetFileName(f))
-        Next
-        Picking(Sub() Press(form.Button38), "0,0")
-        Dim click = GetType(System.Windows.Forms.DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        click.Invoke(form.DataGridView6, {New System.Windows.Forms.DataGridViewCellEventArgs(0, 1)})
-        form.ListBox1.SelectedItem = "Колодец"
-        Assert.NotEmpty(form.ListBox2.Items)
-        Assert.Equal("1000", CStr(form.DataGridView6.Rows(1).Cells(6).Value))
-    End Sub
-
-    <Fact>
     Public Sub AClickOnAColumnHeaderKeepsTheChosenLabelRow()
         Dim dir = "", disk = ""
         Dim form = Podgot(dir, disk)
@@ -243,6 +227,7 @@ Public Class GroundModelTests
             File.Copy(f, disk & "/san/BAS/Rus/NormativTxt/" & Path.GetFileName(f))
         Next
         form.ListBox1.SelectedItem = "Грунт"
+        Assert.NotEmpty(form.ListBox2.Items)
         Assert.Equal("7000", CStr(form.DataGridView6.Rows(1).Cells(6).Value))
     End Sub
 

@@ -74,11 +74,9 @@ Partial Public Class Form1
 
         X_MAX = 1
         Y_MAX = 1
-        Dim Val_Shir
-        Dim Val_vys
-
-        Val_Shir = 0
-        Val_vys = 0
+        ' The section size of the last click is kept: a casing row takes half of it as its centre.
+        Static Val_Shir
+        Static Val_vys
 
         Y = 480
 
@@ -189,6 +187,8 @@ Partial Public Class Form1
         ' Every row is redrawn on each click. When the code in column 0 changes between
         ' neighbouring rows, the canvas and the extents are reset, so only the last run of one
         ' code stays visible.
+        Val_Shir = 0
+        Val_vys = 0
         For ii = 0 To N_Posl_Punkt
             If ii > 0 Then
                 If Not (DataGridView3.Rows(ii - 1).Cells(0).Value = DataGridView3.Rows(ii).Cells(0).Value) Then

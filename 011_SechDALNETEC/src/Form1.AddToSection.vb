@@ -22,8 +22,6 @@ Partial Public Class Form1
         gr.Clear(Color.Teal)
         X_MAX = 1
         Y_MAX = 1
-        gab_L = 0
-        gab_H = 0
         Y = 480
         ' Rows.Add returns the new row's index, which also indexes every Rez_ array, so those
         ' arrays must already be large enough for it.
@@ -120,7 +118,10 @@ Partial Public Class Form1
         DataGridView3.Columns(7).Width = 63
 
         ' The canvas is cleared whenever Номер differs from the row above, so only the last run of
-        ' equal numbers stays on screen.
+        ' equal numbers stays on screen. The size of the last click is reset only here, after a
+        ' casing row has taken half of it as its centre.
+        gab_L = 0
+        gab_H = 0
         For i = 0 To Nomer_Po_SpEstak
             If i > 0 Then
                 If Not DataGridView3.Rows(i - 1).Cells(0).Value = DataGridView3.Rows(i).Cells(0).Value Then

@@ -49,6 +49,9 @@ Public Class SechDALNETECTests
         Vyxod("Common5", "ReadShechBKTG")
         Dim dlok = DirectCast(Vyxod("Massivy", "DLOK"), Double(,))
         Assert.Equal({0.108, 0.004, 1.004, 0}, {dlok(1, 1), dlok(1, 2), dlok(1, 3), dlok(1, 4)})
+        f.ComboBox3.Text = "" : f.Button9.PerformClick() : PickPipe(f, 0)   ' its casing 219x6, centred at half the size above (116), not at 0
+        Dim centres = GetType(SechDALNETEC.Form1).GetField("Rez_Priv_X", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+        Assert.Equal(58, centres(1))
         f.Close()
     End Sub
 
@@ -68,6 +71,9 @@ Public Class SechDALNETECTests
         Assert.Equal("9", kanal(0).Trim())
         Assert.Equal({"3", "T", "Центр", "400", "0", "600", "108", "4", "1004", "Наименование"}, kanal.Skip(34).Take(10).Select(Function(s) s.Trim()))
         Assert.Equal(12 + 3 * 11, kanal.Length)   ' no record for the grid's empty new row
+        f.ComboBox9.Text = "Футляр" : f.Button6.PerformClick()   ' a casing, centred at half the size above (116), not at 0
+        Dim centres = GetType(SechDALNETEC.Form1).GetField("Rez_Priv_X", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+        Assert.Equal(58, centres(3))
         f.Close()
     End Sub
 

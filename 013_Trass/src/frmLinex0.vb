@@ -79,9 +79,7 @@ Public Class frmLinex0
 
     Private Sub RadioButton13_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton13.CheckedChanged
         For i As Integer = N_ych To K_ych - 1
-            ' These base options write to Abris_to, as the cover options do, so the last write
-            ' wins for each index.
-            Abris_to(i) = "Естественное"
+            Osnov_to(i) = "Естественное"
 
             metka_color(i, 1)
         Next
@@ -89,7 +87,7 @@ Public Class frmLinex0
 
     Private Sub RadioButton14_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton14.CheckedChanged
         For i As Integer = N_ych To K_ych - 1
-            Abris_to(i) = "Песчаное"
+            Osnov_to(i) = "Песчаное"
 
             metka_color(i, 2)
         Next
@@ -97,7 +95,7 @@ Public Class frmLinex0
 
     Private Sub RadioButton15_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton15.CheckedChanged
         For i As Integer = N_ych To K_ych - 1
-            Abris_to(i) = "Железобетонное"
+            Osnov_to(i) = "Железобетонное"
 
             metka_color(i, 3)
         Next
@@ -344,7 +342,7 @@ Public Class frmLinex0
     Private Sub ListBox3_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox3.SelectedIndexChanged
         For i As Integer = N_ych To K_ych - 1
             ' Stores the item text rather than an index, and always marks with colour 1.
-            Abris_to(i) = ListBox3.Text
+            Osnov_to(i) = ListBox3.Text
             metka_color(i, 1)
         Next
     End Sub

@@ -213,6 +213,8 @@ Public Class CommandTests
         form.Show()
         form.ListBox1.SelectedIndex = 0
         Assert.Equal({1, 1}, Nse.Skip(1).Take(2))
+        form.ListBox3.SelectedIndex = 1 : form.ListBox6.SelectedIndex = 2
+        Assert.Equal({"Песчаное", "Асфальт"}, {Osnov_to(1), Abris_to(1)})
     End Sub
 
     <Fact>

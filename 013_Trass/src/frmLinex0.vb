@@ -17,9 +17,15 @@ Public Class frmLinex0
     Dim N_ych
     Dim K_ych
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        ' The form stays hidden while УкажитеТочку runs and is shown again when it returns.
+        ' The form stays hidden while УкажитеТочку runs and is shown again when it returns. A
+        ' cancelled pick shows it again and keeps the earlier point.
         Hide()
-        УкажитеТочку(N_ych)
+        Try
+            УкажитеТочку(N_ych)
+        Catch
+            Show()
+            Exit Sub
+        End Try
         Label1.Text = Str(N_ych)
         Show()
 
@@ -32,7 +38,12 @@ Public Class frmLinex0
     Dim Последняя As Long
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Hide()
-        УкажитеТочку(K_ych)
+        Try
+            УкажитеТочку(K_ych)
+        Catch
+            Show()
+            Exit Sub
+        End Try
         Dim A_ych1 = K_ych
         ' Keeps N_ych the lower index. Picking 7 then 3 gives N_ych = 3 and K_ych = 7. Equal picks
         ' give an empty range, so every loop below runs zero times.

@@ -215,6 +215,10 @@ Public Class CommandTests
         Assert.Equal({1, 1}, Nse.Skip(1).Take(2))
         form.ListBox3.SelectedIndex = 1 : form.ListBox6.SelectedIndex = 2
         Assert.Equal({"Песчаное", "Асфальт"}, {Osnov_to(1), Abris_to(1)})
+        ' A cancelled pick of either end shows the form again.
+        Picking(Sub() form.Button1.PerformClick(), New StringWriter())
+        Picking(Sub() form.Button2.PerformClick(), New StringWriter())
+        Assert.True(form.Visible)
     End Sub
 
     <Fact>

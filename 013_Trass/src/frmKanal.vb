@@ -68,8 +68,8 @@ Partial Public Class frmKanal
         For i = 0 To Nct_g2
             DataGridView6.Columns.Item(i).HeaderText = LineInput(1)
         Next
-        ' From here any read error jumps to raz5, which closes the file and keeps the rows already
-        ' added.
+        ' From here any read error of the table jumps to raz5, which closes the file and keeps the
+        ' rows already added.
         On Error GoTo raz5 'Для непроверенных файлов
         Do While Not EOF(1)
             Stroka = LineInput(1)
@@ -84,6 +84,7 @@ raz6:
         Loop
 raz5:
         FileClose(1)
+        On Error GoTo 0
 
         ' File number 1 is free again because it was closed just above.
         nom = 1

@@ -107,6 +107,19 @@ Public Class CommandTests
     End Sub
 
     <Fact>
+    Public Sub Sech_t_AMissingDiametersFileListsEachMaterialOnce()
+        NewFolder("secht_nodiam")
+        Dim disk = TempDir("trass_nodiam_disk")
+        For Each name In {"NormativTxt/TRYB_new.txt", "NormativTXT/Materialy.txt"}
+            Directory.CreateDirectory(Path.GetDirectoryName(disk & "/san/BAS/Rus/" & name))
+            File.Copy(Path.Combine(RepoRoot(), "disk/san/BAS/Rus", name), disk & "/san/BAS/Rus/" & name)
+        Next
+        Setting("Disk", disk)
+        RunCommand(Plugin, "sech_t")
+        Assert.Equal({"сталь", "полиэтилен", "чугун"}, OpenForm(Of frmKanal)().ComboBox23.Items.Cast(Of String)())
+    End Sub
+
+    <Fact>
     Public Sub Rain_Ris_Kol_MakesTheCollectorLayerStartsThe3DPolylineAndSaves()
         Dim dir = NewFolder("riskol")
         Dim out = RunOn(dir & "kol.dwg", "Rain_Ris_Kol")

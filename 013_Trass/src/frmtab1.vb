@@ -21,8 +21,8 @@ Public Class frmtab1
 
 
         metka = 1
-        ' tw1 keeps the picked point so Button2 can restore T1 after the category handlers have
-        ' shifted or snapped it.
+        ' tw1 keeps the picked point; each category starts T1 again from a copy of it, so the
+        ' shift and snapping of a category chosen before do not carry over.
         tw1(0) = T1(0)
         tw1(1) = T1(1)
         T2 = T1
@@ -42,31 +42,35 @@ Err_IP:
 
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
         Iw = 1
+        T1 = tw1.Clone()
         V_Podp()
     End Sub
 
     Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
         Iw = 2
-        ' CheckedChanged fires on both check and uncheck, so each event lifts T1 by another 5;
-        ' Button2 undoes this from tw1.
+        ' The point goes 5 units above the picked one.
+        T1 = tw1.Clone()
         T1(1) = T1(1) + 5
         V_Podp()
     End Sub
 
     Private Sub RadioButton3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton3.CheckedChanged
         Iw = 3
+        T1 = tw1.Clone()
         T1(1) = T1(1) + 5
         V_Podp()
     End Sub
 
     Private Sub RadioButton4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton4.CheckedChanged
         Iw = 4
+        T1 = tw1.Clone()
         If Mid(Nastr.Names, 1, 1) = "G" Then Exit Sub
         V_Podp()
     End Sub
 
     Private Sub RadioButton5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton5.CheckedChanged
         Iw = 5
+        T1 = tw1.Clone()
         V_Podp()
     End Sub
 
@@ -204,9 +208,6 @@ Err_IP:
         Dim rb As AcadText
         Dim stroka1 As String
         Dim th As Double
-        'восстановить точку
-        T1(0) = tw1(0)
-        T1(1) = tw1(1)
         RadioButton1.Enabled = False
         RadioButton2.Enabled = False
         RadioButton3.Enabled = False

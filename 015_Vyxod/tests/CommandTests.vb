@@ -210,6 +210,8 @@ Public Class CommandTests
     Public Sub ZemDrawsTheEarthworksTable()
         NewFolder("zem")
         WriteRoute()
+        ' the last well only 1 m deep
+        OKT(4) = h(4) - 1 : oci(4) = OKT(4) : запись()
         RunCommand(App, "zem")
         Dim form = OpenForm(Of frmzem0)()
         form.ListBox1.SelectedIndex = 3
@@ -220,6 +222,9 @@ Public Class CommandTests
         ' segment 1: depths 2.1 and 2.2, width 0.7, slope 0.5 (row 4, band 2): a trapezoid's end
         ' areas (0.7 + 0.5·2.1)·2.1 and (0.7 + 0.5·2.2)·2.2 over 40 m give 152.7
         Assert.Contains(Format(152.7, "n1"), Texts())
+        ' segment 3: depths 2.3 and 1.0; a loam trench up to 1.5 m deep has upright walls (slope 0):
+        ' (0.7 + 0.5·2.3)·2.3 and 0.7·1.0 over 40 m give 99.1
+        Assert.Contains(Format(99.1, "n1"), Texts())
         ' each segment row gets its own rule above it: y -300, -305, -310
         Assert.Equal({-300.0, -305.0, -310.0}, Entities("AcDbLine").Where(Function(l) l.StartPoint(0) = 0 AndAlso l.EndPoint(0) = 366).Take(3).Select(Function(l) CDbl(l.StartPoint(1))).ToArray())
     End Sub

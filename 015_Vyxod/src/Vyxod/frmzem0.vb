@@ -85,7 +85,7 @@ Public Class frmzem0
         Dim dkr(8, 3) As Double, dktr(20) As Double, dkkr(20) As Double
         Dim i As Integer
         Dim Shir_t, Trap1, Trap2 As Single
-        dkr(1, 1) = 0.67 : dkr(2, 1) = 0.5 : dkr(3, 1) = 0.25 : dkr(4, 1) = 1 : dkr(5, 1) = 1 : dkr(6, 1) = 1 : dkr(7, 1) = 0.25 : dkr(8, 1) = 0.2
+        dkr(1, 1) = 0.67 : dkr(2, 1) = 0.5 : dkr(3, 1) = 0.25 : dkr(4, 1) = 0 : dkr(5, 1) = 0 : dkr(6, 1) = 0 : dkr(7, 1) = 0.25 : dkr(8, 1) = 0.2
         dkr(1, 2) = 1 : dkr(2, 2) = 1 : dkr(3, 2) = 0.67 : dkr(4, 2) = 0.5 : dkr(5, 2) = 0.25 : dkr(6, 2) = 0.5 : dkr(7, 2) = 0.57 : dkr(8, 2) = 0.5
         dkr(1, 3) = 1.25 : dkr(2, 3) = 1 : dkr(3, 3) = 0.85 : dkr(4, 3) = 0.75 : dkr(5, 3) = 0.5 : dkr(6, 3) = 0.5 : dkr(7, 3) = 0.75 : dkr(8, 3) = 0.65
         For i = 1 To 20

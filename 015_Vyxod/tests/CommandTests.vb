@@ -98,8 +98,15 @@ Public Class CommandTests
         form.RadioButton1.Checked = True
         form.ComboBox1.SelectedIndex = 0
         form.Button2.PerformClick()
+        ' a base line goes to the nearest station (x 120) and 5 up, then 5 down as every line
+        Console.SetIn(New StringReader("100,50"))
+        form.Button1.PerformClick()
+        form.RadioButton2.Checked = True
+        form.ComboBox1.SelectedIndex = 0
+        form.Button2.PerformClick()
         form.Close()
-        Assert.Equal({"Футляр стальной d325x8"}, Texts())
+        Assert.Equal({"Футляр стальной d325x8", "Основание песчаное h=0.10 м"}, Texts())
+        Assert.Equal({102.0, 45.0, 122.0, 50.0}, Entities("AcDbText").SelectMany(Function(t) CType(t.InsertionPoint, Double()).Take(2)).ToArray())
     End Sub
 
     <Fact>

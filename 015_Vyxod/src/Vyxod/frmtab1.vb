@@ -26,7 +26,7 @@ L0:
         Prompt = vbNewLine & "Укажите точку 1   :"
         T1 = ThisDrawing.Utility.GetPoint(, Prompt)
         metka = 1
-        ' tw1 keeps the picked point so Button2 can drop the shifts and snapping applied to T1.
+        ' tw1 keeps the picked point; the options shift and snap T1, which Button2 writes at.
         tw1(0) = T1(0)
         tw1(1) = T1(1)
         T2 = T1
@@ -53,7 +53,7 @@ L1:
         If Not RadioButton2.Checked Then Exit Sub
         'точка вставки M
         Iw = 2
-        ' Every check of this option raises T1(1) by 5 again. Button2 restores T1 from tw1.
+        ' Every check of this option raises T1(1) by 5 again.
         T1(1) += 5
         V_Podp()
 
@@ -221,8 +221,6 @@ L1:
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim text5 As AcadText
         Dim T5(2) As Double
-        T1(0) = tw1(0)
-        T1(1) = tw1(1)
         RadioButton1.Enabled = False
         RadioButton2.Enabled = False
         RadioButton3.Enabled = False

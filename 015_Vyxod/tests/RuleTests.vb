@@ -24,6 +24,16 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub TheAllNetworksPlanLeavesTheChosenNetworkSet()
+        Dim dir = NewFolder("plan_all")
+        WriteRoute()
+        File.WriteAllLines(dir & "obekt.pro", {"K1", "B1"})
+        CadHost.Drawing.Activate(New CadHost.Drawing())
+        Common5.Cbod_N_PlanCeti()
+        Assert.Equal({"K1", "K1"}, {GetSetting("ZaldaTra", "Startup", "Names"), Names})
+    End Sub
+
+    <Fact>
     Public Sub NastroykaStopsWithACommaDecimalSeparator()
         NewFolder("separator")
         Names = "" : DirR = ""

@@ -140,6 +140,7 @@ Partial Module Common5
     Public Sub Cbod_N_PlanCeti()
         ' Channel 5 is closed first so FileOpen does not fail if an earlier run left it open.
         Call FileClose(5)
+        Dim Names_sav As String = GetSetting("ZaldaTra", "Startup", "Names", "")
         FileOpen(5, DirR & "obekt.pro", OpenMode.Input)
         Do While Not EOF(5)
             Names = LineInput(5)
@@ -189,6 +190,8 @@ Partial Module Common5
                 If Mid(Names, 1, 1) = "T" Then Call Ric_line_T()
             End If
         Loop
+        Names = Names_sav
+        SaveSetting("ZaldaTra", "Startup", "Names", Names_sav)
         FileClose(nom)
         FileClose(5)
     End Sub

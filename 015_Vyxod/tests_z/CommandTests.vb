@@ -216,7 +216,6 @@ Public Class CommandTests
         Dim form = OpenForm(Of frmzem0)()
         form.ListBox1.SelectedIndex = 3
         form.Button1.PerformClick()
-        form.Close()
         Assert.Equal("zem", Entities("AcDbMInsertBlock").Single().Name)
         Assert.NotEmpty(Texts())
         ' segment 1: depths 2.1 and 2.2, width 0.7, slope 0.5 (row 4, band 2): a trapezoid's end
@@ -224,6 +223,14 @@ Public Class CommandTests
         Assert.Contains(Format(152.7, "n1"), Texts())
         ' each segment row gets its own rule above it: y -300, -305, -310
         Assert.Equal({-300.0, -305.0, -310.0}, Entities("AcDbLine").Where(Function(l) l.StartPoint(0) = 0 AndAlso l.EndPoint(0) = 366).Take(3).Select(Function(l) CDbl(l.StartPoint(1))).ToArray())
+        ' loam up to 1.5 m deep stands vertical (row 4, band 1): depths 1.1 and 1.2 give 0.7·1.1
+        ' and 0.7·1.2 over 40 m, 32.2
+        For p = 1 To Nz : OKT(p) = h(p) - 1 - 0.1 * p : oci(p) = OKT(p) : Next
+        запись()
+        form.Show()
+        form.Button1.PerformClick()
+        form.Close()
+        Assert.Contains(Format(32.2, "n1"), Texts())
     End Sub
 
     <Fact>

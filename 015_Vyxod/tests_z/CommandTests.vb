@@ -100,9 +100,18 @@ Public Class CommandTests
         form.RadioButton1.Checked = True
         form.ComboBox1.SelectedIndex = 0
         form.Button2.PerformClick()
+        ' the pipe list snaps to station 1 (x 120) and lifts the point by 5 once, however often a
+        ' list is chosen
+        Console.SetIn(New StringReader("100,50"))
+        form.Button1.PerformClick()
+        form.RadioButton2.Checked = True
+        form.RadioButton3.Checked = True
+        form.ComboBox1.SelectedIndex = 0
+        form.Button2.PerformClick()
         form.Close()
-        Assert.Equal({"Футляр стальной d325x8"}, Texts())
+        Assert.Equal({"Футляр стальной d325x8", "Футляр стальной d325x8"}, Texts())
         Assert.Equal({102.0, 45.0}, CType(Entities("AcDbText")(0).InsertionPoint, Double()).Take(2).ToArray())
+        Assert.Equal({122.0, 50.0}, CType(Entities("AcDbText")(1).InsertionPoint, Double()).Take(2).ToArray())
     End Sub
 
     <Fact>
@@ -119,6 +128,8 @@ Public Class CommandTests
         form.Button2.PerformClick()
         form.Close()
         Assert.Equal({"Труба ПВХ d200 SN8", "L=12.0 м"}, Texts())
+        ' the casing keeps the picked point, not the station that the cover list snapped to
+        Assert.Equal({102.0, 45.0}, CType(Entities("AcDbText")(0).InsertionPoint, Double()).Take(2).ToArray())
     End Sub
 
     <Fact>

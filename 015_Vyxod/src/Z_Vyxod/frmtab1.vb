@@ -31,8 +31,8 @@ Public Class frmtab1
         Prompt = vbCrLf & "Укажите точку 1   :"
         T1 = ThisDrawing.Utility.GetPoint(, Prompt)
         metka = 1
-        ' tw1 keeps the picked point unchanged; Button2 restores T1 from it, discarding the
-        ' category shifts and snapping.
+        ' tw1 keeps the picked point unchanged; each category starts T1 again from a copy of it,
+        ' so the shift and snapping of a category chosen before do not carry over.
         tw1(0) = T1(0)
         tw1(1) = T1(1)
         T2 = T1
@@ -50,14 +50,15 @@ L0:
     Private Sub RadioButton1_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton1.CheckedChanged
         If Not RadioButton1.Checked Then Exit Sub
         Iw = 1
+        T1 = tw1.Clone()
         V_Podp()
     End Sub
 
     Private Sub RadioButton2_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton2.CheckedChanged
         If Not RadioButton2.Checked Then Exit Sub
         Iw = 2
-        ' Each time this handler runs, the point moves another 5 units up; only Button2 resets it
-        ' from tw1.
+        ' The point goes 5 units above the picked one.
+        T1 = tw1.Clone()
         T1(1) += 5
         V_Podp()
     End Sub
@@ -65,6 +66,7 @@ L0:
     Private Sub RadioButton3_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton3.CheckedChanged
         If Not RadioButton3.Checked Then Exit Sub
         Iw = 3
+        T1 = tw1.Clone()
         T1(1) += 5
 
         V_Podp()
@@ -73,6 +75,7 @@ L0:
     Private Sub RadioButton4_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton4.CheckedChanged
         If Not RadioButton4.Checked Then Exit Sub
         Iw = 4
+        T1 = tw1.Clone()
         ' For settings starting with "G" the list is never loaded; load also disables this button
         ' for them.
         If Mid(Nastr.Names, 1, 1) = "G" Then Exit Sub
@@ -82,6 +85,7 @@ L0:
     Private Sub RadioButton5_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton5.CheckedChanged
         If Not RadioButton5.Checked Then Exit Sub
         Iw = 5
+        T1 = tw1.Clone()
         V_Podp()
     End Sub
     Private Sub Z_Podp() Handles Button3.Click
@@ -214,8 +218,6 @@ L0:
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Dim ip2(2) As Double
-        T1(0) = tw1(0)
-        T1(1) = tw1(1)
         RadioButton1.Enabled = False
         RadioButton2.Enabled = False
         RadioButton3.Enabled = False
@@ -278,6 +280,7 @@ L0:
     Private Sub RadioButton6_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton6.CheckedChanged
         If Not RadioButton6.Checked Then Exit Sub
         Iw = 6
+        T1 = tw1.Clone()
         T1(1) += 5
         V_Podp()
     End Sub

@@ -339,7 +339,7 @@ m1:
             DataGridView3.Columns(i).Width = 37
 
         Next
-        DataGridView3.Rows.Clear()
+        DataGridView6.Rows.Clear()
         Dim tip As Integer
 
         Dim k As Integer

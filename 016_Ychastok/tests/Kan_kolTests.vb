@@ -171,6 +171,8 @@ Public Class Kan_kolTests
         Assert.True(f.DataGridView6.Visible)
         Assert.Equal({"4", "IV", "ДК-44", "1000", "1440", "0", "-1", "ДБ"}, Row(f.DataGridView6, 0, 0, 1, 2, 3, 4, 5, 6, 7))
         Assert.Equal(2, f.DataGridView6.Rows.Count)
+        ' The wells' specification stays for its own table.
+        Assert.Equal({"2", "3", "5", "6", "0", "ИТОГО"}, Cells(f.DataGridView3, 0))
         f.Button5.PerformClick()
         Assert.Contains("Таблица дождеприемных колодцев", Texts())
         Assert.Contains("ДК-44", Texts())

@@ -55,6 +55,7 @@ Partial Public Class frmDralatoOBOR
             End If
         End If
 201:
+        _angleVertical = Val(TextBox15.Text) * Pi / 180
         ' With no current row (-1), a start row is created from the point in TextBox10-12 before
         ' any fitting is placed.
         If n_CtR_Tryb = -1 Then

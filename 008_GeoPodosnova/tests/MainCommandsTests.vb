@@ -171,6 +171,15 @@ Public Class MainCommandsTests
         Assert.Equal("Отвод_100_ 90", bend.Name)
         Assert.Equal({0.15, 0, 0}, CType(bend.InsertionPoint, Double()).Select(Function(v) Math.Round(v, 6)))
         Assert.Equal(-Math.PI / 2, bend.Rotation, 6)
+
+        ' a cross after the flat bend rises by its own tilt of 30 degrees
+        GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(form.DataGridView13, {New DataGridViewCellEventArgs(0, 1)})
+        form.ComboBox10.SelectedItem = "Крест"
+        form.TextBox15.Text = "30"
+        form.Button31.PerformClick()
+        Dim branch = form.DataGridView13.Rows(rows.Count + 1)
+        Assert.Equal(CDbl(branch.Cells(3).Value) + 100 * Math.Sqrt(2) / 2, CDbl(branch.Cells(13).Value), 6)
     End Sub
 
     <Fact>

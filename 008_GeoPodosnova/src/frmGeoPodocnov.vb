@@ -764,9 +764,11 @@ as3:
         Dim index_max, i
 
         xx = ""
+        On Error GoTo 1235
         Me.Hide()
         El = ThisDrawing
         Call ThisDrawing.Utility.GetEntity(El, xx, " Укажите красную горизонталь")
+        On Error GoTo 0
 
 
         ' The object name is tested in lower case first, then with a capital P.

@@ -1394,7 +1394,12 @@ as3:
 
         Me.Hide()
         ' T1 comes from Button33, which is why Button34 stays disabled until that pick is made.
-        T2 = ThisDrawing.Utility.GetPoint(T1, "Укажите правый верхний угол")
+        Try
+            T2 = ThisDrawing.Utility.GetPoint(T1, "Укажите правый верхний угол")
+        Catch ex As Exception
+            Me.Show()
+            Exit Sub
+        End Try
 
         ' X_minG, Y_minG, X_maxG and Y_maxG bound the design zone.
         X_maxG = T2(0)
@@ -1412,7 +1417,12 @@ as3:
 
     Private Sub Button33_Click(sender As Object, e As EventArgs) Handles Button33.Click
         Me.Hide()
-        T1 = ThisDrawing.Utility.GetPoint(, "Укажите левый нижний угол")
+        Try
+            T1 = ThisDrawing.Utility.GetPoint(, "Укажите левый нижний угол")
+        Catch ex As Exception
+            Me.Show()
+            Exit Sub
+        End Try
 
         X_minG = T1(0)
         Y_minG = T1(1)

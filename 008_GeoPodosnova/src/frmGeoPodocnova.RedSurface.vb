@@ -242,7 +242,12 @@ Partial Public Class frmGeoPodocnova
         Me.Hide()
         ' T1 from the lower-left pick is the base point and the first zoom corner, so Button33
         ' must run first.
-        T2 = ThisDrawing.Utility.GetPoint(T1, "Укажите правый верхний угол")
+        Try
+            T2 = ThisDrawing.Utility.GetPoint(T1, "Укажите правый верхний угол")
+        Catch ex As Exception
+            Me.Show()
+            Exit Sub
+        End Try
         X_maxG = T2(0)
         Y_maxG = T2(1)
         Button1.Enabled = True
@@ -257,7 +262,12 @@ Partial Public Class frmGeoPodocnova
 
     Private Sub Button33_Click(sender As Object, e As EventArgs) Handles Button33.Click
         Me.Hide()
-        T1 = ThisDrawing.Utility.GetPoint(, "Укажите левый нижний угол")
+        Try
+            T1 = ThisDrawing.Utility.GetPoint(, "Укажите левый нижний угол")
+        Catch ex As Exception
+            Me.Show()
+            Exit Sub
+        End Try
         X_minG = T1(0)
         Y_minG = T1(1)
 

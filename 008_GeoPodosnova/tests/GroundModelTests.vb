@@ -140,11 +140,16 @@ Public Class GroundModelTests
     End Sub
 
     <Fact>
-    Public Sub CancellingTheRedContourPickBringsTheFormBack()
+    Public Sub CancellingTheRedContourOrACornerPickBringsTheFormBack()
         Dim dir = "", disk = ""
         Dim form = Podgot(dir, disk)
         form.TextBox4.Text = "101.25"
         Picking(Sub() Press(form.Button13))
+        Assert.True(form.Visible)
+        Picking(Sub() Press(form.Button33))
+        Assert.True(form.Visible)
+        Picking(Sub() Press(form.Button33), "0,0")
+        Picking(Sub() Press(form.Button34))
         Assert.True(form.Visible)
     End Sub
 

@@ -64,7 +64,12 @@ Partial Public Class frmGeoPodocnov
 
     Private Sub Button33_Click(sender As Object, e As EventArgs) Handles Button33.Click
         Me.Hide()
-        T1 = ThisDrawing.Utility.GetPoint(, "Укажите левый нижний угол")
+        Try
+            T1 = ThisDrawing.Utility.GetPoint(, "Укажите левый нижний угол")
+        Catch ex As Exception
+            Me.Show()
+            Exit Sub
+        End Try
 
         X_minG = T1(0)
         Y_minG = T1(1)

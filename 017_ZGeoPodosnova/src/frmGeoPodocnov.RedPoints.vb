@@ -339,7 +339,12 @@ Partial Public Class frmGeoPodocnov
 
         ' T1 must already hold the opposite corner. It is both the rubber-band base and the other
         ' corner of the zoom window.
-        T2 = ThisDrawing.Utility.GetPoint(T1, "Укажите правый верхний угол")
+        Try
+            T2 = ThisDrawing.Utility.GetPoint(T1, "Укажите правый верхний угол")
+        Catch ex As Exception
+            Me.Show()
+            Exit Sub
+        End Try
 
         X_maxG = T2(0)
         Y_maxG = T2(1)

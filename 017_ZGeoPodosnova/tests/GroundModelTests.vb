@@ -208,7 +208,12 @@ Public Class GroundModelTests
         Press(form.Button26)
         Assert.Single(Application.OpenForms.OfType(Of frmSurf_ACAD)())
 
+        ' an Esc at either corner brings the window back
+        Picking(Sub() Press(form.Button33))
+        Assert.True(form.Visible)
         Picking(Sub() Press(form.Button33), "0,0")
+        Picking(Sub() Press(form.Button34))
+        Assert.True(form.Visible)
         Picking(Sub() Press(form.Button34), "200,1000")
         Press(form.Button26)
         Dim pick = Application.OpenForms.OfType(Of frmSurf_ACAD)().Last()

@@ -73,6 +73,7 @@ Partial Public Class frmKanal
         Loop
 21:
         FileClose(1)
+        On Error GoTo 0
         Massivy.nom = 1
         ' Materialy.txt starts with five header lines. Each record is four lines, and only the
         ' second goes into ComboBox23.

@@ -188,6 +188,24 @@ Public Class FormCommandTests
     End Sub
 
     <Fact>
+    Public Sub sech_tListsEachMaterialOnceWhenTheDiametersFileIsMissing()
+        NewFolder("secht_nodia")
+        Dim disk = TempDir("ztrass_secht_nodia_disk")
+        ' The pipe table is read from NormativTxt, the materials and diameters from NormativTXT.
+        For Each f In {"NormativTxt/TRYB_new.txt", "NormativTXT/Materialy.txt"}
+            Directory.CreateDirectory(Path.GetDirectoryName(disk & "/san/BAS/Rus/" & f))
+            File.Copy(Path.Combine(RepoRoot(), "disk/san/BAS/Rus/NormativTxt", Path.GetFileName(f)), disk & "/san/BAS/Rus/" & f)
+        Next
+        Setting("Disk", disk)
+        Dim form As New frmKanal()
+        Dim load = GetType(frmKanal).GetMethod("frmKanal_Load", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Record.Exception(Sub() load.Invoke(form, {form, EventArgs.Empty}))
+        form.Dispose()
+        ' Materialy.txt holds three materials.
+        Assert.Equal(3, form.ComboBox23.Items.Count)
+    End Sub
+
+    <Fact>
     Public Sub sech_tSumsTheChannelWidthsOfASectionInTheSummary()
         Dim dir = NewFolder("secht_sum")
         RunCommand(ZTrass, "sech_t")

@@ -231,11 +231,6 @@ lapo_0:
         Dim os1 As String
         Dim n1, n2, n3 As Object
 
-        ' The radio handlers for base and pipe raise T1(1) by 5 each time they are checked, and
-        ' V_Podp moves T1(0). Restoring the point picked in
-        ' Button1 keeps those shifts out of the written text.
-        T1(0) = tw1(0)
-        T1(1) = tw1(1)
         RadioButton1.Enabled = False
         RadioButton2.Enabled = False
         RadioButton3.Enabled = False

@@ -140,7 +140,9 @@ Public Class frmPoit_x0
         If Mid(Names, 1, 1) = "G" Then layerObj.Color = ZcColor.zcYellow
 
 
+        On Error GoTo 1
         УкажитеТочку(nac)
+        On Error GoTo 0
         Stroka = " "
         If TextBox1.Text <> "" Then
             NOMKOL(nac) = TextBox1.Text
@@ -202,6 +204,7 @@ Public Class frmPoit_x0
 
         ThisDrawing.Regen(ZcRegenType.zcActiveViewport)
         Button2.Enabled = True
+1:      Me.Show()
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Me.Hide()
@@ -442,7 +445,9 @@ Public Class frmPoit_x0
     End Sub
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Me.Hide()
+        On Error GoTo 1
         tw1 = ThisDrawing.Utility.GetPoint(, " Укажите точку ")
+        On Error GoTo 0
         ' If every point is farther than 99999 units away, nac keeps its previous value.
         Dim minDist As Double = 99999
         For i = 1 To Nz
@@ -513,7 +518,7 @@ Public Class frmPoit_x0
         Next
         ThisDrawing.Regen(ZcRegenType.zcActiveViewport)
 
-        Me.Show()
+1:      Me.Show()
     End Sub
     Sub Удаление_точки()
         ' Shifts every per-point array down one slot from nac, which overwrites the deleted point.

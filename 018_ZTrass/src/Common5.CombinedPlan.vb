@@ -150,6 +150,7 @@ Gran_K2:
 
             nom = FreeFile()
             If Dir(DirR & Names & ".fl1") = "" Then
+                Continue Do
             Else
                 FileOpen(nom, DirR & Names & ".fl1", OpenMode.Input) ' читаю план
                 read11()

@@ -98,9 +98,11 @@ Public Class CommandTests
         form.RadioButton1.Checked = True
         form.ComboBox1.SelectedIndex = 0
         form.Button2.PerformClick()
-        ' a base line goes to the nearest station (x 120) and 5 up, then 5 down as every line
+        ' a base line goes to the nearest station (x 120) and 5 up, once after a switch of list,
+        ' then 5 down as every line
         Console.SetIn(New StringReader("100,50"))
         form.Button1.PerformClick()
+        form.RadioButton3.Checked = True
         form.RadioButton2.Checked = True
         form.ComboBox1.SelectedIndex = 0
         form.Button2.PerformClick()

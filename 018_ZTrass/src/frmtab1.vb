@@ -43,6 +43,8 @@ L0:
 
         Iw = 1
 
+        T1 = tw1.Clone()
+
         V_Podp()
 
     End Sub
@@ -50,6 +52,7 @@ L0:
     Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
         If Not RadioButton2.Checked Then Exit Sub
         Iw = 2
+        T1 = tw1.Clone()
 
         T1(1) = T1(1) + 5
         V_Podp()
@@ -61,6 +64,7 @@ L0:
     Private Sub RadioButton3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton3.CheckedChanged
         If Not RadioButton3.Checked Then Exit Sub
         Iw = 3
+        T1 = tw1.Clone()
         T1(1) = T1(1) + 5
         V_Podp()
     End Sub
@@ -68,6 +72,7 @@ L0:
     Private Sub RadioButton4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton4.CheckedChanged
         If Not RadioButton4.Checked Then Exit Sub
         Iw = 4
+        T1 = tw1.Clone()
 
         ' Names starting with "G" never load the cover list. Button1 re-enables this button even
         ' though Load disabled it.
@@ -82,6 +87,7 @@ L0:
     Private Sub RadioButton5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton5.CheckedChanged
         If Not RadioButton5.Checked Then Exit Sub
         Iw = 5
+        T1 = tw1.Clone()
 
         V_Podp()
     End Sub

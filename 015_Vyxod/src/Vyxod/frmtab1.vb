@@ -26,7 +26,8 @@ L0:
         Prompt = vbNewLine & "Укажите точку 1   :"
         T1 = ThisDrawing.Utility.GetPoint(, Prompt)
         metka = 1
-        ' tw1 keeps the picked point; the options shift and snap T1, which Button2 writes at.
+        ' tw1 keeps the picked point; each option starts T1 again from a copy of it, then shifts
+        ' and snaps it, and Button2 writes at T1.
         tw1(0) = T1(0)
         tw1(1) = T1(1)
         T2 = T1
@@ -46,6 +47,7 @@ L1:
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
         If Not RadioButton1.Checked Then Exit Sub
         Iw = 1
+        T1 = tw1.Clone()
         V_Podp()
     End Sub
 
@@ -53,7 +55,8 @@ L1:
         If Not RadioButton2.Checked Then Exit Sub
         'точка вставки M
         Iw = 2
-        ' Every check of this option raises T1(1) by 5 again.
+        T1 = tw1.Clone()
+        ' The point goes 5 units above the picked one.
         T1(1) += 5
         V_Podp()
 
@@ -63,6 +66,7 @@ L1:
         If Not RadioButton3.Checked Then Exit Sub
         ' точка вставки
         Iw = 3
+        T1 = tw1.Clone()
         T1(1) += 5
         V_Podp()
 
@@ -72,6 +76,7 @@ L1:
     Private Sub RadioButton4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton4.CheckedChanged
         If Not RadioButton4.Checked Then Exit Sub
         Iw = 4
+        T1 = tw1.Clone()
         ' Load disables this option for "G"; here it only sets Iw.
         If Mid$(Names, 1, 1) = "G" Then Exit Sub
         V_Podp()
@@ -80,6 +85,7 @@ L1:
     Private Sub RadioButton5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton5.CheckedChanged
         If Not RadioButton5.Checked Then Exit Sub
         Iw = 5
+        T1 = tw1.Clone()
         V_Podp()
     End Sub
     Private Sub Z_Podp() Handles Button3.Click
@@ -288,6 +294,7 @@ L2:
     Private Sub RadioButton6_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton6.CheckedChanged
         If Not RadioButton6.Checked Then Exit Sub
         Iw = 6
+        T1 = tw1.Clone()
         T1(1) += 5
         V_Podp()
     End Sub

@@ -47,6 +47,7 @@ L1:
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
         If Not RadioButton1.Checked Then Exit Sub
         Iw = 1
+        T1 = tw1.Clone()
 
         V_Podp()
     End Sub
@@ -54,9 +55,9 @@ L1:
     Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
         If Not RadioButton2.Checked Then Exit Sub
         Iw = 2
+        T1 = tw1.Clone()
 
-        ' Base, pipe and soil each raise T1(1) by 5 on every check, which moves the snapping
-        ' point, not the written text.
+        ' The point goes 5 units above the picked one.
         T1(1) = T1(1) + 5
 
         V_Podp()
@@ -66,6 +67,7 @@ L1:
     Private Sub RadioButton3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton3.CheckedChanged
         If Not RadioButton3.Checked Then Exit Sub
         Iw = 3
+        T1 = tw1.Clone()
 
         T1(1) = T1(1) + 5
 
@@ -76,6 +78,7 @@ L1:
     Private Sub RadioButton4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton4.CheckedChanged
         If Not RadioButton4.Checked Then Exit Sub
         Iw = 4
+        T1 = tw1.Clone()
         ' Coating loads no list when Names starts with "G"; the load handler also disables it
         ' there.
         If Mid(Names, 1, 1) = "G" Then Exit Sub
@@ -86,6 +89,7 @@ L1:
     Private Sub RadioButton5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton5.CheckedChanged
         If Not RadioButton5.Checked Then Exit Sub
         Iw = 5
+        T1 = tw1.Clone()
         V_Podp()
     End Sub
 
@@ -237,11 +241,6 @@ L1:
         Dim Stroka As String
         Dim A
 
-        ' Restores the picked point so the offsets added by the category handlers do not move the
-        ' text.
-        T1(0) = tw1(0)
-        T1(1) = tw1(1)
-
 
         RadioButton1.Enabled = False
         RadioButton2.Enabled = False
@@ -322,6 +321,7 @@ L1:
     Private Sub RadioButton6_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton6.CheckedChanged
         If Not RadioButton6.Checked Then Exit Sub
         Iw = 6
+        T1 = tw1.Clone()
 
         T1(1) = T1(1) + 5
 

@@ -66,6 +66,7 @@ Partial Module Common5
     End Sub
     Sub Cbod_N_PlanCeti()
         FileClose(5)
+        Dim Names_sav As String = GetSetting("ZaldaTra", "Startup", "Names", "")
 
         ' Each line of obekt.pro is one network name. Names with no matching .fl1 file are
         ' skipped.
@@ -112,6 +113,8 @@ Partial Module Common5
             If Mid(Names, 1, 1) <> "T" Then Ric_line_Bkg()
             If Mid(Names, 1, 1) = "T" Then Ric_line_T()
 11:     End While
+        Names = Names_sav
+        SaveSetting("ZaldaTra", "Startup", "Names", Names_sav)
 
         FileClose(1)
         FileClose(5)

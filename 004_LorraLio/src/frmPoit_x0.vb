@@ -105,6 +105,7 @@ Partial Public Class frmPoit_x0
     Loop
 2:
     FileClose(1)
+    On Error GoTo 0
 
     ComboBox3.Text() = " "
 

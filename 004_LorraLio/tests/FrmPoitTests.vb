@@ -51,6 +51,24 @@ Public Class FrmPoitTests
     End Sub
 
     <Fact>
+    Public Sub TheSectionsAreListedOnceWhenTheDiametersFileIsMissing()
+        Dim dir = NewFolder("poit_nodia")
+        File.WriteAllLines(dir & "Name_nad.txt", {"1", "У-15б", "У-15", "У-15б", "0", "1", "1000", "1"})
+        ' The norms without NormativTXT/Diametry.txt.
+        Dim disk = TempDir("poit_nodia_disk")
+        Directory.CreateDirectory(disk & "/san/BAS/Rus/NormativTxt")
+        For Each f In Directory.GetFiles(Path.Combine(RepoRoot(), "disk/san/BAS/Rus/NormativTxt"))
+            File.Copy(f, disk & "/san/BAS/Rus/NormativTxt/" & Path.GetFileName(f))
+        Next
+        Setting("Disk", disk)
+        Dim form As New frmPoit_x0()
+        Dim load = GetType(frmPoit_x0).GetMethod("frmPoit_x0_Load", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Record.Exception(Sub() load.Invoke(form, {form, EventArgs.Empty}))
+        form.Dispose()
+        Assert.Equal(1, form.ListBox1.Items.Count)
+    End Sub
+
+    <Fact>
     Public Sub CancelInTheClosePointsQuestionCopiesNothing()
         NewFolder("poit_cancel")
         Route({1000, 500}, {1040, 500}, {1000.6, 500.6})

@@ -21,7 +21,9 @@ Partial Public Class frmPoit_x0
         Dim iU As Integer
         ' The form is hidden so the point can be picked in the drawing.
         Me.Hide()
+        On Error GoTo 2
         tw1 = ThisDrawing.Utility.GetPoint(, " Укажите точку ")
+        On Error GoTo 0
         For i = 1 To Nz
             rasst = Math.Sqrt((KoordX(i) - tw1(0)) ^ 2 + (KoordY(i) - tw1(1)) ^ 2)
 
@@ -101,7 +103,7 @@ Partial Public Class frmPoit_x0
             acHatch.AppendOuterLoop(arr)
 
         Next
-        Me.Show()
+2:      Me.Show()
     End Sub
     Sub Удаление_точки()
         ' Nz is lowered first, so the loop below runs to the new Nz and slot i takes slot i + 1.
@@ -342,7 +344,9 @@ Partial Public Class frmPoit_x0
         Dim i_ko As Integer = DataGridView6.RowCount - 1
         Dim EntO, NoeD
 
+        On Error GoTo 999
         ThisDrawing.Utility.GetEntity(EntO, NoeD, "Укажите подпись")
+        On Error GoTo 0
         EntO.Update()
         Dim nom_pp, cod, j As Object
         ' This local hides the form's Tip_lot field. Here it holds the first character of cell 1,

@@ -17,7 +17,9 @@ Partial Public Class frmPoit_x0
 
         Sloi_Active(Names)
 
+        On Error GoTo 1
         УкажитеТочку(nac)
+        On Error GoTo 0
         Stroka = " "
         Dim i As Object, sm As Double
         Dim patternType As Long, patternName As String, associative As Boolean, myHatch As ZcadHatch
@@ -61,7 +63,7 @@ Partial Public Class frmPoit_x0
         K_ych = 999
         Button2.Enabled = True
 
-        Call frmPoit_x.Show()
+1:      Call frmPoit_x.Show()
 
     End Sub
 

@@ -41,6 +41,11 @@ Public Class FrmPoitTests
         NewFolder("poit_pick")
         Route({1000, 500}, {1000.3, 500.3}, {1000.4, 500.3}, {1040, 500})
         Dim form = PointForm()
+        ' A cancelled pick of the point, of the point to delete or of a label shows the form again.
+        For Each b In {form.Button1, form.Button6, form.Button18}
+            Console.SetIn(New StringReader("")) : b.PerformClick()
+            Assert.True(form.Visible)
+        Next
         form.TextBox1.Text = "К-7"
         Console.SetIn(New StringReader("1000.1,500"))
         form.Button1.PerformClick()

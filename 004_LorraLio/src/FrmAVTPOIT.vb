@@ -247,7 +247,12 @@ Public Class FrmAVTPOIT
         Dim txt As ZWCAD.IZcadText
         Me.Hide()
         Button1.Enabled = False
-        T1 = ThisDrawing.Utility.GetPoint(, "Укажите точку")
+        Try
+            T1 = ThisDrawing.Utility.GetPoint(, "Укажите точку")
+        Catch ex As Exception
+            Button1.Enabled = True : Me.Show()
+            Exit Sub
+        End Try
 
         Sloi_Active("ЛинХарУчастков")
         tw1(0) = T1(0)

@@ -74,6 +74,16 @@ Public Class FrmPoitTests
     End Sub
 
     <Fact>
+    Public Sub ACancelledTemplatePointShowsTheLabelRulesFormAgain()
+        NewFolder("avtpoit_cancel")
+        Dim form As New FrmAVTPOIT()
+        form.Show()
+        Console.SetIn(New StringReader("")) : form.Button1.PerformClick()
+        Assert.True(form.Visible And form.Button1.Enabled)
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub CancelInTheClosePointsQuestionCopiesNothing()
         NewFolder("poit_cancel")
         Route({1000, 500}, {1040, 500}, {1000.6, 500.6})

@@ -5,6 +5,7 @@ Partial Module Common5
     Public Sub Cbod_N_PlanCeti()
         ' File number 1 is fixed; FileClose(1) at the end relies on it.
         Dim FileNum As Object = 1
+        Dim Names_sav As String = GetSetting("ZaldaTra", "Startup", "Names", "")
         FileOpen(FileNum, Nastr.DirR & "obekt.pro", OpenMode.Input)
         Do While Not EOF(FileNum)
             Names = LineInput(FileNum)
@@ -60,6 +61,8 @@ m1:
             If Mid(Names, 1, 1) = "T" Then Call Ric_line_T() 'Для теплотрасс
 m3:
         Loop
+        Names = Names_sav
+        SaveSetting("ZaldaTra", "Startup", "Names", Names_sav)
         FileClose(1)
     End Sub
 

@@ -117,6 +117,7 @@ Partial Module Common5
             ЦВЕТ(Names)
             Stroka = Mid(Names, 1, 2) : nom = FreeFile()
             If Dir$(DirR & Names & ".fl1") = "" Then
+                Continue Do
             Else
                 FileOpen(nom, DirR & Names & ".fl1", OpenMode.Input)
                 read11() : Piket() : Чтение_OGraw()

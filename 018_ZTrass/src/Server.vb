@@ -590,6 +590,7 @@ L2:
         ' by about zero, so 90 degrees is set directly.
         If Abs(b * b1 + 1) < 0.001 Then
             Ygol = Math.PI / 2
+            Ygolgr = 90
             GoTo 999
 
         Else

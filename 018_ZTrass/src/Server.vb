@@ -600,6 +600,7 @@ L2:
         End If
 
         Ygolgr = (Ygol * 180 / Pi0)
+        GoTo 99
 
 999:
         ' Negating a negative degree value leaves Ygol holding the size of the angle in radians;

@@ -355,6 +355,8 @@ Partial Module ris
                 ZapOtmet_piket(otm, Z_HAT)
 
                 otm = Profil.НизТрубыG(i - 1) + (Profil.НизТрубыG(i) - Profil.НизТрубыG(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
+                If Mid(Names, 1, 1) = "B" Then otm = НизТрубыB(i - 1) + (НизТрубыB(i) - НизТрубыB(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
+                If Mid(Names, 1, 1) = "K" Then otm = НизТрубыK(i - 1) + (НизТрубыK(i) - НизТрубыK(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
                 ZapOtmet_piket(otm, z_НизТрубыG)
 88:
                 On Error GoTo -1

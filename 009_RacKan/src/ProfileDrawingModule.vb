@@ -498,7 +498,13 @@ L2:             LinePazm(-110)
 ' is the midpoint value.
 L1:             ZapOtmet_piket((h(i - 1) + (h(i) - h(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), z_h)
                 ZapOtmet_piket((HAT(i - 1) + (HAT(i) - HAT(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), Z_HAT)
-                ZapOtmet_piket((НизТрубыG(i - 1) + (НизТрубыG(i) - НизТрубыG(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), z_НизТрубыG)
+                If Mid(Names, 1, 1) = "B" Then
+                    ZapOtmet_piket((НизТрубыB(i - 1) + (НизТрубыB(i) - НизТрубыB(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), z_НизТрубыG)
+                ElseIf Mid(Names, 1, 1) = "K" Then
+                    ZapOtmet_piket((НизТрубыK(i - 1) + (НизТрубыK(i) - НизТрубыK(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), z_НизТрубыG)
+                Else
+                    ZapOtmet_piket((НизТрубыG(i - 1) + (НизТрубыG(i) - НизТрубыG(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))), z_НизТрубыG)
+                End If
 
             End If
 L2:     Next njc

@@ -204,6 +204,18 @@ Public Class ProfileTests
         Assert.Equal({80.0}, Xs(d, "AcDbText", "2"))
     End Sub
 
+    ''' <summary>NomPik (ZapTabBK_3P) writes at a picket of a sewer the pipe bottom that its row -15 holds.</summary>
+    <Fact>
+    Public Sub APicketOfASewerTableGetsTheSewerBottom()
+        SheetRoute("nompik")
+        Dim d = CadHost.Drawing.OpenFile(DirR & "Zaldatra.dwg")
+        DLOK(1, 1) = 0.2 : Pik_et_Nom(0) = "ПK1" : Pik_et_Priv(0) = 40 : Pik_et_Nom(1) = ""
+        z_h = -30 : Z_HAT = -45 : z_НизТрубыG = -15
+        NomPik(-115)
+        ' halfway between OKT 97.7 and 97.4, less the whole 0.2 of a sewer
+        Assert.Equal({String.Format("{0:n2}", 97.35)}, d.ModelSpace.Cast(Of Object)().Where(Function(e) e.ObjectName = "AcDbText" AndAlso e.InsertionPoint(1) = -14).Select(Function(e) CStr(e.TextString)).ToArray())
+    End Sub
+
     <Fact>
     Public Sub TheFifthTopographyTableDrawsThePlanLinesInItsPlanRow()
         Dim d = SheetRoute("tp5")

@@ -55,6 +55,8 @@ Partial Module ris
             Otm = HAT(Ind - 1) + (HAT(Ind) - HAT(Ind - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(Ind - 1)) / (PAB(Ind) - PAB(Ind - 1))
             ZapOtmet_piket(Otm, Z_HAT)
             Otm = НизТрубыG(Ind - 1) + (НизТрубыG(Ind) - НизТрубыG(Ind - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(Ind - 1)) / (PAB(Ind) - PAB(Ind - 1))
+            If Mid(Names, 1, 1) = "B" Then Otm = НизТрубыB(Ind - 1) + (НизТрубыB(Ind) - НизТрубыB(Ind - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(Ind - 1)) / (PAB(Ind) - PAB(Ind - 1))
+            If Mid(Names, 1, 1) = "K" Then Otm = НизТрубыK(Ind - 1) + (НизТрубыK(Ind) - НизТрубыK(Ind - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(Ind - 1)) / (PAB(Ind) - PAB(Ind - 1))
             ZapOtmet_piket(Otm, z_НизТрубыG)
 88:
             On Error GoTo -1

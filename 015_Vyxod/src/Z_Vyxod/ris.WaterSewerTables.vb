@@ -400,6 +400,8 @@ l:
                 h1 = HAT(i - 1) + (HAT(i) - HAT(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
                 ZapOtmet_piket(h1, Z_HAT)
                 h1 = НизТрубыG(i - 1) + (НизТрубыG(i) - НизТрубыG(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
+                If Mid(names, 1, 1) = "B" Then h1 = НизТрубыB(i - 1) + (НизТрубыB(i) - НизТрубыB(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
+                If Mid(names, 1, 1) = "K" Then h1 = НизТрубыK(i - 1) + (НизТрубыK(i) - НизТрубыK(i - 1)) * (Pik_et_Priv(njc) * 0.1 - PAB(i - 1)) / (PAB(i) - PAB(i - 1))
                 ZapOtmet_piket(h1, z_НизТрубыG)
 e2:
 88:

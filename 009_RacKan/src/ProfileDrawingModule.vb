@@ -700,11 +700,12 @@ L2:     Next njc
                     tw2(0) = tw1(0) : tw2(1) = -74 : tw3(0) = tw1(0) : tw3(1) = -65
                     lineLi = ThisDrawing.ModelSpace.AddLine(tw2, tw3)
 
-                    ' Shifts the second depth label 3 units right of the first. tw1(0) is
-                    ' reset at the start of the next point.
+                    ' Shifts the second depth label 3 units right of the first. The shift is
+                    ' taken back out of tw1(0) afterwards.
                     tw1(0) = tw1(0) + 3
 
                     ZapOtmet1(h(njc) - НизТрубыG(njc), -75, 24, 0, ox55)
+                    tw1(0) = tw1(0) - 3
                 End If
             End If
 

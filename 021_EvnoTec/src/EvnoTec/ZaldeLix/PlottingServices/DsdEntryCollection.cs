@@ -101,10 +101,8 @@ namespace EvnoTec.ZaldeLix.PlottingServices
             AcPlDSDEntryCollection* p = GetImpObj();
             if (p != null)
             {
-                // The native destructor runs first and the raw memory is freed afterwards, in that
-                // order.
+                // The deleting destructor runs the native destructor and frees the raw memory too.
                 AcPlDSDEntryCollection_Deleting_Dtor(p);
-                operator_delete((void*)p);
             }
         }
 

@@ -198,6 +198,7 @@ internal partial class Module1
         *(int*)(((sbyte*)self) + 24) = 0;
         *(int*)(((sbyte*)self) + 32) = 0;
         *(int*)(((sbyte*)self) + 32 + 4) = 0;
+        *(int*)(((sbyte*)self) + 40) = 0;
         *(int*)(((sbyte*)self) + 44) = 0;
         *(int*)(((sbyte*)self) + 44 + 4) = 0;
         *(int*)(((sbyte*)self) + 44 + 8) = 0;

@@ -1146,14 +1146,10 @@ internal partial class Module1
             ZcDMMXMLAttribute* i_Source_iterator = _First;
             do
             {
-                // The four string fields are zeroed first so the setters below find no old buffer
-                // to free in uninitialised memory.
+                // The destination is a live attribute, so the setters below free its old string
+                // buffers before taking copies of the source's.
                 if (_Dest != i_Source_iterator)
                 {
-                    *(int*)_Dest = 0;
-                    *(int*)((byte*)_Dest + 8 - 4) = 0;
-                    *(int*)((byte*)_Dest + 8) = 0;
-                    *(int*)((byte*)_Dest + 8 + 4) = 0;
                     jdp(_Dest, (char*)(*(int*)i_Source_iterator));
                     jdr(_Dest, (char*)(*(int*)((byte*)i_Source_iterator + 8 - 4)));
                     jdt(_Dest, (char*)(*(int*)((byte*)i_Source_iterator + 8)));

@@ -193,7 +193,7 @@ Partial Public Class frmGeoPodocnova
         layerObj.color = ZWCAD.ZcColor.zcMagenta
         layerObj.Lineweight = ZWCAD.ZCAD_LWEIGHT.zcLnWt040
 
-        Dim Polyline As ZWCAD.ZcadPolyline
+        Dim Polyline
         Dim P_Layer As Object = ThisDrawing.Layers.Count
         Dim Prompt As Object
         Prompt = " "

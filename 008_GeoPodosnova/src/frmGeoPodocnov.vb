@@ -545,7 +545,7 @@ as3:
         layerObj.color = ZwCAD.ZcColor.zcMagenta
         layerObj.Lineweight = ZwCAD.ZCAD_LWEIGHT.zcLnWt040
 
-        Dim El As ZwCAD.ZcadPolyline
+        Dim El
         Dim Polilin
         Dim index_max
         Dim xx1() As Double

@@ -1121,7 +1121,7 @@ as3:
     Private Sub Button27_Click(sender As Object, e As EventArgs) Handles Button27.Click
 
         Me.Hide()
-        On Error Resume Next
+        On Error GoTo 1
 
         Dim ig As Integer
         Call Sloi_Active("KrasnyeOtmetki")

@@ -90,7 +90,12 @@ Partial Public Class frmSurf_ACAD
     Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
         Me.Hide()
         Prompt = vbCrLf & "Укажите точку маркера отметки   " & nac1 & ":"
-        T1 = ThisDrawing.Utility.GetPoint(, Prompt)
+        Try
+            T1 = ThisDrawing.Utility.GetPoint(, Prompt)
+        Catch
+            Me.Show()
+            Exit Sub
+        End Try
         Me.Button10.Enabled = True
         Me.Show()
         Me.TextBox11.Text = " "

@@ -1337,7 +1337,12 @@ Tovarish:
         Me.Hide()
 
         Prompt = vbCrLf & "Укажите точку маркера отметки   " & nac1 & ":"
-        T1 = ThisDrawing.Utility.GetPoint(, Prompt)
+        Try
+            T1 = ThisDrawing.Utility.GetPoint(, Prompt)
+        Catch
+            Me.Show()
+            Exit Sub
+        End Try
 
         Button10.Enabled = True
         Me.Show()

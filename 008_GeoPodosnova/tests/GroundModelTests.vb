@@ -197,12 +197,14 @@ Public Class GroundModelTests
     End Sub
 
     <Fact>
-    Public Sub CancellingTheFacePickBringsTheMarkerFormBack()
+    Public Sub CancellingTheFaceOrMarkerPickBringsTheMarkerFormBack()
         Dim dir = "", disk = ""
         Dim form = Podgot(dir, disk)
-        Press(form.Button1)
+        Press(form.Button30)
         Dim pick = OpenForm(Of frmSurf_ACAD)()
         Picking(Sub() Press(pick.Button12))
+        Assert.True(pick.Visible)
+        Picking(Sub() Press(pick.Button11))
         Assert.True(pick.Visible)
         Assert.Empty(Drawn("AcDbCircle"))
     End Sub

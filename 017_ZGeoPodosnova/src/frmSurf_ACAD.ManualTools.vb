@@ -268,7 +268,13 @@ L0:
 
     Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
         Me.Hide()
-        Prompt = vbCrLf & "Укажите точку маркера отметки   " & nac1 & ":" : T1 = ThisDrawing.Utility.GetPoint(, Prompt)
+        Prompt = vbCrLf & "Укажите точку маркера отметки   " & nac1 & ":"
+        Try
+            T1 = ThisDrawing.Utility.GetPoint(, Prompt)
+        Catch
+            Me.Show()
+            Exit Sub
+        End Try
 
         Button10.Enabled = True
         Me.Show()

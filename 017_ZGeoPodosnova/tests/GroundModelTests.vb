@@ -179,12 +179,14 @@ Public Class GroundModelTests
     End Sub
 
     <Fact>
-    Public Sub AHeightLabelOutsideTheRangeBringsTheMarkerFormBack()
+    Public Sub ACancelledMarkerOrAHeightLabelOutsideTheRangeBringsTheMarkerFormBack()
         Dim dir = "", disk = ""
         Dim form = Podgot(dir, disk)
         Press(form.Button30)
         Dim pick = OpenForm(Of frmSurf_ACAD)()
         Dim label = Drawing.Current.ModelSpace.AddText("900", New Double() {5, 5, 0}, 1)
+        Picking(Sub() Press(pick.Button11))
+        Assert.True(pick.Visible)
         Picking(Sub() Press(pick.Button11), "5,5")
         Assert.Equal({" Указанная отметка лежит за границей диапазона отметок. Запись не производится. Повторите!!!"},
                      Answering(Sub() Picking(Sub() Press(pick.Button10), CType(label, Entity).Handle)))

@@ -117,6 +117,7 @@ Public Class FrmAVTPOIT
         Dim M_T, i, hd As Object, j, i1, ssst As Integer
         Me.Hide()
         hd = 0
+        DataGridView7.Rows.Clear()
         For Each M_T In ThisDrawing.ModelSpace
             For j = 0 To DataGridView6.RowCount - 2
                 ' Only text entities whose layer matches a row's layer (cell 7) are collected.

@@ -73,13 +73,22 @@ Public Class FrmPoitTests
         Assert.Equal(1, form.ListBox1.Items.Count)
     End Sub
 
+    ''' <summary>
+    ''' A cancelled template point shows the label rules form again; the template's 16 labels are
+    ''' then listed once in Koord_nad.txt (Button37), however often the list is made.
+    ''' </summary>
     <Fact>
     Public Sub ACancelledTemplatePointShowsTheLabelRulesFormAgain()
-        NewFolder("avtpoit_cancel")
+        Dim dir = NewFolder("avtpoit_cancel")
         Dim form As New FrmAVTPOIT()
         form.Show()
         Console.SetIn(New StringReader("")) : form.Button1.PerformClick()
         Assert.True(form.Visible And form.Button1.Enabled)
+        Console.SetIn(New StringReader("1000,500")) : form.Button1.PerformClick()
+        form.Button36.PerformClick() : form.Button37.PerformClick() : form.Button37.PerformClick()
+        Dim lines = File.ReadAllLines(dir & "Koord_nad.txt")
+        Assert.Equal({"17", "S 1"}, {lines(0).Trim(), lines(1)})
+        Assert.Equal(1 + 16 * 3, lines.Length)
         form.Close()
     End Sub
 

@@ -239,10 +239,9 @@ Skip_tras:
                 ' two transitions.
                 If Radius(k) < 0.01 Then Uh = Alfa(k) Else Uh = Alfa(k) - LLokr(k) / Radius(k) * 180 / Pi
                 If LL1(k) = LL2(k) Then
-                    ' Integer division rounds Uh to a whole number before halving. For example,
-                    ' Alfa=30, LLokr=100, R=500 gives 0.2 rad = 11.46°, so Uh=18.54 and 19 \ 2 =
-                    ' 9.
-                    bt1(k) = Uh \ 2
+                    ' Equal transitions take half each. For example, Alfa=30, LLokr=100, R=500
+                    ' gives 0.2 rad = 11.46°, so Uh=18.54 and each takes 9.27°.
+                    bt1(k) = Uh / 2
                     bt2(k) = bt1(k)
                 Else
                     ' угол наклона первого прямого

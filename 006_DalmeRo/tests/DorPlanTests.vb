@@ -79,7 +79,7 @@ Public Class DorPlanTests
             Assert.Equal(dir & "D1_PlanTrass.dwg", CadHost.Drawing.Current.FullName)
             Dim t = Texts()
             Assert.Superset(New HashSet(Of String) From {"Н.тр ПК0+0.00", "K.тр ПК7+13.14", "ПК1", "ПК7", "ВУ_ 1", "ПК4+0.00",
-                "a=90°0'0.00""", "R=200.000", "L=50.00", "p=0.52", "t=24.99", "Т=200.52", "К=364.16"}, New HashSet(Of String)(t))
+                "a=90°0'0.00""", "R=200.000", "L=50.00", "p=0.52", "t=24.99", "Т=200.52", "К=364.16", "в=7°9'43.10"""}, New HashSet(Of String)(t))
         Finally
             form.Close()
         End Try

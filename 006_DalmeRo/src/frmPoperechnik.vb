@@ -831,10 +831,10 @@ Public Class frmPoperechnik
         N_pop = 0 : DLIna_c = 0 : Sym_Nac_pop = 0 : Sym_Vie_pop = 0
 
         ClearChertNull(5)
-        If CheckBox1.Capture = False Then
+        If CheckBox1.Checked = False Then
         Else
 
-            PrPov = 1
+            PrPov = 0
 
             For k = 1 To Sech_kol
                 For i = 1 To 50

@@ -198,6 +198,11 @@ Public Class PoperechnikTests
             Click(form.Button3)
             Assert.Equal({"ПК0+0.00", "ПК2+0.00", "ПК4+0.00", "ПК6+0.00", "ПК7+13.14"}, Texts().Where(Function(s) s.StartsWith("ПК")))
             Assert.Equal({" 1", " 0", "0.00", "11.76", "0.00"}, Drawn(Nothing, "AcDbText").Where(Function(e) CType(e.InsertionPoint, Double())(1) = -5 AndAlso CType(e.InsertionPoint, Double())(0) <= -415).Select(Function(e) e.TextString))
+            ' Checked for the listed stations, the sheet shows those alone.
+            TestKit.Kit.Pump(1000)
+            form.CheckBox1.Checked = True
+            Assert.Empty(Click(form.Button3))
+            Assert.Equal({"ПК0+0.00", "ПК7+13.14"}, Texts().Where(Function(s) s.StartsWith("ПК")))
         Finally
             form.Close() : CadHost.Drawing.Current.Close()
         End Try

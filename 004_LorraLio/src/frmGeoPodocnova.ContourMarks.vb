@@ -46,14 +46,14 @@ Partial Public Class frmGeoPodocnova
                 ' have no other Z.
                 If Vvv = 0 Then GoTo 1234
                 tw1(2) = Vvv
-                ' Each vertex gets a circle and, 0.5 to its right, a label with the text of
-                ' TextBox2.
+                ' Each vertex gets a circle and, 0.5 to its right, a label with the polyline's
+                ' elevation.
                 For A = 0 To Ver_P Step 2
                     tw1(0) = Coord(A)
                     tw1(1) = Coord(A + 1)
                     Circus = ThisDrawing.ModelSpace.AddCircle(tw1, 0.2)
                     Circus.Color = ZWCAD.ZCAD_COLOR.zcBlue
-                    Dim Qstr As String = Me.TextBox2.Text
+                    Dim Qstr As String = String.Format("{0:n2}", Vvv)
                     tw1(0) = tw1(0) + 0.5
                     QText = ThisDrawing.ModelSpace.AddText(Qstr, tw1, 0.5)
                     Kol_p_R = Kol_p_R + 1

@@ -252,7 +252,7 @@ m2:
                     Circus = ThisDrawing.ModelSpace.AddCircle(tw1, 0.2)
                     Circus.color = 5
 
-                    ispis = TextBox2.Text
+                    ispis = String.Format("{0:n2}", ElevationOb)
                     tw1(0) = tw1(0) + 0.5
 
                     QText = ThisDrawing.ModelSpace.AddText(ispis, tw1, 1.0)

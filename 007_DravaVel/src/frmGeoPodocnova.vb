@@ -238,7 +238,7 @@ Partial Public Class frmGeoPodocnova
                     tw1(1) = A(i + 1)
                     Circus = ThisDrawing.ModelSpace.AddCircle(tw1, 0.2)
                     Circus.color = 5
-                    TT = TextBox2.Text
+                    TT = String.Format("{0:n2}", r)
                     ' The label is shifted 0.5 along X so it does not cover the circle.
                     tw1(0) = tw1(0) + 0.5
                     QText = ThisDrawing.ModelSpace.AddText(TT, tw1, 0.5)

@@ -343,7 +343,7 @@ as3:
                     tw1(1) = xx1(i + 1)
                     Circus = ThisDrawing.ModelSpace.AddCircle(tw1, 0.2)
                     Circus.color = ZWCAD.ZCAD_COLOR.zcBlue
-                    Dim str As String = TextBox2.Text
+                    Dim str As String = String.Format("{0:n2}", otm4)
                     tw1(0) = tw1(0) + 0.5
                     QText = ThisDrawing.ModelSpace.AddText(str, tw1, 0.5)
                     kol_p_R = kol_p_R + 1

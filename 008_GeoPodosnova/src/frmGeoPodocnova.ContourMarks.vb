@@ -58,10 +58,10 @@ Partial Public Class frmGeoPodocnova
                     Circus = ThisDrawing.ModelSpace.AddCircle(tw1, 0.2)
                     Circus.color = ACAD_COLOR.acBlue
 
-                    Dim sss As String = TextBox2.Text
+                    Dim sss As String = String.Format("{0:n2}", v)
                     tw1(0) = tw1(0) + 0.5
-                    ' The label shows the elevation field's text, not the polyline's own
-                    ' elevation. It sits 0.5 to the right of a circle of radius 0.2.
+                    ' The label shows the polyline's own elevation. It sits 0.5 to the right of a
+                    ' circle of radius 0.2.
                     QText = ThisDrawing.ModelSpace.AddText(sss, tw1, 0.5)
                     Kol_p_R = Kol_p_R + 1
                 Next

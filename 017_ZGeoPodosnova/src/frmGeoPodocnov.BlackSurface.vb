@@ -206,7 +206,7 @@ Restore:
                     tw1(1) = coord(k + 1)
                     Circus = ThisDrawing.ModelSpace.AddCircle(tw1, 0.2)
                     Circus.color = ZCAD_COLOR.zcBlue
-                    Dim tex As String = TextBox2.Text
+                    Dim tex As String = String.Format("{0:n2}", Eleva)
                     tw1(0) = tw1(0) + 0.5
                     QText = ThisDrawing.ModelSpace.AddText(tex, tw1, 0.5)
                     Kol_p_R = Kol_p_R + 1

@@ -126,12 +126,17 @@ Public Class GroundModelTests
     End Sub
 
     <Fact>
-    Public Sub EveryVertexOfThePickedBlackContourIsMarked()
+    Public Sub EveryVertexOfTheBlackContoursOnThePickedLayerIsMarkedWithItsElevation()
         Dim dir = "", disk = ""
         Dim form = Podgot(dir, disk)
         Dim contour = Drawing.Current.ModelSpace.Add3DPoly(New Double() {0, 0, 100, 10, 0, 101, 10, 10, 102})
+        For Each h In {150, 152.5}
+            Dim flat = CType(Drawing.Current.ModelSpace.AddLightWeightPolyline(New Double() {h, 0, h, 5}), Entity)
+            flat.Elevation = h
+        Next
         Picking(Sub() Press(form.Button6), CType(contour, Entity).Handle)
-        Assert.Equal({"0,0,100", "10,0,101", "10,10,102"}, Marks("Извлечённые_отметки"))
+        Assert.Equal({"0,0,100", "10,0,101", "10,10,102", "150,0,150", "150,5,150", "152.5,0,152.5", "152.5,5,152.5"}, Marks("Извлечённые_отметки"))
+        Assert.Equal({"150.00", "150.00", "152.50", "152.50"}, Drawn("AcDbText", "Извлечённые_отметки").Select(Function(t) t.TextString))
     End Sub
 
     <Fact>
